@@ -1,0 +1,50 @@
+Imports BLL
+Imports Entity
+''' <summary>
+''' Pass-through for 26Q detail queries. Each call builds a new BLL_Detail26Q, so no state is kept
+''' between calls.
+''' </summary>
+Public Class CTRL_Detail26Q
+
+    Public Function GetDataMain(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
+
+        Dim obj As New BLL_Detail26Q
+        ' SqlStr and TableName are handed on unchanged, so the caller supplies the complete query
+        ' text.
+        Dim DS As DataSet = obj.GetDataMain(SqlStr, TableName, FYear, DatabaseName)
+        Return (DS)
+
+    End Function
+
+    Public Function GetData(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
+
+        Dim obj As New BLL_Detail26Q
+        Dim DS As DataSet = obj.GetData(SqlStr, TableName, FYear, DatabaseName)
+        Return (DS)
+
+    End Function
+
+End Class
+
+''' <summary>
+''' Uses the same business class, BLL_Detail26Q, as CTRL_Detail26Q, with the same arguments.
+''' </summary>
+Public Class CTRL_Detail27Q
+
+    Public Function GetDataMain(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
+
+        Dim obj As New BLL_Detail26Q
+        Dim DS As DataSet = obj.GetDataMain(SqlStr, TableName, FYear, DatabaseName)
+        Return (DS)
+
+    End Function
+
+    Public Function GetData(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
+
+        Dim obj As New BLL_Detail26Q
+        Dim DS As DataSet = obj.GetData(SqlStr, TableName, FYear, DatabaseName)
+        Return (DS)
+
+    End Function
+
+End Class

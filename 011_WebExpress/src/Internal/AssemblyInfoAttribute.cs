@@ -1,0 +1,11 @@
+using System;
+
+namespace WebExpress.Internal
+{
+    internal class AssemblyInfoAttribute : Attribute
+    {
+        public AssemblyInfoAttribute(string str)
+        {
+        }
+    }
+}

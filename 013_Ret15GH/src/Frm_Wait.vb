@@ -1,0 +1,3 @@
+Public Class Frm_Wait
+
+End Class

@@ -1,0 +1,7 @@
+namespace App.Resources
+{
+    class AssemblyInfoAttribute : System.Attribute
+    {
+        public AssemblyInfoAttribute(string str) { }
+    }
+}

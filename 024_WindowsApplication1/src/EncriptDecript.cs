@@ -1,0 +1,48 @@
+using System;
+using System.Text;
+using System.IO;
+using System.Security.Cryptography;
+
+namespace WindowsApplication1    
+{
+    public class EncriptDecript
+    {
+        private static byte[] webendscbytes;
+
+        public static string Decrypt(string cryptedString, string key)
+        {           
+            webendscbytes = Encoding.ASCII.GetBytes(key);
+
+            if (string.IsNullOrEmpty(cryptedString))
+            {
+                return " ";
+            }
+
+            DESCryptoServiceProvider key1 = new DESCryptoServiceProvider();
+            MemoryStream stream1 = new MemoryStream(Convert.FromBase64String(cryptedString));
+            CryptoStream stream2 = new CryptoStream(stream1, key1.CreateDecryptor(webendscbytes, webendscbytes), CryptoStreamMode.Read);
+            StreamReader reader1 = new StreamReader(stream2);
+            return reader1.ReadToEnd();
+        }
+
+        public static string Encrypt(string originalString, string key)
+        {
+            webendscbytes = Encoding.ASCII.GetBytes(key);
+
+            if (string.IsNullOrEmpty(originalString))
+            {
+               return " ";
+            }
+
+            DESCryptoServiceProvider key1 = new DESCryptoServiceProvider();
+            MemoryStream stream1 = new MemoryStream();
+            CryptoStream stream2 = new CryptoStream(stream1, key1.CreateEncryptor(webendscbytes, webendscbytes), CryptoStreamMode.Write);
+            StreamWriter writer1 = new StreamWriter(stream2);
+            writer1.Write(originalString);
+            writer1.Flush();
+            stream2.FlushFinalBlock();
+            writer1.Flush();
+            return Convert.ToBase64String(stream1.GetBuffer(), 0, (int)stream1.Length);
+        }
+    }
+}
