@@ -10,8 +10,9 @@ namespace IdentifyFramework
         {
             bool exit = false;
             // Takes the drive root from the system directory, e.g. "C:\Windows\system32" gives
-            // "C:\", then appends the fixed framework folder path.
-            string sysdir = Environment.SystemDirectory.Substring(0, 3) + @"Windows\Microsoft.NET\Framework";
+            // "C:\", then appends the fixed framework folder path. Mono on Linux has no system
+            // directory: there the root of the program's own path ("/") stands for the drive.
+            string sysdir = (Environment.SystemDirectory != "" ? Environment.SystemDirectory.Substring(0, 3) : Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory)) + @"Windows\Microsoft.NET\Framework";
             string[] directories = Directory.GetDirectories(sysdir);
             foreach (string d in directories)
             {

@@ -39,5 +39,26 @@ namespace ServiceUtility.Extensions
 
             return list;
         }
+
+        /// <summary>
+        /// The reverse of ToList: one column per public property of T, typed by the property, and
+        /// one row per item. A null value is stored as DBNull.
+        /// </summary>
+        public static DataTable ToDataTable<T>(this IEnumerable<T> items)
+        {
+            var table = new DataTable(typeof(T).Name);
+            var properties = typeof(T).GetProperties();
+            foreach (var prop in properties)
+            {
+                table.Columns.Add(prop.Name, Nullable.GetUnderlyingType(prop.PropertyType) ?? prop.PropertyType);
+            }
+
+            foreach (var item in items)
+            {
+                table.Rows.Add(properties.Select(p => p.GetValue(item) ?? DBNull.Value).ToArray());
+            }
+
+            return table;
+        }
     }
 }

@@ -1,0 +1,102 @@
+using System.Data;
+using System.Linq;
+using ServiceUtility.Services;
+using Xunit;
+
+namespace ServiceUtility.Tests
+{
+    public class ParseSalaryTests
+    {
+        private readonly SalaryService service = new SalaryService();
+
+        // An import sheet: rows 0-2 give each amount column's parent head, head and name; column 9
+        // holds the row's deduction limit text; data rows follow.
+        private static DataTable Sheet(string[][] heads, params string[][] rows)
+        {
+            var dt = new DataTable();
+            for (int c = 0; c < 10 + heads.Length; c++) dt.Columns.Add("c" + c);
+            for (int h = 0; h < 3; h++)
+                dt.Rows.Add(new object[10].Concat(heads.Select(x => (object)x[h])).ToArray());
+            foreach (var r in rows) dt.Rows.Add(new object[] { "" }.Concat(r).ToArray());
+            return dt;
+        }
+
+        private static readonly string[][] SalaryAnd80C =
+        {
+            new[] { "27", "37", "Basic Salary" },
+            new[] { "11", "172", "80C" },
+            new[] { "28", "96", "Special Allowance" },
+        };
+
+        private static DataRow Head(DataSet ds, string table, double serial, double head) =>
+            ds.Tables[table].Rows.Cast<DataRow>().Single(r => (double)r["AssesseeID"] == serial && (double)r["HeadId"] == head);
+
+        [Fact]
+        public void ParseSalary_MergesTheSheetIntoTheExistingEmployees()
+        {
+            var existing = new DataSet();
+            var mst = existing.Tables.Add("mstemployee");
+            mst.Columns.Add("SerialNo", typeof(double));
+            mst.Columns.Add("strPAN");
+            mst.Columns.Add("strEmpName");
+            mst.Rows.Add(5, "ABCPR1234K", "Asha Rao");
+
+            var sheet = Sheet(SalaryAnd80C,
+                new[] { "Asha Rao", "E01", "ABCPR1234K", "W", "", "", "15/08/1985", "ALL MONTHS", "80C = 150000", "50000", "20000", "" },
+                new[] { "Vikram Sen", "E02", "BCDPS2345L", "S", "", "", "01/01/1960", "ALL MONTHS", "", "90000", "", "5000" });
+
+            var result = service.ParseSalary(sheet, existing, 2024);
+
+            Assert.Empty(result.Tables["errors"].Rows);
+            var employees = result.Tables["mstemployee"].Rows.Cast<DataRow>().ToDictionary(r => (string)r["strEmpName"]);
+            Assert.Equal(5d, employees["Asha Rao"]["SerialNo"]);
+            Assert.Equal(6d, employees["Vikram Sen"]["SerialNo"]);
+            Assert.Equal("Y", employees["Vikram Sen"]["SeniorCitiz"]);
+            Assert.Equal(19600101d, employees["Vikram Sen"]["dtpDOB"]);
+            Assert.Equal(600000d, Head(result, "monthlyheads", 5, 37)["Tot"]);
+            Assert.Equal(1080000d, Head(result, "monthlyheads", 6, 37)["Tot"]);
+            Assert.Equal("E02", result.Tables["mstemployeeext"].Rows.Cast<DataRow>().Single(r => (double)r["SerialNo"] == 6)["EmployeeCode"]);
+        }
+
+        [Fact]
+        public void ParseSalary_CapsDeductionsAndNumbersCustomHeadsFrom401()
+        {
+            var sheet = Sheet(SalaryAnd80C,
+                new[] { "Asha Rao", "E01", "ABCPR1234K", "W", "", "", "", "ALL MONTHS", "150000", "50000", "20000", "3000" });
+
+            var result = service.ParseSalary(sheet, null, 2024);
+
+            // 12 x 20000 = 240000 claimed under 80C, of which 150000 is allowed.
+            var ded = Head(result, "monthlydedhead", 1, 172);
+            Assert.Equal(150000d, ded["Taxable"]);
+            Assert.Equal(240000d, ded["Tot"]);
+            var custom = result.Tables["customizehead"].Rows.Cast<DataRow>().Single();
+            Assert.Equal(401d, custom["HeadID"]);
+            Assert.Equal(96d, custom["ParentID"]);
+            Assert.Equal(36000d, Head(result, "monthlyheads", 1, 401)["Tot"]);
+        }
+
+        [Fact]
+        public void ParseSalary_ReportsBadCellsAndStoresNoRowAfterAnError()
+        {
+            var sheet = Sheet(SalaryAnd80C,
+                new[] { "Ravi Kumar", "E03", "CDEPK3456M", "G", "", "", "", "MAY", "", "40000", "1000", "" },
+                new[] { "Asha Rao", "E01", "", "x", "15/06/2024", "", "", "ALL MONTHS", "", "50000", "", "" },
+                new[] { "Vikram Sen", "E02", "BCDPS2345L", "S", "10/10/2024", "", "", "SEPTEMBER", "", "90000", "", "" });
+
+            var result = service.ParseSalary(sheet, null, 2024);
+
+            var errors = result.Tables["errors"].Rows.Cast<DataRow>()
+                .Select(r => $"{r["RowNumber"]} {r["ColumnNumber"]} {r["Message"]}").ToArray();
+            Assert.Equal(new[]
+            {
+                "4 L Please provide Limit for Deduction 80D", // no limit text in column J
+                "5 D Please Fill PAN.",
+                "5 E Invalid value in Employee Gender.",
+                "5 I Please select correct month",            // joined after 1 April
+                "6 I Please select correct month",            // September is before joining
+            }, errors);
+            Assert.Equal("Ravi Kumar", result.Tables["mstemployee"].Rows.Cast<DataRow>().Single()["strEmpName"]);
+        }
+    }
+}
