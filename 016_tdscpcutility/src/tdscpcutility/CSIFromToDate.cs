@@ -100,7 +100,7 @@ namespace tdscpcutility
                 AppSettings.isDebug = Convert.ToBoolean(0);
                 DialogResult msg = MessageBox.Show(error, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
-            OK.Visible = Convert.ToBoolean(0);
+            OK.Visible = Convert.ToBoolean(1);
         }
 
         /// <summary>
@@ -223,9 +223,9 @@ namespace tdscpcutility
             // This replaces the install path given to Start.
             file_installpath = Application.StartupPath;
 
-            // The dates go out as yyyy-MM-dd whatever the culture. AppSettings.lastError here
+            // The dates go out as dd.MM.yyyy, which Downloadcsi splits on dots. AppSettings.lastError here
             // carries the path given to Start as pfilepath.
-            if (cOnlineChallan.Downloadcsi(AppSettings.selectedSector, AppSettings.lastError, FromDateP1.Value.ToString("yyyy-MM-dd"), ToDateP1.Value.ToString("yyyy-MM-dd"), captcha))
+            if (cOnlineChallan.Downloadcsi(AppSettings.selectedSector, AppSettings.lastError, FromDateP1.Value.ToString("dd.MM.yyyy"), ToDateP1.Value.ToString("dd.MM.yyyy"), captcha))
             {
                 IsConfirmed = Convert.ToBoolean(1);
                 this.Close();

@@ -89,7 +89,7 @@ namespace tdscpcutility
                 // login post and the request pages. The captcha the user types is checked against
                 // the session cookies set here, so every later request must reuse this jar.
                 cookiejarqq = new CookieContainer();
-                jsButton = "https://www.tdscpc.gov.in/app/login.xhtml";
+                jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml");
 
                 http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
 
@@ -112,7 +112,7 @@ namespace tdscpcutility
                 pageSource = new System.IO.StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd();
 
 
-                jsButton = "https://www.tdscpc.gov.in/app/view-image.xhtml";
+                jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/view-image.xhtml");
                 http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
                 File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", ">>  passes getHttpWebRequest   <<  2");
                 if (proxyUrl.Trim() != "")
@@ -179,7 +179,7 @@ namespace tdscpcutility
             System.Net.ServicePointManager.ServerCertificateValidationCallback = (senderc, certc, chainc, sslPolicyErrorsc) => sslPolicyErrorsc == SslPolicyErrors.None;
 
             cookiejarqq = new CookieContainer();
-            jsButton = "https://www.tdscpc.gov.in/app/login.xhtml";
+            jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml");
 
             http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
 
@@ -196,7 +196,7 @@ namespace tdscpcutility
 
             pageSource = new System.IO.StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd();
 
-            jsButton = "https://www.tdscpc.gov.in/app/view-image.xhtml";
+            jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/view-image.xhtml");
             http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
             if (proxyUrl.Trim() != "")
             {
@@ -440,7 +440,7 @@ namespace tdscpcutility
                 // The portal user name is the user id and the TAN joined by a caret. For example,
                 // id "u1" with TAN "T9" gives "u1^T9".
                 string userTan = tracesUserId + "^" + tracesTan;
-                jsButton = "https://www.tdscpc.gov.in/app/login-submit.xhtml";
+                jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login-submit.xhtml");
                 http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
                 if (proxyUrl.Trim() != "")
                 {
@@ -476,7 +476,7 @@ namespace tdscpcutility
                 File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Login response url:" + ReferURI);
                 // Login counts as successful when the final URI is exactly the home page, or is
                 // any URI containing "home".
-                if (ReferURI != "https://www.tdscpc.gov.in/app/home.xhtml")
+                if (ReferURI != AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/home.xhtml"))
                 {
                     File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Login response url differs ");
                     if (!ReferURI.Contains("home"))
@@ -503,7 +503,7 @@ namespace tdscpcutility
             string outputFolder = AppSettings.outputFolder;
             Application.DoEvents();
             File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request page started ");
-            jsButton = "https://www.tdscpc.gov.in/app/request.xhtml";
+            jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/request.xhtml");
             http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
             if (proxyUrl.Trim() != "")
             {
@@ -525,7 +525,7 @@ namespace tdscpcutility
             File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request page parsing ");
             HtmlAgilityPack.HtmlDocument requestDocument = new HtmlAgilityPack.HtmlDocument();
             requestDocument.LoadHtml(pageSource);
-            jsButton = "https://www.tdscpc.gov.in/app/request.xhtml";
+            jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/request.xhtml");
             http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
             if (proxyUrl.Trim() != "")
             {
@@ -554,7 +554,7 @@ namespace tdscpcutility
             ReferURI = http_QqWebResp.ResponseUri.ToString();
             // Being redirected back to the login page means the portal no longer accepts this
             // session. The user has to refresh the captcha to start a new one.
-            if (ReferURI == "https://www.tdscpc.gov.in/app/login.xhtml")
+            if (ReferURI == AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml"))
             {
                 MessageBox.Show("Session expired. Please refresh the captcha and try again.");
                 return;

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
+using System.Drawing;
 using System.Net;
 using System.Net.Security;
 using System.Text;

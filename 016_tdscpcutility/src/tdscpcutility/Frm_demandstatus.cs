@@ -133,7 +133,7 @@ namespace tdscpcutility {
       // process-wide, so it also applies to every later request in the application.
       ServicePointManager.ServerCertificateValidationCallback = (ss, cert, chain, sslPolicyErrors) => sslPolicyErrors == SslPolicyErrors.None;
       this._cookie = new CookieContainer();
-      this._htmlFrmpan = @"https://www.tdscpc.gov.in/app/login.xhtml";
+      this._htmlFrmpan = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/login.xhtml");
       this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
       if (proxyip.Trim().Length > 0)
       this._httpWReq.Proxy = myproxy;
@@ -147,7 +147,7 @@ namespace tdscpcutility {
       this._httpWResp = (HttpWebResponse)this._httpWReq.GetResponse();
       StreamReader streamReader = new StreamReader(this._httpWResp.GetResponseStream());
       this._htmlFrmall = streamReader.ReadToEnd();
-      this._htmlFrmpan = @"https://www.tdscpc.gov.in/app/getcaptcha.pngx";
+      this._htmlFrmpan = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/getcaptcha.pngx");
       this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
       if (proxyip.Trim().Length > 0)
       this._httpWReq.Proxy = myproxy;
@@ -252,7 +252,7 @@ namespace tdscpcutility {
             // The userId form field is built as TAN, a hyphen, then the value read from the PAN
             // column.
             string value = this._tannumber + "-" + this._tanpassword;
-            this._htmlFrmpan = "https://www.tdscpc.gov.in/app/login.xhtml";
+            this._htmlFrmpan = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml");
             this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
             if (proxyip.Trim().Length > 0)
             this._httpWReq.Proxy = myproxy;
@@ -272,7 +272,7 @@ namespace tdscpcutility {
             this._XMLtanname = this._httpWResp.ResponseUri.ToString();
             // Success is detected only by the final response URI after redirects landing on the
             // home page. Any other landing page aborts the run and shows the Submit button again.
-            if (this._XMLtanname != "https://www.tdscpc.gov.in/app/home.xhtml") {
+            if (this._XMLtanname != AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/home.xhtml")) {
               MessageBox.Show("Sorry You entered Wrong captcha or may be wrong userid or password. \nPlease try another time!");
               this.progressBar1.Hide();
               this.btn_submit.Visible = true;
@@ -296,7 +296,7 @@ namespace tdscpcutility {
             this.progressBar1.Value = index;
             this.lbl_process.Text = "Processing... Form No.24Q (" + (index - 4) + ") " + this.cmb_qtr.Text;
             Application.DoEvents();
-            this._htmlFrmpan = "https://www.tdscpc.gov.in/app/tdscpc/TDS_Statement_Listing_24Q";
+            this._htmlFrmpan = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/tdscpc/TDS_Statement_Listing_24Q");
             this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
             if (proxyip.Trim().Length > 0)
             this._httpWReq.Proxy = myproxy;
@@ -318,7 +318,7 @@ namespace tdscpcutility {
             // An expired session shows up as a redirect back to the login page. Reloading the form
             // replaces the cookie container and fetches a new captcha, so the user must log in
             // again.
-            if (this._XMLtanname == "https://www.tdscpc.gov.in/app/login.xhtml") {
+            if (this._XMLtanname == AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml")) {
               MessageBox.Show("Your Session has been expired \nPlease Re-login and try again...!");
               this.Frm_demandstatus_Load(new object(), (EventArgs)null);
               return;
@@ -619,7 +619,7 @@ namespace tdscpcutility {
           // throws here and is caught, so that row is skipped too.
           int quarter = this.getquarter(viewrow.Cells[0].Value.ToString());
           if (quarter > 0) {
-            this._htmlFrmpan = @"https://www.tdscpc.gov.in/app/tdscpc/TDS_Statement_Upload_Status_Tab_24Q.xhtml?tab=view&tan=" + period_.Trim() + "&page=" + viewrow.Cells[2].Value.ToString().Trim() + "&pageid=" + quarter.ToString().Trim() + "&date=" + viewrow.Cells[1].Value.ToString().Trim() + "&period=" + period.Trim();
+            this._htmlFrmpan = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/tdscpc/TDS_Statement_Upload_Status_Tab_24Q.xhtml?tab=view&tan=" + period_.Trim() + "&page=" + viewrow.Cells[2].Value.ToString().Trim() + "&pageid=" + quarter.ToString().Trim() + "&date=" + viewrow.Cells[1].Value.ToString().Trim() + "&period=" + period.Trim());
             this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
               if (proxyip.Trim().Length > 0)
               this._httpWReq.Proxy = myproxy;
@@ -724,7 +724,7 @@ namespace tdscpcutility {
         }
       }
       ServicePointManager.Expect100Continue = false;
-      this._htmlFrmpan = @"https://www.tdscpc.gov.in/app/getcaptcha.pngx";
+      this._htmlFrmpan = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/getcaptcha.pngx");
       this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
       if (proxyip.Trim().Length > 0)
       this._httpWReq.Proxy = myproxy;

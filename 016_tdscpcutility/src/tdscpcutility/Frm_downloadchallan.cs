@@ -10,7 +10,6 @@ using System.IO;
 using System.Diagnostics;
 using System.Threading;
 using System.Data.SqlClient;
-using WatiN.Core;
 using System.Data.OleDb;
 using App.Resources;
 using IncTaxCalc;
@@ -159,7 +158,7 @@ namespace tdscpcutility
             {
 
                 // This GET comes before the POSTs so the server can set its session cookies first.
-                url = "https://tin.tin.nsdl.com/eTIS/login.xhtml";
+                url = AppSettings.PortalUrl("https://tin.tin.nsdl.com/eTIS/login.xhtml");
                 request = (HttpWebRequest)WebRequest.Create(url);
                 if (proxy.Trim().Length > 0)
                 {
@@ -174,7 +173,7 @@ namespace tdscpcutility
 
 
 
-                url = "https://tin.tin.nsdl.com/eTIS/login1.xhtml";
+                url = AppSettings.PortalUrl("https://tin.tin.nsdl.com/eTIS/login1.xhtml");
                 request = (HttpWebRequest)WebRequest.Create(url);
                 if (proxy.Trim().Length > 0)
                 {
@@ -200,7 +199,7 @@ namespace tdscpcutility
 
 
 
-                url = "https://tin.tin.nsdl.com/eTIS/login1.xhtml";
+                url = AppSettings.PortalUrl("https://tin.tin.nsdl.com/eTIS/login1.xhtml");
                 request = (HttpWebRequest)WebRequest.Create(url);
                 if (proxy.Trim().Length > 0)
                 {
@@ -228,7 +227,7 @@ namespace tdscpcutility
                 // The body of the last response is saved as challan.xlsx. File.Create overwrites
                 // any existing file of that name.
                 Stream sd = response.GetResponseStream();
-                string destPath = Path.Combine("D:\\PROJECTS14\\UTILITIES\\CPCTDSREGISTRATION\\DFA\\bin\\Debug", "challan.xlsx");
+                string destPath = Path.Combine(finalochallanpath, "challan.xlsx");
                 using (var output = File.Create(destPath))
                     CopyStream(sd, output);
             }

@@ -103,7 +103,7 @@ namespace tdscpcutility
                     postData = "";
                     System.GC.WaitForPendingFinalizers();
                     iLoop = iLoop + 1;
-                    String sURL = "https://www.tdscpc.gov.in/app/tapsn/tancaptchaimg.xhtml";
+                    String sURL = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/tapsn/tancaptchaimg.xhtml");
                     request = (HttpWebRequest)HttpWebRequest.Create(sURL);
                     if (proxyName.Trim().Length > 0)
                     {
@@ -115,7 +115,7 @@ namespace tdscpcutility
                     // This first response is only fetched for its session cookies; its body is not
                     // read.
                     response = (HttpWebResponse)request.GetResponse();
-                    sURL = "https://www.tdscpc.gov.in/app/tapsn/NSDL_TAN_Correction_Intermediatory1.xhtml";
+                    sURL = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/tapsn/NSDL_TAN_Correction_Intermediatory1.xhtml");
                     request = (HttpWebRequest)HttpWebRequest.Create(sURL);
                     if (proxyName.Trim().Length > 0)
                     {
@@ -281,7 +281,7 @@ namespace tdscpcutility
                     {
                         //for first URLauthentication
                         ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12 | SecurityProtocolType.Tls11 | SecurityProtocolType.Tls;
-                        URLAuthentication = "https://www.tdscpc.gov.in/app/tapsn/NSDL_TAN_Correction_Intermediatory1.xhtml";
+                        URLAuthentication = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/tapsn/NSDL_TAN_Correction_Intermediatory1.xhtml");
                         request = (HttpWebRequest)WebRequest.Create(URLAuthentication);
                         if (proxyName.Trim().Length > 0)
                         {
@@ -315,7 +315,7 @@ namespace tdscpcutility
                     //for IntermediaryAuthentication 
                     ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12 | SecurityProtocolType.Tls11 | SecurityProtocolType.Tls;
 
-                    String sIntermediaryAuthentication = "https://www.tdscpc.gov.in/app/tapsn/NSDL_TAN_Correction_Intermediatory1.xhtml";
+                    String sIntermediaryAuthentication = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/tapsn/NSDL_TAN_Correction_Intermediatory1.xhtml");
                     request  = (HttpWebRequest)WebRequest.Create(sIntermediaryAuthentication);
                     if (proxyName.Trim().Length > 0)
                     {

@@ -253,7 +253,7 @@ namespace tdscpcutility
                 System.Net.ServicePointManager.ServerCertificateValidationCallback = (sender, certificate, chain, sslPolicyErrors) => sslPolicyErrors == SslPolicyErrors.None;
                 cookies = new CookieContainer();
 
-                url = "https://incometaxindiaefiling.gov.in/e-Filing/UserLogin/LoginHome.html";
+                url = AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-Filing/UserLogin/LoginHome.html");
                 request = (HttpWebRequest)WebRequest.Create(url);
                 if (proxyaddress.Trim().Length > 0)
                 {
@@ -266,7 +266,7 @@ namespace tdscpcutility
                 response = (HttpWebResponse)request.GetResponse();
                 responseFromServer = new StreamReader(response.GetResponseStream()).ReadToEnd();
 
-                url = "https://incometaxindiaefiling.gov.in/e-FilingGS/Services/DynamicCaptchaImgServlet1";
+                url = AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-FilingGS/Services/DynamicCaptchaImgServlet1");
 
                 request = (HttpWebRequest)WebRequest.Create(url);
                 if (proxyaddress.Trim().Length > 0)
@@ -1079,7 +1079,7 @@ namespace tdscpcutility
 
                     // The user id and key are joined with '^' for the "a" field of the login post.
                     String siCaptcha1 = userid + "^" + key;
-                    url = "https://incometaxindiaefiling.gov.in/e-FilingGS/Services/TANPANStatusSearchHistoryAction.do";
+                    url = AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-FilingGS/Services/TANPANStatusSearchHistoryAction.do");
 
                     request = (HttpWebRequest)WebRequest.Create(url);
                     if (proxyaddress.Trim().Length > 0)
@@ -1109,7 +1109,7 @@ namespace tdscpcutility
                     // A successful captcha and login is judged only by the final redirect URL
                     // matching this exact address. Any other landing page is treated as a rejected
                     // captcha.
-                    if (responseFromServerurl != "https://incometaxindiaefiling.gov.in/e-FilingGS/Services/TANPANStatusSearchHistoryAction.do?actionParam=tanPanStatusSearch")
+                    if (responseFromServerurl != AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-FilingGS/Services/TANPANStatusSearchHistoryAction.do?actionParam=tanPanStatusSearch"))
                     {
                         DialogResult dg = MessageBox.Show("Captcha Image is Invalid !!! Kindly try again. Process is being stopped");
                         loadData();
@@ -1146,7 +1146,7 @@ namespace tdscpcutility
                         txtpanno = dgvpanvalidation.Rows[0].Cells[0].Value.ToString().Trim();
                         lblrecnoinlist.Visible = true;
                         Application.DoEvents();
-                        url = "https://incometaxindiaefiling.gov.in/e-FilingGS/Services/PanStatusSearchHistoryAction.do";
+                        url = AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-FilingGS/Services/PanStatusSearchHistoryAction.do");
                         request = (HttpWebRequest)WebRequest.Create(url);
                         if (proxyaddress.Trim().Length > 0)
                         {
@@ -1166,7 +1166,7 @@ namespace tdscpcutility
                         HtmlAgilityPack.HtmlDocument doc1 = new HtmlAgilityPack.HtmlDocument();
                         doc1.LoadHtml(responseFromServer);
 
-                        url = "https://incometaxindiaefiling.gov.in/e-FilingGS/Services/PanStatusSearchHistoryAction.do";
+                        url = AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-FilingGS/Services/PanStatusSearchHistoryAction.do");
                         request = (HttpWebRequest)WebRequest.Create(url);
                         if (proxyaddress.Trim().Length > 0)
                         {
@@ -1197,7 +1197,7 @@ namespace tdscpcutility
 
                         // The portal sends an expired session back to the login home page. That
                         // redirect is the only session check made here.
-                        if (responseFromServerurl == "https://incometaxindiaefiling.gov.in/e-Filing/UserLogin/LoginHome.html")
+                        if (responseFromServerurl == AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-Filing/UserLogin/LoginHome.html"))
                         {
                             DialogResult dg = MessageBox.Show("Session expired !!! Kindly try again. Process is being stopped");
                             loadData();
