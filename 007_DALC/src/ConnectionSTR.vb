@@ -28,7 +28,7 @@ Public Class ConnectionSTR
         If DALC_GlobalVar.ConnectionType = 0 Then
             connString = "Provider=Microsoft.Jet.OLEDB.4.0;user id=admin;Jet OLEDB:Database Password=<access-db-password>;Data Source=" + Application.StartupPath + "\" + CompanyYear + "\" + databaseName
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
-            Dim dbName As String = "" + databaseName : Dim uid As String = "root" : Dim pwd As String = "<mysql-password>"
+            Dim dbName As String = "" + databaseName : Dim uid As String = "root" : Dim pwd As String = "YOUR_DB_PASSWORD"
             ' Server name and port are read again from the config files on every call. The
             ' connection timeout is 300 seconds.
             connString = "Server= " & getServerName() & ";Port=" & Getportno() & ";Database=" + dbName + ";UID=" + uid + ";Password=" + pwd + ";max pool size = 1000;Connection Timeout=300"
@@ -44,7 +44,7 @@ Public Class ConnectionSTR
         If DALC_GlobalVar.ConnectionType = 0 Then
             connString = "Provider=Microsoft.Jet.OLEDB.4.0;user id=admin;Jet OLEDB:Database Password=<access-db-password>;Data Source=" + Application.StartupPath + "\" + CompanyYear + "\" + databaseName
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
-            Dim dbName As String = "" + databaseName : Dim uid As String = "root" : Dim pwd As String = "<mysql-password>"
+            Dim dbName As String = "" + databaseName : Dim uid As String = "root" : Dim pwd As String = "YOUR_DB_PASSWORD"
             connString = "Server= " & getServerName() & ";Port=" & Getportno() & ";Database=" + dbName + ";UID=" + uid + ";Password=" + pwd + ";max pool size = 1000;Connection Timeout=990"
         End If
         Return connString
@@ -60,7 +60,7 @@ Public Class ConnectionSTR
             If DALC_GlobalVar.ConnectionType = 0 Then
                 connString = "Provider=Microsoft.Jet.OLEDB.4.0;user id=admin;Jet OLEDB:Database Password=<access-db-password>;Data Source=" + Application.StartupPath + "\" + databaseName
             ElseIf DALC_GlobalVar.ConnectionType = 1 Then
-                Dim dbName As String = "TdsMain" : Dim uid As String = "root" : Dim pwd As String = "<mysql-password>"
+                Dim dbName As String = "TdsMain" : Dim uid As String = "root" : Dim pwd As String = "YOUR_DB_PASSWORD"
                 If databaseName.ToUpper() = "defaultdb".ToUpper Then
                     dbName = databaseName
                 End If
@@ -104,8 +104,8 @@ Public Class ConnectionSTR
     ''' </summary>
     Public Sub CreateBlankXmlFiles()
         Try
-            If Not (File.Exists(My.Application.Info.DirectoryPath & "\config\config.xml")) Then
-                Dim sw As StreamWriter = File.CreateText(My.Application.Info.DirectoryPath & "\config\config.xml")
+            If Not (File.Exists(My.Application.Info.DirectoryPath & "\Config\Config.xml")) Then
+                Dim sw As StreamWriter = File.CreateText(My.Application.Info.DirectoryPath & "\Config\Config.xml")
                 Dim sXML As String = "<?xml version=""1.0"" encoding=""utf-8"" ?><TDSConfig><DatabaseType></DatabaseType><ConnectionString1></ConnectionString1><ConnectionString2></ConnectionString2><ConnectionString3></ConnectionString3><UserName></UserName><PassWord></PassWord><ServerName></ServerName></TDSConfig>"
                 sw.Write(sXML)
                 sw.Close()

@@ -8,14 +8,14 @@ Imports ExtExpress.DBTransactionAccess
 ''' </summary>
 Public Class DALC_Commuted_pension
 
-    Dim obj_DBTransactionAccess As ExtExpress.DBTransactionAccess
-    Dim obj_DBTransactionMySQL As ExtExpress.DBTransactionMySQL
+    Dim obj_DBTransactionAccess As DBTransactionAccess
+    Dim obj_DBTransactionMySQL As DBTransactionMySQL
 
-    Dim obj_DALC_mstCompany As New ExtExpress.DALC.DALC_mstCompany
+    Dim obj_DALC_mstCompany As New DALC_mstCompany
     Dim strSQL As String
     Public Function InsertCommuted_pension(ByVal FYear As Integer, ByVal alist_Commuted_pension As ArrayList, ByVal DatabaseName As String) As Boolean
-        obj_DBTransactionAccess = New ExtExpress.DBTransactionAccess
-        obj_DBTransactionMySQL = New ExtExpress.DBTransactionMySQL
+        obj_DBTransactionAccess = New DBTransactionAccess
+        obj_DBTransactionMySQL = New DBTransactionMySQL
         If ConnectionType = 0 Then
             Try
                 ' Every element must be an Entity.Commuted_pension. A failed cast is swallowed and

@@ -19,7 +19,7 @@ Public Class DALC_CompanyType
             objHash.Add("CompanyType", strSQL)
             Dim ds As New DataSet
             If ConnectionType = 0 Then
-                Dim obj_DBTransactionAccess As New ExtExpress.DBTransactionAccess
+                Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds = obj_DBTransactionAccess.GetDataTDSMain(objHash, DatabaseComp)
             ElseIf ConnectionType = 1 Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL

@@ -66,13 +66,13 @@ Public Class DALC_DataBaseSetup
 
         If FileName.Contains("xml") Then
 
-            _FilePath = System.AppDomain.CurrentDomain.BaseDirectory + "Liveupdate\" & FileName
+            _FilePath = System.AppDomain.CurrentDomain.BaseDirectory + "LiveUpdate\" & FileName
         Else
-            _FilePath = System.AppDomain.CurrentDomain.BaseDirectory + "Liveupdate\Renvelin\" & FileName
+            _FilePath = System.AppDomain.CurrentDomain.BaseDirectory + "LiveUpdate\Renvelin\" & FileName
 
         End If
 
-        Dim _FileFolder As String = If(FileName.Contains("xml"), System.AppDomain.CurrentDomain.BaseDirectory + "Liveupdate", System.AppDomain.CurrentDomain.BaseDirectory + "Liveupdate\Renvelin")
+        Dim _FileFolder As String = If(FileName.Contains("xml"), System.AppDomain.CurrentDomain.BaseDirectory + "LiveUpdate", System.AppDomain.CurrentDomain.BaseDirectory + "LiveUpdate\Renvelin")
 
         If IsInsideFolder(_FileFolder, _FilePath) AndAlso System.IO.File.Exists(_FilePath) Then
 

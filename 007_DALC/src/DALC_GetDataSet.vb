@@ -128,14 +128,14 @@ Public Class DALC_GetDataSet
             If DALC_GlobalVar.ConnectionType = 0 Then
                 Dim objDb As New DBTransactionAccess
                 If DatabaseName.Trim.ToUpper = "TDSMain.mdb".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB.mdb".ToUpper Then
-                    dsData = objDb.GetDataTDSMain(hstData, DatabaseName)
+                    dsData = objDb.GetDataTDSMain(New Hashtable(QueStr), DatabaseName)
                 Else
                     dsData = objDb.GetDataTDSAll(QueStr, FYear, DatabaseName)
                 End If
             ElseIf DALC_GlobalVar.ConnectionType = 1 Then
                 Dim objDB As New DBTransactionMySQL
                 If DatabaseName.Trim.ToUpper = "TDSMain".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB".ToUpper Then
-                    dsData = objDB.GetDataTDSMain(hstData, DatabaseName)
+                    dsData = objDB.GetDataTDSMain(New Hashtable(QueStr), DatabaseName)
                 Else
                     dsData = objDB.GetDataSet_ALL(QueStr, FYear, DatabaseName)
                 End If
@@ -156,14 +156,14 @@ Public Class DALC_GetDataSet
             If DALC_GlobalVar.ConnectionType = 0 Then
                 Dim objDb As New DBTransactionAccess
                 If DatabaseName.Trim.ToUpper = "TDSMain.mdb".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB.mdb".ToUpper Then
-                    dsData = objDb.GetDataTDSMain(hstData, DatabaseName)
+                    dsData = objDb.GetDataTDSMain(New Hashtable(QueStr), DatabaseName)
                 Else
                     dsData = objDb.GetDataTDSAB(QueStr, FYear, DatabaseName)
                 End If
             ElseIf DALC_GlobalVar.ConnectionType = 1 Then
                 Dim objDB As New DBTransactionMySQL
                 If DatabaseName.Trim.ToUpper = "TDSMain".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB".ToUpper Then
-                    dsData = objDB.GetDataTDSMain(hstData, DatabaseName)
+                    dsData = objDB.GetDataTDSMain(New Hashtable(QueStr), DatabaseName)
                 Else
                     dsData = objDB.GetDataTDSAB(QueStr, FYear, DatabaseName)
                 End If

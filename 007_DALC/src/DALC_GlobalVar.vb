@@ -4,6 +4,12 @@ Public Class DALC_GlobalVar
 
     Private Shared PVT_connectionType
 
+    ''' <summary>The values of ConnectionType: 0 = Access (Jet, OleDb), 1 = MySQL.</summary>
+    Public Enum ConType
+        MSAccess = 0
+        MySQL = 1
+    End Enum
+
     Public Shared Property ConnectionType() As Integer
         Get
             Return PVT_connectionType

@@ -14,7 +14,7 @@ Public Class DALC_MedicalInAbroad
         obj_DBTransactionAccess = New DBTransactionAccess()
         obj_DBTransactionMySQL = New DBTransactionMySQL()
         Dim obj_MedicalInAbroad As MedicalInAbroad
-        If ConnectionType = ConnType.MSAccess_CTDS Then
+        If ConnectionType = ConType.MSAccess Then
             Try
                 ' Each item must be a MedicalInAbroad. A cast or insert failure ends the loop
                 ' silently, and rows already inserted stay.
@@ -29,7 +29,7 @@ Public Class DALC_MedicalInAbroad
             Catch ex As Exception
 
             End Try
-        ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_Item As Object In alist_MedicalInAbroad
                     Dim Sqllist As New ArrayList
@@ -45,13 +45,13 @@ Public Class DALC_MedicalInAbroad
     End Function
     Public Function DeleteMedicalInAbroad(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 ' Access reads #...# literals as month/day/year, hence the MM/dd/yyyy format. Rows
                 ' are matched on employee and start date only, so every head for that period goes.
                 strSQL = "delete from MedicalInAbroad where AssesseeId=" & EmployeeID & " and AStartDate=#" + AYearFrom.ToString("MM/dd/yyyy") + "#"
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL()
                 ' Compares the first four characters of StartDate with the year after FYear. For
                 ' example, FYear 2023 matches a StartDate beginning "2024".
@@ -68,14 +68,14 @@ Public Class DALC_MedicalInAbroad
         Dim ht As New Hashtable
         Try
             Dim ds As New DataSet
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ' Access filters on employee and start date only. The MySQL query below also
                 ' filters on HeadId.
                 strSQL = "Select * from MedicalInAbroad where AssesseeId=" & EmployeeID & " and AStartDate=#" + AYearFrom.ToString("MM/dd/yyyy") + "# "
                 ht.Add("MedicalInAbroad", strSQL)
                 ds = obj_DBTransactionAccess.GetDataTDS(ht, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL()
                 ' StartDate may equal either GetDateNumber result: one from the Date, one from its
                 ' MM/dd/yyyy text.

@@ -14,7 +14,7 @@ Public Class DALC_MedicalInIndia
         obj_DBTransactionAccess = New DBTransactionAccess()
         obj_DBTransactionMySQL = New DBTransactionMySQL()
         Dim obj_MedicalInIndia As MedicalInIndia
-        If ConnectionType = ConnType.MSAccess_CTDS Then
+        If ConnectionType = ConType.MSAccess Then
             Try
                 ' Each item must be a MedicalInIndia. The first cast or insert failure stops the
                 ' loop silently, and earlier rows stay inserted.
@@ -29,7 +29,7 @@ Public Class DALC_MedicalInIndia
             Catch ex As Exception
 
             End Try
-        ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_Item As Object In alist_MedicalInIndia
                     Dim Sqllist As New ArrayList
@@ -45,14 +45,14 @@ Public Class DALC_MedicalInIndia
     End Function
     Public Function DeleteMedicalInIndia(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 ' Access reads #...# literals as month/day/year, hence the MM/dd/yyyy format. The
                 ' match is on employee and start date only, so all heads for that period are
                 ' removed.
                 strSQL = "delete from MedicalInIndia where AssesseeId=" & EmployeeID & " and AStartDate=#" + AYearFrom.ToString("MM/dd/yyyy") + "#"
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL()
                 ' The first four characters of StartDate must equal FYear + 1. For example, FYear
                 ' 2023 removes rows whose StartDate begins "2024".
@@ -69,14 +69,14 @@ Public Class DALC_MedicalInIndia
         Dim ht As New Hashtable
         Try
             Dim ds As New DataSet
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ' Access filters on employee and start date only. The MySQL query below adds a
                 ' HeadId condition.
                 strSQL = "Select * from MedicalInIndia where AssesseeId=" & EmployeeID & " and AStartDate=#" + AYearFrom.ToString("MM/dd/yyyy") + "# "
                 ht.Add("MedicalInIndia", strSQL)
                 ds = obj_DBTransactionAccess.GetDataTDS(ht, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL()
                 ' StartDate may equal either GetDateNumber result: one from the Date, one from its
                 ' MM/dd/yyyy text.

@@ -16,10 +16,10 @@ Public Class DALC_Ministry
             strSQL = "select * from Ministry"
             ht.Add("Ministry", strSQL)
             Dim ds As New DataSet
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds = obj_DBTransactionAccess.GetDataTDSMain(ht, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL
                 ds = obj_DBTransactionMySql.GetDataTDSMain(ht, DatabaseName)
             End If

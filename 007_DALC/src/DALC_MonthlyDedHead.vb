@@ -19,13 +19,13 @@ Public Class DALC_MonthlyDedHead
         Dim ht As New Hashtable
         Try
             Dim ds As New DataSet
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ' Both backends run this same statement.
                 strSQL = "Select * from MonthlyDedHead where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID
                 ht.Add("MonthlyDedHead", strSQL)
                 ds = obj_DBTransactionAccess.GetDataTDS(ht, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL
                 strSQL = "Select * from MonthlyDedHead where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID
                 ht.Add("MonthlyDedHead", strSQL)
@@ -52,7 +52,7 @@ Public Class DALC_MonthlyDedHead
         obj_DBTransactionMySQL = New DBTransactionMySQL()
 
         Dim obj_LeaveIncashment As MonthlyDedHead
-        If ConnectionType = ConnType.MSAccess_CTDS Then
+        If ConnectionType = ConType.MSAccess Then
             Try
                 ' Items must be MonthlyDedHead. The first cast or insert failure stops the loop
                 ' without notice, leaving earlier rows inserted.
@@ -67,7 +67,7 @@ Public Class DALC_MonthlyDedHead
             Catch ex As Exception
 
             End Try
-        ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_Item As Object In alist_MonthlyDedHead
                     Dim Sqllist As New ArrayList
@@ -84,13 +84,13 @@ Public Class DALC_MonthlyDedHead
     Public Function DeleteMonthlyDedHead(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal ParentID As Integer, _
                                           ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 ' Removes every row for this employee and head, with no date condition. MySQL
                 ' receives the same text.
                 strSQL = "delete  from MonthlyDedHead where assesseeid=" & EmployeeID & " and headid=" & HeadID
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 strSQL = "delete  from MonthlyDedHead where assesseeid=" & EmployeeID & " and headid=" & HeadID
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL
                 Return obj_DBTransactionMySql.DeleteQueryTDS(strSQL, FYear, DatabaseName)

@@ -20,10 +20,10 @@ Public Class DALC_MonthlyHeads
             strSQL = "Select * from MonthlyHeads where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID
             ht.Add("MonthlyHeads", strSQL)
             Dim ds As New DataSet
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds = obj_DBTransactionAccess.GetDataTDS(ht, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ds = obj_DBTransactionMySQL.GetDataTDS(ht, FYear, DatabaseName)
             End If
@@ -49,7 +49,7 @@ Public Class DALC_MonthlyHeads
 
 
         Dim obj_MonthlyHeads As MonthlyHeads
-        If ConnectionType = ConnType.MSAccess_CTDS Then
+        If ConnectionType = ConType.MSAccess Then
             Try
                 ' Items must be MonthlyHeads. The first cast or insert failure stops the loop, and
                 ' earlier rows stay inserted.
@@ -63,7 +63,7 @@ Public Class DALC_MonthlyHeads
             Catch ex As Exception
 
             End Try
-        ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_Item As Object In alist_MonthlyHeads
                     Dim Sqllist As New ArrayList
@@ -83,10 +83,10 @@ Public Class DALC_MonthlyHeads
         Try
             ' No date condition: every row for the employee and head is removed.
             strSQL = "delete from MonthlyHeads where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID
-            If ConnectionType = ConnType.MSAccess_CTDS Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnType.MySQL_CTDS Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 Return obj_DBTransactionMySQL.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If

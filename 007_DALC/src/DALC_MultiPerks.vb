@@ -20,7 +20,7 @@ Public Class DALC_MultiPerks
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySql = New DBTransactionMySQL
         Dim obj_MultiPerks As Entity.MultiPerks
-        If ConnectionType = ConnectionTypeEnum.MSSQL Then
+        If ConnectionType = ConType.MSAccess Then
             Try
                 For Each item As Object In alist_MultiPerks
                     Dim alist As New ArrayList
@@ -31,7 +31,7 @@ Public Class DALC_MultiPerks
             Catch ex As Exception
 
             End Try
-        ElseIf ConnectionType = ConnectionTypeEnum.MySQL Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Try
                 For Each item As Object In alist_MultiPerks
                     Dim alist As New ArrayList
@@ -47,13 +47,13 @@ Public Class DALC_MultiPerks
 
     Public Function DeleteMultiPerks(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
-            If ConnectionType = ConnectionTypeEnum.MSSQL Then
+            If ConnectionType = ConType.MSAccess Then
                 ' Matches on the calendar year of AYearFrom. For example, an AYearFrom of 1 Apr
                 ' 2024 deletes rows whose astartdate falls in 2024.
                 strSQL = "delete from MultiPerks where AssesseeId=" & EmployeeID & " and HeadId = " & HeadID & " and year(astartdate) =" & Year(AYearFrom) & ""
                 Dim objDBTransactionAccess As New DBTransactionAccess
                 Return objDBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnectionTypeEnum.MySQL Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim objDBTransactionMySql As New DBTransactionMySQL
                 ' Matches on the first four characters of aStartDate equal to FYear + 1. For
                 ' example, FYear 2023 matches start dates beginning with 2024.
@@ -67,7 +67,7 @@ Public Class DALC_MultiPerks
 
     ''' <summary>
     ''' The result holds a single inner ArrayList of MultiPerks entities, so callers read element 0.
-    ''' If ConnectionType is neither MSSQL nor MySQL, DS has no tables. Tables(0) then throws, and
+    ''' If ConnectionType is neither Access nor MySQL, DS has no tables. Tables(0) then throws, and
     ''' the outer list comes back empty.
     ''' </summary>
     Public Function GetDataMultiPerks(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As ArrayList
@@ -76,12 +76,12 @@ Public Class DALC_MultiPerks
         Dim hstbl As New Hashtable
         Try
             Dim DS As New DataSet
-            If ConnectionType = ConnectionTypeEnum.MSSQL Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim objDBTransactionAccess As New DBTransactionAccess
                 strSQL = "Select * from MultiPerks where AssesseeId=" & EmployeeID & " and headId=" & HeadID & " and year(aStartdate) = " & Year(AYearFrom) & ""
                 hstbl.Add("MultiPerks", strSQL)
                 DS = objDBTransactionAccess.GetDataTDS(hstbl, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnectionTypeEnum.MySQL Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim objDBTransactionMySql As New DBTransactionMySQL
                 strSQL = "Select * from  MultiPerks where Assesseeid=" & EmployeeID & " and left(aStartDate,4)= " & FYear + 1 & "  and HeadId=" & HeadID & ""
                 hstbl.Add("MultiPerks", strSQL)

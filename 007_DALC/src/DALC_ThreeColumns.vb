@@ -13,7 +13,7 @@ Public Class DALC_ThreeColumns
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
         Dim obj_ThreeColumns As ThreeColumns
-        If ConnectionType = ConnectionTypeEnum.Access Then
+        If ConnectionType = ConType.MSAccess Then
             Try
                 ' Records are inserted one at a time. An element that is not a ThreeColumns, or a
                 ' failing insert, ends the loop, and later records are not written.
@@ -27,7 +27,7 @@ Public Class DALC_ThreeColumns
             Catch ex As Exception
 
             End Try
-        ElseIf ConnectionType = ConnectionTypeEnum.MySQL Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Try
                 For Each obj As Object In alist_ThreeColumns
                     Dim alist_Record As New ArrayList
@@ -43,14 +43,14 @@ Public Class DALC_ThreeColumns
 
     Public Function DeleteThreeColumns(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
-            If ConnectionType = ConnectionTypeEnum.Access Then
+            If ConnectionType = ConType.MSAccess Then
                 ' The row is matched on the calendar year after FYear, so FYear 2023 deletes rows
                 ' whose StartDate falls in 2024. The read query instead takes its year from
                 ' AYearFrom.
                 strSQL = "delete from ThreeColumns where AssesseeId=" & EmployeeID & " and Year(StartDate)=" & FYear + 1 & " and HeadId=" & HeadID
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 DeleteThreeColumns = obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf ConnectionType = ConnectionTypeEnum.MySQL Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ' MySQL compares the first four characters of StartDate, its year, with FYear + 1,
                 ' mirroring the Access filter.
@@ -68,12 +68,12 @@ Public Class DALC_ThreeColumns
         obj_mstCompany = New DALC_mstCompany
         Try
             Dim ds As New DataSet
-            If ConnectionType = ConnectionTypeEnum.Access Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 strSQL = "Select * from ThreeColumns where AssesseeId=" & EmployeeID & " and year(StartDate)=" & Year(AYearFrom) & " and HeadId=" & HeadID
                 htOut.Add("ThreeColumns", strSQL)
                 ds = obj_DBTransactionAccess.GetDataTDS((htOut), FYear, DatabaseName)
-            ElseIf ConnectionType = ConnectionTypeEnum.MySQL Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 strSQL = "Select * from  ThreeColumns where Assesseeid=" & EmployeeID & " and left(StartDate,4) =" & Year(AYearFrom) & " and HeadId=" & HeadID & ""
                 htOut.Add("ThreeColumns", strSQL)

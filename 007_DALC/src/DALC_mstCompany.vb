@@ -28,10 +28,10 @@ Public Class DALC_mstCompany
             Dim ds As DataSet = New DataSet()
             ' If ConnectionType is neither value, ds stays an empty DataSet, and both lookups
             ' below find no table.
-            If ConnectionType = GlobalEnums.enumConnectionType.DataAccess Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As DBTransactionAccess = New DBTransactionAccess()
                 ds = obj_DBTransactionAccess.GetDataTDSMain(collections, DatabaseName)
-            ElseIf ConnectionType = GlobalEnums.enumConnectionType.MySQL Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As DBTransactionMySQL = New DBTransactionMySQL()
                 ds = obj_DBTransactionMySQL.GetDataTDSMain(collections, DatabaseName)
             End If
@@ -86,10 +86,10 @@ Public Class DALC_mstCompany
             collections.Add("mstCompany", strSQL)
 
             Dim ds As DataSet = New DataSet()
-            If ConnectionType = GlobalEnums.enumConnectionType.DataAccess Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As DBTransactionAccess = New DBTransactionAccess()
                 ds = obj_DBTransactionAccess.GetDataTDSMain(collections, DatabaseName)
-            ElseIf ConnectionType = GlobalEnums.enumConnectionType.MySQL Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As DBTransactionMySQL = New DBTransactionMySQL()
                 ds = obj_DBTransactionMySQL.GetDataTDSMain(collections, DatabaseName)
             End If
@@ -115,7 +115,7 @@ Public Class DALC_mstCompany
         ID = GetCompanyMaxID(DatabaseName) 'generate new id for master entry
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
-        If ConnectionType = GlobalEnums.enumConnectionType.DataAccess Then        ''here it is decide to save in mysql or dataaccess
+        If ConnectionType = ConType.MSAccess Then        ''here it is decide to save in mysql or dataaccess
 
             Dim objmastCompany As Entity.mstCompany
             Try
@@ -148,7 +148,7 @@ Public Class DALC_mstCompany
             Catch ex As Exception
                 RetVal = False
             End Try
-        ElseIf ConnectionType = GlobalEnums.enumConnectionType.MySQL Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Dim objmastCompany As Entity.mstCompany
             Try
                 For Each objItem As Object In alist_mstCompany
@@ -185,7 +185,7 @@ Public Class DALC_mstCompany
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
         Dim RetVal As Boolean = True
-        If ConnectionType = GlobalEnums.enumConnectionType.DataAccess Then        ''here it is decide to save in mysql or dataaccess
+        If ConnectionType = ConType.MSAccess Then        ''here it is decide to save in mysql or dataaccess
             Dim objmastCompany As Entity.mstCompany
             Try
                 For Each objItem As Object In alist_mstCompany
@@ -216,7 +216,7 @@ Public Class DALC_mstCompany
                 RetVal = False
             End Try
 
-        ElseIf ConnectionType = GlobalEnums.enumConnectionType.MySQL Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Dim objmastCompany As Entity.mstCompany
             Try
                 For Each objItem As Object In alist_mstCompany

@@ -2,7 +2,6 @@ Imports System.Data.SqlClient
 Imports System.Data.OleDb
 
 Imports System.Text
-Imports Entity = Entity
 Imports Oracle.ManagedDataAccess.Client
 Imports System.Data
 Imports MySql.Data.MySqlClient

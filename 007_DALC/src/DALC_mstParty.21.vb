@@ -144,6 +144,20 @@ Partial Public Class DALC_mstParty
 
 
     ''' <summary>
+    ''' The non-resident mapping above, read from a tds_27partymaster DataRow.
+    ''' </summary>
+    Public Function Get27SectionDescription_Briradex(ByVal dr As DataRow) As String
+        Dim objPartyMasetr As New Entity.GST_Push27PartyMaster
+        objPartyMasetr.Section = dr("Section").ToString
+        objPartyMasetr.PAN = dr("PAN").ToString
+        objPartyMasetr.CertificateNo = dr("CertificateNo").ToString
+        objPartyMasetr.Rate = Val(dr("Rate").ToString)
+        objPartyMasetr.Nature_Of_Remittance = dr("Nature_Of_Remittance").ToString
+        objPartyMasetr.Is195PaymentToNonResidentRent = dr("Is195PaymentToNonResidentRent").ToString
+        Return Get27SectionDescription(objPartyMasetr)
+    End Function
+
+    ''' <summary>
     ''' Same mapping, read from a DataRow with Section, CertificateNo, Rate and
     ''' Sec194C/Sec194I/Sec194J columns. Each section also accepts its alternative codes.
     ''' </summary>

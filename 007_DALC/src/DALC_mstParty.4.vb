@@ -324,8 +324,5 @@ Partial Public Class DALC_mstParty
         Return hs_Errors
     End Function
 
-    Private Shared Function SqlText(ByVal value As Object) As String
-        Return MySqlHelper.EscapeString(Convert.ToString(value))
-    End Function
 
 End Class

@@ -109,6 +109,43 @@ Partial Public Class DALC_mstParty
         Return hs
     End Function
 
+    ''' <summary>
+    ''' Imports the distinct staging employees of one TAN and year (FormType "24" or "24 Deductee")
+    ''' into mstEmployee through DALC_mstEmployee: a PAN already on file is skipped, a valid new
+    ''' one is inserted, and an invalid one is returned, its PAN mapped to the first error found.
+    ''' </summary>
+    Public Function InsertEmployee_Briradex(ByVal DatabaseName As String, ByVal Tan As String, ByVal FYear As String, ByVal FormType As String) As Hashtable
+        Dim hs As New Hashtable
+        Try
+            LoadEmployee(DatabaseName, FYear)
+            Dim objDALC_mstEmployee As New DALC_mstEmployee
+            Dim dsStaging As DataSet = LoadStagingDistinctParty(Tan, FYear, FormType)
+            Dim hsDone As New Hashtable
+            For Each dr As DataRow In dsStaging.Tables(0).Rows
+                Dim strPAN As String = dr("PAN").ToString.Trim
+                If hsDone.ContainsKey(strPAN) OrElse dsEmployee.Tables("mstEmployee").Select("strPAN='" & Replace(strPAN, "'", "''") & "'").Length > 0 Then Continue For
+                hsDone.Add(strPAN, Nothing)
+                Dim errors As String = ValidateDataEmployee(dr, DatabaseName)
+                If Not String.IsNullOrEmpty(errors) Then
+                    hs.Add(strPAN, errors)
+                Else
+                    Dim objEmployee As New Entity.mstEmployee
+                    objEmployee.strEmpName = dr("EmployeeName").ToString.Trim
+                    objEmployee.EmpDisplayName = objEmployee.strEmpName
+                    objEmployee.strPAN = strPAN
+                    If dr.Table.Columns.Contains("DOJ") Then
+                        objEmployee.dtpDOJ = objEmployee.GetNumberDate(Val(dr("DOJ").ToString))
+                        objEmployee.dtpDOL = objEmployee.GetNumberDate(Val(dr("DOL").ToString))
+                    End If
+                    objDALC_mstEmployee.InsertmstEmployee(CInt(FYear), New ArrayList From {objEmployee}, New ArrayList, DatabaseName)
+                End If
+            Next
+        Catch ex As Exception
+            CreateLogStaging("InsertEmployee_Briradex ::: Exception =" & ex.Message & " ::: " + DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
+        End Try
+        Return hs
+    End Function
+
 
     ''' <summary>
     ''' Returns the rows that failed, as ID, Error, DocumentNo and FYear. sbIds receives every

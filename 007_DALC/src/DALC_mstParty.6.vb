@@ -248,8 +248,5 @@ Partial Public Class DALC_mstParty
         Return MySqlHelper.EscapeString(Convert.ToString(value))
     End Function
 
-    Private Shared Function SqlNumber(ByVal value As Object) As String
-        Return Convert.ToDecimal(value).ToString(System.Globalization.CultureInfo.InvariantCulture)
-    End Function
 #End Region
 End Class

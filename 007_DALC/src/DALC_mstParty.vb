@@ -59,7 +59,7 @@ Partial Public Class DALC_mstParty
         Dim myenumerator_mstPartyExt As IEnumerator = alist_mstPartyExt.GetEnumerator()
 
         ' Connection types other than Access and MySql insert nothing and still return True.
-        If DALC_GlobalVar.ConnectionType = eConnectionType.Access Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
 
             Try
                 While myenumerator_mstParty.MoveNext()
@@ -90,7 +90,7 @@ Partial Public Class DALC_mstParty
                 bln_ReturnValue = False
             End Try
 
-        ElseIf DALC_GlobalVar.ConnectionType = eConnectionType.MySql Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
 
             Try
                 While myenumerator_mstParty.MoveNext()

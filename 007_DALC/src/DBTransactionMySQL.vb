@@ -173,27 +173,27 @@ Public Class DBTransactionMySQL
             cmd.Connection = connStatging
             cmd.CommandText = "InsertFromStaging"
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Parameters.Add("arg_CompName", DatabaseName)
-            cmd.Parameters.Add("arg_DeducteeCode", objPartyMasetr.DeducteeCode.Trim)
-            cmd.Parameters.Add("arg_DeducteeName", objPartyMasetr.DeducteeName)
-            cmd.Parameters.Add("arg_Section", objPartyMasetr.Section)
-            cmd.Parameters.Add("arg_PAN", objPartyMasetr.PAN)
-            cmd.Parameters.Add("arg_DocumentNo", objPartyMasetr.DocumentNo)
-            cmd.Parameters.Add("arg_Reason", IIf(objPartyMasetr.CertificateNo.Trim.Length > 0 AndAlso objPartyMasetr.Reason.Trim.Length = 0, "A", objPartyMasetr.Reason.Trim))
-            cmd.Parameters.Add("arg_CertificateNo", objPartyMasetr.CertificateNo.Trim)
-            cmd.Parameters.Add("arg_PaymentAmount", objPartyMasetr.PaymentAmount)
-            cmd.Parameters.Add("arg_PaymentDate", objPartyMasetr.PaymentDate)
-            cmd.Parameters.Add("arg_Rate", objPartyMasetr.Rate)
-            cmd.Parameters.Add("arg_TDS", objPartyMasetr.TDS)
-            cmd.Parameters.Add("arg_Surcharge", objPartyMasetr.Surcharge)
-            cmd.Parameters.Add("arg_Cess", objPartyMasetr.Cess)
-            cmd.Parameters.Add("arg_TotalDeductedAmt", objPartyMasetr.TotalDeductedAmt)
-            cmd.Parameters.Add("arg_IsModified", objPartyMasetr.IsModified)
-            cmd.Parameters.Add("arg_VendorID", objPartyMasetr.VendorID)
-            cmd.Parameters.Add("arg_Description", Desc)
-            cmd.Parameters.Add("arg_PartyId", PartyId)
-            cmd.Parameters.Add("arg_PartyIdWithSection", PartyIdWithSection)
-            cmd.Parameters.Add("arg_SectionTaxRate", SectionTaxRate)
+            cmd.Parameters.AddWithValue("arg_CompName", DatabaseName)
+            cmd.Parameters.AddWithValue("arg_DeducteeCode", objPartyMasetr.DeducteeCode.Trim)
+            cmd.Parameters.AddWithValue("arg_DeducteeName", objPartyMasetr.DeducteeName)
+            cmd.Parameters.AddWithValue("arg_Section", objPartyMasetr.Section)
+            cmd.Parameters.AddWithValue("arg_PAN", objPartyMasetr.PAN)
+            cmd.Parameters.AddWithValue("arg_DocumentNo", objPartyMasetr.DocumentNo)
+            cmd.Parameters.AddWithValue("arg_Reason", IIf(objPartyMasetr.CertificateNo.Trim.Length > 0 AndAlso objPartyMasetr.Reason.Trim.Length = 0, "A", objPartyMasetr.Reason.Trim))
+            cmd.Parameters.AddWithValue("arg_CertificateNo", objPartyMasetr.CertificateNo.Trim)
+            cmd.Parameters.AddWithValue("arg_PaymentAmount", objPartyMasetr.PaymentAmount)
+            cmd.Parameters.AddWithValue("arg_PaymentDate", objPartyMasetr.PaymentDate)
+            cmd.Parameters.AddWithValue("arg_Rate", objPartyMasetr.Rate)
+            cmd.Parameters.AddWithValue("arg_TDS", objPartyMasetr.TDS)
+            cmd.Parameters.AddWithValue("arg_Surcharge", objPartyMasetr.Surcharge)
+            cmd.Parameters.AddWithValue("arg_Cess", objPartyMasetr.Cess)
+            cmd.Parameters.AddWithValue("arg_TotalDeductedAmt", objPartyMasetr.TotalDeductedAmt)
+            cmd.Parameters.AddWithValue("arg_IsModified", objPartyMasetr.IsModified)
+            cmd.Parameters.AddWithValue("arg_VendorID", objPartyMasetr.VendorID)
+            cmd.Parameters.AddWithValue("arg_Description", Desc)
+            cmd.Parameters.AddWithValue("arg_PartyId", PartyId)
+            cmd.Parameters.AddWithValue("arg_PartyIdWithSection", PartyIdWithSection)
+            cmd.Parameters.AddWithValue("arg_SectionTaxRate", SectionTaxRate)
             QryStr = "Parameter :'" & DatabaseName & "','" & objPartyMasetr.DeducteeCode & "','" & objPartyMasetr.DeducteeName & "','" & objPartyMasetr.Section & "','" & objPartyMasetr.PAN & "','" & objPartyMasetr.DocumentNo & "','" & objPartyMasetr.Reason & "','" _
               & objPartyMasetr.CertificateNo & "'," & objPartyMasetr.PaymentAmount & "," _
               & objPartyMasetr.PaymentDate & "," & objPartyMasetr.Rate & "," & objPartyMasetr.TDS & "," _
@@ -305,46 +305,46 @@ Public Class DBTransactionMySQL
             cmd.Connection = connStatging
             cmd.CommandText = "InsertFrom27Staging"
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Parameters.Add("arg_CompName", DatabaseName)
-            cmd.Parameters.Add("arg_DeducteeCode", objPartyMasetr.DeducteeCode)
-            cmd.Parameters.Add("arg_DeducteeName", objPartyMasetr.DeducteeName)
-            cmd.Parameters.Add("arg_Section", objPartyMasetr.Section)
-            cmd.Parameters.Add("arg_PAN", objPartyMasetr.PAN)
-            cmd.Parameters.Add("arg_DocumentNo", objPartyMasetr.DocumentNo)
-            cmd.Parameters.Add("arg_Reason", IIf(objPartyMasetr.CertificateNo.Trim.Length > 0 AndAlso objPartyMasetr.Reason.Trim.Length = 0, "A", objPartyMasetr.Reason.Trim))
-            cmd.Parameters.Add("arg_CertificateNo", objPartyMasetr.CertificateNo.Trim)
-            cmd.Parameters.Add("arg_PaymentAmount", objPartyMasetr.PaymentAmount)
-            cmd.Parameters.Add("arg_PaymentDate", objPartyMasetr.PaymentDate)
-            cmd.Parameters.Add("arg_Rate", objPartyMasetr.Rate)
-            cmd.Parameters.Add("arg_TDS", objPartyMasetr.TDS)
-            cmd.Parameters.Add("arg_Surcharge", objPartyMasetr.Surcharge)
-            cmd.Parameters.Add("arg_Cess", objPartyMasetr.Cess)
-            cmd.Parameters.Add("arg_TotalDeductedAmt", objPartyMasetr.TotalDeductedAmt)
-            cmd.Parameters.Add("arg_GrossingUpIndicator", objPartyMasetr.GrossingUpIndicator)
-            cmd.Parameters.Add("arg_Nature_Of_Remittance", objPartyMasetr.Nature_Of_Remittance)
-            cmd.Parameters.Add("arg_TDS_as_per_IT_Act_and_DTAA", objPartyMasetr.TDS_as_per_IT_Act_and_DTAA)
-            cmd.Parameters.Add("arg_Unique_ackno_of_the_form_15CA", objPartyMasetr.Unique_ackno_of_the_form_15CA)
-            cmd.Parameters.Add("arg_Flat_Door_Block_No", objPartyMasetr.Flat_Door_Block_No)
-            cmd.Parameters.Add("arg_Name_of_Premises", objPartyMasetr.Name_of_Premises)
-            cmd.Parameters.Add("arg_Road_Street_Lane", objPartyMasetr.Road_Street_Lane)
-            cmd.Parameters.Add("arg_Area_Locality", objPartyMasetr.Area_Locality)
-            cmd.Parameters.Add("arg_Town_District_City", objPartyMasetr.Town_District_City)
-            cmd.Parameters.Add("arg_State", objPartyMasetr.State)
-            cmd.Parameters.Add("arg_Country_to_which_remittance_is_made", objPartyMasetr.Country_to_which_remittance_is_made.ToUpper)
-            cmd.Parameters.Add("arg_PIN", objPartyMasetr.PIN)
-            cmd.Parameters.Add("arg_EmailId", objPartyMasetr.EmailId)
-            cmd.Parameters.Add("arg_Contact_No", objPartyMasetr.Contact_No)
-            cmd.Parameters.Add("arg_Tax_Identification_No_Unique_Identification_No", objPartyMasetr.Tax_Identification_No_Unique_Identification_No)
-            cmd.Parameters.Add("arg_IsModified", objPartyMasetr.IsModified)
-            cmd.Parameters.Add("arg_VendorID", objPartyMasetr.VendorID)
-            cmd.Parameters.Add("arg_Description", Desc)
-            cmd.Parameters.Add("arg_PartyId", PartyId)
-            cmd.Parameters.Add("arg_PartyIdWithSection", PartyIdWithSection)
-            cmd.Parameters.Add("arg_Quarter", GetQuarter(objPartyMasetr.PaymentDate, objPartyMasetr.Fyear))
-            cmd.Parameters.Add("arg_SectionTaxRate", SectionTaxRate)
-            cmd.Parameters.Add("arg_CompId", CompId)
-            cmd.Parameters.Add("arg_FYear", FYear)
-            cmd.Parameters.Add("arg_ChallanDetails", objPartyMasetr.ChallanDetails)
+            cmd.Parameters.AddWithValue("arg_CompName", DatabaseName)
+            cmd.Parameters.AddWithValue("arg_DeducteeCode", objPartyMasetr.DeducteeCode)
+            cmd.Parameters.AddWithValue("arg_DeducteeName", objPartyMasetr.DeducteeName)
+            cmd.Parameters.AddWithValue("arg_Section", objPartyMasetr.Section)
+            cmd.Parameters.AddWithValue("arg_PAN", objPartyMasetr.PAN)
+            cmd.Parameters.AddWithValue("arg_DocumentNo", objPartyMasetr.DocumentNo)
+            cmd.Parameters.AddWithValue("arg_Reason", IIf(objPartyMasetr.CertificateNo.Trim.Length > 0 AndAlso objPartyMasetr.Reason.Trim.Length = 0, "A", objPartyMasetr.Reason.Trim))
+            cmd.Parameters.AddWithValue("arg_CertificateNo", objPartyMasetr.CertificateNo.Trim)
+            cmd.Parameters.AddWithValue("arg_PaymentAmount", objPartyMasetr.PaymentAmount)
+            cmd.Parameters.AddWithValue("arg_PaymentDate", objPartyMasetr.PaymentDate)
+            cmd.Parameters.AddWithValue("arg_Rate", objPartyMasetr.Rate)
+            cmd.Parameters.AddWithValue("arg_TDS", objPartyMasetr.TDS)
+            cmd.Parameters.AddWithValue("arg_Surcharge", objPartyMasetr.Surcharge)
+            cmd.Parameters.AddWithValue("arg_Cess", objPartyMasetr.Cess)
+            cmd.Parameters.AddWithValue("arg_TotalDeductedAmt", objPartyMasetr.TotalDeductedAmt)
+            cmd.Parameters.AddWithValue("arg_GrossingUpIndicator", objPartyMasetr.GrossingUpIndicator)
+            cmd.Parameters.AddWithValue("arg_Nature_Of_Remittance", objPartyMasetr.Nature_Of_Remittance)
+            cmd.Parameters.AddWithValue("arg_TDS_as_per_IT_Act_and_DTAA", objPartyMasetr.TDS_as_per_IT_Act_and_DTAA)
+            cmd.Parameters.AddWithValue("arg_Unique_ackno_of_the_form_15CA", objPartyMasetr.Unique_ackno_of_the_form_15CA)
+            cmd.Parameters.AddWithValue("arg_Flat_Door_Block_No", objPartyMasetr.Flat_Door_Block_No)
+            cmd.Parameters.AddWithValue("arg_Name_of_Premises", objPartyMasetr.Name_of_Premises)
+            cmd.Parameters.AddWithValue("arg_Road_Street_Lane", objPartyMasetr.Road_Street_Lane)
+            cmd.Parameters.AddWithValue("arg_Area_Locality", objPartyMasetr.Area_Locality)
+            cmd.Parameters.AddWithValue("arg_Town_District_City", objPartyMasetr.Town_District_City)
+            cmd.Parameters.AddWithValue("arg_State", objPartyMasetr.State)
+            cmd.Parameters.AddWithValue("arg_Country_to_which_remittance_is_made", objPartyMasetr.Country_to_which_remittance_is_made.ToUpper)
+            cmd.Parameters.AddWithValue("arg_PIN", objPartyMasetr.PIN)
+            cmd.Parameters.AddWithValue("arg_EmailId", objPartyMasetr.EmailId)
+            cmd.Parameters.AddWithValue("arg_Contact_No", objPartyMasetr.Contact_No)
+            cmd.Parameters.AddWithValue("arg_Tax_Identification_No_Unique_Identification_No", objPartyMasetr.Tax_Identification_No_Unique_Identification_No)
+            cmd.Parameters.AddWithValue("arg_IsModified", objPartyMasetr.IsModified)
+            cmd.Parameters.AddWithValue("arg_VendorID", objPartyMasetr.VendorID)
+            cmd.Parameters.AddWithValue("arg_Description", Desc)
+            cmd.Parameters.AddWithValue("arg_PartyId", PartyId)
+            cmd.Parameters.AddWithValue("arg_PartyIdWithSection", PartyIdWithSection)
+            cmd.Parameters.AddWithValue("arg_Quarter", GetQuarter(objPartyMasetr.PaymentDate, objPartyMasetr.Fyear))
+            cmd.Parameters.AddWithValue("arg_SectionTaxRate", SectionTaxRate)
+            cmd.Parameters.AddWithValue("arg_CompId", CompId)
+            cmd.Parameters.AddWithValue("arg_FYear", FYear)
+            cmd.Parameters.AddWithValue("arg_ChallanDetails", objPartyMasetr.ChallanDetails)
             QryStr = ""
             QryStr = QryStr & DatabaseName & ","
             QryStr = QryStr & objPartyMasetr.DeducteeCode & ","
@@ -488,31 +488,31 @@ Public Class DBTransactionMySQL
             cmd.Connection = connStatging
             cmd.CommandText = "InsertFrom28Staging"
             cmd.CommandType = CommandType.StoredProcedure
-            cmd.Parameters.Add("arg_CompName", DatabaseName)
-            cmd.Parameters.Add("arg_CollecteeCode", objPartyMasetr.CollecteeCode)
-            cmd.Parameters.Add("arg_CollecteeName", objPartyMasetr.CollecteeName)
-            cmd.Parameters.Add("arg_Section", objPartyMasetr.Section)
-            cmd.Parameters.Add("arg_PAN", objPartyMasetr.PAN)
-            cmd.Parameters.Add("arg_DocumentNo", objPartyMasetr.DocumentNo)
-            cmd.Parameters.Add("arg_Reason", IIf(objPartyMasetr.CertificateNo.Trim.Length > 0 AndAlso objPartyMasetr.Reason.Trim.Length = 0, "A", objPartyMasetr.Reason.Trim))
-            cmd.Parameters.Add("arg_CertificateNo", objPartyMasetr.CertificateNo.Trim)
-            cmd.Parameters.Add("arg_CollectAmount", objPartyMasetr.CollectAmount)
-            cmd.Parameters.Add("arg_CollectDate", objPartyMasetr.CollectDate)
-            cmd.Parameters.Add("arg_Rate", objPartyMasetr.Rate)
-            cmd.Parameters.Add("arg_TCS", objPartyMasetr.TCS)
-            cmd.Parameters.Add("arg_Surcharge", objPartyMasetr.Surcharge)
-            cmd.Parameters.Add("arg_Cess", objPartyMasetr.Cess)
-            cmd.Parameters.Add("arg_TotalCollectedAmt", objPartyMasetr.TotalCollectedAmt)
-            cmd.Parameters.Add("arg_GrossingUpIndicator", objPartyMasetr.GrossingUpIndicator)
-            cmd.Parameters.Add("arg_Is_Collectee_NonResident", objPartyMasetr.Is_Collectee_NonResident)
-            cmd.Parameters.Add("arg_Is_Permanent_Establishment_in_India", objPartyMasetr.Is_Permanent_Establishment_in_India)
-            cmd.Parameters.Add("arg_IsModified", objPartyMasetr.IsModified)
-            cmd.Parameters.Add("arg_VendorID", objPartyMasetr.VendorID)
-            cmd.Parameters.Add("arg_Description", Desc)
-            cmd.Parameters.Add("arg_PartyId", PartyId)
-            cmd.Parameters.Add("arg_PartyIdWithSection", PartyIdWithSection)
-            cmd.Parameters.Add("arg_Quarter", GetQuarter(objPartyMasetr.CollectDate, objPartyMasetr.Fyear))
-            cmd.Parameters.Add("arg_SectionTaxRate", SectionTaxRate)
+            cmd.Parameters.AddWithValue("arg_CompName", DatabaseName)
+            cmd.Parameters.AddWithValue("arg_CollecteeCode", objPartyMasetr.CollecteeCode)
+            cmd.Parameters.AddWithValue("arg_CollecteeName", objPartyMasetr.CollecteeName)
+            cmd.Parameters.AddWithValue("arg_Section", objPartyMasetr.Section)
+            cmd.Parameters.AddWithValue("arg_PAN", objPartyMasetr.PAN)
+            cmd.Parameters.AddWithValue("arg_DocumentNo", objPartyMasetr.DocumentNo)
+            cmd.Parameters.AddWithValue("arg_Reason", IIf(objPartyMasetr.CertificateNo.Trim.Length > 0 AndAlso objPartyMasetr.Reason.Trim.Length = 0, "A", objPartyMasetr.Reason.Trim))
+            cmd.Parameters.AddWithValue("arg_CertificateNo", objPartyMasetr.CertificateNo.Trim)
+            cmd.Parameters.AddWithValue("arg_CollectAmount", objPartyMasetr.CollectAmount)
+            cmd.Parameters.AddWithValue("arg_CollectDate", objPartyMasetr.CollectDate)
+            cmd.Parameters.AddWithValue("arg_Rate", objPartyMasetr.Rate)
+            cmd.Parameters.AddWithValue("arg_TCS", objPartyMasetr.TCS)
+            cmd.Parameters.AddWithValue("arg_Surcharge", objPartyMasetr.Surcharge)
+            cmd.Parameters.AddWithValue("arg_Cess", objPartyMasetr.Cess)
+            cmd.Parameters.AddWithValue("arg_TotalCollectedAmt", objPartyMasetr.TotalCollectedAmt)
+            cmd.Parameters.AddWithValue("arg_GrossingUpIndicator", objPartyMasetr.GrossingUpIndicator)
+            cmd.Parameters.AddWithValue("arg_Is_Collectee_NonResident", objPartyMasetr.Is_Collectee_NonResident)
+            cmd.Parameters.AddWithValue("arg_Is_Permanent_Establishment_in_India", objPartyMasetr.Is_Permanent_Establishment_in_India)
+            cmd.Parameters.AddWithValue("arg_IsModified", objPartyMasetr.IsModified)
+            cmd.Parameters.AddWithValue("arg_VendorID", objPartyMasetr.VendorID)
+            cmd.Parameters.AddWithValue("arg_Description", Desc)
+            cmd.Parameters.AddWithValue("arg_PartyId", PartyId)
+            cmd.Parameters.AddWithValue("arg_PartyIdWithSection", PartyIdWithSection)
+            cmd.Parameters.AddWithValue("arg_Quarter", GetQuarter(objPartyMasetr.CollectDate, objPartyMasetr.Fyear))
+            cmd.Parameters.AddWithValue("arg_SectionTaxRate", SectionTaxRate)
             QryStr = "Parameter :'" & DatabaseName & "','" & objPartyMasetr.CollecteeCode & "','" & objPartyMasetr.CollecteeName & "','" & objPartyMasetr.Section & "','" & objPartyMasetr.PAN & "','" & objPartyMasetr.DocumentNo & "','" & objPartyMasetr.Reason & "','" _
               & objPartyMasetr.CertificateNo & "'," & objPartyMasetr.CollectAmount & "," _
               & objPartyMasetr.CollectDate & "," & objPartyMasetr.Rate & "," & objPartyMasetr.TCS & "," _
@@ -1439,15 +1439,15 @@ tag:        If conn.State = ConnectionState.Closed Then
 
                     If objEntity.CurrObjOleDataType = OleDb.OleDbType.Date Or objEntity.CurrObjMySQLDataType = MySql.Data.MySqlClient.MySqlDbType.Date Then
                         lIntDate = dalcCompany.GetDateNumber(lObjVal)
-                        cmd.Parameters.Add("?" & objEntity.GetObjName(), lIntDate)
+                        cmd.Parameters.AddWithValue("?" & objEntity.GetObjName(), lIntDate)
 
                     Else
                         If objEntity.GetObjName().ToString() = "Dec" Then
 
-                            cmd.Parameters.Add("?Decc", lObjVal)
+                            cmd.Parameters.AddWithValue("?Decc", lObjVal)
                         Else
 
-                            cmd.Parameters.Add("?" & objEntity.GetObjName(), lObjVal)
+                            cmd.Parameters.AddWithValue("?" & objEntity.GetObjName(), lObjVal)
                         End If
                     End If
                 End If
@@ -1512,9 +1512,9 @@ tag:        If conn.State = ConnectionState.Closed Then
                         If objEntity.GetObjName().ToString() = "AYearFrom" Or objEntity.GetObjName().ToString() = "AYearTo" _
                             Or objEntity.GetObjName().ToString() = "FYearFrom" Or objEntity.GetObjName().ToString() = "FYearTo" Then
                             lIntDate = dalcCompany.GetDateNumber(lObjVal)
-                            cmd.Parameters.Add("?" & objEntity.GetObjName(), lIntDate)
+                            cmd.Parameters.AddWithValue("?" & objEntity.GetObjName(), lIntDate)
                         Else
-                            cmd.Parameters.Add("?" & objEntity.GetObjName(), lObjVal)
+                            cmd.Parameters.AddWithValue("?" & objEntity.GetObjName(), lObjVal)
                         End If
                     End If
                 End If
@@ -1574,9 +1574,9 @@ tag:        If conn.State = ConnectionState.Closed Then
                             If objEntity.GetObjName().ToString() = "AYearFrom" Or objEntity.GetObjName().ToString() = "dtpDOJ" Or objEntity.GetObjName().ToString() = "dtpDOB" Or objEntity.GetObjName().ToString() = "dtpDOL" Or objEntity.GetObjName().ToString() = "AYearTo" _
                                 Or objEntity.GetObjName().ToString() = "FYearFrom" Or objEntity.GetObjName().ToString() = "FYearTo" Or objEntity.CurrObjOleDataType = OleDb.OleDbType.Date Then
                                 lIntDate = dalcCompany.GetDateNumber(lObjVal1)
-                                cmd.Parameters.Add("?" & objEntity.GetObjName(), lIntDate)
+                                cmd.Parameters.AddWithValue("?" & objEntity.GetObjName(), lIntDate)
                             Else
-                                cmd.Parameters.Add("?" & objEntity.GetObjName(), lObjVal1)
+                                cmd.Parameters.AddWithValue("?" & objEntity.GetObjName(), lObjVal1)
                             End If
 
                         End If
@@ -1589,7 +1589,7 @@ tag:        If conn.State = ConnectionState.Closed Then
 
             updataquery.Append(" WHERE " & UpdateColumnName & " = ?" & UpdateColumnName & "")
             If UpdateColumnDatatype = 0 Then
-                cmd.Parameters.Add("?" & UpdateColumnName, ucObjVal)
+                cmd.Parameters.AddWithValue("?" & UpdateColumnName, ucObjVal)
             ElseIf UpdateColumnDatatype = 1 Then
                 cmd.Parameters.Add(AddParameter("?" & UpdateColumnName & "", ucObjVal, MySql.Data.MySqlClient.MySqlDbType.String))
             End If

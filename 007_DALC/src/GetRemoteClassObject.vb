@@ -151,7 +151,7 @@ Public Overrides Function InitializeLifetimeService() As Object
 
     Public Function IsExitApplication(ByVal ClientName As String, ByVal IsInternetAvailable As Boolean, ByRef RemainingHours As Long, ByVal RegistrtionID As String) As Boolean
         Dim oDALC_Login As New DALC_Login
-        oDALC_Login.IsExitApplication(ClientName, IsInternetAvailable, RemainingHours, RegistrtionID)
+        Return oDALC_Login.IsExitApplication(ClientName, IsInternetAvailable, RemainingHours, RegistrtionID)
     End Function
 
 #End Region

@@ -17,7 +17,7 @@ Module mdl_Functions
 
         End Try
     End Sub
-    Public Sub CreateLogStaging(ByRef ErrorMsg As String, ByRef FormName As String, ByRef FunctionName As String)
+    Public Sub CreateLogStaging(ByRef ErrorMsg As String, Optional ByRef FormName As String = "", Optional ByRef FunctionName As String = "")
         Try
             Dim st As Object = New StreamWriter(My.Application.Info.DirectoryPath & "\LogStaging.log", True)
             st.WriteLine(Now & "--" & FormName & "--" & FunctionName & "--" & ErrorMsg & "--")

@@ -49,6 +49,13 @@ namespace WebExpress
         }
 
         /// <summary>
+        /// The form the licence code calls: one argument, the user name.
+        /// </summary>
+        public BasicAuth(string arg) : this(new string[] { arg })
+        {
+        }
+
+        /// <summary>
         /// getHashType extracts the hash value from a plain text.
         /// </summary>
         /// <returns> 

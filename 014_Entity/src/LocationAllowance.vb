@@ -492,7 +492,7 @@ Public Class LocationAllowance
         Catch ex As Exception
         End Try
         Try
-            PVT_Dec = Val(NullCheckString(dr.Item("Dec")))
+            PVT_Dec = Val(NullCheckString(dr.Item(If(dr.Table.Columns.Contains("Dec"), "Dec", "Decc"))))
         Catch ex As Exception
         End Try
         Try

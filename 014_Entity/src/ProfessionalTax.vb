@@ -515,7 +515,7 @@ Public Class ProfessionalTax
         End Try
 
         Try
-            PVT_Dec = Val(mdl_Functions.NullCheckString(dr.Item("Dec")))
+            PVT_Dec = Val(mdl_Functions.NullCheckString(dr.Item(If(dr.Table.Columns.Contains("Dec"), "Dec", "Decc"))))
         Catch ex As Exception
         End Try
 

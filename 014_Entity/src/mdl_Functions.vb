@@ -1,0 +1,27 @@
+' The helpers that the row classes call, as 007_DALC's mdl_Functions holds them (007 references
+' this library, so its Friend module cannot serve here).
+Module mdl_Functions
+    Public Function NullCheckString(ByVal NewVal As Object) As String
+        If Microsoft.VisualBasic.IsDBNull(NewVal) Then
+            Return " "
+        ElseIf TypeOf NewVal Is String Then
+            Return CStr(NewVal)
+        ElseIf TypeOf NewVal Is Boolean Then
+            If NewVal = True Then
+                Return "1"
+            Else
+                Return "0"
+            End If
+        ElseIf TypeOf NewVal Is Integer Or TypeOf NewVal Is Decimal Or TypeOf NewVal Is Long Or TypeOf NewVal Is Double Or TypeOf NewVal Is [Single] Or TypeOf NewVal Is Int64 Or TypeOf NewVal Is Int32 Or TypeOf NewVal Is Int16 Or TypeOf NewVal Is [SByte] Then
+            Return Str(NewVal)
+        End If
+    End Function
+    Public Function AssignXmlSpChar(ByVal StrValue As String) As String
+        StrValue = StrValue.Replace("&", "&amp;")
+        StrValue = StrValue.Replace("<", "&lt;")
+        StrValue = StrValue.Replace(">", "&gt;")
+        StrValue = StrValue.Replace("'", "&apos;")
+        StrValue = StrValue.Replace("""", "&quot;")
+        Return StrValue
+    End Function
+End Module

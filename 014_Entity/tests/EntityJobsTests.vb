@@ -1,0 +1,86 @@
+' The jobs of 014_Entity: a row class filled from a DataRow, walked by position (what 007_DALC
+' reads to build its SQL), written as XML, and the lookup and staging classes.
+Public Class EntityJobsTests
+
+    Private Shared Function Row(ByVal ParamArray pairs As Object()) As DataRow
+        Dim dt As New DataTable
+        For i As Integer = 0 To pairs.Length - 1 Step 2
+            dt.Columns.Add(CStr(pairs(i)), If(pairs(i + 1) Is DBNull.Value, GetType(String), pairs(i + 1).GetType))
+        Next
+        Dim values As New List(Of Object)
+        For i As Integer = 1 To pairs.Length - 1 Step 2
+            values.Add(pairs(i))
+        Next
+        Return dt.Rows.Add(values.ToArray)
+    End Function
+
+    <Fact>
+    Public Sub FillsFromRowAndKeepsFieldWhereValueIsNullOrMissing()
+        Dim head As New HeadsTotal
+        head.HeadTaxable = 7
+        head.DataSetToEntity(Row("AssesseeId", 12.0, "HeadId", 3.0, "HeadTotal", 5000.5, "HeadExempted", 1000.0, "HeadTaxable", DBNull.Value))
+        Assert.Equal(12, head.AssesseeId)
+        Assert.Equal(3, head.HeadId)
+        Assert.Equal(5000.5, head.HeadTotal)
+        Assert.Equal(1000.0, head.HeadExempted)
+        ' A null reads as " ", and Val(" ") is 0; a column the row lacks leaves the field alone.
+        Assert.Equal(0.0, head.HeadTaxable)
+        Dim tax As New ProfessionalTax
+        tax.DataSetToEntity(Row("AssesseeId", "41"))
+        Assert.Equal(41, tax.Value("AssesseeId"))
+    End Sub
+
+    <Fact>
+    Public Sub WalksFieldsByPositionWithNamesValuesAndTypes()
+        Dim company As New mstCompany
+        company.id = 5
+        company.OrgCode = "ORG5"
+        Dim names As New List(Of String)
+        company.ResetPos()
+        Assert.True(company.MoveNext())
+        Assert.True(company.IsFirstItem())
+        Assert.Equal("id", company.GetObjName())
+        Assert.Equal(5, company.CurrObjVal())
+        Assert.Equal(MySql.Data.MySqlClient.MySqlDbType.Int32, company.CurrObjMySQLDataType())
+        Do
+            names.Add(company.GetObjName())
+        Loop While company.MoveNext()
+        Assert.Equal(company.FieldCount(), names.Count)
+        Assert.Equal("OrgCode", names(1))
+        Assert.False(company.IsLastItem())
+
+        Dim head As New HeadsTotal(1, 2, #4/1/2024#, #3/31/2025#, #4/1/2024#, #3/31/2025#, 300, 100, 200)
+        head.InitPos()
+        Dim walked As New Dictionary(Of String, Object)
+        Do
+            walked.Add(head.GetObjName(), head.CurrObjVal())
+            If head.GetObjName() = "AStartDate" Then Assert.Equal(OleDb.OleDbType.Date, head.CurrObjOleDataType())
+        Loop While head.MoveNext() AndAlso head.GetObjName() <> ""
+        Assert.Equal(head.FieldCount(), walked.Count)
+        Assert.Equal(200.0, walked("HeadTaxable"))
+        Assert.Equal(#4/1/2024#, head.GetNumberDate(20240401))
+    End Sub
+
+    <Fact>
+    Public Sub WritesXmlWithSpecialCharactersEscaped()
+        Dim address As New Entity_CITAddress(4, "Ward <3> & Co", "1 Main ""Road""", "Pune", "411001", "x", 0)
+        Dim doc As XmlDocument = address.ToXML()
+        Assert.Equal("Ward <3> & Co", doc.SelectSingleNode("CITAddress/Jurisdiction").InnerText)
+        Dim proc As New XmlDocument
+        proc.LoadXml(address.ToXMLForProcedure().ToString)
+        Assert.Equal("1 Main ""Road""", proc.DocumentElement.GetAttribute("Address"))
+    End Sub
+
+    <Fact>
+    Public Sub LookupAndStagingClassesCarryTheirRows()
+        Dim companyType As New CompanyType
+        companyType.DataSetToEntity(Row("CType", "Company"))
+        Assert.Equal("Company", companyType.Value("ctype"))
+        Assert.Equal("CType", companyType.Field(0))
+        Assert.Equal("", companyType.Value(1))
+
+        Dim row27 As New GST_Push27PartyMaster With {.ChallanNo = "00012", .BSRCode = "0510308", .ChallanDate = 20240607}
+        Assert.Equal("00012_0510308_20240607", row27.ChallanDetails)
+        Assert.Equal("", New GST_Push28PartyMaster().CertificateNo)
+    End Sub
+End Class
