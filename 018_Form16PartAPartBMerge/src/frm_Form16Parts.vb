@@ -143,7 +143,7 @@ Public Class frm_Form16Parts
 
         ' The progress maximum counts PDFs in the Part B folder including subfolders, while the
         ' loop below reads only its top level.
-        totalFilesPartA = Directory.GetFiles(txt_PartB.Text, "*.PDF", SearchOption.AllDirectories)
+        totalFilesPartA = Directory.GetFiles(txt_PartB.Text, "*.pdf", SearchOption.AllDirectories)
         PartATag = Convert.ToDouble(totalFilesPartA.Length)
 
         Try
@@ -446,6 +446,7 @@ Public Class frm_Form16Parts
         Else
             copy1.Close()
         End If
+        fs.Close()
     End Sub
     Private Sub DigSignPdf_eToken(ByVal empcode As String, ByVal PdfSourcePath As String, ByVal PdfDestPath As String, ByVal pdfsign As WebControlCS.SignPDF.SignDoc)
 
@@ -463,7 +464,7 @@ Public Class frm_Form16Parts
 
         pfxfilename = txt_pfxfile.Text.Trim()
         Dim mycert As New Cert(pfxfilename, txt_CertPass.Text.Trim, Nothing, "", "")
-        Dim pdfenc As New PDFEncryption
+        Dim pdfenc As New WebControlCS.SignPDF.PDFEncryption
 
         ' User and owner passwords are both the PAN, or both empty when protection is off.
         If Me.chk_pwd.Checked = True Then

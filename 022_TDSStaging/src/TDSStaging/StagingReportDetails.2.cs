@@ -1,7 +1,5 @@
-using HRMSCompliance;
 using System;
 using System.Windows.Forms;
-using TDSCompliance;
 
 namespace TDSStaging
 {

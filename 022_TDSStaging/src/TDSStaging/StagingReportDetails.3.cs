@@ -76,12 +76,12 @@ namespace TDSStaging
                     {
                         // The date goes back as a yyyyMMdd integer, the reverse of
                         // GetNumberToDate, so "15/03/2024" is stored as 20240315.
-                        // Convert.ToDateTime uses the current culture, so the dd/MM text only
-                        // parses back to the same day under a day-first culture.
+                        // The dd/MM/yyyy text is parsed back with that exact pattern, whatever the
+                        // current culture.
                         q = "UPDATE tds_24deductee set IsSuccess=0, IsCompleted=0, ErrorMsg= ' ',ModifyDate=NOW(), EmployeeName = '" + EscapeSqlValue(d.Field<string>("EmployeeName")) + "', " +
                             "PAN = '" + EscapeSqlValue(d.Field<string>("PAN")) + "', " +
                             "DocumentNo= '" + EscapeSqlValue(d.Field<string>("DocumentNo")) + "', " +
-                            "Tan ='" + EscapeSqlValue(d.Field<string>("Tan")) + "', Fyear=" + d.Field<int>("Fyear") + ", DateofPayment=" + Convert.ToInt32(Convert.ToDateTime(d.Field<string>("DateofPayment")).ToString("yyyyMMdd")) + "," +
+                            "Tan ='" + EscapeSqlValue(d.Field<string>("Tan")) + "', Fyear=" + d.Field<int>("Fyear") + ", DateofPayment=" + Convert.ToInt32(DateTime.ParseExact(d.Field<string>("DateofPayment"), "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("yyyyMMdd")) + "," +
                             "GrossAmount=" + d.Field<decimal>("GrossAmount") + ", TDS=" + d.Field<decimal>("TDS") + ", Surcharge=" + d.Field<decimal>("Surcharge") + ", ECess=" + d.Field<decimal>("ECess") + "," +
                             "TotalTaxDeducted=" + d.Field<decimal>("TotalTaxDeducted") + ",IsModified = 'Y' WHERE Id = " + d.Field<long>("ID");
                     }
@@ -97,7 +97,7 @@ namespace TDSStaging
                             "DocumentNo= '" + EscapeSqlValue(d.Field<string>("DocumentNo")) + "', " +
                             "Reason= '" + EscapeSqlValue(d.Field<string>("Reason")) + "', " +
                             "CertificateNo ='" + EscapeSqlValue(d.Field<string>("CertificateNo")) + "', " +
-                            "Tan ='" + EscapeSqlValue(d.Field<string>("Tan")) + "', Fyear=" + d.Field<int>("Fyear") + ", PaymentAmount=" + d.Field<decimal>("PaymentAmount") + ", PaymentDate=" + Convert.ToInt32(Convert.ToDateTime(d.Field<string>("PaymentDate")).ToString("yyyyMMdd")) + "," +
+                            "Tan ='" + EscapeSqlValue(d.Field<string>("Tan")) + "', Fyear=" + d.Field<int>("Fyear") + ", PaymentAmount=" + d.Field<decimal>("PaymentAmount") + ", PaymentDate=" + Convert.ToInt32(DateTime.ParseExact(d.Field<string>("PaymentDate"), "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("yyyyMMdd")) + "," +
                             "Rate=" + d.Field<decimal>("Rate") + ", TDS=" + d.Field<decimal>("TDS") + ", Surcharge=" + d.Field<decimal>("Surcharge") + ", Cess=" + d.Field<decimal>("Cess") + "," +
                             "TotalDeductedAmt=" + d.Field<decimal>("TotalDeductedAmt") + ",Sec194C='" + EscapeSqlValue(d.Field<string>("IsTransporter(InCase194C)")) + "'," +
                             "Sec194I='" + EscapeSqlValue(d.Field<string>("IsRentOnMachinery(InCase194I)")) + "'," +
@@ -113,7 +113,7 @@ namespace TDSStaging
                             "DocumentNo= '" + EscapeSqlValue(d.Field<string>("DocumentNo")) + "', " +
                             "Reason= '" + EscapeSqlValue(d.Field<string>("Reason")) + "', " +
                             "CertificateNo ='" + EscapeSqlValue(d.Field<string>("CertificateNo")) + "', " +
-                            "Tan ='" + EscapeSqlValue(d.Field<string>("Tan")) + "', Fyear=" + d.Field<int>("Fyear") + ", PaymentAmount=" + d.Field<decimal>("PaymentAmount") + ", PaymentDate=" + Convert.ToInt32(Convert.ToDateTime(d.Field<string>("PaymentDate")).ToString("yyyyMMdd")) + "," +
+                            "Tan ='" + EscapeSqlValue(d.Field<string>("Tan")) + "', Fyear=" + d.Field<int>("Fyear") + ", PaymentAmount=" + d.Field<decimal>("PaymentAmount") + ", PaymentDate=" + Convert.ToInt32(DateTime.ParseExact(d.Field<string>("PaymentDate"), "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("yyyyMMdd")) + "," +
                             "Rate=" + d.Field<decimal>("Rate") + ", TDS=" + d.Field<decimal>("TDS") + ", Surcharge=" + d.Field<decimal>("Surcharge") + ", Cess=" + d.Field<decimal>("Cess") + "," +
                             "TotalDeductedAmt=" + d.Field<decimal>("TotalDeductedAmt") + ",GrossingUpIndicator='" + EscapeSqlValue(d.Field<string>("GrossingUpIndicator")) + "'," +
                             "TDS_as_per_IT_Act_and_DTAA='" + EscapeSqlValue(d.Field<string>("TDS_as_per_IT_Act_and_DTAA")) + "'," +
@@ -143,7 +143,7 @@ namespace TDSStaging
                             "DocumentNo= '" + EscapeSqlValue(d.Field<string>("DocumentNo")) + "', " +
                             "Reason= '" + EscapeSqlValue(d.Field<string>("Reason")) + "', " +
                             "CertificateNo ='" + EscapeSqlValue(d.Field<string>("CertificateNo")) + "', " +
-                            "Tan ='" + EscapeSqlValue(d.Field<string>("Tan")) + "', Fyear=" + d.Field<int>("Fyear") + ", CollectAmount=" + d.Field<decimal>("CollectAmount") + ", CollectDate=" + Convert.ToInt32(Convert.ToDateTime(d.Field<string>("CollectDate")).ToString("yyyyMMdd")) + "," +
+                            "Tan ='" + EscapeSqlValue(d.Field<string>("Tan")) + "', Fyear=" + d.Field<int>("Fyear") + ", CollectAmount=" + d.Field<decimal>("CollectAmount") + ", CollectDate=" + Convert.ToInt32(DateTime.ParseExact(d.Field<string>("CollectDate"), "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture).ToString("yyyyMMdd")) + "," +
                             "Rate=" + d.Field<decimal>("Rate") + ", TCS=" + d.Field<decimal>("TCS") + ", Surcharge=" + d.Field<decimal>("Surcharge") + ", Cess=" + d.Field<decimal>("Cess") + "," +
                             "TotalCollectedAmt=" + d.Field<decimal>("TotalCollectedAmt") + ",GrossingUpIndicator='" + EscapeSqlValue(d.Field<string>("GrossingUpIndicator")) + "'," +
                             "Is_Collectee_NonResident='" + EscapeSqlValue(d.Field<string>("Is_Collectee_NonResident")) + "'," +

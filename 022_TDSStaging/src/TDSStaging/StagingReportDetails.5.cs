@@ -1,4 +1,3 @@
-using DevExpress.Office.History;
 using DevExpress.Spreadsheet;
 using MySql.Data.MySqlClient;
 using System;

@@ -5,9 +5,7 @@ using System.Net.Mail;
 using DataTable = System.Data.DataTable;
 using DevExpress.Spreadsheet;
 using DevExpress.XtraSpreadsheet;
-using DevExpress.Office.Utils;
 using System.Drawing.Printing;
-using WebPdfDoc;
 using System.Data;
 
 

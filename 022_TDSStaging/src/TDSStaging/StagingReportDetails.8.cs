@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using DevExpress.Spreadsheet;
 using DevExpress.XtraSpreadsheet;
 using System.Linq;
-using DevExpress.Data.Filtering;
 using MySql.Data.MySqlClient;
 using WebPDFDoc;
 using System.Xml.XPath;
@@ -53,7 +52,7 @@ namespace TDSStaging
             decimal Total = 0;
             decimal Value = 0;
 
-            if (FormType == "Challan")
+            if (FormType == "24Q Deductee")
             {
                 // Editing TDS, Surcharge or ECess recomputes TotalTaxDeducted as the sum of those
                 // three cells. For example, 100 + 10 + 4 gives 114.
@@ -341,7 +340,11 @@ namespace TDSStaging
                 string strQuery = "";
                 // Each form type maps to its own table. The IDs are joined into one
                 // comma-separated IN list, so the whole delete runs as a single statement.
-                if (FormType == "24Q Deductee")
+                if (FormType == "24Q")
+                {
+                    strQuery = "DELETE FROM tds_24partymaster WHERE FIND_IN_SET(ID, @ids)";
+                }
+                else if (FormType == "24Q Deductee")
                 {
                     strQuery = string.Format("DELETE FROM tds_24deductee WHERE ID IN ({0})", string.Join(",", ids));
                 }
@@ -366,6 +369,7 @@ namespace TDSStaging
                 cn.Open();
                 MySqlCommand cmd = new MySqlCommand(strQuery, cn);
                 cmd.CommandType = System.Data.CommandType.Text;
+                cmd.Parameters.AddWithValue("@ids", string.Join(",", ids));
                 cmd.ExecuteNonQuery();
                 MessageBox.Show("Data deleted successfully.");
 

@@ -2,11 +2,8 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Windows.Forms;
-using DevExpress.Office.Utils;
 using DevExpress.Spreadsheet;
 using DevExpress.XtraSpreadsheet;
-using DevExpress.XtraSpreadsheet.Layout;
-using DevExpress.XtraSpreadsheet.Model;
 using DevExpress.XtraSpreadsheet.Services;
 using WebPDFDoc;
 

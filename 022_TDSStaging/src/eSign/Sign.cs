@@ -3,7 +3,6 @@ using Org.BouncyCastle.X509;
 using Org.BouncyCastle.Ocsp;
 using Org.BouncyCastle.Asn1.X509;
 using WebPDFDoc.text.pdf;
-using WebPDFDoc.text.pdf.interfaces;
 using WebPDFDoc.text.pdf.security;
 using WebPDFDoc.text;
 using System.IO;
