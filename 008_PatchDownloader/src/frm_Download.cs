@@ -179,7 +179,7 @@ namespace PatchDownloader
                                 GeneralModule.WriteLog("Starting patch updater");
                                 Process p = new Process();
                                 p.StartInfo.Arguments = "\"" + files + "\"";
-                                p.StartInfo.FileName = Application.StartupPath + "\\PatchUpdater.exe";
+                                p.StartInfo.FileName = Path.Combine(Application.StartupPath, "PatchUpdater.exe");
                                 bool flag = p.Start();
                                 Environment.Exit(0);
                                 break; 
@@ -214,7 +214,7 @@ namespace PatchDownloader
         {
 
             this.Enabled = false;
-            string FileName = destinationPath.ToLower().Replace(".zip", ".exe");            
+            string FileName = destinationPath.Replace(".zip", ".exe");            
             long startPoint = 0;
 
             int bufferSize = 2048 * 10;
@@ -340,7 +340,7 @@ namespace PatchDownloader
                 {
                     Process p = new Process();
                     p.StartInfo.Arguments = "\"" + file + "\"";
-                    p.StartInfo.FileName = Application.StartupPath + "\\PatchUpdater.exe";
+                    p.StartInfo.FileName = Path.Combine(Application.StartupPath, "PatchUpdater.exe");
                     bool flag = p.Start();
 
                     break;
@@ -376,7 +376,7 @@ namespace PatchDownloader
         private void tim_Auto_Download_Tick(object sender, EventArgs e)
         {
             tim_Auto_Download.Enabled = false;
-            StartDownload(null, null);
+            StartDownload((object)null, (EventArgs)null);
         }
     }
 }

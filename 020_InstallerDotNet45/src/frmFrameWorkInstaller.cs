@@ -17,7 +17,7 @@ namespace Installer_DotNet4_5
     public partial class frmFrameWorkInstaller : Form
     {
         public static string[] CommandArgs;
-        private readonly string UrlDownloadFile = "http://patch.example/framework/dotNetFrameWork.zip";
+        private readonly string UrlDownloadFile = Settings.Default.UrlDownloadFile;
         private readonly string FolderName = "framework";
         private readonly string DestinationPath = string.Empty;
         private List<IExtension> extensions;
@@ -270,7 +270,7 @@ namespace Installer_DotNet4_5
         {
             int seg = 1;
             string path = Application.StartupPath;
-            path = path.Substring(0, path.LastIndexOf(@"\"));
+            path = path.Substring(0, path.LastIndexOf(Path.DirectorySeparatorChar));
             string st_file = path + @"\settings\segment.xml";
             if (File.Exists(st_file))
             {

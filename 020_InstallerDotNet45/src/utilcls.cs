@@ -162,7 +162,7 @@ namespace Installer_DotNet4_5
         internal static string GetFrameworkInstalled()
         {
             string resVer = "0";
-            string fx_pth = Path.GetPathRoot(Environment.SystemDirectory) + @"\Windows\Microsoft.NET\Framework";
+            string fx_pth = Path.GetPathRoot(Environment.SystemDirectory + @"\") + @"\Windows\Microsoft.NET\Framework";
             if (Directory.Exists(fx_pth))
             {
                 foreach (string folder in Directory.GetDirectories(fx_pth))

@@ -268,7 +268,7 @@ namespace DalvaZa
                         }
 
                         WriteLog("DownloadDll Start");
-                        ResourceLocation resource = new ResourceLocation();
+                        BrasatiaDownload.ResourceLocation resource = new BrasatiaDownload.ResourceLocation();
                         resource.URL = DllUrl;
                         Downloader downloader = BrasatiaDownload.DownloadManager.Instance.Add_BackGround(resource, null, DownLoadPath, 25, true);
                         

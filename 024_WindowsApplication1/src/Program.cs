@@ -4,6 +4,7 @@ using System.Windows.Forms;
 using System.IO;
 using Ionic.Zip;
 using Newtonsoft.Json;
+using ExtExpress = WebExpress;
 
 namespace WindowsApplication1
 {
@@ -233,7 +234,7 @@ namespace WindowsApplication1
             }
             else
             {
-                if (File.Exists(Application.StartupPath + "\\settings\\RegDefault.ini") || File.Exists(Application.StartupPath + "\\settings\\RegDefault2015.ini") || File.Exists(Application.StartupPath + "\\settings\\RegDefault2016.ini") || File.Exists(Application.StartupPath + "\\settings\\RegDefault2017.ini") || File.Exists(Application.StartupPath + "\\settings\\RegDefault2018.ini"))
+                if (File.Exists(Application.StartupPath + "\\Settings\\RegDefault.ini") || File.Exists(Application.StartupPath + "\\Settings\\RegDefault2015.ini") || File.Exists(Application.StartupPath + "\\Settings\\RegDefault2016.ini") || File.Exists(Application.StartupPath + "\\Settings\\RegDefault2017.ini") || File.Exists(Application.StartupPath + "\\Settings\\RegDefault2018.ini"))
                 {
                     if (cls_static.CheckRegistration())
                     {
@@ -247,11 +248,11 @@ namespace WindowsApplication1
                         if (yearKey > 2000 && !cls_static.reg2026)
                         {
 
-                            if (File.Exists(Application.StartupPath + "\\settings\\ADP_F.dll"))
+                            if (File.Exists(Application.StartupPath + "\\Settings\\ADP_F.dll"))
                             {
                                 try
                                 {
-                                    File.Delete(Application.StartupPath + "\\settings\\ADP_F.dll");
+                                    File.Delete(Application.StartupPath + "\\Settings\\ADP_F.dll");
                                 }
                                 catch
                                 {
@@ -289,9 +290,9 @@ namespace WindowsApplication1
                         }
                         else
                         {
-                            if (File.Exists(Application.StartupPath + "\\settings\\ADP_F.dll"))
+                            if (File.Exists(Application.StartupPath + "\\Settings\\ADP_F.dll"))
                             {
-                                double.TryParse(EncriptDecript.Decrypt(File.ReadAllText(Application.StartupPath + "\\settings\\ADP_F.dll"), Microsoft.VisualBasic.Strings.Right(cls_static.regid, 8)), out cls_static.tm);
+                                double.TryParse(EncriptDecript.Decrypt(File.ReadAllText(Application.StartupPath + "\\Settings\\ADP_F.dll"), Microsoft.VisualBasic.Strings.Right(cls_static.regid, 8)), out cls_static.tm);
                             }
 
                             if (cls_static.tm > 36000)
@@ -482,11 +483,11 @@ namespace WindowsApplication1
                                    
                                         if (yearKey > 2000)
                                         {
-                                            if (File.Exists(Application.StartupPath + "\\settings\\ADP_F.dll"))
+                                            if (File.Exists(Application.StartupPath + "\\Settings\\ADP_F.dll"))
                                             {
                                                 try
                                                 {
-                                                    File.Delete(Application.StartupPath + "\\settings\\ADP_F.dll");
+                                                    File.Delete(Application.StartupPath + "\\Settings\\ADP_F.dll");
                                                 }
                                                 catch
                                                 {
@@ -524,9 +525,9 @@ namespace WindowsApplication1
                                         }
                                         else
                                         {
-                                            if (File.Exists(Application.StartupPath + "\\settings\\ADP_F.dll"))
+                                            if (File.Exists(Application.StartupPath + "\\Settings\\ADP_F.dll"))
                                             {
-                                                double.TryParse(EncriptDecript.Decrypt(File.ReadAllText(Application.StartupPath + "\\settings\\ADP_F.dll"), Microsoft.VisualBasic.Strings.Right(cls_static.regid, 8)), out cls_static.tm);
+                                                double.TryParse(EncriptDecript.Decrypt(File.ReadAllText(Application.StartupPath + "\\Settings\\ADP_F.dll"), Microsoft.VisualBasic.Strings.Right(cls_static.regid, 8)), out cls_static.tm);
                                             }
 
                                             if (cls_static.tm >36000)

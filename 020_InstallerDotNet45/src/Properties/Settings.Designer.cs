@@ -13,5 +13,14 @@ namespace Installer_DotNet4_5.Properties {
                 return defaultInstance;
             }
         }
+        
+        [global::System.Configuration.ApplicationScopedSettingAttribute()]
+        [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("http://patch.example/framework/dotNetFrameWork.zip")]
+        public string UrlDownloadFile {
+            get {
+                return ((string)(this["UrlDownloadFile"]));
+            }
+        }
     }
 }

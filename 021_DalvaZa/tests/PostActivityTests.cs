@@ -1,0 +1,103 @@
+using System;
+using System.IO;
+using System.Text;
+using DalvaZa;
+using Ionic.Zip;
+using Xunit;
+
+namespace DalvaZaTests
+{
+    public class Greeter
+    {
+        public string Hello(string name)
+        {
+            return "Hello " + name;
+        }
+    }
+
+    /// <summary>Runs PostActivity in a domain whose base folder ends with a separator, as a
+    /// program's does (the test runner's lacks it).</summary>
+    public class Host : MarshalByRefObject
+    {
+        public object Run(string dll, string cls, string product, string method, object[] args)
+        {
+            return new PostActivity(dll, cls, product).CallMethod(method, args);
+        }
+
+        public static readonly string Base = AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/') + "/";
+
+        public static Host Create()
+        {
+            AppDomainSetup setup = new AppDomainSetup();
+            setup.ApplicationBase = Base;
+            AppDomain domain = AppDomain.CreateDomain("PostActivity" + Guid.NewGuid(), null, setup);
+            return (Host)domain.CreateInstanceAndUnwrap(typeof(Host).Assembly.FullName, typeof(Host).FullName);
+        }
+    }
+
+    public class PostActivityTests : IDisposable
+    {
+        private const string Product = "DalvaTestProduct";
+        private const string Dll = "DalvaZaTests";
+        private readonly string baseDir = Host.Base;
+        private readonly UpdateHost host = new UpdateHost();
+
+        public PostActivityTests()
+        {
+            if (Directory.Exists(baseDir + Product)) Directory.Delete(baseDir + Product, true);
+            host.WriteProxySetting(baseDir);
+            host.Files["www.updates-main.example/LiveUpdate/CheckNet.xml"] = Encoding.ASCII.GetBytes("<ok/>");
+        }
+
+        public void Dispose()
+        {
+            host.Dispose();
+            File.Delete(Path.Combine(baseDir, "Settings", "proxySetting.xml"));
+        }
+
+        private byte[] PluginZip()
+        {
+            MemoryStream ms = new MemoryStream();
+            using (ZipFile zip = new ZipFile())
+            {
+                zip.AddFile(typeof(Greeter).Assembly.Location, "");
+                zip.Save(ms);
+            }
+            return ms.ToArray();
+        }
+
+        private void Publish(string updateHost, string version)
+        {
+            string root = updateHost + "/liveupdate/BrasatiaPost/" + Product + "/";
+            host.Files[root + "Version.txt"] = Encoding.ASCII.GetBytes(version);
+            host.Files[root + Dll + ".zip"] = PluginZip();
+        }
+
+        [Fact]
+        public void NewerVersionIsDownloadedLoadedAndCalled()
+        {
+            Publish("liveupdate.updates-main.example", "1.5");
+            Assert.Equal("Hello A", Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "A" }));
+            Assert.Equal("1.5", File.ReadAllText(baseDir + Product + "/Version.ini"));
+            Assert.Null(Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "NoSuchMethod", new object[0]));
+        }
+
+        [Fact]
+        public void BackupHostServesWhenMainHostFails()
+        {
+            Publish("liveupdate.updates-backup.example", "2");
+            Assert.Equal("Hello C", Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "C" }));
+            Assert.Contains("liveupdate.updates-backup.example/liveupdate/BrasatiaPost/" + Product + "/" + Dll + ".zip", host.Requests);
+        }
+
+        [Fact]
+        public void SameVersionKeepsTheInstalledDll()
+        {
+            Publish("liveupdate.updates-main.example", "3");
+            Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "B" });
+            host.Requests.Clear();
+            Assert.Equal("Hello B", Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "B" }));
+            Assert.DoesNotContain("liveupdate.updates-main.example/liveupdate/BrasatiaPost/" + Product + "/" + Dll + ".zip", host.Requests);
+        }
+    }
+}

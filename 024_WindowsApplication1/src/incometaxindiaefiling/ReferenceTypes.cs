@@ -1,0 +1,5 @@
+namespace WindowsApplication1.incometaxindiaefiling {
+
+    /// <remarks/>
+    public delegate void getITRVStatusCompletedEventHandler(object sender, getITRVStatusCompletedEventArgs e);
+}
