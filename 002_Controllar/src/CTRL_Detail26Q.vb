@@ -27,13 +27,13 @@ Public Class CTRL_Detail26Q
 End Class
 
 ''' <summary>
-''' Uses the same business class, BLL_Detail26Q, as CTRL_Detail26Q, with the same arguments.
+''' Pass-through for 27Q detail queries to BLL_Detail27Q, with the same arguments as CTRL_Detail26Q.
 ''' </summary>
 Public Class CTRL_Detail27Q
 
     Public Function GetDataMain(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
 
-        Dim obj As New BLL_Detail26Q
+        Dim obj As New BLL_Detail27Q
         Dim DS As DataSet = obj.GetDataMain(SqlStr, TableName, FYear, DatabaseName)
         Return (DS)
 
@@ -41,7 +41,7 @@ Public Class CTRL_Detail27Q
 
     Public Function GetData(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
 
-        Dim obj As New BLL_Detail26Q
+        Dim obj As New BLL_Detail27Q
         Dim DS As DataSet = obj.GetData(SqlStr, TableName, FYear, DatabaseName)
         Return (DS)
 

@@ -204,7 +204,7 @@ Public Class CTRL_mstParty
         While enumerator_mstParty.MoveNext
             obj_mstParty = New Entity.Entity_mstParty
             obj_mstParty = enumerator_mstParty.Current
-            BulidString.Append(obj_mstParty.ToXML())
+            BulidString.Append(obj_mstParty.ToXML().DocumentElement.OuterXml)
         End While
         BulidString.Append("</root>")
         Dim xmlSR As New StringReader(BulidString.ToString())

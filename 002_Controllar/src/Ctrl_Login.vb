@@ -138,7 +138,7 @@ Public Class Ctrl_Login
     Public Function IsExitApplication(ByVal ClientName As String, ByVal IsInternetAvailable As Boolean, ByRef RemainingHours As Long, ByVal RegistrtionID As String) As Boolean
         Try
             bll_login = New BLL_Login
-            bll_login.IsExitApplication(ClientName, IsInternetAvailable, RemainingHours, RegistrtionID)
+            IsExitApplication = bll_login.IsExitApplication(ClientName, IsInternetAvailable, RemainingHours, RegistrtionID)
         Catch ex As Exception
         End Try
     End Function

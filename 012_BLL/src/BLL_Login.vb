@@ -149,7 +149,7 @@ Public Class BLL_Login : Inherits bll_UtilFunction
         Dim RemoteObject As DALC.GetRemoteClassObject
         Try
             RemoteObject = New DALC.GetRemoteClassObject
-            RemoteObject.IsExitApplication(ClientName, IsInternetAvailable, RemainingHours, RegistrtionID)
+            IsExitApplication = RemoteObject.IsExitApplication(ClientName, IsInternetAvailable, RemainingHours, RegistrtionID)
         Catch ex As Exception
         End Try
     End Function

@@ -1,0 +1,49 @@
+' The business classes that no controller wraps, and the prompts of the retry loops.
+Public Class BLLTests
+    Public Sub New()
+        Call New BLL_DataBaseSetup().SetConnectionType("MULTIUSER")
+        Prepare()
+    End Sub
+
+    <Fact>
+    Public Sub Job8_KeepsSectionsTaxDepositsAnd27QDetails()
+        Dim sections As New BLL_SectionDetail
+        Dim section As New Entity_SectionDetail("194J", "Fees for professional services", 10, 0, 26, 0)
+        sections.Insert(FYear, New ArrayList From {section}, Comp)
+        section.TaxRate = 2
+        sections.Update(" TaxSection = '194J'", FYear, New ArrayList From {section}, Comp)
+        Dim stored As New ArrayList
+        sections.getData(FYear, stored, Comp)
+        Assert.Equal(2.0, DirectCast(stored.Cast(Of Entity_SectionDetail).Single(Function(s) s.TaxSection = "194J"), Entity_SectionDetail).TaxRate)
+
+        Assert.True(New BLL_TaxDeposited().InsertData(New ArrayList From {"INSERT INTO detSalTaxDeposit (EmpID, TaxPayment) VALUES (91, 700)"}, FYear, Comp))
+        Dim ds As DataSet = New BLL_Detail27Q().GetData("SELECT SUM(TaxPayment) AS Paid FROM detSalTaxDeposit WHERE EmpID = 91", "D27", FYear, Comp)
+        Assert.Equal(700.0, ds.Tables("D27").Rows(0)("Paid"))
+        Run("TdsMain", "DELETE FROM StateCode WHERE StateName = 'BLL Test State'", "INSERT INTO StateCode (StateCode, StateName) VALUES (96, 'BLL Test State')")
+        Dim states As New ArrayList
+        Call New BLL_StateCode().Getdata(states, "TdsMain")
+        Assert.Contains(states.Cast(Of StateCode), Function(s) s.Value("StateName") = "BLL Test State")
+    End Sub
+
+    <Fact>
+    Public Sub Job6_KeepsProfessionalTax()
+        Dim heads As New BLL_ProfessionalTax
+        Dim tax As New ProfessionalTax(62, 9, "2024-04-01", "2025-03-31", 200, 200, 200, 200, 200, 200, 200, 200, 200, 200, 200, 300, 2500, 0)
+        heads.InsertProfessionalTax(FYear, New ArrayList From {tax}, Comp)
+        Dim rows As New ArrayList
+        heads.GetdataProfessionalTax(62, 9, FYear, rows, Comp)
+        Assert.Equal(300.0, DirectCast(rows.Cast(Of ProfessionalTax).Single(), ProfessionalTax).Dec)
+        heads.DeleteProfessionalTax(62, 9, FYear, Comp)
+        heads.GetdataProfessionalTax(62, 9, FYear, rows, Comp)
+        Assert.Empty(rows)
+    End Sub
+
+    <Fact>
+    Public Sub AFailedCallIsShownToTheUserAndGivesNoData()
+        Dim queries As New BLL_GetDataSet
+        Dim ds As DataSet = Nothing
+        Dim shown As List(Of String) = Answer(Sub() ds = queries.GetDataSetAll(Nothing, FYear, "X", Comp))
+        Assert.Null(ds)
+        Assert.Contains("null", shown.Single())
+    End Sub
+End Class
