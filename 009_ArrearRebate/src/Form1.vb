@@ -99,12 +99,10 @@ Public Class Form1
 
                     If Global_Class.Global_OpenAs = "A" Then
                         frm = New frm_10eannexure1
-                        frm.OpenASForm10E()
                         frm.ShowDialog()
                         Me.Close()
                     ElseIf Global_Class.Global_OpenAs = "C" Then
                         frm = New frm_10eannexure1
-                        frm.OpenASCalculator()
                         frm.ShowDialog()
                         Me.Close()
                     End If

@@ -181,7 +181,7 @@ Partial Public Class Import_Single_user
                                             ' numeric text. A non-numeric value makes Select
                                             ' throw, which ends the run.
                                             drc = DS_Singleuser.Tables(0).Select("ID = " & cid)
-                                            If File.Exists(Glb_TDSPath & "\" & FYear & " \Comp" + Val(cid).ToString + ".mdb") Then
+                                            If File.Exists(Glb_TDSPath & "\" & FYear & "\Comp" + Val(cid).ToString + ".mdb") Then
                                                 lblCompany.Text = ""
                                                 lblCompany.Visible = True
                                                 lblCompany.Text = "Company Name - " & cname
@@ -353,7 +353,7 @@ Partial Public Class Import_Single_user
                                                                                 End If
 
                                                                             Else
-                                                                                Dim myCSVFile As String = Application.StartupPath & "\TmpCSVData.csv"
+                                                                                Dim myCSVFile As String = Glb_TDSPath & "\TmpCSVData.csv"
                                                                                 If File.Exists(Glb_TDSPath & "\TmpCSVData.csv") Then
                                                                                     File.Delete(myCSVFile)
                                                                                 End If
@@ -469,7 +469,7 @@ Partial Public Class Import_Single_user
                                                                                     AL.Clear()
                                                                                 End If
                                                                             Else
-                                                                                Dim myCSVFile As String = Application.StartupPath & "\TmpCSVData.csv"
+                                                                                Dim myCSVFile As String = Glb_TDSPath & "\TmpCSVData.csv"
                                                                                 If File.Exists(Glb_TDSPath & "\TmpCSVData.csv") Then
                                                                                     File.Delete(myCSVFile)
                                                                                 End If
@@ -622,7 +622,7 @@ Partial Public Class Import_Single_user
                                                                                     AL.Clear()
                                                                                 End If
                                                                             Else
-                                                                                Dim myCSVFile As String = Application.StartupPath & "\TmpCSVData.csv"
+                                                                                Dim myCSVFile As String = Glb_TDSPath & "\TmpCSVData.csv"
                                                                                 If File.Exists(Glb_TDSPath & "\TmpCSVData.csv") Then
                                                                                     File.Delete(myCSVFile)
                                                                                 End If
@@ -702,7 +702,7 @@ Partial Public Class Import_Single_user
                                                                                         AL.Clear()
                                                                                     End If
                                                                                 Else
-                                                                                    Dim myCSVFile As String = Application.StartupPath & "\TmpCSVData.csv"
+                                                                                    Dim myCSVFile As String = Glb_TDSPath & "\TmpCSVData.csv"
                                                                                     If File.Exists(Glb_TDSPath & "\TmpCSVData.csv") Then
                                                                                         File.Delete(myCSVFile)
                                                                                     End If
@@ -722,7 +722,7 @@ Partial Public Class Import_Single_user
                                                             End If
                                                         Next
 
-                                                        If CounterNew < DSYear.Tables(0).Rows.Count Then
+                                                        If DSYear.Tables.Count > 0 AndAlso CounterNew < DSYear.Tables(0).Rows.Count Then
                                                             GoTo NextYear
                                                         End If
                                                     End If

@@ -273,6 +273,7 @@ Partial Public Class Import_Single_user
         lblCompany.Visible = False
         Lbltable.Visible = False
 
+        Glb_Portno = Getportno(Application.StartupPath)
         If Not txtPortno.Text = "" Then
             Glb_Portno = txtPortno.Text
         End If

@@ -427,7 +427,7 @@ Partial Module Module1
         ' Glb_Portno has to be set, for example from Getportno, before any connection is built.
         ' Otherwise the string carries an empty Port value.
         v_Port = Glb_Portno
-        Dim pass As String = "YOUR_MYSQL_PASSWORD"
+        Dim pass As String = "YOUR_DB_PASSWORD"
         Dim userId As String = "root"
 
         ' Every database on the server shares this user and password, and only the Database part

@@ -7,8 +7,8 @@ Imports MySql.Data.MySqlClient
 Imports System.Data
 Imports System.Globalization
 Partial Module Module1
-    Public pvt_conn As New OleDbConnection
-    Public pvt_connComp As New OleDbConnection
+    Public pvt_conn As OleDbConnection
+    Public pvt_connComp As OleDbConnection
 
     Public pvt_cmd As OleDbCommand
     Public pvt_da As OleDbDataAdapter
@@ -180,7 +180,7 @@ Partial Module Module1
             Dim PortNo As String = Glb_Portno
             Dim Server As String = GetServer(Glb_TDSPath)
 
-            Dim ConStr As String = "Server=" & Server & ";Database=" & "information_schema" & ";User ID=root" & ";Password=<MYSQL_ROOT_PASSWORD>" & ";Pooling=true" & ";Port=" & PortNo & ";"
+            Dim ConStr As String = "Server=" & Server & ";Database=" & "information_schema" & ";User ID=root" & ";Password=YOUR_DB_PASSWORD" & ";Pooling=true" & ";Port=" & PortNo & ";"
             Connectionmysql = New MySqlConnection(ConStr)
             Dim Ds As New DataSet
             Dim sqlDA As New MySqlDataAdapter("SHOW FULL PROCESSLIST;", Connectionmysql)

@@ -1,0 +1,109 @@
+Imports System.Reflection
+Imports ImportSingleUser
+Imports MySql.Data.MySqlClient
+
+''' <summary>
+''' The single-user import as the program joins it. Its Access side needs Jet, which Mono lacks,
+''' so these tests run the form and the MySQL side: the company database that an import creates.
+''' Databases: tdscomp9101 and tdsmain9101 on the local MariaDB.
+''' </summary>
+Public Class ImportSingleUserTests
+    Private Const Root As String = "Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;"
+    Private Shared ReadOnly Module1 As Type = GetType(Import_Single_user).Assembly.GetType("ImportSingleUser.Module1")
+
+    Shared Sub New()
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("en-IN")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+    End Sub
+
+    Private Shared Function Exec(ByVal sql As String) As Object
+        Using conn As New MySqlConnection(Root)
+            conn.Open()
+            Return New MySqlCommand(sql, conn).ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function Call1(ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Return Module1.GetMethod(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, args)
+    End Function
+
+    Private Shared Sub SetGlobal(ByVal name As String, ByVal value As Object)
+        Module1.GetField(name, BindingFlags.Public Or BindingFlags.Static).SetValue(Nothing, value)
+    End Sub
+
+    Private Shared Function Control(Of T As Control)(ByVal frm As Form, ByVal name As String) As T
+        Return CType(frm.Controls.Find(name, True)(0), T)
+    End Function
+
+    <Fact>
+    Public Sub StartLoadsTheFormAndTakesThePortFromTheSetting()
+        Using frm As New Import_Single_user
+            frm.Show()
+            Assert.Equal(6, Control(Of ComboBox)(frm, "Cmb_Finyear").Items.Count)
+            Assert.Equal(Call1("Getportno", Application.StartupPath), Module1.GetField("Glb_Portno").GetValue(Nothing))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SelectAllAndNoneTickEveryCompanyAndYear()
+        Using frm As New Import_Single_user
+            frm.Show()
+            Dim companies = Control(Of ListView)(frm, "ltv_Company")
+            Dim years = Control(Of ListView)(frm, "lvwBackupyear")
+            companies.Items.Add("Example Traders").SubItems.Add("1")
+            companies.Items.Add("Sample Mills").SubItems.Add("2")
+            years.Items.Add("2024-2025")
+            years.Items.Add("2025-2026")
+            Control(Of CheckBox)(frm, "ChkCompany").Checked = True
+            Control(Of CheckBox)(frm, "chkSelectYear").Checked = True
+            Assert.True(companies.Items.Cast(Of ListViewItem).All(Function(i) i.Checked))
+            Assert.True(years.Items.Cast(Of ListViewItem).All(Function(i) i.Checked))
+            Control(Of CheckBox)(frm, "ChkCompany").Checked = False
+            Control(Of CheckBox)(frm, "chkSelectYear").Checked = False
+            Assert.False(companies.Items.Cast(Of ListViewItem).Any(Function(i) i.Checked))
+            Assert.False(years.Items.Cast(Of ListViewItem).Any(Function(i) i.Checked))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImportWithNoCompanyTickedAsksForOne()
+        Using frm As New Import_Single_user
+            frm.Show()
+            Dim shown As New List(Of Form)
+            Dim tmr As New Timer With {.Interval = 200}
+            AddHandler tmr.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                         If f.Modal Then
+                                             shown.Add(f)
+                                             f.Close()
+                                         End If
+                                     Next
+                                 End Sub
+            tmr.Start()
+            frm.GetType().GetMethod("cmd_Import_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
+            tmr.Stop()
+            Assert.Single(shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImportCreatesTheCompanyDatabaseThatTheToolsRead()
+        SetGlobal("Glb_Portno", "3306")
+        SetGlobal("Database_Main", "tdsmain9101")
+        Exec("DROP DATABASE IF EXISTS tdscomp9101; DROP DATABASE IF EXISTS tdsmain9101; CREATE DATABASE tdsmain9101; CREATE DATABASE tdscomp9101")
+        Call1("ReturnConstr", 9101.0)
+        Call1("CreateTableforTdsmain", "tdscomp9101", 2025)
+        Call1("UpdateTableNew", "tdscomp9101", 2025)
+        Assert.Equal(37L, CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.statecode")))
+        Assert.True(CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.individual")) > 100)
+        Assert.True(CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.sectionrate WHERE FromDate = 20230401")) > 0)
+        Assert.Equal(1L, CLng(Exec("SELECT COUNT(*) FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='employeetaxinformation' AND column_name='RegimeStatus'")))
+        Assert.Equal(1L, CLng(Exec("SELECT COUNT(*) FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='mstemployee' AND column_name='dtpDOB'")))
+    End Sub
+
+    <Fact>
+    Public Sub DatesGoToMySqlAsYyyymmdd()
+        Assert.Equal("20250401", Call1("StrDateFormtQuery", New Date(2025, 4, 1)))
+        Assert.Equal("20240331", Call1("StrDateFormtQuery", CStr(New Date(2024, 3, 31))))
+    End Sub
+End Class
