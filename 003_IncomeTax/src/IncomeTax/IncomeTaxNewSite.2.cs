@@ -1,7 +1,6 @@
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using System;
-using Helper;
 using System.Data.SqlClient;
 using System.IO.Compression;
 using System.Data.OleDb;
@@ -11,9 +10,6 @@ using System.Windows.Forms;
 using WebtelDownload;
 using HtmlAgilityPack;
 using System.Security.Cryptography;
-using PostgreDatabase;
-using RestSharp;
-using RestSharp.Extensions;
 using System.Net.Mail;
 using System.Net.Security;
 using System.Net.Http.Headers;

@@ -11,10 +11,8 @@ using Newtonsoft.Json.Linq;
 using OpenQA.Selenium;
 using OpenQA.Selenium.Chrome;
 using OpenQA.Selenium.Interactions;
-using OpenQA.Selenium.PhantomJS;
 using WebtelDownload;
 using WebtelDownload.Models;
-using RestSharp;
 using System.Security.Cryptography.X509Certificates;
 using System.Security.Cryptography;
 namespace IncomeTax

@@ -1,4 +1,3 @@
-using WebtelCaptcha;
 using WebtelDownload;
 using System.Windows.Forms;
 using System.Runtime.CompilerServices;

@@ -1,13 +1,11 @@
 using HtmlAgilityPack;
 
-using Itaxservice;
 
 using Microsoft.CSharp.RuntimeBinder;
 
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 
-using RestSharp;
 
 using System;
 using System.Drawing.Imaging;
@@ -18,8 +16,6 @@ using System.Security.Cryptography.X509Certificates;
 
 using TracesRequest;
 
-using Menu = Itaxservice.Menu;
-using Stub;
 
 using BrasatiaDownload;
 

@@ -4,8 +4,6 @@ using System.Net;
 using System.Net.Cache;
 using System.Net.Security;
 using System.Web;
-using FireFox;
-using Excel_Operations;
 using OpenQA.Selenium;
 using OpenQA.Selenium.Firefox;
 using HtmlAgilityPack;

@@ -5,7 +5,6 @@ using System.Collections.Generic;
 using System.Text;
 using System.Data;
 using Newtonsoft.Json;
-using InsightConnections.IncomeTax;
 using testRequest;
 using Newtonsoft.Json.Linq;
 using OpenQA.Selenium;
@@ -229,7 +228,7 @@ namespace IncomeTax
                 // echoed back with the code.
                 postdata = "{\"serviceName\":\"verifyOtpUsingAadhar\",\"header\":{\"formName\":\"FO-091-EVERI\"}}";
                 str_pageoutput = webresponse("https://eportal.incometax.gov.in/iec/verificationservices/auth/saveEntity", "POST", true, "https://eportal.incometax.gov.in/iec/foservices/", ck, accept, useragent, contenttype, postdata);
-                var result_AadhaarOTP = JsonConvert.DeserializeObject<JsonAdhaarOTP.Root>(str_pageoutput);
+                var result_AadhaarOTP = JsonConvert.DeserializeObject<Json_FVU_Otp.Root>(str_pageoutput);
                 if (result_AadhaarOTP != null)
                 {
                     string otp_value="";

@@ -235,10 +235,11 @@ namespace testRequest
                 try
                 {
                     Thread.Sleep(3000);
-                    // Matches the whole card text, including the CRLF line breaks between its
-                    // three lines. Any change to the card wording stops the match.
+                    // Matches the whole card text, including the line breaks between its three
+                    // lines, which Selenium gives as Environment.NewLine. Any change to the card
+                    // wording stops the match.
                     var vv = IWD.FindElements(By.ClassName("subCardList"))
-                    .Where(p => p.Text.Equals("Deduction of tax at source (Form TDS)\r\nQuarterly TDS/TCS Return (24Q,26Q,27Q,27EQ)\r\nFile Now")).FirstOrDefault();
+                    .Where(p => p.Text.Equals("Deduction of tax at source (Form TDS)" + Environment.NewLine + "Quarterly TDS/TCS Return (24Q,26Q,27Q,27EQ)" + Environment.NewLine + "File Now")).FirstOrDefault();
                     vv.Click();
                 }
                 catch (Exception ex)
