@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports MySql.Data.MySqlClient
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' Test setup (shared by 002_Controllar and 012_BLL tests): points the data layer at the MariaDB
@@ -70,10 +67,11 @@ Public Module Db
         End Using
     End Sub
 
-    Public Function Scalar(ByVal database As String, ByVal sql As String) As Object
+    Public Function Scalar(ByVal database As String, ByVal sql As String, ByVal ParamArray values As Object()) As Object
         Using conn As New MySqlConnection("Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;Database=" & database)
             conn.Open()
             Using cmd As New MySqlCommand(sql, conn)
+                For i As Integer = 0 To values.Length - 1 : cmd.Parameters.AddWithValue("@" & i, values(i)) : Next
                 Return cmd.ExecuteScalar()
             End Using
         End Using

@@ -1,5 +1,3 @@
-Imports System.Net.Sockets
-
 ' The jobs of the business layer as the client calls them: Controllar, then BLL, then DALC,
 ' against MariaDB.
 Public Class JobTests
@@ -87,7 +85,7 @@ Public Class JobTests
         company.addmstCompanyExt()
         Assert.True(company.Insert(FYear, "TdsMain"))
         Dim saved As New CTRL_mstCompany
-        saved.getData(company.GetCompanyMaxID("TdsMain"), "TdsMain")
+        saved.getData(CInt(Scalar("TdsMain", "SELECT MAX(id) FROM mstCompany WHERE TANNo = @0", Tan)), "TdsMain")
         Assert.Equal(Tan, saved.Data_mstCompany.TANNo)
         Assert.Equal("12", saved.Data_MstCompanyExt.MinistryCode)
 

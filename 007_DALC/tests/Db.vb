@@ -1,5 +1,3 @@
-Imports MySql.Data.MySqlClient
-
 ' Test setup: points the data layer at the MariaDB on this machine through its own setting
 ' (Config\Config.xml under the start-up folder) and makes the databases the tests read.
 Public Module Db
@@ -62,10 +60,11 @@ Public Module Db
         End Using
     End Sub
 
-    Public Function Scalar(ByVal database As String, ByVal sql As String) As Object
+    Public Function Scalar(ByVal database As String, ByVal sql As String, ByVal ParamArray values As Object()) As Object
         Using conn As New MySqlConnection("Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;Database=" & database)
             conn.Open()
             Using cmd As New MySqlCommand(sql, conn)
+                For i As Integer = 0 To values.Length - 1 : cmd.Parameters.AddWithValue("@" & i, values(i)) : Next
                 Return cmd.ExecuteScalar()
             End Using
         End Using

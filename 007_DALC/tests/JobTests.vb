@@ -1,6 +1,3 @@
-Imports System.Net.Sockets
-Imports System.Runtime.Serialization.Formatters.Binary
-
 ' Jobs 3 to 10 through the remoting facade that 012_BLL and 019_GalroDor use.
 <Collection("DALC database")>
 Public Class JobTests
@@ -45,7 +42,7 @@ Public Class JobTests
         Assert.Single(stored(1))
         Dim company As New mstCompany With {.OrgName = "DALC Test Co", .TANNo = "PNED97002E", .IsCompDel = 1}
         Assert.True(Remote.DALC_InsertmstCompany(FYear, New ArrayList From {company}, New ArrayList From {New MstCompanyExt With {.MinistryCode = "12"}}, "TdsMain"))
-        Dim newId As Integer = Remote.DALC_GetCompanyMaxID("TdsMain")
+        Dim newId As Integer = CInt(Scalar("TdsMain", "SELECT MAX(id) FROM mstCompany WHERE TANNo = @0", "PNED97002E"))
         Dim saved As ArrayList = Remote.DALC_GetDatamstCompany(newId, "TdsMain")
         Assert.Equal("PNED97002E", DirectCast(saved(0)(0), mstCompany).TANNo)
         Assert.Equal("12", DirectCast(saved(1)(0), MstCompanyExt).MinistryCode)

@@ -1,7 +1,3 @@
-Imports System.Reflection
-Imports ArrearRebate
-Imports MySql.Data.MySqlClient
-
 ''' <summary>
 ''' Drives the Form 10E relief calculator as the program joins it, against database tdscomp9091
 ''' on the local MariaDB: the form is opened as Form1 opens it (without its command line, which

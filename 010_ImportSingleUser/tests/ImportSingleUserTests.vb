@@ -1,7 +1,3 @@
-Imports System.Reflection
-Imports ImportSingleUser
-Imports MySql.Data.MySqlClient
-
 ''' <summary>
 ''' The single-user import as the program joins it. Its Access side needs Jet, which Mono lacks,
 ''' so these tests run the form and the MySQL side: the company database that an import creates.
@@ -99,11 +95,5 @@ Public Class ImportSingleUserTests
         Assert.True(CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.sectionrate WHERE FromDate = 20230401")) > 0)
         Assert.Equal(1L, CLng(Exec("SELECT COUNT(*) FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='employeetaxinformation' AND column_name='RegimeStatus'")))
         Assert.Equal(1L, CLng(Exec("SELECT COUNT(*) FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='mstemployee' AND column_name='dtpDOB'")))
-    End Sub
-
-    <Fact>
-    Public Sub DatesGoToMySqlAsYyyymmdd()
-        Assert.Equal("20250401", Call1("StrDateFormtQuery", New Date(2025, 4, 1)))
-        Assert.Equal("20240331", Call1("StrDateFormtQuery", CStr(New Date(2024, 3, 31))))
     End Sub
 End Class

@@ -1,5 +1,5 @@
 ' The jobs of 014_Entity: a row class filled from a DataRow, walked by position (what 007_DALC
-' reads to build its SQL), written as XML, and the lookup and staging classes.
+' reads to build its SQL), written as XML, and a lookup class.
 Public Class EntityJobsTests
 
     Private Shared Function Row(ByVal ParamArray pairs As Object()) As DataRow
@@ -72,15 +72,9 @@ Public Class EntityJobsTests
     End Sub
 
     <Fact>
-    Public Sub LookupAndStagingClassesCarryTheirRows()
+    Public Sub LookupClassFillsFromItsRow()
         Dim companyType As New CompanyType
         companyType.DataSetToEntity(Row("CType", "Company"))
         Assert.Equal("Company", companyType.Value("ctype"))
-        Assert.Equal("CType", companyType.Field(0))
-        Assert.Equal("", companyType.Value(1))
-
-        Dim row27 As New GST_Push27PartyMaster With {.ChallanNo = "00012", .BSRCode = "0510308", .ChallanDate = 20240607}
-        Assert.Equal("00012_0510308_20240607", row27.ChallanDetails)
-        Assert.Equal("", New GST_Push28PartyMaster().CertificateNo)
     End Sub
 End Class

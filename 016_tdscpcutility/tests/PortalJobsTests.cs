@@ -24,9 +24,9 @@ namespace tdscpcutility.Tests
 
         static TracesPortal.Portal StartPortal()
         {
-            TracesPortal.Portal p = new TracesPortal.Portal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "portal.xml"));
-            p.Start(18000 + new Random().Next(2000));
-            return p;
+            for (int port = 18000 + new Random().Next(2000); ; port++)
+                try { TracesPortal.Portal p = new TracesPortal.Portal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "portal.xml")); p.Start(port); return p; }
+                catch (System.Net.HttpListenerException) { }
         }
 
         public PortalJobsTests()

@@ -1,10 +1,3 @@
-Imports System.Reflection
-Imports System.Text
-Imports iTextSharp.text
-Imports iTextSharp.text.pdf
-Imports Xunit
-Imports Form16_PartA_PartB_Merge
-
 ' frm_Form16Parts started as the program starts it, on Part A and Part B PDFs made here.
 Public Class Form16PartsTests
 

@@ -24,7 +24,7 @@ namespace InstallerTests
             Directory.CreateDirectory(dir);
             foreach (string f in Directory.GetFiles(bin).Where(f => f.EndsWith(".dll") || f.EndsWith(".exe") || f.EndsWith(".config")))
                 File.Copy(f, Path.Combine(dir, Path.GetFileName(f)));
-            File.WriteAllText(Path.Combine(dir, "shutdown"), "#!/bin/sh\necho \"$*\" > shutdown.log\n");
+            File.Copy(Path.Combine(bin, "shutdown"), Path.Combine(dir, "shutdown"));
             Process.Start("chmod", "+x " + Path.Combine(dir, "shutdown")).WaitForExit();
         }
 
@@ -37,8 +37,9 @@ namespace InstallerTests
         private void Serve()
         {
             int port = new Random().Next(20000, 40000);
-            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
-            listener.Start();
+            for (; ; port++)
+                try { listener.Prefixes.Clear(); listener.Prefixes.Add("http://127.0.0.1:" + port + "/"); listener.Start(); break; }
+                catch (HttpListenerException) { }
             string config = Path.Combine(dir, "InstallerDotNet45.exe.config");
             File.WriteAllText(config, File.ReadAllText(config).Replace("http://patch.example/", "http://127.0.0.1:" + port + "/"));
             new Thread(() =>

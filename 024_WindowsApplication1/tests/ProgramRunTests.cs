@@ -1,14 +1,18 @@
 using System;
+using System.Collections.Generic;
+using System.Configuration;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Threading;
+using System.Windows.Forms;
+using WindowsApplication1;
 using Xunit;
 
 namespace WindowsApplication1Tests
 {
     /// <summary>Starts the program as a user does, in a copy of its folder, against the local
-    /// stand-ins (the licence service always refuses).</summary>
+    /// stand-ins (the licence service always refuses); the demo runs its snapshot in this process.</summary>
     public class ProgramRunTests : IDisposable
     {
         private readonly string bin = AppDomain.CurrentDomain.BaseDirectory;
@@ -93,35 +97,75 @@ namespace WindowsApplication1Tests
             Assert.Contains("TDS KEY Fyear = 0", Log);
         }
 
-        [Fact]
-        public void PayrollStartMakesTheSnapshotAndCachesPanResults()
+        /// <summary>Frm_Demo as an unregistered copy opens it, through the registration form's Demo
+        /// button, here on a UI thread of this process; the figures it shows once the snapshot is done.</summary>
+        private static Dictionary<string, string> Demo(params string[] labels)
         {
-            string work = Path.Combine(dir, "return");
-            Directory.CreateDirectory(work);
-            File.Copy(Path.Combine(bin, "Statement26Q.txt"), Path.Combine(work, "Statement26Q.txt"));
-            File.WriteAllText(Path.Combine(work, "TDSCSI.csi"), "header\n");
-            Directory.CreateDirectory(Path.Combine(dir, "Config"));
-            File.WriteAllText(Path.Combine(dir, "Config", "core.txt"), "");
-            standIns.ValidPans.Add("BBBPB1234C");
-            Run(Path.Combine(work, "Statement26Q.txt"), "traceuser", "tracepass");
-            string cache = Path.Combine(dir, "Info2", "MUMA12345B");
-            Assert.True(WaitFor(() => File.Exists(cache), 60));
-            Thread.Sleep(1000);
-            string xml = File.ReadAllText(cache);
-            Assert.Contains("<PANNo>BBBPB1234C</PANNo>\n    <IsValidPAN>true</IsValidPAN>", xml.Replace("\r", ""));
-            Assert.Contains("<PANNo>CCCPC9999D</PANNo>\n    <IsValidPAN>false</IsValidPAN>", xml.Replace("\r", ""));
-            Assert.DoesNotContain("pan PANNOTAVBL", standIns.Calls);
-            Assert.True(File.Exists(Path.Combine(work, "DSACMETR26QQ1-202425.xls")));
-            Assert.True(File.Exists(Path.Combine(dir, "Config", "TRACES.txt")));
+            Dictionary<string, string> shown = new Dictionary<string, string>();
+            Thread ui = new Thread(() =>
+            {
+                frm_register register = new frm_register();
+                System.Windows.Forms.Timer poll = new System.Windows.Forms.Timer { Interval = 200 };
+                poll.Tick += (s, e) =>
+                {
+                    Form demo = Application.OpenForms.OfType<Frm_Demo>().FirstOrDefault();
+                    if (demo == null || demo.Controls.Find("lbl_DelayInDeposit_Interest", true)[0].Text == "") return;
+                    poll.Stop();
+                    foreach (string name in labels) shown[name] = demo.Controls.Find(name, true)[0].Text;
+                    demo.Close();
+                };
+                register.Shown += (s, e) => { poll.Start(); ((Button)register.Controls.Find("btn_Demo", true)[0]).PerformClick(); };
+                Application.Run(register);
+            }) { IsBackground = true };
+            ui.SetApartmentState(ApartmentState.STA);
+            ui.Start();
+            Assert.True(ui.Join(90000));
+            return shown;
+        }
 
-            // a second run answers the PAN found valid from the cache and asks again for the other
-            process.Kill();
-            lock (standIns.Calls) standIns.Calls.Clear();
-            DateTime cached = File.GetLastWriteTime(cache);
-            Run(Path.Combine(work, "Statement26Q.txt"));
-            Assert.True(WaitFor(() => File.GetLastWriteTime(cache) > cached, 60));
-            Assert.Contains("pan CCCPC9999D", standIns.Calls);
-            Assert.DoesNotContain("pan BBBPB1234C", standIns.Calls);
+        [Fact]
+        public void DemoMakesTheSnapshotAndCachesPanResults()
+        {
+            // The snapshot reads defaults.cfg and keeps its PAN cache beside the program, here the test host.
+            string[] made = new[] { "defaults.cfg", "Info2", "logADP.txt" }.Where(n => !File.Exists(Path.Combine(Application.StartupPath, n)) && !Directory.Exists(Path.Combine(Application.StartupPath, n))).ToArray();
+            File.Copy(Path.Combine(bin, "defaults.cfg"), Path.Combine(Application.StartupPath, "defaults.cfg"), true);
+            SettingsBase settings = (SettingsBase)typeof(Frm_Demo).Assembly.GetType("WindowsApplication1.Properties.Settings").GetProperty("Default").GetValue(null);
+            settings["WindowsApplication1_incometaxindiaefiling_itrvstatusService"] = standIns.Root + "e-FilingWS/ditws";
+            cls_static.filePath = Path.Combine(dir, "Statement26Q.txt");
+            File.Copy(Path.Combine(bin, "Statement26Q.txt"), cls_static.filePath);
+            File.WriteAllText(Path.Combine(dir, "TDSCSI.csi"), "header\n");
+            standIns.ValidPans.Add("BBBPB1234C");
+            string cache = Path.Combine(Application.StartupPath, "Info2", "MUMA12345B");
+            try
+            {
+                Dictionary<string, string> shown = Demo("lbl_TotalFee", "lbl_ChallanAmt", "lbl_NumOfChallans", "lbl_InvalidPAN_Shortfall", "lbl_InvalidPAN_NumOfRecords", "lbl_DelayInDeduction_Interest", "lbl_DelayInDeposit_Interest");
+                Assert.Equal("30000", shown["lbl_TotalFee"]);                   // 234E: 200 a day, capped at the tax
+                Assert.Equal("30000", shown["lbl_ChallanAmt"]);                 // the CSI file holds neither challan
+                Assert.Equal("2", shown["lbl_NumOfChallans"]);
+                Assert.Equal("10000", shown["lbl_InvalidPAN_Shortfall"]);       // 20% of 100000 less 10000 deducted
+                Assert.Equal("2", shown["lbl_InvalidPAN_NumOfRecords"]);
+                Assert.Equal("50", shown["lbl_DelayInDeduction_Interest"]);     // 1% of 5000 for one month
+                Assert.Equal("675", shown["lbl_DelayInDeposit_Interest"]);      // 1.5% a month, three months, on 5000 and 10000
+                string xml = File.ReadAllText(cache).Replace("\r", "");
+                Assert.Contains("<PANNo>BBBPB1234C</PANNo>\n    <IsValidPAN>true</IsValidPAN>", xml);
+                Assert.Contains("<PANNo>CCCPC9999D</PANNo>\n    <IsValidPAN>false</IsValidPAN>", xml);
+                Assert.DoesNotContain("pan PANNOTAVBL", standIns.Calls);
+                Assert.True(File.Exists(Path.Combine(dir, "DSACMETR26QQ1-202425.xls")));
+
+                // a second run answers the PAN found valid from the cache and asks again for the other
+                lock (standIns.Calls) standIns.Calls.Clear();
+                Demo();
+                Assert.Contains("pan CCCPC9999D", standIns.Calls);
+                Assert.DoesNotContain("pan BBBPB1234C", standIns.Calls);
+            }
+            finally
+            {
+                foreach (string name in made.Select(n => Path.Combine(Application.StartupPath, n)))
+                {
+                    if (File.Exists(name)) File.Delete(name);
+                    if (Directory.Exists(name)) Directory.Delete(name, true);
+                }
+            }
         }
     }
 }

@@ -19,9 +19,9 @@ namespace WindowsApplication1Tests
 
         public StandIns()
         {
-            Root = "http://127.0.0.1:" + new Random().Next(20000, 40000) + "/";
-            listener.Prefixes.Add(Root);
-            listener.Start();
+            for (int port = new Random().Next(20000, 40000); ; port++)
+                try { Root = "http://127.0.0.1:" + port + "/"; listener.Prefixes.Clear(); listener.Prefixes.Add(Root); listener.Start(); break; }
+                catch (HttpListenerException) { }
             new Thread(Serve) { IsBackground = true }.Start();
         }
 

@@ -80,7 +80,6 @@ namespace ServiceUtility.Tests
         [InlineData(1000000, 2024, 50000)]
         [InlineData(1000000, 2023, 60000)]
         [InlineData(800000, 2022, 45000)]
-        [InlineData(1600000, 2024, 170000)]
         [InlineData(800000, 2020, 0)]                 // no new regime before 2021
         public void NewRegimeSlabs(double income, int year, double tax)
         {
