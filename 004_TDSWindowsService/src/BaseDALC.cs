@@ -83,7 +83,7 @@ namespace TDS_WindowsService
                             UserID = Sectionmysql["UserName"].InnerText;
                             // The stored password is encoded in the config and is decoded by
                             // XMLDecode before use.
-                            Password = DALC.UtilityFunction.XMLDecode(Sectionmysql["Password"].InnerText);
+                            Password = UtilityFunction.XMLDecode(Sectionmysql["Password"].InnerText);
                             Port = Sectionmysql["Port"].InnerText;
 
                         }
@@ -126,7 +126,7 @@ namespace TDS_WindowsService
                             // DATABASE can run before tdsstaging exists.
                             Database = "mysql";
                             UserID = Sectionmysql["UserName"].InnerText;
-                            Password = DALC.UtilityFunction.XMLDecode(Sectionmysql["Password"].InnerText);
+                            Password = UtilityFunction.XMLDecode(Sectionmysql["Password"].InnerText);
                             Port = Sectionmysql["Port"].InnerText;
 
                         }
@@ -293,7 +293,7 @@ namespace TDS_WindowsService
                 // For text files the Data Source is the folder and the file becomes the table
                 // name, written with '#' in place of '.'. Example: C:\in\a.csv is read as table
                 // "a#csv" from C:\in.
-                _ExcelApplicationString = string.Format("Provider = Microsoft.ACE.OLEDB.12.0; Data Source = {0}; Extended Properties = \"Text;HDR=Yes;FMT=Delimited\"", Path.GetDirectoryName(filePath));
+                _ExcelApplicationString = string.Format("Provider = Microsoft.ACE.OLEDB.12.0; Data Source={0}; Extended Properties = \"Text;HDR=Yes;FMT=Delimited\"", Path.GetDirectoryName(filePath));
             }
             else
             {
@@ -841,7 +841,7 @@ namespace TDS_WindowsService
             MySqlCommand cmd = new MySqlCommand("Update tds_challanmaster set IsSuccess=1,IsCompleted=1 ,ErrorMsg='' , ModifyDate=NOW() WHERE FIND_IN_SET(ID, ?args_ID) > 0", conn);
             // The list goes in as one string parameter, unlike the other Update*Set methods that
             // splice GetIdList output into the SQL.
-            cmd.Parameters.Add("?args_ID", allIds);
+            cmd.Parameters.AddWithValue("?args_ID", allIds);
             try
             {
                 conn.Open();
@@ -924,7 +924,7 @@ namespace TDS_WindowsService
             bool result = false;
 
             DataSet ds = new DataSet();
-            ds = GetDataSet("SELECT EXISTS(SELECT * FROM information_schema.tables WHERE table_schema = 'tdsstaging' AND table_name = 'tds_24Deductee'); ");
+            ds = GetDataSet("SELECT EXISTS(SELECT * FROM information_schema.tables WHERE table_schema = 'tdsstaging' AND table_name = 'tds_24deductee'); ");
 
             if (ds != null && ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0)
             {
@@ -939,7 +939,7 @@ namespace TDS_WindowsService
             MySqlConnection conn = new MySqlConnection(GetAppConnectionString());
             // The table and its columns are created only when the existence check finds nothing.
             // No column check or ALTER is done for an existing tds_24Deductee.
-            MySqlCommand cmd = new MySqlCommand("CREATE TABLE  `tdsstaging`.`tds_24Deductee` (`ID` bigint(20) NOT NULL AUTO_INCREMENT,  `EmployeeName` varchar(500) DEFAULT '',  `PAN` varchar(250) DEFAULT '', `Tan` varchar(250) DEFAULT '',  `Fyear` int(11) DEFAULT '0',    `DateofPayment` int(11) DEFAULT '0', `DateofDeduction` int(11) DEFAULT '0',  `GrossAmount` decimal(18, 2) DEFAULT '0.00',`TDS` decimal(18, 2) DEFAULT '0.00',`Surcharge` decimal(18, 2) DEFAULT '0.00',`ECess` decimal(18, 2) DEFAULT '0.00',`TotalTaxDeducted` decimal(18, 2) DEFAULT '0.00',`TotalTaxDeposited` decimal(18, 2) DEFAULT '0.00',`ChallanNo` varchar(250) DEFAULT '',`DateofDeposit` int(11) DEFAULT '0', `DocumentNo` varchar(250) DEFAULT '',  `IsModified` varchar(250) DEFAULT '',  `IsSuccess` int(10) DEFAULT '0',  `IsCompleted` int(10) DEFAULT '0',  `ErrorMsg` varchar(250) DEFAULT '',  `ModifyDate` datetime DEFAULT NULL,  PRIMARY KEY(`ID`)) ENGINE = " + (Glb_IsMyISAM ? "MyISAM" : "INNODB") + " AUTO_INCREMENT = 1 DEFAULT CHARSET = latin1; ", conn);
+            MySqlCommand cmd = new MySqlCommand("CREATE TABLE  `tdsstaging`.`tds_24deductee` (`ID` bigint(20) NOT NULL AUTO_INCREMENT,  `EmployeeName` varchar(500) DEFAULT '',  `PAN` varchar(250) DEFAULT '', `Tan` varchar(250) DEFAULT '',  `Fyear` int(11) DEFAULT '0',    `DateofPayment` int(11) DEFAULT '0', `DateofDeduction` int(11) DEFAULT '0',  `GrossAmount` decimal(18, 2) DEFAULT '0.00',`TDS` decimal(18, 2) DEFAULT '0.00',`Surcharge` decimal(18, 2) DEFAULT '0.00',`ECess` decimal(18, 2) DEFAULT '0.00',`TotalTaxDeducted` decimal(18, 2) DEFAULT '0.00',`TotalTaxDeposited` decimal(18, 2) DEFAULT '0.00',`ChallanNo` varchar(250) DEFAULT '',`DateofDeposit` int(11) DEFAULT '0', `DocumentNo` varchar(250) DEFAULT '',  `IsModified` varchar(250) DEFAULT '',  `IsSuccess` int(10) DEFAULT '0',  `IsCompleted` int(10) DEFAULT '0',  `ErrorMsg` varchar(250) DEFAULT '',  `ModifyDate` datetime DEFAULT NULL,  PRIMARY KEY(`ID`)) ENGINE = " + (Glb_IsMyISAM ? "MyISAM" : "INNODB") + " AUTO_INCREMENT = 1 DEFAULT CHARSET = latin1; ", conn);
             try
             {
                 conn.Open();
@@ -1511,10 +1511,10 @@ namespace TDS_WindowsService
                 // A row is updated only when DocumentNo, FYear and ID all match. The statement is
                 // prepared once and its parameters are rebound for each row.
                 MySqlCommand cmd = new MySqlCommand("Update tds_partymaster set IsSuccess=0 ,ErrorMsg=?ErrorMsg,ModifyDate=NOW() WHERE DocumentNo=?DocumentNo AND FYear=?FYear AND ID=?ID", conn);
-                cmd.Parameters.Add("?ErrorMsg", "");
-                cmd.Parameters.Add("?DocumentNo", "");
-                cmd.Parameters.Add("?FYear", "");
-                cmd.Parameters.Add("?ID", "");
+                cmd.Parameters.AddWithValue("?ErrorMsg", "");
+                cmd.Parameters.AddWithValue("?DocumentNo", "");
+                cmd.Parameters.AddWithValue("?FYear", "");
+                cmd.Parameters.AddWithValue("?ID", "");
                 cmd.CommandType = CommandType.Text;
                 foreach (DataRow row in dt.Rows)
                 {
@@ -1561,10 +1561,10 @@ namespace TDS_WindowsService
                 // This uses the same three-key match as the party tables. An empty DataTable
                 // leaves result at 0 with no update run.
                 MySqlCommand cmd = new MySqlCommand("Update tds_24deductee set IsSuccess=0 ,ErrorMsg=?ErrorMsg,ModifyDate=NOW() WHERE DocumentNo=?DocumentNo AND FYear=?FYear AND ID=?ID", conn);
-                cmd.Parameters.Add("?ErrorMsg", "");
-                cmd.Parameters.Add("?DocumentNo", "");
-                cmd.Parameters.Add("?FYear", "");
-                cmd.Parameters.Add("?ID", "");
+                cmd.Parameters.AddWithValue("?ErrorMsg", "");
+                cmd.Parameters.AddWithValue("?DocumentNo", "");
+                cmd.Parameters.AddWithValue("?FYear", "");
+                cmd.Parameters.AddWithValue("?ID", "");
                 cmd.CommandType = CommandType.Text;
                 foreach (DataRow row in dt.Rows)
                 {
@@ -1605,10 +1605,10 @@ namespace TDS_WindowsService
             {
                 conn.Open();
                 MySqlCommand cmd = new MySqlCommand("Update tds_24partymaster set IsSuccess=0 ,ErrorMsg=?ErrorMsg,ModifyDate=NOW() WHERE DocumentNo=?DocumentNo AND FYear=?FYear AND ID=?ID", conn);
-                cmd.Parameters.Add("?ErrorMsg", "");
-                cmd.Parameters.Add("?DocumentNo", "");
-                cmd.Parameters.Add("?FYear", "");
-                cmd.Parameters.Add("?ID", "");
+                cmd.Parameters.AddWithValue("?ErrorMsg", "");
+                cmd.Parameters.AddWithValue("?DocumentNo", "");
+                cmd.Parameters.AddWithValue("?FYear", "");
+                cmd.Parameters.AddWithValue("?ID", "");
                 cmd.CommandType = CommandType.Text;
                 foreach (DataRow row in dt.Rows)
                 {
@@ -1651,10 +1651,10 @@ namespace TDS_WindowsService
             {
                 conn.Open();
                 MySqlCommand cmd = new MySqlCommand("Update tds_partymaster set IsSuccess=0 ,ErrorMsg=?ErrorMsg,ModifyDate=NOW() WHERE DocumentNo=?DocumentNo AND FYear=?FYear AND ID=?ID", conn);
-                cmd.Parameters.Add("?ErrorMsg", "");
-                cmd.Parameters.Add("?DocumentNo", "");
-                cmd.Parameters.Add("?FYear", "");
-                cmd.Parameters.Add("?ID", "");
+                cmd.Parameters.AddWithValue("?ErrorMsg", "");
+                cmd.Parameters.AddWithValue("?DocumentNo", "");
+                cmd.Parameters.AddWithValue("?FYear", "");
+                cmd.Parameters.AddWithValue("?ID", "");
                 cmd.CommandType = CommandType.Text;
                 foreach (Push_ErrorList row in objErrorList)
                 {
@@ -1697,10 +1697,10 @@ namespace TDS_WindowsService
             {
                 conn.Open();
                 MySqlCommand cmd = new MySqlCommand("Update tds_27partymaster set IsSuccess=0 ,ErrorMsg=?ErrorMsg,ModifyDate=NOW() WHERE DocumentNo=?DocumentNo AND FYear=?FYear AND ID=?ID", conn);
-                cmd.Parameters.Add("?ErrorMsg", "");
-                cmd.Parameters.Add("?DocumentNo", "");
-                cmd.Parameters.Add("?FYear", "");
-                cmd.Parameters.Add("?ID", "");
+                cmd.Parameters.AddWithValue("?ErrorMsg", "");
+                cmd.Parameters.AddWithValue("?DocumentNo", "");
+                cmd.Parameters.AddWithValue("?FYear", "");
+                cmd.Parameters.AddWithValue("?ID", "");
                 cmd.CommandType = CommandType.Text;
                 foreach (Push_ErrorList row in objErrorList)
                 {
@@ -1742,10 +1742,10 @@ namespace TDS_WindowsService
                 conn.Open();
                 MySqlCommand cmd = new MySqlCommand("Update tds_28partymaster set IsSuccess=0 ,ErrorMsg=?ErrorMsg,ModifyDate=NOW() WHERE DocumentNo=?DocumentNo AND FYear=?FYear AND ID=?ID", conn);
 
-                cmd.Parameters.Add("?ErrorMsg", "");
-                cmd.Parameters.Add("?DocumentNo", "");
-                cmd.Parameters.Add("?FYear", "");
-                cmd.Parameters.Add("?ID", "");
+                cmd.Parameters.AddWithValue("?ErrorMsg", "");
+                cmd.Parameters.AddWithValue("?DocumentNo", "");
+                cmd.Parameters.AddWithValue("?FYear", "");
+                cmd.Parameters.AddWithValue("?ID", "");
                 cmd.CommandType = CommandType.Text;
                 foreach (Push_ErrorList row in objErrorList)
                 {
@@ -1787,10 +1787,10 @@ namespace TDS_WindowsService
                 conn.Open();
                 MySqlCommand cmd = new MySqlCommand("Update tds_28partymaster set IsSuccess=0 ,ErrorMsg=?ErrorMsg,ModifyDate=NOW() WHERE DocumentNo=?DocumentNo AND FYear=?FYear AND ID=?ID", conn);
 
-                cmd.Parameters.Add("?ErrorMsg", "");
-                cmd.Parameters.Add("?DocumentNo", "");
-                cmd.Parameters.Add("?FYear", "");
-                cmd.Parameters.Add("?ID", "");
+                cmd.Parameters.AddWithValue("?ErrorMsg", "");
+                cmd.Parameters.AddWithValue("?DocumentNo", "");
+                cmd.Parameters.AddWithValue("?FYear", "");
+                cmd.Parameters.AddWithValue("?ID", "");
                 cmd.CommandType = CommandType.Text;
                 foreach (DataRow row in dt.Rows)
                 {
@@ -1833,10 +1833,10 @@ namespace TDS_WindowsService
                 // tds_challanmaster is matched on DocumentNo, FYear and ID, like the party tables.
                 // result is the last row's affected count.
                 MySqlCommand cmd = new MySqlCommand("Update tds_challanmaster set IsSuccess=0 ,ErrorMsg=?ErrorMsg,ModifyDate=NOW() WHERE DocumentNo=?DocumentNo AND FYear=?FYear AND ID=?ID", conn);
-                cmd.Parameters.Add("?ErrorMsg", "");
-                cmd.Parameters.Add("?DocumentNo", "");
-                cmd.Parameters.Add("?FYear", "");
-                cmd.Parameters.Add("?ID", "");
+                cmd.Parameters.AddWithValue("?ErrorMsg", "");
+                cmd.Parameters.AddWithValue("?DocumentNo", "");
+                cmd.Parameters.AddWithValue("?FYear", "");
+                cmd.Parameters.AddWithValue("?ID", "");
                 cmd.CommandType = CommandType.Text;
                 foreach (Push_ErrorList row in objErrorList)
                 {

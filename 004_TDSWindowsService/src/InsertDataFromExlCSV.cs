@@ -160,8 +160,8 @@ namespace TDS_WindowsService
             {
                 FileCount = FileCount + 1;
 
-                FileName = file.Name.ToLower();
-                BaseDALC.SetExcelParameters(file.FullName.ToLower());
+                FileName = file.Name;
+                BaseDALC.SetExcelParameters(file.FullName);
                 if (string.IsNullOrEmpty(BaseDALC._ExcelApplicationString) || string.IsNullOrEmpty(BaseDALC._ExcelSheetName))
                 {
                     UtilityFunction.WriteErrorLog("Excel Application String or Sheet is not found  (Blank)");
@@ -204,8 +204,8 @@ namespace TDS_WindowsService
             {
                 FileCount = FileCount + 1;
 
-                FileName = file.Name.ToLower();
-                BaseDALC.SetExcelParameters(file.FullName.ToLower());
+                FileName = file.Name;
+                BaseDALC.SetExcelParameters(file.FullName);
                 if (string.IsNullOrEmpty(BaseDALC._ExcelApplicationString) || string.IsNullOrEmpty(BaseDALC._ExcelSheetName))
                 {
                     UtilityFunction.WriteErrorLog("Excel Application String or Sheet is not found  (Blank)");
@@ -248,8 +248,8 @@ namespace TDS_WindowsService
 
                 FileCount = FileCount + 1;
 
-                FileName = file.Name.ToLower();
-                BaseDALC.SetExcelParameters(file.FullName.ToLower());
+                FileName = file.Name;
+                BaseDALC.SetExcelParameters(file.FullName);
                 if (string.IsNullOrEmpty(BaseDALC._ExcelApplicationString) || string.IsNullOrEmpty(BaseDALC._ExcelSheetName))
                 {
                     UtilityFunction.WriteErrorLog("Excel Application String or Sheet is not found  (Blank)");
@@ -293,8 +293,8 @@ namespace TDS_WindowsService
             {
                 FileCount = FileCount + 1;
 
-                FileName = file.Name.ToLower();
-                BaseDALC.SetExcelParameters(file.FullName.ToLower());
+                FileName = file.Name;
+                BaseDALC.SetExcelParameters(file.FullName);
                 if (string.IsNullOrEmpty(BaseDALC._ExcelApplicationString) || string.IsNullOrEmpty(BaseDALC._ExcelSheetName))
                 {
                     UtilityFunction.WriteErrorLog("27Excel Application String or Sheet is not found  (Blank)");
@@ -338,8 +338,8 @@ namespace TDS_WindowsService
             {
                 FileCount = FileCount + 1;
 
-                FileName = file.Name.ToLower();
-                BaseDALC.SetExcelParameters(file.FullName.ToLower());
+                FileName = file.Name;
+                BaseDALC.SetExcelParameters(file.FullName);
                 if (string.IsNullOrEmpty(BaseDALC._ExcelApplicationString) || string.IsNullOrEmpty(BaseDALC._ExcelSheetName))
                 {
                     UtilityFunction.WriteErrorLog("28Excel Application String or Sheet is not found  (Blank)");
@@ -388,8 +388,8 @@ namespace TDS_WindowsService
             {
                 FileCount = FileCount + 1;
 
-                FileName = file.Name.ToLower();
-                BaseDALC.SetExcelParameters(file.FullName.ToLower());
+                FileName = file.Name;
+                BaseDALC.SetExcelParameters(file.FullName);
                 if (string.IsNullOrEmpty(BaseDALC._ExcelApplicationString) || string.IsNullOrEmpty(BaseDALC._ExcelSheetName))
                 {
                     UtilityFunction.WriteErrorLog("Challan Excel Application String or Sheet is not found  (Blank)");
@@ -1696,10 +1696,10 @@ namespace TDS_WindowsService
                     if (doc.SelectSingleNode("ServerConfig/FolderPath").InnerText != "")
                         BasePath = adrs.InnerText ?? string.Empty;
                     else
-                        BasePath = AppDomain.CurrentDomain.BaseDirectory + "Staging";
+                        BasePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Staging");
                 }
                 else
-                    BasePath = AppDomain.CurrentDomain.BaseDirectory + "Staging";
+                    BasePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Staging");
             }
 
             return BasePath;

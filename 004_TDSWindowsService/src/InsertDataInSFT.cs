@@ -169,7 +169,7 @@ namespace TDS_WindowsService
         public List<Push_ErrorList> Insert27Party(List<GST_Push27PartyMaster> parties)
         {
             UtilityFunction.WriteErrorLog("INSERT DATA IN MST_27PARTYMATER : START");
-            var objErrorList = new DALC_mstParty().Insert27FromStagingByProc(parties).ToList();
+            var objErrorList = new DALC_mstParty().Insert27FromStagingByProc(JsonConvert.DeserializeObject<List<Entity.GST_Push27PartyMaster>>(JsonConvert.SerializeObject(parties))).ToList();
             UtilityFunction.WriteErrorLog("INSERT DATA IN MST_27PARTYMATER : END");
             if (objErrorList == null) objErrorList = new List<Entity.Push_ErrorList>();
 

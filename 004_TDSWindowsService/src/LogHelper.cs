@@ -2,8 +2,6 @@ using System;
 using System.IO;
 using System.Linq;
 using System.Xml;
-using TDS_BO;
-using TDS_BusLogic;
 
 namespace TDS_WindowsService
 {

@@ -2,7 +2,7 @@ using System;
 using System.Linq;
 using System.Text;
 using MySql.Data.MySqlClient;
-using WebtelException;
+using BrasatiaException;
 
 namespace TDS_WindowsService
 {
@@ -24,14 +24,14 @@ namespace TDS_WindowsService
         /// Chooses the statement from the entity state: an Id of 0 gives an INSERT, otherwise
         /// IsDeleteRow 1 gives a soft-delete UPDATE, 2 adds nothing, and any other value gives a
         /// full UPDATE. Returns false on failure, with the message left on the shared
-        /// WebtelException object.
+        /// BrasatiaException object.
         /// </summary>
         public static Boolean GetInsertQuery(EntityBaseNew objEntity, ref MySqlCommand cmd)
         {
             bool _success = true;
             StringBuilder Query = new StringBuilder();
             StringBuilder queryval = new StringBuilder();
-            WebtelException.WebtelException wexception = WebtelException.WebtelException.getObject();
+            BrasatiaException.BrasatiaException wexception = BrasatiaException.BrasatiaException.getObject();
             object Value = null;
             // An Id of 0 marks an unsaved row, so every non-null member becomes an INSERT column.
             if (objEntity.GetId() == 0)
@@ -222,7 +222,7 @@ namespace TDS_WindowsService
             bool _success = true;
             StringBuilder Query = new StringBuilder();
             StringBuilder queryval = new StringBuilder();
-            WebtelException.WebtelException wexception = WebtelException.WebtelException.getObject();
+            BrasatiaException.BrasatiaException wexception = BrasatiaException.BrasatiaException.getObject();
             object Value = null;
             if (objEntity.GetId() == 0)
             {
@@ -421,7 +421,7 @@ namespace TDS_WindowsService
             bool _success = true;
             StringBuilder Query = new StringBuilder();
             StringBuilder queryval = new StringBuilder();
-            WebtelException.WebtelException wexception = WebtelException.WebtelException.getObject();
+            BrasatiaException.BrasatiaException wexception = BrasatiaException.BrasatiaException.getObject();
             object Value = null;
 
             if (objEntity.GetId() != 0)
@@ -467,7 +467,7 @@ namespace TDS_WindowsService
         {
             bool _success = true;
             StringBuilder Query = new StringBuilder();
-            WebtelException.WebtelException wexception = WebtelException.WebtelException.getObject();
+            BrasatiaException.BrasatiaException wexception = BrasatiaException.BrasatiaException.getObject();
 
             Query.Append("delete from " + objEntity.GetTableName());
             try
@@ -498,7 +498,7 @@ namespace TDS_WindowsService
             bool _success = true;
             StringBuilder Query = new StringBuilder();
             StringBuilder queryval = new StringBuilder();
-            WebtelException.WebtelException wexception = WebtelException.WebtelException.getObject();
+            BrasatiaException.BrasatiaException wexception = BrasatiaException.BrasatiaException.getObject();
             object Value = null;
 
             Query.Append("UPDATE " + objEntity.GetTableName() + " Set ");

@@ -918,13 +918,13 @@ namespace TDS_WindowsService
         }
         /// <summary>
         /// The prepared statement text in sb and the preV value are handed on as they are to
-        /// InsertNew_Briradex on a new instance.
+        /// InsertNew_Dhiru on a new instance.
         /// </summary>
         public bool InsertPartyMaster_DALC_Briradex(StringBuilder sb, string preV)
         {
             bool isInserted = false;
             Party_DALC p = new Party_DALC();
-            isInserted = p.InsertNew_Briradex(sb, preV);
+            isInserted = p.InsertNew_Dhiru(sb, preV);
             return isInserted;
         }
 

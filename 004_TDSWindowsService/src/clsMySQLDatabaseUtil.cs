@@ -1,4 +1,3 @@
-using TDS_WindowsService.Web.Comman;
 using MySql;
 using MySql.Data;
 using MySql.Data.MySqlClient;
@@ -7,7 +6,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Data;
 using System.Xml;
-using WebtelException;
+using BrasatiaException;
 namespace TDS_WindowsService
 {
     [Serializable]
@@ -504,7 +503,7 @@ namespace TDS_WindowsService
             {
                 // Unlike the other methods, this also sets Message to "Failed" on the shared error
                 // object.
-                WebtelException.WebtelException Exobj = WebtelException.WebtelException.getObject();
+                BrasatiaException.BrasatiaException Exobj = BrasatiaException.BrasatiaException.getObject();
                 Exobj.DatabaseError = err.Message;
                 Exobj.Message = "Failed";
             }
@@ -576,7 +575,7 @@ namespace TDS_WindowsService
         {
             // Every failure overwrites this one shared message, so only the most recent database
             // error is kept.
-            WebtelException.WebtelException Exobj = WebtelException.WebtelException.getObject();
+            BrasatiaException.BrasatiaException Exobj = BrasatiaException.BrasatiaException.getObject();
             Exobj.DatabaseError = errMsg;
         }
     }

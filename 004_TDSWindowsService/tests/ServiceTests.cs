@@ -1,0 +1,213 @@
+using System;
+using System.Configuration.Install;
+using System.Data;
+using System.IO;
+using System.IO.Compression;
+using System.Linq;
+using System.Reflection;
+using System.ServiceProcess;
+using System.Xml;
+using MySql.Data.MySqlClient;
+using TDS_WindowsService;
+using Xunit;
+
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace TDS_WindowsServiceTests
+{
+    /// <summary>
+    /// The service's jobs against the MariaDB here: staging rows carry the TAN of a company made
+    /// for these tests (tdscomp_t004), so other parts' rows in tdsstaging are not asserted on.
+    /// </summary>
+    public class ServiceTests
+    {
+        const string Tan = "TSTS04004T";
+        const string Company = "tdscomp_t004";
+        const string Server = "Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;";
+        static readonly string Base = AppDomain.CurrentDomain.BaseDirectory;
+        static readonly string Header = "DeducteeCode,DeducteeName*,VendorID,Section*,PAN*,DocumentNo*,LowerDeductionFlag,CertificateNo,Tan*,Fyear*,PaymentAmount*,PaymentDate*,Rate*,TDS*,Surcharge,Cess,TotalDeductedAmt,IsTransporter(InCase194C),IsRentOnMachinery(InCase194I),IsFeeForTechnicalServices(InCase194J),IsModified,ChallanNo,BSRCode,ChallanDate";
+        static bool ready;
+
+        public ServiceTests()
+        {
+            if (ready) return;
+            // 007 finds the server through Config\Config.xml beside the start-up program.
+            string config = Path.Combine(System.Windows.Forms.Application.StartupPath, "Config", "Config.xml");
+            if (!File.Exists(config))
+            {
+                Directory.CreateDirectory(Path.GetDirectoryName(config));
+                File.Copy(Path.Combine(Base, "Config", "Config.xml"), config);
+            }
+            Type module = Assembly.Load("ImportSingleUser").GetTypes().First(t => t.Name == "Module1");
+            const BindingFlags any = BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic;
+            Run("", "DROP DATABASE IF EXISTS " + Company, "CREATE DATABASE " + Company, "CREATE DATABASE IF NOT EXISTS tdsmain",
+                "CREATE TABLE IF NOT EXISTS tdsmain.mstcompany (id double NOT NULL default 0, OrgCode varchar(255) NOT NULL default '', TANNo varchar(255) NOT NULL default '', FinancialYear double NOT NULL default 0, IsCompDel double NOT NULL default 0)",
+                "DELETE FROM tdsmain.mstcompany WHERE TANNo = '" + Tan + "'",
+                "INSERT INTO tdsmain.mstcompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '_t004', '" + Tan + "', 2024, 0)");
+            foreach (string builder in new[] { "CreateDBxmlcombo", "CreateStateXMLcombo", "CreateIndividualXMLcombo", "createSectionDetailXMLcombo" })
+            {
+                var xml = new XmlDocument();
+                xml.LoadXml((string)module.GetMethod(builder, any).Invoke(null, null));
+                foreach (XmlNode node in xml.DocumentElement.ChildNodes)
+                {
+                    try { Run(Company, node.InnerText); } catch (MySqlException) { } // the Access system tables of the script
+                }
+            }
+            module.GetField("Glb_TDSType", any).SetValue(null, "MULTIUSER");
+            module.GetField("Glb_Portno", any).SetValue(null, "3306");
+            module.GetMethod("CreateTable", any).Invoke(null, new object[] { 2024, Company });
+            ready = true;
+        }
+
+        [Fact]
+        public void ImportStagesGoodFilesAndSetsAsideFailedOnes()
+        {
+            string folder = Path.Combine(Base, "Staging", "26Q_Party");
+            if (Directory.Exists(folder)) Directory.Delete(folder, true);
+            Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
+            Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
+            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
+            File.WriteAllLines(Path.Combine(folder, "Party26Q.csv"), new[] { Header,
+                "D1,Asha Consultants,V1,194J,AAFCA1234K,T004-001,,," + Tan + ",2024,100000,15/06/2024,10,10000,0,0,10000,,,N,N,,,",
+                "D2,Esha Design,V2,194J,AAFCE2222N,T004-002,,," + Tan + ",2024,-30000,20240801,10,-3000,0,0,-3000,,,N,N,,,",
+                "D3,Esha Design,V2,194J,AAFCE2222N,T004-003,,," + Tan + ",2024,60000,20240801,10,6000,0,0,6000,,,N,N,,," });
+            WriteSheet(Path.Combine(folder, "late.xlsx"), Header.Split(','),
+                new object[] { "D4", "Farah Tech", "V4", "194J", "AAFCF3333P", "T004-004", null, null, Tan, 2024, 40000, "1/08/2024", 10, 4000, 0, 0, 4000, null, null, "N", "N" });
+
+            NewInternal("InsertDataFromExlCSV").GetType().GetMethod("InsertData").Invoke(NewInternal("InsertDataFromExlCSV"), null);
+
+            Assert.Single(Directory.GetFiles(Path.Combine(folder, "CompleteParty"), "*_Party26Q.csv"));
+            Assert.Single(Directory.GetFiles(Path.Combine(folder, "FailedParty"), "*_late.xlsx"));
+            Assert.Contains("ConvertDate", File.ReadAllText(Directory.GetFiles(Path.Combine(folder, "FailedParty"), "*_late.txt").Single()));
+            DataTable rows = Query("tdsstaging", "SELECT DocumentNo, PaymentAmount, TDS, PaymentDate FROM tds_partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo");
+            Assert.Equal(new[] { "T004-001|100000.00|10000.00|20240615", "T004-003,T004-002|30000.00|3000.00|20240801" },
+                rows.Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+        }
+
+        [Fact]
+        public void ImportReadsACompanyLayoutThroughTheMappingFileBesideIt()
+        {
+            string folder = Path.Combine(Base, "Staging", "26Q_Party");
+            if (Directory.Exists(folder)) Directory.Delete(folder, true);
+            Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
+            Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
+            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
+            WriteSheet(Path.Combine(folder, "acme_jul.xlsx"), new[] { "Vendor", "Sec", "PAN No", "Voucher", "TAN", "FY", "Amount", "Date", "Rate", "Tax" },
+                new object[] { "Jai Audit", "194J", "AAFCJ7777T", "T004-201", Tan, 2024, -45000, "20/07/2024", 10, 4500 },
+                new object[] { "IGNORE", "194J", "AAFCK8888U", "T004-202", Tan, 2024, 1000, "21/07/2024", 10, 100 });
+            // key=source column, or key==default (==formula); the staging insert takes the keys in this order.
+            string[] map = { "DeducteeCode==", "DeducteeName=Vendor", "VendorID==", "Section=Sec", "PAN=PAN No", "DocumentNo=Voucher", "LowerDeductionFlag==", "CertificateNo==", "Tan=TAN", "Fyear=FY",
+                "PaymentAmount=Amount", "PaymentDate=Date", "Rate=Rate", "TDS=Tax", "Surcharge==0=", "Cess==0=", "TotalDeductedAmt==[Tax]=", "IsTransporter(InCase194C)==N", "IsRentOnMachinery(InCase194I)==N", "IsFeeForTechnicalServices(InCase194J)==N", "IsModified==N" };
+            string[][] parts = map.Select(m => m.Split('=')).ToArray();
+            File.WriteAllText(Path.Combine(folder, "acme_map.xml"), "<Mapping>"
+                + string.Concat(parts.Select(m => "<col><key>" + m[0] + "</key><value>" + (m[1] == "" ? m[0] : m[1]) + "</value></col>"))
+                + "<DefaultData>" + string.Concat(parts.Where(m => m[1] == "").Select(m => "<d><key>" + m[0] + "</key><value>" + m[2] + "</value>" + (m.Length > 3 ? "<useformula>1</useformula>" : "") + "</d>")) + "</DefaultData>"
+                + "<ReverseValue><Field>Amount</Field><Abs>1</Abs></ReverseValue>"
+                + "<Conditions><Field>Vendor</Field><Op>!= '{0}'</Op><Value>IGNORE</Value><ConOp>AND</ConOp></Conditions></Mapping>");
+
+            NewInternal("InsertDataFromExlCSV").GetType().GetMethod("InsertData").Invoke(NewInternal("InsertDataFromExlCSV"), null);
+
+            Assert.Single(Directory.GetFiles(Path.Combine(folder, "CompleteParty"), "*_acme_jul.xlsx"));
+            Assert.Equal("Jai Audit|T004-201|45000.00|20240720|4500.00", Row("tdsstaging",
+                "SELECT DeducteeName, DocumentNo, PaymentAmount, PaymentDate, TotalDeductedAmt FROM tds_partymaster WHERE Tan = '" + Tan + "'"));
+            Assert.Equal("1", Row("tdsstaging", "SELECT COUNT(*) FROM tds_partymaster WHERE Tan = '" + Tan + "'"));
+        }
+
+        [Fact]
+        public void PushWritesGoodRowsToTheCompanyAndErrorsBack()
+        {
+            if (Directory.Exists(Path.Combine(Base, "Staging"))) Directory.Delete(Path.Combine(Base, "Staging"), true);
+            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'", "DELETE FROM tds_27partymaster WHERE Tan = '" + Tan + "'");
+            // The staging tables and procedures are made by the import's first step.
+            NewInternal("InsertDataFromExlCSV").GetType().GetMethod("InsertData").Invoke(NewInternal("InsertDataFromExlCSV"), null);
+            Run("tdsstaging",
+                "INSERT INTO tds_partymaster (DeducteeCode, DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, TotalDeductedAmt, IsModified) VALUES " +
+                "('D1', 'Bharat Advisors', '194J', 'AAFCB5678L', 'T004-101', '" + Tan + "', 2024, 50000, 20240620, 10, 5000, 5000, 'N'), " +
+                "('D2', 'Chandra Co', '194J', 'AAFC123', 'T004-102', '" + Tan + "', 2024, 20000, 20240625, 10, 2000, 2000, 'N')",
+                "INSERT INTO tds_27partymaster (DeducteeCode, DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, Cess, TotalDeductedAmt, GrossingUpIndicator, TDS_as_per_IT_Act_and_DTAA, Nature_Of_Remittance, Country_to_which_remittance_is_made, IsModified, ChallanNo, BSRCode, ChallanDate) VALUES " +
+                "('N1', 'Oliver Smith', '195', 'ABCPS1234Q', 'T004-701', '" + Tan + "', 2024, 200000, 20240710, 20, 40000, 1600, 41600, 'N', 'A', '6', 'UNITED KINGDOM', 'N', '00123', '0510001', 20240715)");
+
+            NewInternal("InsertDataInSFT").GetType().GetMethod("UploadData").Invoke(NewInternal("InsertDataInSFT"), null);
+
+            Assert.Equal(new[] { "T004-101|1|", "T004-102|0|PAN Not In Proper Structure(First 5 Is Alphabet, Next 4 Is Numeric, Last 1 Is Alphabet)" },
+                Query("tdsstaging", "SELECT DocumentNo, IsSuccess, ErrorMsg FROM tds_partymaster WHERE Tan = '" + Tan + "' AND IsCompleted = 1 ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+            Assert.Equal("Bharat Advisors|194J|50000|5000", Row(Company, "SELECT p.PName, d.TaxSection, d.AmountPaid, d.AmtOfTax FROM DetailOfTaxDed26 d JOIN mstParty p ON p.ID = d.PartyID WHERE d.DocumentNo = 'T004-101'"));
+            // The 27Q row goes through the InsertFrom27Staging procedure of Config\StagingProc.xml.
+            Assert.Equal("1", Row("tdsstaging", "SELECT IsSuccess FROM tds_27partymaster WHERE Tan = '" + Tan + "'"));
+            Assert.Equal("Oliver Smith|Non-Resident|UNITED KINGDOM|200000|41600|Q2|ROYALTY", Row(Company,
+                "SELECT p.PName, p.Residency, p.CountryName, d.AmountPaid, d.AmtOfTax, d.Quarter, e.NatureRemittance FROM DetailOfTaxDed27 d JOIN mstParty p ON p.ID = d.PartyID JOIN ExtDetailOfTaxDed27 e ON e.Dedid = d.ID WHERE d.DocumentNo = 'T004-701'"));
+        }
+
+        [Fact]
+        public void StartArmsTheTimerAndATickDuringARunOnlyLogs()
+        {
+            var service = new Service1();
+            service.OnDebug();
+            var timer = (System.Timers.Timer)typeof(Service1).GetField("timer1", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(service);
+            Assert.True(timer.Enabled);
+            Assert.Equal(60000, timer.Interval); // TimePeriod 1 in Config\ConfigFile.xml
+            typeof(Service1).GetField("_isRunning", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(service, 1);
+            service.timer1_Tick(null, null);
+            Assert.True(timer.Enabled);
+            Assert.EndsWith("timer tick running", File.ReadAllLines(Directory.GetFiles(Path.Combine(Base, "LogFolder"), "LogFile_????????.txt", SearchOption.AllDirectories).Single()).Last());
+            timer.Enabled = false;
+        }
+
+        [Fact]
+        public void TheInstallerRegistersTheServiceThatRuns()
+        {
+            // As InstallUtil does: the [RunInstaller(true)] classes of the program.
+            ServiceInstaller installer = typeof(Service1).Assembly.GetTypes()
+                .Where(t => t.GetCustomAttributes(typeof(System.ComponentModel.RunInstallerAttribute), false).Cast<System.ComponentModel.RunInstallerAttribute>().Any(a => a.RunInstaller))
+                .SelectMany(t => ((Installer)Activator.CreateInstance(t)).Installers.OfType<ServiceInstaller>()).Single();
+            Assert.Equal(new Service1().ServiceName, installer.ServiceName);
+            Assert.Equal(ServiceStartMode.Automatic, installer.StartType);
+        }
+
+        static object NewInternal(string name)
+        {
+            return Activator.CreateInstance(typeof(Service1).Assembly.GetType("TDS_WindowsService." + name), true);
+        }
+
+        static void Run(string database, params string[] statements)
+        {
+            using (var conn = new MySqlConnection(Server + (database == "" ? "" : "Database=" + database + ";")))
+            {
+                conn.Open();
+                foreach (string sql in statements)
+                    new MySqlCommand(sql, conn).ExecuteNonQuery();
+            }
+        }
+
+        static DataTable Query(string database, string sql)
+        {
+            var table = new DataTable();
+            using (var conn = new MySqlConnection(Server + "Database=" + database + ";"))
+                new MySqlDataAdapter(sql, conn).Fill(table);
+            return table;
+        }
+
+        static string Row(string database, string sql)
+        {
+            DataTable table = Query(database, sql);
+            return table.Rows.Count == 0 ? null : string.Join("|", table.Rows[0].ItemArray);
+        }
+
+        /// <summary>A one-sheet .xlsx: text cells inline, numbers as numbers.</summary>
+        static void WriteSheet(string path, string[] header, params object[][] rows)
+        {
+            string Cell(object v) => v == null ? "<c/>" : v is string ? "<c t=\"inlineStr\"><is><t>" + System.Security.SecurityElement.Escape((string)v) + "</t></is></c>" : "<c><v>" + Convert.ToString(v, System.Globalization.CultureInfo.InvariantCulture) + "</v></c>";
+            string data = string.Concat(new object[][] { header }.Concat(rows).Select(r => "<row>" + string.Concat(r.Select(Cell)) + "</row>"));
+            const string ns = "http://schemas.openxmlformats.org/";
+            using (var zip = ZipFile.Open(path, ZipArchiveMode.Create))
+            {
+                void Part(string name, string xml) { using (var w = new StreamWriter(zip.CreateEntry(name).Open())) w.Write("<?xml version=\"1.0\" encoding=\"UTF-8\"?>" + xml); }
+                Part("[Content_Types].xml", "<Types xmlns=\"" + ns + "package/2006/content-types\"><Default Extension=\"rels\" ContentType=\"application/vnd.openxmlformats-package.relationships+xml\"/><Default Extension=\"xml\" ContentType=\"application/xml\"/><Override PartName=\"/xl/workbook.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml\"/><Override PartName=\"/xl/worksheets/sheet1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/></Types>");
+                Part("_rels/.rels", "<Relationships xmlns=\"" + ns + "package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"" + ns + "officeDocument/2006/relationships/officeDocument\" Target=\"xl/workbook.xml\"/></Relationships>");
+                Part("xl/workbook.xml", "<workbook xmlns=\"" + ns + "spreadsheetml/2006/main\" xmlns:r=\"" + ns + "officeDocument/2006/relationships\"><sheets><sheet name=\"Sheet1\" sheetId=\"1\" r:id=\"rId1\"/></sheets></workbook>");
+                Part("xl/_rels/workbook.xml.rels", "<Relationships xmlns=\"" + ns + "package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"" + ns + "officeDocument/2006/relationships/worksheet\" Target=\"worksheets/sheet1.xml\"/></Relationships>");
+                Part("xl/worksheets/sheet1.xml", "<worksheet xmlns=\"" + ns + "spreadsheetml/2006/main\"><sheetData>" + data + "</sheetData></worksheet>");
+            }
+        }
+    }
+}
