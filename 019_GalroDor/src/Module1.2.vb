@@ -16,7 +16,7 @@ Partial Module Module1
         Try
             ' Overwrite is True, so the old config is truncated before Encrypt runs; if Encrypt
             ' throws, an empty config file is left behind.
-            CreateXml = New Scripting.FileSystemObject().CreateTextFile(My.Application.Info.DirectoryPath + "\config\configServer.xml", True, False)
+            CreateXml = New Scripting.FileSystemObject().CreateTextFile(My.Application.Info.DirectoryPath + "\Config\configserver.xml", True, False)
             ' The three parts joined in order make one ODBC string. ConnectionString1 ends at
             ' "Database=", ConnectionString2 adds the plain database name with its ";", and
             ' ConnectionString3 adds the credentials. Glb_SQLPortNo must be set before this call
@@ -49,7 +49,7 @@ Partial Module Module1
         Try
             Dim obj_DatabaseSetup As New clsDALC.Database_Setup
             If obj_DatabaseSetup.CheckTDSMain(DatabaseNameTDS, "", ServerName) = True Then
-                CreateXmlFiles(ServerName, "<db-password>", DatabaseNameTDS)
+                CreateXmlFiles(ServerName, "YOUR_DB_PASSWORD", DatabaseNameTDS)
             Else
                 CreateBlankXmlFiles()
             End If
@@ -63,8 +63,6 @@ Partial Module Module1
         'check database setting file
         getServerName = ""
         Dim dbsetting_path As String
-        ' The case differs from the path CreateXmlFiles uses, which does not matter on Windows
-        ' file systems.
         dbsetting_path = Application.StartupPath + "\Config\configserver.xml"
         Try
             ' A missing file is replaced by a blank one and "" is returned. Load errors and a
@@ -120,12 +118,12 @@ Partial Module Module1
         Dim CreateXml As TextStream
         Dim ConnectionStr As String
         Try
-            Dim FILE_NAME As String = My.Application.Info.DirectoryPath + "\config\configServer.xml"
+            Dim FILE_NAME As String = My.Application.Info.DirectoryPath + "\Config\configserver.xml"
             Dim fsObject As New Scripting.FileSystemObjectClass
             ' An existing config is never overwritten, so saved settings survive. The Config
             ' folder must already exist (setCopyfile creates it).
             If fsObject.FileExists(FILE_NAME) = False Then 'If the specific file does not exists the create new file
-                CreateXml = fsObject.CreateTextFile(My.Application.Info.DirectoryPath + "\config\configServer.xml", False, False)
+                CreateXml = fsObject.CreateTextFile(My.Application.Info.DirectoryPath + "\Config\configserver.xml", False, False)
                 ConnectionStr = "<?xml version=""1.0"" encoding=""utf-8"" ?><TDSConfig><DatabaseType></DatabaseType><ConnectionString1></ConnectionString1><ConnectionString2></ConnectionString2><ConnectionString3></ConnectionString3><UserName></UserName><PassWord></PassWord><ServerName></ServerName></TDSConfig>"
                 CreateXml.Write(ConnectionStr)
                 CreateXml.Close()

@@ -286,8 +286,7 @@ Step4:
             config.Save(path & "\BackUP.dll")
 
             ' The old encrypted file has to be gone before EncryptFile runs, because EncryptFile
-            ' opens its output without truncating. On Windows "BackUP.enc" and "BackUp.enc" are
-            ' the same file.
+            ' opens its output without truncating.
             Try
                 Dim DBF As New FileInfo(path & "\BackUP.enc")
                 If DBF.Exists Then
@@ -299,7 +298,7 @@ Step4:
 
             ' GenrateDecryptCode must yield an 8-character ASCII key, or EncryptFile fails and
             ' deletes BackUP.dll without writing a result.
-            EncryptFile(path & "\BackUP.dll", path & "\BackUp.enc", GenrateDecryptCode)
+            EncryptFile(path & "\BackUP.dll", path & "\BackUP.enc", GenrateDecryptCode)
 
             ' The plain XML is removed so that only the encrypted copy of the user count stays on
             ' disk.
@@ -432,7 +431,7 @@ Step4:
                     dbdone = IsMySqlDatabaseExist()
                     If dbdone Then
                         ' The returned message is not checked here.
-                        Dim err1 As String = CreateXmlFiles("localhost", "DB_PASSWORD_PLACEHOLDER", DatabaseNameTDS)
+                        CreateXmlFiles("localhost", "YOUR_DB_PASSWORD", DatabaseNameTDS)
                     Else
                         If Not Directory.Exists(WinInstallPath) Then
                             Dim obj As New Frm_Wait

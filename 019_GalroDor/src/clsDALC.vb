@@ -114,7 +114,7 @@ Partial Public Class clsDALC
         Public Function CheckCompanyDatabase(ByVal DatabaseName As String, Optional ByVal ServerName As String = "localhost") As Boolean
             Dim blnCheck As Boolean = False
             Try
-                If Not CheckCompany("root", "<root-password>", ServerName, DatabaseName) Then
+                If Not CheckCompany("root", "YOUR_DB_PASSWORD", ServerName, DatabaseName) Then
                     Return False
                 End If
                 Return True

@@ -579,18 +579,16 @@ Partial Friend Class frmRegistration
                 ' ignored and EncryptFile still runs.
                 Dim fso As New Scripting.FileSystemObject
                 Try
-                    fso.DeleteFile(strFilePath & "\Backup.enc", True)
+                    fso.DeleteFile(strFilePath & "\BackUP.enc", True)
                     fso = Nothing
                 Catch ex1 As Exception
 
                 End Try
 
             End Try
-            ' The key comes from GenrateDecryptCode on every call. BackUp.enc differs from the
-            ' BackUP.enc deleted above only in case, and Windows file names ignore case, so both
-            ' refer to one file. If encryption throws, the outer Catch ends the method silently
-            ' and the plain BackUP.dll stays on disk.
-            EncryptFile(strFilePath & "\BackUP.dll", strFilePath & "\BackUp.enc", GenrateDecryptCode())
+            ' The key comes from GenrateDecryptCode on every call. If encryption throws, the outer
+            ' Catch ends the method silently and the plain BackUP.dll stays on disk.
+            EncryptFile(strFilePath & "\BackUP.dll", strFilePath & "\BackUP.enc", GenrateDecryptCode())
             Try
                 ' Removing the plain XML leaves the count only in the encrypted file. It also
                 ' makes the next call rebuild the skeleton from scratch, so <uln> is normally

@@ -40,7 +40,7 @@ Public Class frm_Database_Setup
         Try
             Dim FileSys As Scripting.IFileSystem3 = New Scripting.FileSystemObject
             Dim FileSysStream As Scripting.TextStream
-            FileSysStream = FileSys.CreateTextFile(My.Application.Info.DirectoryPath & "\config\configServer.xml", True, False)
+            FileSysStream = FileSys.CreateTextFile(My.Application.Info.DirectoryPath & "\Config\configserver.xml", True, False)
             Dim configstring As String
             Dim constr As String = "Driver={MySQL ODBC 3.51 Driver};Server=" & ServerName & ";Port=" & Glb_SQLPortNo & ";Database="
             constr = Encrypt(constr)
@@ -80,7 +80,7 @@ Public Class frm_Database_Setup
                 End If
 
             Else
-                CreateXmlFiles(UCase(Trim(CBoComputerName.Text)), "DB_PASSWORD_PLACEHOLDER", DatabaseNameTDS)
+                CreateXmlFiles(UCase(Trim(CBoComputerName.Text)), "YOUR_DB_PASSWORD", DatabaseNameTDS)
             End If
             glb_DataBaseSetup.Close()
         Else

@@ -169,7 +169,7 @@ Public Class InstallProcess
 
     Private Shared Function CreateInitINI()
         ' Sets the root password for both localhost and any host ('%').
-        Dim MINI_Text As String = "SET PASSWORD FOR 'root'@'localhost' = PASSWORD('<ROOT_PASSWORD>');" & vbNewLine & "SET PASSWORD FOR 'root'@'%' = PASSWORD('<ROOT_PASSWORD>');"
+        Dim MINI_Text As String = "SET PASSWORD FOR 'root'@'localhost' = PASSWORD('YOUR_DB_PASSWORD');" & vbNewLine & "SET PASSWORD FOR 'root'@'%' = PASSWORD('YOUR_DB_PASSWORD');"
 
         Dim StrWr As New System.IO.StreamWriter(WinInstallPath & "MySQL Server 5.0\init.txt")
         StrWr.Write(MINI_Text)
@@ -183,7 +183,7 @@ Public Class InstallProcess
 
     Private Shared Function CreateA_BAT()
         Dim fsoB As New Scripting.FileSystemObject
-        Dim ini_file As Scripting.File = CType(fsoB.GetFile(WinInstallPath & "MySQL Server 5.0\My.ini"), Scripting.IFile)
+        Dim ini_file As Scripting.IFile = CType(fsoB.GetFile(WinInstallPath & "MySQL Server 5.0\My.ini"), Scripting.IFile)
         Dim MINI_Text As String = ""
         MINI_Text &= "cd\" & vbNewLine
         ' "cd" alone does not change drive, so the drive letter is issued. For example, "D:\Apps\"

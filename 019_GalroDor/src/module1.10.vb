@@ -77,7 +77,7 @@ Partial Module Module1
                     CreateLog("", "InstallMySql", "Installed MySql in case of Multi User ")
                     Dim isp As Boolean = True
                     Dim Service_Commonpath As String = temp_path & "\"
-                    Dim GrantPrivilege As String = "GRANT ALL PRIVILEGES ON *.* TO 'root'@'%' IDENTIFIED BY '<ROOT_PASSWORD>' WITH GRANT OPTION;"
+                    Dim GrantPrivilege As String = "GRANT ALL PRIVILEGES ON *.* TO 'root'@'%' IDENTIFIED BY 'YOUR_DB_PASSWORD' WITH GRANT OPTION;"
                     Dim Result As Boolean
                     GetServiceStatus(serviceName, Result)
                     CreateLog(serviceName & " result = " & Result, "InstallMySql", "Installed MySql in case of Multi User ")
@@ -124,7 +124,7 @@ Partial Module Module1
                                     obj.StartInfo.FileName = Service_Commonpath & "bin\mysqlinstanceconfig.exe"
                                     ' This root password must match the one used by the grant step
                                     ' below.
-                                    obj.StartInfo.Arguments = "-i -q ServiceName=" & serviceName & " RootPassword=<ROOT_PASSWORD> ServerType=DEVELOPMENT DatabaseType=MYISAM Port=3306 "
+                                    obj.StartInfo.Arguments = "-i -q ServiceName=" & serviceName & " RootPassword=YOUR_DB_PASSWORD ServerType=DEVELOPMENT DatabaseType=MYISAM Port=3306 "
                                     obj.Start()
                                     obj.WaitForExit()
                                     CreateLog("", "InstallMySql", "Install MySQL Instance File Completed")
@@ -175,7 +175,7 @@ Partial Module Module1
                                     obj.StartInfo.FileName = Service_Commonpath & "bin\mysqlinstanceconfig.exe"
                                     ' Service_Commonpath ends with "\", so the template and config
                                     ' file names append directly to it.
-                                    obj.StartInfo.Arguments = "-i -q " & """-l" & Application.StartupPath & "\mysql_config_log.txt"" ""-nMySQL Server 5.4"" ""-p" & Service_Commonpath & """ -v5.4.3 ""-t" & Service_Commonpath & "my-template.ini"" ""-c" & Service_Commonpath & "my.ini"" ServerType=DEVELOPMENT DatabaseType=InnoDB ConnectionUsage=DSS Port=3306 ServiceName=" & serviceName & " RootPassword=<ROOT_PASSWORD> AddBinToPath=yes StrictMode=yes"
+                                    obj.StartInfo.Arguments = "-i -q " & """-l" & Application.StartupPath & "\mysql_config_log.txt"" ""-nMySQL Server 5.4"" ""-p" & Service_Commonpath & """ -v5.4.3 ""-t" & Service_Commonpath & "my-template.ini"" ""-c" & Service_Commonpath & "my.ini"" ServerType=DEVELOPMENT DatabaseType=InnoDB ConnectionUsage=DSS Port=3306 ServiceName=" & serviceName & " RootPassword=YOUR_DB_PASSWORD AddBinToPath=yes StrictMode=yes"
                                     obj.Start()
                                     obj.WaitForExit()
                                     CreateLog("", "InstallMySql", "Install MySQL 5.4 Instance File Completed")
@@ -196,7 +196,7 @@ Partial Module Module1
                                 obj.StartInfo.FileName = Service_Commonpath & "bin\mysql.exe"
                                 ' The outer double quotes pass the whole statement as one -e
                                 ' argument, and its single quotes reach the server unchanged.
-                                obj.StartInfo.Arguments = "-uroot -p<ROOT_PASSWORD> -e """ & GrantPrivilege & """"
+                                obj.StartInfo.Arguments = "-uroot -pYOUR_DB_PASSWORD -e """ & GrantPrivilege & """"
                                 obj.Start()
                                 obj.WaitForExit()
                                 CreateLog("", "InstallMySql", "TF_2013 - True :Set Password and Services to MySQL Completed")

@@ -1,0 +1,148 @@
+Imports System.Reflection
+Imports System.Runtime.Remoting
+
+' One test a job, through the server's own code. The licence gate stays shut (nothing is
+' registered here), so the start is run from the steps that Startup takes past it.
+Public Class JobTests
+
+    Private Shared Function Ctl(ByVal owner As Object, ByVal name As String) As Object
+        Return owner.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(owner)
+    End Function
+
+    <Fact>
+    Public Sub Start_BehindTheLicence_CreatesTdsmainAndServesTDSServer()
+        Assert.False(CBool(M("SetLoginYearPrecedence")))
+
+        M("Glb_SQLPortNo", M("Getportno"))
+        Dim a3 As New clsDALC.Database_Setup
+        Assert.True(a3.CheckTDSMain("tdsmain", "", ""))
+        a3.CreateTables(CStr(M("createTDSXML")), "tdsmain")
+        Assert.True(CBool(M("setActiveYear")))
+        For Each table As String In {"bankdata", "activeuser", "userdata", "statecode"}
+            Assert.Equal(1L, CLng(Scalar("select count(*) from information_schema.tables where table_schema='tdsmain' and table_name='" & table & "'")))
+        Next
+
+        ' getPortServer reads Config\portset.xml beside the program.
+        Dim appConfig As String = Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Config")
+        Directory.CreateDirectory(appConfig)
+        File.WriteAllText(Path.Combine(appConfig, "portset.xml"), "<root><serverport>18019</serverport></root>")
+        Using f As New Form1
+            CallPrivate(f, "RegisterRemoteClass")
+        End Using
+        Dim remote As DALC.GetRemoteClassObject = CType(Activator.GetObject(GetType(DALC.GetRemoteClassObject), "tcp://127.0.0.1:18019/TDSServer"), DALC.GetRemoteClassObject)
+        Assert.True(RemotingServices.IsTransparentProxy(remote))
+        Assert.Equal(2014, remote.DALC_login_GetRegYearMU())
+        Assert.False(remote.DALC_login_IfValidClient("PC-019-NOSEAT", False))
+    End Sub
+
+    <Fact>
+    Public Sub TrayMenu_ListsTheClientsAndSavesTheProxy()
+        Using f As New Form1
+            Dim menu As ContextMenuStrip = CType(Ctl(f, "ContextMenuStrip1"), ContextMenuStrip)
+            Dim texts As List(Of String) = menu.Items.Cast(Of ToolStripItem).Select(Function(i) i.Text.Replace("&", "")).ToList()
+            For Each item As String In {"Registration", "Proxy Setting", "Client List", "Close"}
+                Assert.Contains(item, texts)
+            Next
+
+            DALC.DALC_Login.ar_UsersNew.Add("PC-019")
+            Try
+                CallPrivate(f, "ClientListToolStripMenuItem_Click", f, EventArgs.Empty)
+                Dim list As Form = Application.OpenForms.OfType(Of Frm_ClientList).Single()
+                Assert.Contains("PC-019", CType(Ctl(list, "ListBox1"), ListBox).Items.Cast(Of Object).Select(Function(o) CStr(o)))
+                list.Close()
+            Finally
+                DALC.DALC_Login.ar_UsersNew.Remove("PC-019")
+            End Try
+
+            File.Delete(Dir("Proxy.xml"))
+            CallPrivate(f, "ProxySettingToolStripMenuItem_Click", f, EventArgs.Empty)
+            Dim proxy As Form = Application.OpenForms.OfType(Of FrmProxySetting).Single()
+            CType(Ctl(proxy, "txtName"), TextBox).Text = "proxy.lan"
+            CType(Ctl(proxy, "txtPort"), TextBox).Text = "3128"
+            CType(Ctl(proxy, "txtUser"), TextBox).Text = "u19"
+            CType(Ctl(proxy, "txtPassword"), TextBox).Text = "p19"
+            CType(Ctl(proxy, "btnSave"), Button).PerformClick()
+            Dim read() As Object = {Application.StartupPath, "", 0, "", ""}
+            GetType(GalroDor.Form1).Assembly.GetType("GalroDor.Module1").GetMethod("getproxySetting").Invoke(Nothing, read)
+            Assert.Equal({"proxy.lan", "3128", "u19", "p19"}, {CStr(read(1)), CStr(read(2)), CStr(read(3)), CStr(read(4))})
+            File.Delete(Dir("Proxy.xml"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Registration_RefusesWithoutAValidKey()
+        Dim reg As Form = CType(Activator.CreateInstance(GetType(Form1).Assembly.GetType("GalroDor.frmRegistration")), Form)
+        reg.Show()
+        Try
+            CType(Ctl(reg, "txtuser"), TextBox).Text = "5"
+            Dim said As List(Of String) = Answer(Sub()
+                                                     For Each pair As String() In {New String() {"cdkey1", "840000"}, New String() {"cdkey2", "ABCDE"}, New String() {"cdkey3", "12345"},
+                                                                                   New String() {"txtCode1", "AAAAA"}, New String() {"txtCode2", "BBBBB"}, New String() {"txtCode3", "CCCCC"}}
+                                                         CType(Ctl(reg, pair(0)), TextBox).Text = pair(1)
+                                                     Next
+                                                     CallPrivate(reg, "OKButton_Click", reg, EventArgs.Empty)
+                                                 End Sub)
+            Assert.Contains("Please check the registration info.", said)
+            Assert.False(File.Exists(Dir(Path.Combine("Settings", "regGQSettingsTTTT.ini"))))
+            Assert.False(CBool(M("SetLoginYearPrecedence")))
+
+            ' Online restore: the licence service knows no key, so no code is filled in.
+            CType(Ctl(reg, "txtCode1"), TextBox).Text = ""
+            said = Answer(Sub() CallPrivate(reg, "cmdrestore_Click", reg, EventArgs.Empty))
+            Assert.Equal({"Activation code not found for this CD Key."}, said)
+            Assert.Equal("", CType(Ctl(reg, "txtCode1"), TextBox).Text)
+        Finally
+            Answer(Sub() reg.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseSetup_KeepsTheServerChosenAndRefusesThisMachine()
+        ' The form writes beside the program (My.Application.Info.DirectoryPath).
+        Dim appConfig As String = Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Config")
+        Dim config As String = Path.Combine(appConfig, "configserver.xml")
+        Directory.CreateDirectory(appConfig)
+        File.Delete(config)
+        Dim setup As New frm_Database_Setup
+        M("glb_DataBaseSetup", setup)
+        setup.Show()
+        Dim combo As ComboBox = CType(Ctl(setup, "CBoComputerName"), ComboBox)
+        combo.Text = "localhost"
+        Dim said As List(Of String) = Answer(Sub() CallPrivate(setup, "Btn_TestConnection_Click", setup, EventArgs.Empty))
+        Assert.Single(said)
+        Assert.False(File.Exists(config))
+
+        combo.Text = "dbhost019"
+        CallPrivate(setup, "Btn_TestConnection_Click", setup, EventArgs.Empty)
+        Assert.True(setup.IsDisposed)
+        Dim doc As New XmlDocument
+        doc.Load(config)
+        Assert.Equal("DBHOST019", doc.SelectSingleNode("TDSConfig/ServerName").InnerText)
+        Assert.Equal("tdsmain;", doc.SelectSingleNode("TDSConfig/ConnectionString2").InnerText)
+    End Sub
+
+    <Fact>
+    Public Sub Services_SwapInTheNewServiceFilesAndRecordTheServerPath()
+        Dim home As String = CStr(M("XMLFilePath", Dir("mysqlhome")))
+        Directory.CreateDirectory(home)
+        File.Delete(Path.Combine(home, "Path.xml"))
+        File.WriteAllText(Dir("staging.txt"), "")
+        File.WriteAllText(Dir("TaxSrv1.exe"), "new tax service")
+        File.WriteAllText(Dir("TDS_WindowsService1.exe"), "new staging service")
+        Try
+            Using f As New Form1
+                CallPrivate(f, "InstallTaxSrv")
+                CallPrivate(f, "InstallStagingWService")
+            End Using
+            Assert.False(File.Exists(Dir("TaxSrv1.exe")))
+            Assert.Equal("new tax service", File.ReadAllText(Dir("TaxSrv.exe")))
+            Assert.False(File.Exists(Dir("TDS_WindowsService1.exe")))
+            Assert.Equal("new staging service", File.ReadAllText(Dir("TDS_WindowsService.exe")))
+            Assert.Contains("GalroDor.exe</a>", File.ReadAllText(Path.Combine(home, "Path.xml")))
+        Finally
+            For Each name As String In {"staging.txt", "TaxSrv.exe", "TDS_WindowsService.exe"}
+                File.Delete(Dir(name))
+            Next
+        End Try
+    End Sub
+End Class
