@@ -5,7 +5,7 @@ Imports System.Security.Cryptography
 Imports System.Text
 
 <Serializable()> _
-Module mdl_Functions
+Public Module mdl_Functions
     Public GlobalMySqlDrivepath As String = ""
     Public Sub CreateLog(ByRef ErrorMsg As String, ByRef FormName As String, ByRef FunctionName As String)
         Try
