@@ -112,7 +112,7 @@ Public Class Frm_MainNew
             Ver = 0
         End Try
 
-        FileSystemWatcher1.Path = Application.StartupPath & "\Web-e-Help"
+        FileSystemWatcher1.Path = IO.Path.Combine(Application.StartupPath, "Web-e-Help")
 
         ' Temp1 is emptied on every start by deleting and recreating it.
         If System.IO.Directory.Exists(Application.StartupPath & "\Temp1") Then
@@ -514,7 +514,7 @@ Public Class Frm_MainNew
         e.Handled = True
     End Sub
 
-    Private Sub txt_Search_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_Search_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Search.Enter
         If txt_Search.Text.Trim = "Type in the word(s) to search for:" Then
             txt_Search.Text = ""
             txt_Search.ForeColor = System.Drawing.Color.Black
@@ -532,7 +532,7 @@ Public Class Frm_MainNew
 
         End If
     End Sub
-    Private Sub txt_Search_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_Search_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Search.Leave
         If txt_Search.Text.Trim = "" Then
             txt_Search.Text = "Type in the word(s) to search for:"
             txt_Search.ForeColor = System.Drawing.Color.DimGray

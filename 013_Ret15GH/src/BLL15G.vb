@@ -188,7 +188,7 @@ Public Class BLL15G
 
         If Global_FYear >= 2026 Then
             strQuery = "Select SrNo, UidNo_1, NameofAs_2, PanofAs_3, Flatdoorblock_7, RdStLane_8, Area_Locality_10, TownCity_11, State_12, PIN_13, Email_14" & _
-                    ", TelephoneNo_16, EstimatedIncome_20, EstimatedTotIncome_21, AggregateAmt_23, DateofDeclar_24, Fyear, Qtr, CompanyId, Country, DOB, PleaseSpecify,PostOffice " & _
+                    ", TelephoneNo_16, EstimatedIncome_20, EstimatedTotIncome_21, AggregateAmt_23, DateofDeclar_24, Fyear, Qtr, CompanyId, AadhaarId, Country, DOB, PleaseSpecify,PostOffice " & _
                     " from Form15G where Qtr='" & SqlText(Quarter) & "' and Fyear='" & Global_FYear & "' and CompanyID=" & Global_CompID & " order by Srno"
 
         Else

@@ -40,7 +40,7 @@ Public Class DBHelper
             connStr = ""
             ' DBName becomes the MySQL database, and the server and port come from ServerName and
             ' Port.
-            connStr = Convert.ToString("Server=" & ServerName & ";Port=" & Port & ";Database=") & DBName & "; UID=root;Password=YOUR_MYSQL_PASSWORD;"
+            connStr = Convert.ToString("Server=" & ServerName & ";Port=" & Port & ";Database=") & DBName & "; UID=root;Password=YOUR_DB_PASSWORD;"
 
         End If
         Return connStr

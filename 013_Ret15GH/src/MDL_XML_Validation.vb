@@ -172,7 +172,7 @@ Module MDL_XML_Validation
         Try
             ' FileShare.None makes this fail when any other handle has the file open. A missing or
             ' locked file returns False.
-            Using File.Open(filepath, FileMode.Open, FileAccess.Read, FileShare.None)
+            Using IO.File.Open(filepath, FileMode.Open, FileAccess.Read, FileShare.None)
                 ' this will throw an exception if access cannot be gained
             End Using
         Catch ex As System.Exception
@@ -182,8 +182,8 @@ Module MDL_XML_Validation
         Return True
 
     End Function
-    Public Function GetParentTAG(ByVal LineNo As Integer, ByVal FL As File) As String
-        Dim TxtStream As TextStream
+    Public Function GetParentTAG(ByVal LineNo As Integer, ByVal FL As Object) As String
+        Dim TxtStream As Object
         Dim strLine As String = ""
         Dim strCurrentLine As String = ""
         Dim intAttachIndex As Integer = 0
@@ -192,7 +192,7 @@ Module MDL_XML_Validation
         Dim i As Integer = 0
 
         ' Line numbers are 1-based, the same as XmlException.LineNumber.
-        TxtStream = FL.OpenAsTextStream(IOMode.ForReading, Tristate.TristateFalse)
+        TxtStream = FL.OpenAsTextStream(IOMode.ForReading, Scripting.Tristate.TristateFalse)
         Do While Not TxtStream.AtEndOfLine
             strCurrentLine = TxtStream.ReadLine()
             strCurrentLine = strCurrentLine.Trim()
@@ -259,9 +259,9 @@ Module MDL_XML_Validation
                                      ByVal LineNo As Integer, ByRef HeadTag As String, ByRef HeadField As String, ByRef HeadSring As String,
                                      ByRef OutFormName As String, ByRef OutFieldName As String,
                                      ByRef OutFormDetail As String, ByRef OutFieldDetail As String) As String
-        Dim fso As New Scripting.FileSystemObjectClass
-        Dim FL As File = fso.GetFile((XMLPath))
-        Dim TxtStream As TextStream = FL.OpenAsTextStream(IOMode.ForReading, Tristate.TristateFalse)
+        Dim fso As Object = CreateObject("Scripting.FileSystemObject")
+        Dim FL As Object = fso.GetFile((XMLPath))
+        Dim TxtStream As Object = FL.OpenAsTextStream(IOMode.ForReading, Scripting.Tristate.TristateFalse)
         Dim i As Integer = 0
         Dim strLine As String = ""
         Parent_TAG = GetParentTAG(LineNo, FL)

@@ -72,7 +72,7 @@ Module Module_Functions
             strDateNo = strDateNo & Month(Date_To_Number)
         End If
         If Date_To_Number.Day < 10 Then
-            strDateNo = strDateNo & "0" & Day(Date_To_Number)
+            strDateNo = strDateNo & "0" & DateAndTime.Day(Date_To_Number)
         Else
             strDateNo = strDateNo & Date_To_Number.Day
         End If
