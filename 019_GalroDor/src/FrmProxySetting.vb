@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Xml
-
 ''' <summary>
 ''' Proxy for the live update and the web service: saved in Proxy.xml beside the program
 ''' (Proxy/Name, Port, Uname, Pwd), the file that getproxySetting reads.

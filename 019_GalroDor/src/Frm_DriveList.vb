@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Asks for the drive that holds (or is to hold) the MySQL server and saves it in
 ''' config\MySqlPathDrive.xml, the file ReadMySqlPathDrive reads.

@@ -1,5 +1,3 @@
-Imports System.IO
-
 Partial Module Module1
 
     ' The 2022, 2018 and 2017 server checks follow RegistrySettings2016, with the settings file and

@@ -1,5 +1,3 @@
-Imports System.Net.NetworkInformation
-
 ''' <summary>
 ''' Process and network checks that the live update and the key block list ask before they go
 ''' online.

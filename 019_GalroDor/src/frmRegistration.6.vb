@@ -601,7 +601,7 @@ Partial Friend Class frmRegistration
             Catch ex As Exception
                 Dim fso As New Scripting.FileSystemObject
                 Try
-                    fso.DeleteFile(strFilePath & "\Backup.dll", True)
+                    fso.DeleteFile(strFilePath & "\BackUP.dll", True)
                     fso = Nothing
                 Catch ex1 As Exception
 

@@ -1,5 +1,3 @@
-Imports System.IO
-
 Partial Friend Class frmRegistration
 
     ''' <summary>

@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.Runtime.Remoting
-
 ' One test a job, through the server's own code. The licence gate stays shut (nothing is
 ' registered here), so the start is run from the steps that Startup takes past it.
 Public Class JobTests

@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports MySql.Data.MySqlClient
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' Test helpers: answers the message boxes that a job shows (recording their text), calls the

@@ -1,5 +1,3 @@
-Imports System.Security.Cryptography
-
 Public Class JobTests
     Private ReadOnly Server As New DALC_Combo.GetRemotClassObject
 

@@ -234,11 +234,6 @@ namespace Scripting
             this.reader = reader;
         }
 
-        public bool AtEndOfStream
-        {
-            get { return reader.EndOfStream; }
-        }
-
         /// <summary>The next line; past the end, as the COM class does, it throws.</summary>
         public string ReadLine()
         {

@@ -1,5 +1,3 @@
-Imports System.Resources
-
 Namespace Support
     ''' <summary>
     ''' The string table that DBTransactions and ResourceStrings read every literal from (connection-string

@@ -1,5 +1,3 @@
-Imports System.IO
-
 Namespace RemoteClass
 Partial Public Class DALC_Combo
     Partial Public Class Database_Setup
