@@ -1,5 +1,5 @@
 // Stand-in for the Windows Scripting Runtime's FileSystemObject and TextStream (COM, Windows only):
-// the members that 007_DALC, 019_GalroDor and 023_RemoteClass call, done with System.IO.
+// the members that 007_DALC, 013_Ret15GH, 019_GalroDor and 023_RemoteClass call, done with System.IO.
 using System.IO;
 using System.Runtime.InteropServices;
 
@@ -158,6 +158,7 @@ namespace Scripting
     {
         string Path { get; }
         string ShortPath { get; }
+        TextStream OpenAsTextStream(IOMode ioMode = IOMode.ForReading, Tristate format = Tristate.TristateFalse);
     }
 
     /// <summary>A file; there are no 8.3 names here, so the short path is the full path.</summary>
@@ -173,6 +174,11 @@ namespace Scripting
         public string ShortPath
         {
             get { return Path; }
+        }
+
+        public TextStream OpenAsTextStream(IOMode ioMode = IOMode.ForReading, Tristate format = Tristate.TristateFalse)
+        {
+            return new FileSystemObject().OpenTextFile(Path, ioMode, false, format);
         }
     }
 
@@ -232,6 +238,12 @@ namespace Scripting
         internal TextStream(StreamReader reader)
         {
             this.reader = reader;
+        }
+
+        /// <summary>True at the end of a line or of the file.</summary>
+        public bool AtEndOfLine
+        {
+            get { int next = reader.Peek(); return next == -1 || next == '\r' || next == '\n'; }
         }
 
         /// <summary>The next line; past the end, as the COM class does, it throws.</summary>

@@ -1,0 +1,123 @@
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Test databases (a company in mstCompany, an empty data database) and small helpers.
+''' </summary>
+Module Fixture
+
+    Public Sub Sql(ByVal ParamArray statements() As String)
+        Using cn As New MySqlConnection("Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;")
+            cn.Open()
+            For Each s As String In statements
+                Using cmd As New MySqlCommand(s, cn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+    End Sub
+
+    Public Function Scalar(ByVal query As String) As Object
+        Using cn As New MySqlConnection("Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;")
+            cn.Open()
+            Using cmd As New MySqlCommand(query, cn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Settings from the test configuration, an empty data database with its tables, FY 2025.
+    ''' </summary>
+    Public Sub FreshDatabases()
+        Sql("DROP DATABASE IF EXISTS ret15gh_test_main", "CREATE DATABASE ret15gh_test_main",
+            "CREATE TABLE ret15gh_test_main.mstCompany (OrgCode varchar(255) NOT NULL default '', OrgName varchar(255) NOT NULL default '', TANNo varchar(255) NOT NULL default '') ENGINE=INNODB",
+            "INSERT INTO ret15gh_test_main.mstCompany VALUES ('7', 'Test Traders', 'PNEA54321C')",
+            "DROP DATABASE IF EXISTS ret15gh_test_data", "CREATE DATABASE ret15gh_test_data")
+        mdl_Main.Main()
+        Global_Quarter = "Q1"
+        Global_FormType = "Form15G"
+        Call New BLL15G().CheckDatabase()
+    End Sub
+
+    ''' <summary>
+    ''' Runs work while every modal window that opens (message boxes, the error list) is answered
+    ''' Yes, so the program's dialogs don't wait for a click.
+    ''' </summary>
+    Public Sub Answering(ByVal work As Action)
+        Dim t As New Timer With {.Interval = 150}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                   If Not f.Modal Then Continue For
+                                   Dim yes = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                   If yes IsNot Nothing Then yes.PerformClick() Else f.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            work()
+        Finally
+            t.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An .xls like the Import template: a title row, a heading row, then the given rows.
+    ''' </summary>
+    Public Function MakeXls(ByVal path As String, ByVal ParamArray rows()() As Object) As String
+        Dim wb As New HSSFWorkbook
+        Dim sh = wb.CreateSheet("Sheet1")
+        sh.CreateRow(0).CreateCell(0).SetCellValue("Declarations")
+        sh.CreateRow(1).CreateCell(0).SetCellValue("Heading")
+        For r As Integer = 0 To rows.Length - 1
+            Dim row = sh.CreateRow(r + 2)
+            For c As Integer = 0 To rows(r).Length - 1
+                If TypeOf rows(r)(c) Is Double Then
+                    row.CreateCell(c).SetCellValue(CDbl(rows(r)(c)))
+                ElseIf TypeOf rows(r)(c) Is Date Then
+                    Dim cell = row.CreateCell(c)
+                    cell.SetCellValue(CDate(rows(r)(c)))
+                    Dim st = wb.CreateCellStyle()
+                    st.DataFormat = 14
+                    cell.CellStyle = st
+                Else
+                    row.CreateCell(c).SetCellValue(CStr(rows(r)(c)))
+                End If
+            Next
+        Next
+        Using s = File.Create(path)
+            wb.Write(s)
+        End Using
+        Return path
+    End Function
+
+    ''' <summary>
+    ''' A grid with the 15G (FY 2025) columns and one filled declarant a name given.
+    ''' </summary>
+    Public Function Grid15G(ByVal ParamArray names() As String) As WebControlCS.WebDataGridView.WebDataGridView
+        Dim dgv As New WebControlCS.WebDataGridView.WebDataGridView
+        AddColumns(dgv, New frm_15g().Columns2025)
+        For i As Integer = 0 To names.Length - 1
+            Dim r As DataGridViewRow = dgv.Rows(dgv.Rows.Add())
+            For Each c As DataGridViewCell In r.Cells
+                c.Value = ""
+            Next
+            r.Cells("UidNo_1").Value = (i + 1).ToString
+            r.Cells("NameofAs_2").Value = names(i)
+            r.Cells("PanofAs_3").Value = "ABCPK123" & i & "L"
+            r.Cells("Status").Value = "Individual"
+            r.Cells("Resstatus_5").Value = "Resident"
+            r.Cells("State_12").Value = "MAHARASHTRA"
+            r.Cells("PIN_13").Value = "411001"
+            r.Cells("EstimatedIncome_20").Value = "45000"
+            r.Cells("DateofDeclar_24").Value = New Date(2025, 4, 5 + i)
+            r.Cells("DateofPaid_26").Value = New Date(2025, 6, 30)
+            r.Cells("IdAccNo_27").Value = "FD10" & i
+            r.Cells("NatureofIncome").Value = "Interest"
+            r.Cells("Section_28").Value = "194A"
+            r.Cells("AmtofIncome_29").Value = "12000"
+        Next
+        Return dgv
+    End Function
+
+End Module
