@@ -1,4 +1,6 @@
-// Stand-in for Excel automation: no Excel here, so the application, workbooks, sheets and ranges
+// Stand-in for Excel automation (Microsoft.Office.Interop.Excel, ProgId Excel.Application) and the
+// Office Web Components spreadsheet, used by 013_Ret15GH (exports to .xls) and 016_tdscpcutility
+// (PAN validation export to .xlsx): no Excel here, so the application, workbooks, sheets and ranges
 // that the callers drive are kept in an NPOI workbook (.xls through HSSF, .xlsx through XSSF).
 // Only the members the callers use are here; members of branches that lean on Excel's own UI
 // (data validation lists) are plain objects that record nothing.
@@ -21,6 +23,10 @@ namespace Microsoft.Office.Interop.Excel
     public enum XlFormatConditionOperator { xlBetween = 1 }
     public enum XlHAlign { xlHAlignCenter = -4108, xlHAlignLeft = -4131, xlHAlignRight = -4152, xlHAlignGeneral = 1 }
     public enum XlVAlign { xlVAlignCenter = -4108, xlVAlignTop = -4160, xlVAlignBottom = -4107 }
+    public enum XlWBATemplate { xlWBATWorksheet = -4167 }
+    public enum XlBorderWeight { xlHairline = 1, xlThin = 2, xlMedium = -4138, xlThick = 4 }
+    public enum XlFileFormat { xlWorkbookDefault = 51 }
+    public enum XlSaveAsAccessMode { xlNoChange = 1, xlShared = 2, xlExclusive = 3 }
 
     /// <summary>The Excel application; ApplicationClass carries the ProgId for CreateObject.</summary>
     public class Application
@@ -50,9 +56,10 @@ namespace Microsoft.Office.Interop.Excel
         internal Workbooks(Application app) { this.app = app; }
         public int Count => books.Count;
 
+        /// <summary>A new workbook is in Excel's default format, .xlsx; an opened one keeps its own.</summary>
         public Workbook Add(object template = null)
         {
-            var wb = new Workbook(app, new HSSFWorkbook(), null);
+            var wb = new Workbook(app, new XSSFWorkbook(), null);
             for (int i = 1; i <= Math.Max(1, app.SheetsInNewWorkbook); i++) wb.NPOI.CreateSheet("Sheet" + i);
             return Opened(wb);
         }
@@ -88,10 +95,13 @@ namespace Microsoft.Office.Interop.Excel
         public Sheets Sheets => new Sheets(this);
         public Worksheet ActiveSheet => Wrap(NPOI.GetSheetAt(NPOI.ActiveSheetIndex));
 
-        /// <summary>Writes the workbook; a name ending in .xlsx gets the newer format.</summary>
-        public void SaveAs(object filename, object fileFormat = null)
+        /// <summary>Writes the workbook in its own format; a name without extension gets that format's.</summary>
+        public void SaveAs(object filename, object fileFormat = null, object password = null, object writeResPassword = null,
+            object readOnlyRecommended = null, object createBackup = null, XlSaveAsAccessMode accessMode = XlSaveAsAccessMode.xlNoChange,
+            object conflictResolution = null, object addToMru = null, object textCodepage = null, object textVisualLayout = null, object local = null)
         {
             string path = Convert.ToString(filename);
+            if (Path.GetExtension(path) == "") path += NPOI is XSSFWorkbook ? ".xlsx" : ".xls";
             IWorkbook target = NPOI;
             if (path.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) && NPOI is HSSFWorkbook)
                 throw new NotSupportedException("An .xls workbook is saved as .xls: " + path);
@@ -101,7 +111,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public void Save() { if (FullName != null) SaveAs(FullName); }
 
-        public void Close(object saveChanges = null, object filename = null)
+        public void Close(object saveChanges = null, object filename = null, object routeWorkbook = null)
         {
             if (saveChanges is bool b && b) Save();
         }
@@ -157,6 +167,19 @@ namespace Microsoft.Office.Interop.Excel
         public Range Cells => new Range(this, 0, 0, 1048575, 16383);
         public Range Columns => new Range(this, 0, 0, 1048575, 16383, true);
         public Range Range(string address) => Excel.Range.Parse(this, address);
+        public Range get_Range(object cell1, object cell2) =>
+            Excel.Range.Parse(this, cell2 == null || cell2 == Type.Missing ? Convert.ToString(cell1) : cell1 + ":" + cell2);
+
+        /// <summary>The cells from A1 to the last row and column that hold a value.</summary>
+        public Range UsedRange
+        {
+            get
+            {
+                int lastRow = Math.Max(Sheet.LastRowNum, 0), lastCol = 0;
+                for (int r = 0; r <= lastRow; r++) { IRow row = Sheet.GetRow(r); if (row != null) lastCol = Math.Max(lastCol, row.LastCellNum - 1); }
+                return new Range(this, 0, 0, lastRow, lastCol);
+            }
+        }
 
         public void Select() => Activate();
         public void Activate() => Book.NPOI.SetActiveSheet(Book.NPOI.GetSheetIndex(Sheet));
@@ -307,6 +330,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public Font Font => new Font(this);
         public Interior Interior => new Interior(this);
+        public Borders Borders => new Borders(this);
 
         public object HorizontalAlignment
         {
@@ -335,6 +359,7 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         public Range EntireColumn => new Range(ws, 0, c1, 1048575, c2, true);
+        public object Hidden { set { for (int c = c1; c <= c2; c++) ws.Sheet.SetColumnHidden(c, Convert.ToBoolean(value)); } }
         public Range Cells => this;
         /// <summary>Data-validation lists need Excel's own UI; the calls are taken and nothing is kept.</summary>
         public object Validation => new object();
@@ -359,7 +384,30 @@ namespace Microsoft.Office.Interop.Excel
         public object Color
         {
             get => null;
-            set => r.Style((s, f) => { s.FillForegroundColor = Range.Palette(value); s.FillPattern = FillPattern.SolidForeground; });
+            set => r.Style((s, f) =>
+            {
+                // An .xlsx cell takes the exact OLE colour (0x00BBGGRR); an .xls one the nearest palette entry.
+                int ole = Convert.ToInt32(value);
+                if (s is XSSFCellStyle x) x.SetFillForegroundColor(new XSSFColor(new byte[] { (byte)ole, (byte)(ole >> 8), (byte)(ole >> 16) }));
+                else s.FillForegroundColor = Range.Palette(value);
+                s.FillPattern = FillPattern.SolidForeground;
+            });
+        }
+    }
+
+    public class Borders
+    {
+        private readonly Range r;
+        internal Borders(Range r) { this.r = r; }
+        public object Weight
+        {
+            get => null;
+            set
+            {
+                int w = Convert.ToInt32(value);
+                var b = w == (int)XlBorderWeight.xlMedium ? BorderStyle.Medium : w == (int)XlBorderWeight.xlThick ? BorderStyle.Thick : w == (int)XlBorderWeight.xlHairline ? BorderStyle.Hair : BorderStyle.Thin;
+                r.Style((s, f) => s.BorderTop = s.BorderBottom = s.BorderLeft = s.BorderRight = b);
+            }
         }
     }
 }
