@@ -311,6 +311,19 @@ Partial Module Module1
 
                 commandlist.Add("alter table DetailOfTaxDed26 add column SecDescription VARCHAR(255)")
                 commandlist.Add("alter table DetailOfTaxDed26 add column AggregateIncome DOUBLE")
+                commandlist.Add("alter table DetailOfTaxDed26 add column SectionNewITAct VARCHAR(255)")
+                commandlist.Add("alter table DetailOfTaxDed26 add column CodeNewITAct VARCHAR(255)")
+                commandlist.Add("alter table DetailOfTaxDed26 add column Form121 VARCHAR(255)")
+                commandlist.Add("alter table SectionDetail add column SectionNewITAct VARCHAR(255)")
+                commandlist.Add("alter table SectionDetail add column CodeNewITAct VARCHAR(255)")
+                commandlist.Add("alter table mstEmployeeExt add column dtpDOJActual double")
+                ' The staging pushes write ChallanDetails; the 27Q push adds it nowhere itself.
+                commandlist.Add("alter table DetailOfTaxDed26 add column ChallanDetails VARCHAR(255) DEFAULT ''")
+                commandlist.Add("alter table DetailOfTaxDed27 add column ChallanDetails VARCHAR(255) DEFAULT ''")
+                commandlist.Add("alter table DetailOfTaxDed27EQ add column ChallanDetails VARCHAR(255) DEFAULT ''")
+                ' One row a month of salary paid to an employee and the tax on it, written by the
+                ' 24Q deductee staging push.
+                commandlist.Add("Create table salarydeducteeonly(ID bigint(20) NOT NULL AUTO_INCREMENT,EmpID double NOT NULL DEFAULT 0,MonthofPayment double NOT NULL DEFAULT 0,GrossAmount double NOT NULL DEFAULT 0,TDS double NOT NULL DEFAULT 0,Surcharge double NOT NULL DEFAULT 0,Cess double NOT NULL DEFAULT 0,TotalTax double NOT NULL DEFAULT 0,TaxDepNo double NOT NULL DEFAULT 0,DocumentNo varchar(250) NOT NULL DEFAULT '',PRIMARY KEY(`ID`))ENGINE=" & IIf(Glb_IsMyISAM, "MyISAM", "INNODB") & " ")
                 commandlist.Add("alter table DetailOfTaxDed27 add column AggregateIncome DOUBLE")
                 commandlist.Add("Alter Table DetailOfTaxDed27EQ add column WhetherTDS varchar(100) NULL,add column PrevchallanNo varchar(100) NULL,add column Dtepayment double NULL")
                 commandlist.Add("Alter Table DetailOfTaxDed27EQ add column SecDesc varchar(200)")
