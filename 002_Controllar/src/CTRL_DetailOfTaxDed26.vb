@@ -70,7 +70,7 @@ Public Class CTRL_DetailOfTaxDed26
     Public Sub Delete(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
 
         Dim bll_DetailOfTaxDed26 As New BLL_DetailOfTaxDed26
-        ' The same four keys used by getData select the rows to delete, including AYearFrom.
+        ' Like getData, the data layer keys the row by its ID (passed as EmployeeID).
         bll_DetailOfTaxDed26.DeleteDetailOfTaxDed26(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
 
     End Sub

@@ -178,7 +178,8 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job7_GathersWhatTheTaxComputationOfAnEmployeeNeeds()
-        Run(Comp, "INSERT INTO mstEmployee (SerialNo, strEmpName) VALUES (71, 'Vijay')", "INSERT INTO individual (ID, HeadName, Level) VALUES ('10', 'Salary', '2'), ('9', 'Perks', '2')",
+        ' Head 10 is one of the company's own heads.
+        Run(Comp, "INSERT INTO mstEmployee (SerialNo, strEmpName) VALUES (71, 'Vijay')", "INSERT INTO individual (ID, HeadName, Level) VALUES ('9', 'Perks', '2')",
             "INSERT INTO PreSalTDS (Accesseeid, Salary, TDS) VALUES (71, 90000, 900)", "INSERT INTO detSalTaxDeposit (EmpID, TaxPayment) VALUES (71, 400), (71, 600)",
             "INSERT INTO EmployeeTaxInformation (EmployeeId, TotalTax) VALUES (71, 1234)")
         Dim ds As DataSet = New CTRL_Computation().getComputationData(71, FYear, Comp)
@@ -203,6 +204,11 @@ Public Class JobTests
         deduction.addDetailOfTaxDed26()
         deduction.Insert(FYear, Comp)
         Assert.Equal(1000.0, Scalar(Comp, "SELECT AmtOfTax FROM DetailOfTaxDed26 WHERE ID = 81"))
+        ' Read back by the key that Insert and Delete use.
+        Dim stored As New CTRL_DetailOfTaxDed26
+        stored.getData(81, 0, FYear, #4/1/2024#, Comp)
+        Assert.Equal(1.0, stored.CountDetailOfTaxDed26())
+        Assert.Equal(50000.0, stored.Data_DetailOfTaxDed26.AmountPaid)
         Dim ds As DataSet = New CTRL_Detail26Q().GetData("SELECT * FROM DetailOfTaxDed26 WHERE PartyId = 41", "D26", FYear, Comp)
         Assert.Equal(50000.0, ds.Tables("D26").Rows(0)("AmountPaid"))
         Assert.Single(New CTRL_Detail27Q().GetData("SELECT * FROM DetailOfTaxDed26 WHERE ID = 81", "D27", FYear, Comp).Tables("D27").Rows)

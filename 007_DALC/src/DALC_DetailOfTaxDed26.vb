@@ -94,20 +94,14 @@ Public Class DALC_DetailOfTaxDed26
             Dim DetailOfTaxDed26ataSet As New DataSet()
             If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess()
-                ' Access reads #...# literals as month/day/year, which is why this format is used.
-                ' For example, 1 April 2023 becomes #04/01/2023#.
-                strSQL = "Select * from DetailOfTaxDed26 where AssesseeId=" & EmployeeID & " and AStartDate=#" + AYearFrom.ToString("MM/dd/yyyy") + "# "
+                ' The row is keyed by ID, as Insert writes it and Delete removes it.
+                strSQL = "Select * from DetailOfTaxDed26 where ID=" & EmployeeID & " "
                 HTDetailOfTaxDed26.Add("DetailOfTaxDed26", strSQL)
                 DetailOfTaxDed26ataSet = obj_DBTransactionAccess.GetDataTDS(HTDetailOfTaxDed26, FYear, DatabaseName)
 
             ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL()
-                ' Created on the first MySQL read and reused by later calls on this instance.
-                If obj_DALC_mstCompany Is Nothing Then obj_DALC_mstCompany = New DALC_mstCompany()
-                ' Unlike the Access branch, this one also filters on HeadId and compares StartDate
-                ' rather than AStartDate. A row matches either value GetDateNumber gives, one for
-                ' the Date and one for its "MM/dd/yyyy" text.
-                strSQL = "Select * from  DetailOfTaxDed26 where Assesseeid=" & EmployeeID & " and (StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or StartDate = " & obj_DALC_mstCompany.GetDateNumber((AYearFrom.ToString("MM/dd/yyyy"))) & ") and HeadId=" & HeadID & ""
+                strSQL = "Select * from  DetailOfTaxDed26 where ID=" & EmployeeID & " "
                 HTDetailOfTaxDed26.Add("DetailOfTaxDed26", strSQL)
                 DetailOfTaxDed26ataSet = obj_DBTransactionMySQL.GetDataTDS(HTDetailOfTaxDed26, FYear, DatabaseName)
             End If

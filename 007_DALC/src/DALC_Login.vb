@@ -67,7 +67,7 @@ Public Class DALC_Login
                 f = Nothing
             Catch ex As Exception
             End Try
-            EncryptFile(path & "\BackUP.dll", path & "\BackUp.enc", mdl_Functions.GenrateDecryptCode)
+            EncryptFile(path & "\BackUP.dll", path & "\BackUP.enc", mdl_Functions.GenrateDecryptCode)
             Try
                 Dim f As New System.IO.FileInfo(path & "\BackUP.dll")
                 If f.Exists Then
@@ -290,7 +290,7 @@ Public Class DALC_Login
             Dim xf As New XmlDocument
             xf.XmlResolver = Nothing
             Dim MySqlDrivePath As String = ""
-            xf.Load(My.Application.Info.DirectoryPath & "\config\MySqlPathDrive.xml")
+            xf.Load(My.Application.Info.DirectoryPath & "\Config\MySqlPathDrive.xml")
             MySqlDrivePath = xf.SelectSingleNode("WEBETAX/MYSQL").InnerText
 
 
@@ -1537,9 +1537,9 @@ Public Class DALC_Login
         Dim F As String = ""
         Try
             If IsCombo = True Then
-                F = Microsoft.VisualBasic.Left(GlobalMySqlDrivepath & ":\WINDOWS\system32", 1) & ":\Program Files\MySQL\MySQL Server 5.0\Settings\Backup.enc"
+                F = Microsoft.VisualBasic.Left(GlobalMySqlDrivepath & ":\WINDOWS\system32", 1) & ":\Program Files\MySQL\MySQL Server 5.0\Settings\BackUP.enc"
             Else
-                F = Microsoft.VisualBasic.Left(GlobalMySqlDrivepath & ":\WINDOWS\system32", 1) & ":\Program Files\MySQL\MySQL Server 5.0\Settings\Backup.enc"
+                F = Microsoft.VisualBasic.Left(GlobalMySqlDrivepath & ":\WINDOWS\system32", 1) & ":\Program Files\MySQL\MySQL Server 5.0\Settings\BackUP.enc"
             End If
             Dim XMLD As New XmlDocument
             XMLD.XmlResolver = Nothing

@@ -66,6 +66,10 @@ Partial Module Module1
                 commandlist_Multi.Add("Alter table mstcompany add column BsrDvision VARCHAR(75)")
                 commandlist_Multi.Add("alter table MstCompanyExt add column STD VARCHAR(10)")
                 commandlist_Multi.Add("alter table MstCompanyExt add column RespSTD VARCHAR(10)")
+                commandlist_Multi.Add("alter table MstCompanyExt add column RespCountry VARCHAR(100)")
+                commandlist_Multi.Add("alter table MstCompanyExt add column RespCountryCode VARCHAR(10)")
+                commandlist_Multi.Add("alter table MstCompanyExt add column Country VARCHAR(100)")
+                commandlist_Multi.Add("alter table MstCompanyExt add column CountryCode VARCHAR(10)")
 
                 ' A table created here already has every column. The ALTERs below add them to
                 ' LoginSetting tables made before those columns existed; on newer tables they fail

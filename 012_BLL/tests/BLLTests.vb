@@ -8,13 +8,13 @@ Public Class BLLTests
     <Fact>
     Public Sub Job8_KeepsSectionsTaxDepositsAnd27QDetails()
         Dim sections As New BLL_SectionDetail
-        Dim section As New Entity_SectionDetail("194J", "Fees for professional services", 10, 0, 26, 0)
+        Dim section As New Entity_SectionDetail("194T", "Payment to partners", 10, 0, 26, 0)
         sections.Insert(FYear, New ArrayList From {section}, Comp)
         section.TaxRate = 2
-        sections.Update(" TaxSection = '194J'", FYear, New ArrayList From {section}, Comp)
+        sections.Update(" TaxSection = '194T'", FYear, New ArrayList From {section}, Comp)
         Dim stored As New ArrayList
         sections.getData(FYear, stored, Comp)
-        Assert.Equal(2.0, DirectCast(stored.Cast(Of Entity_SectionDetail).Single(Function(s) s.TaxSection = "194J"), Entity_SectionDetail).TaxRate)
+        Assert.Equal(2.0, DirectCast(stored.Cast(Of Entity_SectionDetail).Single(Function(s) s.TaxSection = "194T"), Entity_SectionDetail).TaxRate)
 
         Assert.True(New BLL_TaxDeposited().InsertData(New ArrayList From {"INSERT INTO detSalTaxDeposit (EmpID, TaxPayment) VALUES (91, 700)"}, FYear, Comp))
         Dim ds As DataSet = New BLL_Detail27Q().GetData("SELECT SUM(TaxPayment) AS Paid FROM detSalTaxDeposit WHERE EmpID = 91", "D27", FYear, Comp)
