@@ -505,9 +505,9 @@ Public Class Form1
         Dim XMLDoc As New XmlDocument
         Dim serverName As String
         Try
-            If Directory.Exists(Application.StartupPath & "\config") Then
-                If File.Exists(Application.StartupPath & "\config\tdsserverconfig.xml") Then
-                    XMLDoc.Load(Application.StartupPath & "\config\tdsserverconfig.xml")
+            If Directory.Exists(Application.StartupPath & "\Config") Then
+                If File.Exists(Application.StartupPath & "\Config\tdsserverconfig.xml") Then
+                    XMLDoc.Load(Application.StartupPath & "\Config\tdsserverconfig.xml")
                     Dim nodeList As XmlNodeList = XMLDoc.GetElementsByTagName("ServerName")
                     serverName = nodeList(0).InnerText
                 End If
@@ -598,7 +598,7 @@ Public Class Form1
             CheckMySqlPathDrive = False
             Dim Result As Boolean
             Dim MySQLServiceName As String = "Mysqlwebtel005"
-            If File.Exists(Application.StartupPath & "\config\MySqlServiceName.xml") Then
+            If File.Exists(Application.StartupPath & "\Config\MySqlServiceName.xml") Then
                 MySQLServiceName = ReadMySqlSerivceName()
             End If
             If MySQLServiceName.Trim.Length > 0 Then
@@ -614,7 +614,7 @@ Public Class Form1
             Else
                 Try
 
-                    If File.Exists(Application.StartupPath & "\config\MySqlPathDrive.xml") = False Or Directory.Exists(ReadMySqlPathDrive() & ":\Program Files\MySQL\MySQL Server 5.0") = False Then
+                    If File.Exists(Application.StartupPath & "\Config\MySqlPathDrive.xml") = False Or Directory.Exists(ReadMySqlPathDrive() & ":\Program Files\MySQL\MySQL Server 5.0") = False Then
                         WriteMySQLDriveName()
                         CreateLog("WriteMySQLDriveName", Me.Name, "CheckMySqlPathDrive")
                     End If
@@ -625,7 +625,7 @@ Public Class Form1
                 End Try
             End If
 
-            If File.Exists(Application.StartupPath & "\config\MySqlPathDrive.xml") Then
+            If File.Exists(Application.StartupPath & "\Config\MySqlPathDrive.xml") Then
                 CreateLog("MySqlPathDrive.xml found", Me.Name, "CheckMySqlPathDrive")
                 GlobalMySqlDrivepath = ReadMySqlPathDrive()
                 CreateLog("GlobalMySqlDrivepath = " & GlobalMySqlDrivepath, Me.Name, "CheckMySqlPathDrive")
@@ -731,13 +731,13 @@ Public Class Form1
     End Function
     Private Sub WriteMySQLDriveName()
         Try
-            File.Delete(Application.StartupPath & "\config\MySqlPathDrive.xml")
+            File.Delete(Application.StartupPath & "\Config\MySqlPathDrive.xml")
         Catch ex As Exception
 
         End Try
         Try
             Dim MySQLServiceName As String = "Mysqlwebtel005"
-            If File.Exists(Application.StartupPath & "\config\MySqlServiceName.xml") Then
+            If File.Exists(Application.StartupPath & "\Config\MySqlServiceName.xml") Then
                 MySQLServiceName = ReadMySqlSerivceName()
             End If
             Dim Location As String = ""
@@ -752,7 +752,7 @@ Public Class Form1
                 xml = xml & "<MYSQL>" + Location + "</MYSQL>" & vbCrLf
                 xml += "</WEBETAX>"
                 Dim writer As StreamWriter
-                writer = New StreamWriter(Application.StartupPath & "\config\MySqlPathDrive.xml")
+                writer = New StreamWriter(Application.StartupPath & "\Config\MySqlPathDrive.xml")
                 writer.Write(xml)
                 writer.Close()
                 writer.Dispose()
@@ -924,6 +924,7 @@ Public Class Form1
     End Sub
 
     Private Sub CloseToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseToolStripMenuItem.Click
+        Me.ForTH_Live()
     End Sub
 
     Private Sub RegisterADPToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RegisterADPToolStripMenuItem.Click
@@ -1009,7 +1010,7 @@ Public Class Form1
 
     Private Function createNewRev(ByVal oldRev As Double, ByVal newRev As Double) As Boolean
         Try
-            Dim configDir As String = Path.Combine(Application.StartupPath, "config")
+            Dim configDir As String = Path.Combine(Application.StartupPath, "Config")
             Dim updateDetailFilePath As String = Path.Combine(configDir, "RevDetail.xml")
             If Directory.Exists(configDir) = False Then Directory.CreateDirectory(configDir)
             If File.Exists(updateDetailFilePath) Then File.Delete(updateDetailFilePath)
@@ -1032,8 +1033,8 @@ Public Class Form1
     Private Function DeleteRevDetail() As Boolean
         Dim flag As Boolean = False
         Try
-            If File.Exists(Application.StartupPath & "\config\RevDetail.xml") Then
-                File.Delete(Application.StartupPath & "\config\RevDetail.xml")
+            If File.Exists(Application.StartupPath & "\Config\RevDetail.xml") Then
+                File.Delete(Application.StartupPath & "\Config\RevDetail.xml")
                 flag = True
             End If
         Catch ex As Exception
@@ -1053,7 +1054,7 @@ Public Class Form1
             DownloadUpdatexml()
 
             Dim strPath As String = Application.StartupPath & "\Config\RenveLinLiveUpdate45.xml"
-            Dim strSiteUpdatePath As String = Application.StartupPath & "\temp\RenveLinLiveUpdate45.xml"
+            Dim strSiteUpdatePath As String = Application.StartupPath & "\Temp\RenveLinLiveUpdate45.xml"
             If File.Exists(strSiteUpdatePath) Then
 
                 Dim doc As New XmlDocument   ' site

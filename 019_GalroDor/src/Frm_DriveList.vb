@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Asks for the drive that holds (or is to hold) the MySQL server and saves it in
-''' config\MySqlPathDrive.xml, the file ReadMySqlPathDrive reads.
+''' Config\MySqlPathDrive.xml, the file ReadMySqlPathDrive reads.
 ''' </summary>
 Public Class Frm_DriveList
     Private Mode As String = ""
@@ -30,9 +30,9 @@ Public Class Frm_DriveList
             Exit Sub
         End If
         Try
-            If Not Directory.Exists(Application.StartupPath & "\config") Then Directory.CreateDirectory(Application.StartupPath & "\config")
+            If Not Directory.Exists(Application.StartupPath & "\Config") Then Directory.CreateDirectory(Application.StartupPath & "\Config")
             Dim xml As String = "<WEBETAX>" & vbCrLf & "<MYSQL>" & cboDrive.Text.Trim & "</MYSQL>" & vbCrLf & "</WEBETAX>"
-            File.WriteAllText(Application.StartupPath & "\config\MySqlPathDrive.xml", xml)
+            File.WriteAllText(Application.StartupPath & "\Config\MySqlPathDrive.xml", xml)
             Me.DialogResult = DialogResult.OK
             Me.Close()
         Catch ex As Exception

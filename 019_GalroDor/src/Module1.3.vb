@@ -369,7 +369,7 @@ Partial Module Module1
     Public Function ReadMySqlSerivceName() As String
         Dim xmlDoc As New Xml.XmlDocument
         Try
-            xmlDoc.Load(Application.StartupPath & "\config\MySqlServiceName.xml")
+            xmlDoc.Load(Application.StartupPath & "\Config\MySqlServiceName.xml")
             Dim myXPath As String = "RENVELIN/MYSQL"
             Return xmlDoc.SelectSingleNode(myXPath).InnerText
         Catch ex As Exception
@@ -385,7 +385,7 @@ Partial Module Module1
         Dim xmlDoc As New Xml.XmlDocument
         Dim sDrive As String = ""
         Try
-            xmlDoc.Load(Application.StartupPath & "\config\MySqlPathDrive.xml")
+            xmlDoc.Load(Application.StartupPath & "\Config\MySqlPathDrive.xml")
             Dim myXPath As String = "WEBETAX/MYSQL"
             sDrive = xmlDoc.SelectSingleNode(myXPath).InnerText
             Dim iCnt As Short

@@ -320,7 +320,7 @@ Step4:
         CreateLog("Startup Work", "Startup", "SubMain-TdsServer Started")
         Dim MySqlService As String = "Mysqlwebtel005"
 
-        If System.IO.File.Exists(Application.StartupPath & "\config\MySqlServiceName.xml") Then
+        If System.IO.File.Exists(Application.StartupPath & "\Config\MySqlServiceName.xml") Then
             MySqlService = ReadMySqlSerivceName()
         End If
         ' An empty name read from the file falls back to the default service name.

@@ -45,7 +45,7 @@ Partial Public Class clsDALC
                 Return False
             End Try
         End Function
-        Public Function CreateDB(ByVal databasename As String, Optional ByVal servername As String = "") As Boolean
+        Public Function CreateDB(ByVal databasename As String, Optional ByVal servername As String = "localhost") As Boolean
             Dim cmd As MySqlCommand
             Dim blnCreate As Boolean = False
             Dim con As New ConClass("mySql")

@@ -24,7 +24,7 @@ Partial Module Module1
         Try
             Dim serviceName As String = "Mysqlwebtel005"
             ' A blank or missing service name in the config falls back to the default name.
-            If IO.File.Exists(Application.StartupPath & "\config\MySqlServiceName.xml") = True Then
+            If IO.File.Exists(Application.StartupPath & "\Config\MySqlServiceName.xml") = True Then
                 serviceName = ReadMySqlSerivceName()
             End If
 
@@ -490,9 +490,9 @@ Partial Module Module1
             filepath = Environment.SystemDirectory.Substring(0, 1)
             CreateLog("Step2 path = " & filepath, "module1", "FindMyEngine")
             ' A drive letter in this config file overrides the system drive.
-            If IO.File.Exists(Application.StartupPath & "\config\MySqlPathDrive.xml") Then
+            If IO.File.Exists(Application.StartupPath & "\Config\MySqlPathDrive.xml") Then
                 Dim xmldoc As New Xml.XmlDocument
-                xmldoc.Load(Application.StartupPath & "\config\MySqlPathDrive.xml")
+                xmldoc.Load(Application.StartupPath & "\Config\MySqlPathDrive.xml")
                 filepath = xmldoc.SelectSingleNode("WEBETAX/MYSQL").InnerText
             End If
 

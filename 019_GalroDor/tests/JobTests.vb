@@ -10,9 +10,12 @@ Public Class JobTests
     Public Sub Start_BehindTheLicence_CreatesTdsmainAndServesTDSServer()
         Assert.False(CBool(M("SetLoginYearPrecedence")))
 
+        ' A first start: the server holds no tdsmain yet.
+        Scalar("drop database if exists tdsmain")
         M("Glb_SQLPortNo", M("Getportno"))
         Dim a3 As New clsDALC.Database_Setup
-        Assert.True(a3.CheckTDSMain("tdsmain", "", ""))
+        Assert.Empty(Answer(Sub() Assert.True(a3.CheckTDSMain("tdsmain", "", ""))))
+        Assert.True(CLng(Scalar("select count(*) from tdsmain.statecode")) > 0)
         a3.CreateTables(CStr(M("createTDSXML")), "tdsmain")
         Assert.True(CBool(M("setActiveYear")))
         For Each table As String In {"bankdata", "activeuser", "userdata", "statecode"}
@@ -95,11 +98,15 @@ Public Class JobTests
 
     <Fact>
     Public Sub DatabaseSetup_KeepsTheServerChosenAndRefusesThisMachine()
-        ' The form writes beside the program (My.Application.Info.DirectoryPath).
-        Dim appConfig As String = Path.Combine(Path.GetDirectoryName(GetType(Form1).Assembly.Location), "Config")
-        Dim config As String = Path.Combine(appConfig, "configserver.xml")
-        Directory.CreateDirectory(appConfig)
+        ' The form writes beside the program, into the one Config folder where the start's drive
+        ' choice goes too.
+        OneConfigFolder()
+        Dim config As String = Dir(Path.Combine("Config", "configserver.xml"))
         File.Delete(config)
+        Dim drives As New Frm_DriveList
+        drives.Show()
+        CallPrivate(drives, "btnOK_Click", drives, EventArgs.Empty)
+        Assert.Equal("/", CStr(M("ReadMySqlPathDrive")))
         Dim setup As New frm_Database_Setup
         M("glb_DataBaseSetup", setup)
         setup.Show()
@@ -112,10 +119,48 @@ Public Class JobTests
         combo.Text = "dbhost019"
         CallPrivate(setup, "Btn_TestConnection_Click", setup, EventArgs.Empty)
         Assert.True(setup.IsDisposed)
-        Dim doc As New XmlDocument
-        doc.Load(config)
-        Assert.Equal("DBHOST019", doc.SelectSingleNode("TDSConfig/ServerName").InnerText)
-        Assert.Equal("tdsmain;", doc.SelectSingleNode("TDSConfig/ConnectionString2").InnerText)
+        Assert.Equal("DBHOST019", CStr(M("getServerName")))
+        Assert.False(Directory.Exists(Dir("config")))
+    End Sub
+
+    <Fact>
+    Public Sub LiveUpdate_FetchesTheSiteVersionAndStartsTheUpdater()
+        ' The site is the stand-in, reached through the program's proxy setting; the updater is the
+        ' NetFxSetup stand-in under the name the program starts.
+        Dim site As Process = Process.Start(New ProcessStartInfo("mono", String.Join(" ", {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LiveUpdateSite.exe"),
+                                                 Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/LiveUpdateSite/Site")), "18021"})) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        site.StandardOutput.ReadLine()
+        File.WriteAllText(Dir("Proxy.xml"), "<Proxy><Name>127.0.0.1</Name><Port>18021</Port></Proxy>")
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dotNetFx45_Full_x86_x64.exe"), Dir("Liveupdate.exe"), True)
+        Directory.CreateDirectory(Dir("Config"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Config", "RenveLinLiveUpdate45.xml"), Dir(Path.Combine("Config", "RenveLinLiveUpdate45.xml")), True)
+        For Each name As String In {"Liveupdate.log", Path.Combine("Config", "RevDetail.xml")}
+            File.Delete(Dir(name))
+        Next
+        ' A network namespace with only loopback has no way out: give it a link and a gateway, as a LAN has.
+        If Not ProcessList.IsInternetAvailable() Then Process.Start(New ProcessStartInfo("sh", "-c ""ip link add lan019 type veth peer name lan019b && ip link set lan019b up && ip link set lan019 up && ip addr add 10.19.0.1/24 dev lan019 && ip route add default via 10.19.0.2""") With {.UseShellExecute = False}).WaitForExit()
+        Try
+            Using f As New Form1
+                Dim said As List(Of String) = Answer(Sub() CallPrivate(f, "CloseToolStripMenuItem_Click", f, EventArgs.Empty), DialogResult.Yes)
+                Assert.Equal({"Live update is available. Do you want to download update ?"}, said)
+            End Using
+            ' The update ends the program (Application.Exit): its quit message is taken here, so
+            ' the message boxes of later tests still wait for an answer.
+            Application.DoEvents()
+            Dim rev As String = File.ReadAllText(Dir(Path.Combine("Config", "RevDetail.xml")))
+            Assert.Contains("<OldRevNo>1</OldRevNo>", rev)
+            Assert.Contains("<NewRevNo>2</NewRevNo>", rev)
+            For i As Integer = 1 To 100
+                If File.Exists(Dir("Liveupdate.log")) Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.True(File.Exists(Dir("Liveupdate.log")))
+        Finally
+            site.Kill()
+            For Each name As String In {"Proxy.xml", "Liveupdate.exe", "Liveupdate.log", "Direct.txt"}
+                File.Delete(Dir(name))
+            Next
+        End Try
     End Sub
 
     <Fact>

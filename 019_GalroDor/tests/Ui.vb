@@ -1,16 +1,16 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Test helpers: answers the message boxes that a job shows (recording their text), calls the
-' program's private steps by name, and reads MariaDB.
+' Test helpers: answers the message boxes that a job shows (recording their text; closed, or
+' given the reply), calls the program's private steps by name, and reads MariaDB.
 Public Module Ui
-    Public Function Answer(ByVal job As Action) As List(Of String)
+    Public Function Answer(ByVal job As Action, Optional ByVal reply As DialogResult = DialogResult.None) As List(Of String)
         Dim seen As New List(Of String)
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                    If f.GetType().Name = "MessageBoxForm" Then
                                        seen.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                       f.Close()
+                                       If reply = DialogResult.None Then f.Close() Else f.DialogResult = reply
                                    End If
                                Next
                            End Sub
@@ -46,6 +46,15 @@ Public Module Ui
             Return New MySqlCommand(sql, con).ExecuteScalar()
         End Using
     End Function
+
+    ' The program reads and writes its Config folder as Application.StartupPath and as
+    ' My.Application.Info.DirectoryPath, one folder when it runs; under the test host they are two
+    ' (the host's and the program assembly's), so the second is made a link to the first.
+    Public Sub OneConfigFolder()
+        Directory.CreateDirectory(Dir("Config"))
+        Dim own As String = Path.Combine(Path.GetDirectoryName(GetType(GalroDor.Form1).Assembly.Location), "Config")
+        Process.Start("sh", "-c ""rm -rf '" & own & "' && ln -s '" & Dir("Config") & "' '" & own & "'""").WaitForExit()
+    End Sub
 
     Public Function Dir(ByVal name As String) As String
         Return Path.Combine(Application.StartupPath, name)
