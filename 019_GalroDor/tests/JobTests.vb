@@ -103,6 +103,7 @@ Public Class JobTests
         OneConfigFolder()
         Dim config As String = Dir(Path.Combine("Config", "configserver.xml"))
         File.Delete(config)
+        File.Delete(Dir(Path.Combine("Config", "MySqlPathDrive.xml")))
         Dim drives As New Frm_DriveList
         drives.Show()
         CallPrivate(drives, "btnOK_Click", drives, EventArgs.Empty)
