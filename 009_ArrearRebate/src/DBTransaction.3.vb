@@ -156,11 +156,10 @@ Partial Public Class DBTransaction
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
 
 
-            ' For 2025 the 'm' and 'f' blocks repeat the 2026 empty-regime bands, while 's' and
-            ' 'ss' use the six-band layout also used for 2024. Rows are not loaded strictly by
-            ' year from here: the 2024 empty-regime rows come before the 2025 'old' rows. Nothing
-            ' in this method depends on that order. SQL returns rows in no set order unless asked,
-            ' so anything that needs bands in sequence has to sort by rstart.
+            ' For 2025 all four astatus blocks repeat the 2026 empty-regime bands. Rows are not
+            ' loaded strictly by year from here: the 2024 empty-regime rows come before the 2025
+            ' 'old' rows. Nothing in this method depends on that order. SQL returns rows in no set
+            ' order unless asked, so anything that needs bands in sequence has to sort by rstart.
             Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,0,400000,0,'m','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
             Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,400000,800000,5,'m','')"
@@ -191,37 +190,39 @@ Partial Public Class DBTransaction
             Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,2400000,-1,30,'f','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
 
-            ' Six bands: zero to 300000, then widths of 400000, 300000, 200000 and 300000 up to
-            ' 1500000. At 1500000 the percent reading gives 20000 + 30000 + 30000 + 60000 =
-            ' 140000. The 'ss' block below is identical.
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,0,300000,0,'s','')"
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,0,400000,0,'s','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,300000,700000,5,'s','')"
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,400000,800000,5,'s','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,700000,1000000,10,'s','')"
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,800000,1200000,10,'s','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1000000,1200000,15,'s','')"
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1200000,1600000,15,'s','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1200000,1500000,20,'s','')"
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1600000,2000000,20,'s','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1500000,-1,30,'s','')"
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,2000000,2400000,25,'s','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,0,300000,0,'ss','')"
-            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,300000,700000,5,'ss','')"
-            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,700000,1000000,10,'ss','')"
-            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1000000,1200000,15,'ss','')"
-            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1200000,1500000,20,'ss','')"
-            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
-            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1500000,-1,30,'ss','')"
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,2400000,-1,30,'s','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
 
-            ' All four astatus blocks for 2024 use the same six bands as 2025 's' and 'ss'. No
-            ' 2024 block uses the seven-band layout.
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,0,400000,0,'ss','')"
+            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,400000,800000,5,'ss','')"
+            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,800000,1200000,10,'ss','')"
+            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1200000,1600000,15,'ss','')"
+            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,1600000,2000000,20,'ss','')"
+            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,2000000,2400000,25,'ss','')"
+            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
+            Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2025,2400000,-1,30,'ss','')"
+            VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
+
+            ' All four astatus blocks for 2024 use six bands: zero to 300000, then widths of 400000,
+            ' 300000, 200000 and 300000 up to 1500000. At 1500000 the percent reading gives 20000 +
+            ' 30000 + 30000 + 60000 = 140000. No 2024 block uses the seven-band layout.
             Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2024,0,300000,0,'m','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
             Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(2024,300000,700000,5,'m','')"

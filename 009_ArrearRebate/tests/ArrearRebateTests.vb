@@ -14,7 +14,8 @@ Public Class ArrearRebateTests
              "CREATE TABLE mstemployee (SerialNo double, strEmpName varchar(75), strPAN varchar(255), Block varchar(255), Building varchar(255), PostOffice varchar(255), SubDiv varchar(255), City varchar(255), State varchar(255), Pin varchar(255), SeniorCitiz varchar(255), strSex varchar(255), dtpDOB double);" &
              "CREATE TABLE employeetaxinformation (EmployeeId double, TaxableIncome double, RegimeStatus varchar(50));" &
              "INSERT INTO mstemployee VALUES (1,'Asha Verma','ABCPV1234K','12','Lotus Court','MG Road','Shivaji Nagar','Pune','MAHARASHTRA','411005','N','F',19800515)," &
-             "(2,'Ravi Kumar','BCDPK2345L','4B','Green Towers','Ring Road','Lajpat Nagar','Delhi','DELHI','110024','N','M',19900210);" &
+             "(2,'Ravi Kumar','BCDPK2345L','4B','Green Towers','Ring Road','Lajpat Nagar','Delhi','DELHI','110024','N','M',19900210)," &
+             "(3,'Kamla Devi','CDEPD3456M','7','Sea View','Beach Road','Adyar','Chennai','TAMILNADU','600020','Y','F',19550101);" &
              "INSERT INTO employeetaxinformation VALUES (1,950000,'N'),(2,1400000,'Y');")
         Global_Class.ConnectionType = 1
         Global_Class.DatbaseName = Db
@@ -210,5 +211,7 @@ Public Class ArrearRebateTests
         Assert.Equal(1375400.0, frm.calculate(5010000, "2024-25(Old Regime)", steps))
         ' Full 87A rebate under the old regime at 5 lakh.
         Assert.Equal(0.0, frm.calculate(500000, "2024-25(Old Regime)", steps))
+        ' A senior in the new regime of 2025-26 has everyone's bands: 20000 + 40000 + 45000, with cess.
+        Assert.Equal(109200.0, OpenFor(3, 1500000, "C").calculate(1500000, "2025-26", steps))
     End Sub
 End Class

@@ -60,12 +60,12 @@ Partial Public Class Import_Single_user
             End If
 
 
-            ' An empty setting falls back to the startup folder. Otherwise Glb_TDSPath is treated
-            ' as a file path and cut back to its folder. For example, C:\TDS\Web-e-TDS.exe gives
-            ' C:\TDS. A value that is already a folder loses its last part, so C:\TDS gives C:\.
+            ' An empty setting falls back to the startup folder. A Glb_TDSPath that names a file
+            ' is cut back to its folder: C:\TDS\Web-e-TDS.exe gives C:\TDS. A folder stays as it
+            ' is, so the next Import looks in the same place.
             If Glb_TDSPath.Trim = "" Then
                 Glb_TDSPath = Application.StartupPath
-            Else
+            ElseIf File.Exists(Glb_TDSPath) Then
                 Glb_TDSPath = Path.GetDirectoryName(Glb_TDSPath)
             End If
 
@@ -759,8 +759,7 @@ ImportFinished:
 
                         If Glb_ErrorList.Trim <> "" Then
 
-                            Dim sb As New System.Text.StringBuilder
-                            If sb.Length > 0 Then
+                            If Glb_ErrorList.Length > 0 Then
                                 Dim sW As New StreamWriter(Glb_TDSPath & "\LogImportErrorList.log", False)
                                 sW.Write(Glb_ErrorList)
 

@@ -31,6 +31,24 @@ Public Class ImportSingleUserTests
         Return CType(frm.Controls.Find(name, True)(0), T)
     End Function
 
+    ''' <summary>Clicks Import and closes each message box it shows; returns how many it showed.</summary>
+    Private Shared Function ClickImport(ByVal frm As Import_Single_user) As Integer
+        Dim shown As Integer = 0
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick, Sub()
+                                 For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                     If f.Modal Then
+                                         shown += 1
+                                         f.Close()
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+        frm.GetType().GetMethod("cmd_Import_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
+        tmr.Stop()
+        Return shown
+    End Function
+
     <Fact>
     Public Sub StartLoadsTheFormAndTakesThePortFromTheSetting()
         Using frm As New Import_Single_user
@@ -65,20 +83,23 @@ Public Class ImportSingleUserTests
     Public Sub ImportWithNoCompanyTickedAsksForOne()
         Using frm As New Import_Single_user
             frm.Show()
-            Dim shown As New List(Of Form)
-            Dim tmr As New Timer With {.Interval = 200}
-            AddHandler tmr.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                         If f.Modal Then
-                                             shown.Add(f)
-                                             f.Close()
-                                         End If
-                                     Next
-                                 End Sub
-            tmr.Start()
-            frm.GetType().GetMethod("cmd_Import_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
-            tmr.Stop()
-            Assert.Single(shown)
+            Assert.Equal(1, ClickImport(frm))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TwoImportsInARowLookInTheFolderOfTheChosenProgram()
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "tds9101", "TDS")).FullName
+        IO.File.WriteAllText(IO.Path.Combine(folder, "Web-e-TDS.exe"), "")
+        SetGlobal("Glb_TDSPath", IO.Path.Combine(folder, "Web-e-TDS.exe"))
+        Using frm As New Import_Single_user
+            frm.Show()
+            Control(Of ListView)(frm, "ltv_Company").Items.Add("Example Traders").Checked = True
+            Control(Of ListView)(frm, "lvwBackupyear").Items.Add("2025-2026").Checked = True
+            For click = 1 To 2
+                ClickImport(frm)
+                Assert.Equal(folder, Module1.GetField("Glb_TDSPath").GetValue(Nothing))
+            Next
         End Using
     End Sub
 

@@ -401,8 +401,8 @@ redo:
                 Else
 
                     ' The server database is created through the DBMain connection, since
-                    ' TDSRet15GHMain cannot be opened yet.
-                    Query = "Create Database  TDSRet15GHMain"
+                    ' DBRet15GHMain cannot be opened yet.
+                    Query = "Create Database  " & DBRet15GHMain
                     SaveData(Query, DBMain)
 
                     GoTo redo

@@ -2,10 +2,11 @@ Public Class BLL15H
     Dim Data15H As New List(Of Setdata15H)
 
     Private Function SqlText(value As String) As String
+        If Global_DBType <> 0 Then value = Replace(value, "\", "\\")
         Return Replace(value, "'", "''")
     End Function
 
-    Public Function SaveGridData()
+    Public Function SaveGridData() As Boolean
         Dim leAL As New DBHelper(Global_DBType, Global_CompID)
 
         Dim strTemp As Object = ""
@@ -17,10 +18,11 @@ Public Class BLL15H
             leAL.ExecuteNonQuery(strTemp)
 
             For Each sr As Setdata15H In Data15H
-                strTemp = "Insert into form15H (UidNo_1,NameofAs_2,PanofAs_3,DOB_4,PrevYr_5,Flatdoorblock_6,RdStLane_7,Nameofpremises_8,Area_Locality_9,TownCity_10,State_11,PIN_12,Email_13,StdCode_14,TelephoneNo_15,MobileNo_16,WhAssessedToTax_17,YearAssessed_18,EstimatedIncome_19,EstimatedTotIncome_20,TotalNoofForm_21,AggregateAmt_22,DateofDeclar_23,AmountofincPaid_24,DateofPaid_25,IdAccNo_26,Section_27,AmtofIncome_28,Fyear,Qtr,CompanyId,AadhaarId,PreviousYear,Country,NatureofIncome) values ('" & SqlText(sr.UidNo_1) & "', '" & sr.NameofAs_2.Replace("'", "''") & "', '" & SqlText(sr.PanofAs_3) & "', " & sr.Dob_4 & ", '" & SqlText(sr.PrevYr_5) & "','" & SqlText(sr.Flatdoorblock_6) & "','" & SqlText(sr.RdStLane_7) & "','" & SqlText(sr.Nameofpremises_8) & "','" & SqlText(sr.Area_Locality_9) & "','" & SqlText(sr.TownCity_10) & "'," & sr.State_11 & ",'" & SqlText(sr.PIN_12) & "' ,'" & SqlText(sr.Email_13) & "' ,'" & SqlText(sr.StdCode_14) & "' ,'" & SqlText(sr.TelephoneNo_15) & "','" & SqlText(sr.MobileNo_16) & "', '" & SqlText(sr.WhAssessedToTax_17) & "', '" & SqlText(sr.YearAssessed_18) & "', " & sr.EstimatedIncome_19 & ", " & sr.EstimatedTotIncome_20 & "," & sr.TotalNoofForm_21 & "," & sr.AggregateAmt_22 & "," & sr.DateofDeclar_23 & "," & sr.AmountofincPaid_24 & "," & sr.DateofPaid_25 & ",'" & SqlText(sr.IdAccNo_26) & "', '" & SqlText(sr.Section_27) & "'," & sr.AmtofIncome_28 & ",'" & Global_FYear & "','" & Global_Quarter & "'," & Global_CompID & ",'" & SqlText(sr.AadhaarId) & "','" & SqlText(sr.PreviousYear) & "','" & SqlText(sr.Country) & "','" & SqlText(sr.NatureofIncome) & "')"
+                strTemp = "Insert into form15H (UidNo_1,NameofAs_2,PanofAs_3,DOB_4,PrevYr_5,Flatdoorblock_6,RdStLane_7,Nameofpremises_8,Area_Locality_9,TownCity_10,State_11,PIN_12,Email_13,StdCode_14,TelephoneNo_15,MobileNo_16,WhAssessedToTax_17,YearAssessed_18,EstimatedIncome_19,EstimatedTotIncome_20,TotalNoofForm_21,AggregateAmt_22,DateofDeclar_23,AmountofincPaid_24,DateofPaid_25,IdAccNo_26,Section_27,AmtofIncome_28,Fyear,Qtr,CompanyId,AadhaarId,PreviousYear,Country,NatureofIncome) values ('" & SqlText(sr.UidNo_1) & "', '" & SqlText(sr.NameofAs_2) & "', '" & SqlText(sr.PanofAs_3) & "', " & sr.Dob_4 & ", '" & SqlText(sr.PrevYr_5) & "','" & SqlText(sr.Flatdoorblock_6) & "','" & SqlText(sr.RdStLane_7) & "','" & SqlText(sr.Nameofpremises_8) & "','" & SqlText(sr.Area_Locality_9) & "','" & SqlText(sr.TownCity_10) & "'," & sr.State_11 & ",'" & SqlText(sr.PIN_12) & "' ,'" & SqlText(sr.Email_13) & "' ,'" & SqlText(sr.StdCode_14) & "' ,'" & SqlText(sr.TelephoneNo_15) & "','" & SqlText(sr.MobileNo_16) & "', '" & SqlText(sr.WhAssessedToTax_17) & "', '" & SqlText(sr.YearAssessed_18) & "', " & sr.EstimatedIncome_19 & ", " & sr.EstimatedTotIncome_20 & "," & sr.TotalNoofForm_21 & "," & sr.AggregateAmt_22 & "," & sr.DateofDeclar_23 & "," & sr.AmountofincPaid_24 & "," & sr.DateofPaid_25 & ",'" & SqlText(sr.IdAccNo_26) & "', '" & SqlText(sr.Section_27) & "'," & sr.AmtofIncome_28 & ",'" & Global_FYear & "','" & Global_Quarter & "'," & Global_CompID & ",'" & SqlText(sr.AadhaarId) & "','" & SqlText(sr.PreviousYear) & "','" & SqlText(sr.Country) & "','" & SqlText(sr.NatureofIncome) & "')"
                 leAL.ExecuteNonQuery(strTemp)
             Next
             leAL.CloseConnection(True)
+            Return True
         Catch ex As Exception
             leAL.CloseConnection(False)
         End Try

@@ -42,8 +42,11 @@ Public Class frm_15H
             RowToData(row, d)
             bll.AddData(d)
         Next
-        bll.SaveGridData()
-        MessageBox.Show("Saved Successfully...")
+        If bll.SaveGridData() Then
+            MessageBox.Show("Saved Successfully...")
+        Else
+            MessageBox.Show("Data could not be saved.")
+        End If
     End Sub
 
     Private Sub btnCSV_Click(sender As Object, e As EventArgs) Handles btnCSV.Click

@@ -1572,22 +1572,22 @@ Module mdl_ExcelExports
                 Else
                     Dim rowStr As String = ""
                     For colNum As Integer = 0 To row.Cells.Count - 1
-                        ' Column 2 is upper-cased. Form 15G columns 3, 4 and 10 and the other
-                        ' form's column 9 go through the code lookups, and the date columns (22
-                        ' and 24, or 21 and 23) are rewritten as dd/MM/yyyy.
+                        ' Column 2 is upper-cased. Form 15G columns 4, 7 and 14 and the other
+                        ' form's column 12 go through the code lookups, and the date columns (26
+                        ' and 28, or 24 and 26) are rewritten as dd/MM/yyyy.
                         If Global_Variable.Global_FormType = "Form15G" Then
                             ' A failing cell is dropped without its tab, so every later cell in
                             ' that row moves one column left.
                             Try
                                 If colNum = 2 Then
                                     rowStr += UCase(NullCheckString(row.Cells(colNum).Value)) & vbTab
-                                ElseIf colNum = 3 Then
-                                    rowStr += GetstatusCode(NullCheckString(row.Cells(colNum).Value)) & vbTab
                                 ElseIf colNum = 4 Then
+                                    rowStr += GetstatusCode(NullCheckString(row.Cells(colNum).Value)) & vbTab
+                                ElseIf colNum = 7 Then
                                     rowStr += GetResidentStatus(NullCheckString(row.Cells(colNum).Value)) & vbTab
-                                ElseIf colNum = 10 Then
+                                ElseIf colNum = 14 Then
                                     rowStr += GetstateCode(NullCheckString(row.Cells(colNum).Value)) & vbTab
-                                ElseIf colNum = 22 Or colNum = 24 Then
+                                ElseIf colNum = 26 Or colNum = 28 Then
                                     If row.Cells(colNum).Value.ToString = "" Then
                                         rowStr += NullCheckString(row.Cells(colNum).Value) & vbTab
                                     Else
@@ -1602,9 +1602,9 @@ Module mdl_ExcelExports
                             Try
                                 If colNum = 2 Then
                                     rowStr += UCase(NullCheckString(row.Cells(colNum).Value)) & vbTab
-                                ElseIf colNum = 9 Then
+                                ElseIf colNum = 12 Then
                                     rowStr += GetstateCode(NullCheckString(row.Cells(colNum).Value)) & vbTab
-                                ElseIf colNum = 21 Or colNum = 23 Then
+                                ElseIf colNum = 24 Or colNum = 26 Then
                                     If row.Cells(colNum).Value.ToString = "" Then
                                         rowStr += NullCheckString(row.Cells(colNum).Value) & vbTab
                                     Else

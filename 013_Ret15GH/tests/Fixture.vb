@@ -42,13 +42,19 @@ Module Fixture
 
     ''' <summary>
     ''' Runs work while every modal window that opens (message boxes, the error list) is answered
-    ''' Yes, so the program's dialogs don't wait for a click.
+    ''' Yes, so the program's dialogs don't wait for a click; returns the message boxes' texts.
     ''' </summary>
-    Public Sub Answering(ByVal work As Action)
+    Public Function Answering(ByVal work As Action) As List(Of String)
+        Dim said As New List(Of String)
+        Dim seen As New List(Of Form)
         Dim t As New Timer With {.Interval = 150}
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   If Not f.Modal Then Continue For
+                                   If Not f.Modal OrElse seen.Contains(f) Then Continue For
+                                   seen.Add(f)
+                                   ' Mono's message box keeps its text in this field.
+                                   Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                   If text IsNot Nothing Then said.Add(CStr(text.GetValue(f)))
                                    Dim yes = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
                                    If yes IsNot Nothing Then yes.PerformClick() Else f.DialogResult = DialogResult.OK
                                Next
@@ -59,7 +65,8 @@ Module Fixture
         Finally
             t.Stop()
         End Try
-    End Sub
+        Return said
+    End Function
 
     ''' <summary>
     ''' An .xls like the Import template: a title row, a heading row, then the given rows.

@@ -17,6 +17,13 @@ Public Class Ret15GHTests
     End Sub
 
     <Fact>
+    Public Sub CheckDatabase_CreatesTheDatabaseThatTheSettingNames()
+        Sql("DROP DATABASE ret15gh_test_data")
+        Assert.True(Threading.Tasks.Task.Run(Sub() Call New BLL15G().CheckDatabase()).Wait(60000), "CheckDatabase did not come back")
+        Assert.Equal(0L, CLng(Scalar("select count(*) from ret15gh_test_data.Form15G")))
+    End Sub
+
+    <Fact>
     Public Sub CheckDatabase_AddsTheNewColumnsToAnOldTable()
         Sql("DROP TABLE ret15gh_test_data.Form15G",
             "CREATE TABLE ret15gh_test_data.Form15G (SrNo bigint primary key auto_increment, UidNo_1 varchar(30), CompanyId double, Fyear varchar(6), Qtr varchar(2))")
@@ -51,9 +58,11 @@ Public Class Ret15GHTests
     End Sub
 
     <Fact>
-    Public Sub Save15H_StoresDateOfBirthAsANumber()
-        Dim dgv As New WebControlCS.WebDataGridView.WebDataGridView
-        AddColumns(dgv, New frm_15H().Columns15H)
+    Public Sub Save15H_StoresTheRowAsTypedAndSaysWhenItCannot()
+        Dim frm As New frm_15H
+        frm.SendOption("Q1")
+        frm.Show()
+        Dim dgv = CType(frm.Controls.Find("dgv15H", True)(0), DataGridView)
         Dim r As DataGridViewRow = dgv.Rows(dgv.Rows.Add())
         For Each c As DataGridViewCell In r.Cells
             c.Value = ""
@@ -61,16 +70,18 @@ Public Class Ret15GHTests
         r.Cells("NameofAs_2").Value = "Mohan Lal"
         r.Cells("PanofAs_3").Value = "CDEPL3456N"
         r.Cells("Dob_4").Value = New Date(1955, 3, 12)
+        r.Cells("Flatdoorblock_6").Value = "Flat 3\"
         r.Cells("State_11").Value = "TAMILNADU"
         r.Cells("DateofDeclar_23").Value = New Date(2025, 4, 2)
         r.Cells("DateofPaid_25").Value = New Date(2025, 6, 30)
-        Dim d As New Setdata15H
-        RowToData(r, d)
-        Dim bll As New BLL15H
-        bll.AddData(d)
-        bll.SaveGridData()
+        Dim save As Action = Sub() CType(frm.Controls.Find("btnSave", True)(0), Button).PerformClick()
+        Assert.Equal({"Saved Successfully..."}, Answering(save))
         Assert.Equal(19550312.0, CDbl(Scalar("select DOB_4 from ret15gh_test_data.Form15H where NameofAs_2='Mohan Lal'")))
+        Assert.Equal("Flat 3\", Scalar("select Flatdoorblock_6 from ret15gh_test_data.Form15H"))
         Assert.Equal(1, New BLL15H().GetGridData("Q1").Tables(0).Rows.Count)
+        Sql("DROP TABLE ret15gh_test_data.Form15H")
+        Assert.Equal({"Data could not be saved."}, Answering(save))
+        frm.Close()
     End Sub
 
     <Fact>
@@ -146,11 +157,17 @@ Public Class Ret15GHTests
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Import", "15G.xls"), Path.Combine(Application.StartupPath, "Import", "15G.xls"), True)
         Dim dgv = Grid15G("Ravi Kumar", "Sita Devi")
         dgv.Rows(1).Cells(1).Style.BackColor = System.Drawing.Color.Red
+        dgv.Rows(1).Cells("AadhaarId").Value = "234567890123"
+        dgv.Rows(1).Cells("RdStLane_8").Value = "MG Road"
         Answering(Sub() ExcelExport1(dgv, target))
         Dim wb = NPOI.SS.UserModel.WorkbookFactory.Create(target)
         Dim sh = wb.GetSheet("Sheet1")
         Assert.Equal("Form 15G declarations", sh.GetRow(0).GetCell(0).StringCellValue)
         Assert.Equal("Sita Devi", sh.GetRow(3).GetCell(1).StringCellValue)
+        ' Aadhaar, Status, Residential Status, Road, State, Estimated income, the two dates, account.
+        Assert.Equal(234567890123.0, sh.GetRow(3).GetCell(3).NumericCellValue)
+        Assert.Equal({"1", "RES", "MG Road", "19", "45000", "06/04/2025", "30/06/2025", "FD101"},
+                     {4, 7, 10, 14, 22, 26, 28, 29}.Select(Function(c) sh.GetRow(3).GetCell(c).ToString()))
         Assert.Equal(NPOI.HSSF.Util.HSSFColor.Red.Index, sh.GetRow(3).GetCell(1).CellStyle.FillForegroundColor)
         Assert.False(File.Exists(Path.Combine(Application.StartupPath, "15G.xls")))
     End Sub
