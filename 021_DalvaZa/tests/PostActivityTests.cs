@@ -40,19 +40,34 @@ namespace DalvaZaTests
         private const string Product = "DalvaTestProduct";
         private const string Dll = "DalvaZaTests";
         private readonly string baseDir = Host.Base;
-        private readonly UpdateHost host = new UpdateHost();
+        private readonly string folder = Path.Combine(Path.GetTempPath(), "updatehost-" + Guid.NewGuid().ToString("N"));
+        private readonly UpdateHost.Host host;
 
+        /// <summary>Starts the update host stand-in (stubs/UpdateHost) on a port the code can read as an
+        /// Int16 and points the proxy setting beside the program at it.</summary>
         public PostActivityTests()
         {
             if (Directory.Exists(baseDir + Product)) Directory.Delete(baseDir + Product, true);
-            host.WriteProxySetting(baseDir);
-            host.Files["www.updates-main.example/LiveUpdate/CheckNet.xml"] = Encoding.ASCII.GetBytes("<ok/>");
+            Put("www.updates-main.example/LiveUpdate/CheckNet.xml", Encoding.ASCII.GetBytes("<ok/>"));
+            int port = new Random().Next(20000, 32000);
+            for (host = new UpdateHost.Host(folder); ; port++, host = new UpdateHost.Host(folder))
+                try { host.Start(port); break; } catch (System.Net.HttpListenerException) { }
+            Directory.CreateDirectory(Path.Combine(baseDir, "Settings"));
+            File.WriteAllText(Path.Combine(baseDir, "Settings", "proxySetting.xml"), "<root><name>127.0.0.1</name><port>" + port + "</port></root>");
         }
 
         public void Dispose()
         {
-            host.Dispose();
+            host.Stop();
             File.Delete(Path.Combine(baseDir, "Settings", "proxySetting.xml"));
+            Directory.Delete(folder, true);
+        }
+
+        private void Put(string hostAndPath, byte[] body)
+        {
+            string path = Path.Combine(folder, hostAndPath);
+            Directory.CreateDirectory(Path.GetDirectoryName(path));
+            File.WriteAllBytes(path, body);
         }
 
         private byte[] PluginZip()
@@ -69,8 +84,8 @@ namespace DalvaZaTests
         private void Publish(string updateHost, string version)
         {
             string root = updateHost + "/liveupdate/BrasatiaPost/" + Product + "/";
-            host.Files[root + "Version.txt"] = Encoding.ASCII.GetBytes(version);
-            host.Files[root + Dll + ".zip"] = PluginZip();
+            Put(root + "Version.txt", Encoding.ASCII.GetBytes(version));
+            Put(root + Dll + ".zip", PluginZip());
         }
 
         [Fact]
@@ -95,7 +110,7 @@ namespace DalvaZaTests
         {
             Publish("liveupdate.updates-main.example", "3");
             Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "B" });
-            host.Requests.Clear();
+            lock (host.Requests) host.Requests.Clear();
             Assert.Equal("Hello B", Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "B" }));
             Assert.DoesNotContain("liveupdate.updates-main.example/liveupdate/BrasatiaPost/" + Product + "/" + Dll + ".zip", host.Requests);
         }

@@ -9,11 +9,12 @@ namespace WindowsApplication1
 {
     /// <summary>
     /// Opens the e-filing PAN page in the session's cookies, shows its captcha image and keeps
-    /// what the user types in cls_static.captcha for the PAN lookups.
+    /// what the user types in cls_static.captcha for the PAN lookups. The page is on the e-filing
+    /// host that the PAN status service setting names.
     /// </summary>
     public class Frm_Captcha : Form
     {
-        private const string PageUrl = "https://incometaxindiaefiling.gov.in/e-Filing/Services/KnowYourJurisdiction.html";
+        private static readonly string PageUrl = new Uri(new Uri(Properties.Settings.Default.WindowsApplication1_incometaxindiaefiling_itrvstatusService), "/e-Filing/Services/KnowYourJurisdiction.html").ToString();
         private readonly PictureBox pic_Captcha = new PictureBox();
         private readonly TextBox txt_Captcha = new TextBox();
 

@@ -7,7 +7,7 @@ namespace WindowsApplication1
 {
     /// <summary>
     /// Shown when the CD key could not be activated: it names the key and offers to try the
-    /// activation again or to open the demo snapshot.
+    /// activation again.
     /// </summary>
     public class frm_TDSRegister : Form
     {
@@ -19,18 +19,13 @@ namespace WindowsApplication1
             lbl.SetBounds(12, 12, 370, 40);
             Button btn_Retry = new Button();
             btn_Retry.Text = "Activate";
-            btn_Retry.SetBounds(130, 65, 75, 25);
+            btn_Retry.SetBounds(215, 65, 75, 25);
             btn_Retry.Click += (s, e) => { Process.Start(Application.ExecutablePath); Environment.Exit(0); };
-            Button btn_Demo = new Button();
-            btn_Demo.Name = "btn_Demo";
-            btn_Demo.Text = "Demo";
-            btn_Demo.SetBounds(215, 65, 75, 25);
-            btn_Demo.Click += (s, e) => { Hide(); new Frm_Demo().ShowDialog(); Close(); };
             Button btn_Exit = new Button();
             btn_Exit.Text = "Exit";
             btn_Exit.SetBounds(300, 65, 75, 25);
             btn_Exit.Click += (s, e) => Close();
-            Controls.AddRange(new Control[] { lbl, btn_Retry, btn_Demo, btn_Exit });
+            Controls.AddRange(new Control[] { lbl, btn_Retry, btn_Exit });
             ClientSize = new Size(390, 105);
             FormBorderStyle = FormBorderStyle.FixedDialog;
             StartPosition = FormStartPosition.CenterScreen;

@@ -8,8 +8,7 @@ namespace WindowsApplication1
 {
     /// <summary>
     /// Shown while no licence file exists: the CD key entered here is written to
-    /// Settings\RegDefault.ini and the program starts again to activate it online; Demo opens the
-    /// demo snapshot.
+    /// Settings\RegDefault.ini and the program starts again to activate it online.
     /// </summary>
     public class frm_register : Form
     {
@@ -28,18 +27,13 @@ namespace WindowsApplication1
             Button btn_Register = new Button();
             btn_Register.Name = "btn_Register";
             btn_Register.Text = "Register";
-            btn_Register.SetBounds(130, 80, 75, 25);
+            btn_Register.SetBounds(215, 80, 75, 25);
             btn_Register.Click += btn_Register_Click;
-            Button btn_Demo = new Button();
-            btn_Demo.Name = "btn_Demo";
-            btn_Demo.Text = "Demo";
-            btn_Demo.SetBounds(215, 80, 75, 25);
-            btn_Demo.Click += btn_Demo_Click;
             Button btn_Exit = new Button();
             btn_Exit.Text = "Exit";
             btn_Exit.SetBounds(300, 80, 75, 25);
             btn_Exit.Click += (s, e) => Close();
-            Controls.AddRange(new Control[] { logo, lbl, txt_CDKey, btn_Register, btn_Demo, btn_Exit });
+            Controls.AddRange(new Control[] { logo, lbl, txt_CDKey, btn_Register, btn_Exit });
             AcceptButton = btn_Register;
             ClientSize = new Size(390, 120);
             FormBorderStyle = FormBorderStyle.FixedDialog;
@@ -59,13 +53,6 @@ namespace WindowsApplication1
             cls_static.WriteLog("CD key saved for activation");
             Process.Start(Application.ExecutablePath);
             Environment.Exit(0);
-        }
-
-        private void btn_Demo_Click(object sender, EventArgs e)
-        {
-            Hide();
-            new Frm_Demo().ShowDialog();
-            Close();
         }
     }
 }

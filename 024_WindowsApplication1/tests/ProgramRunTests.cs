@@ -4,6 +4,7 @@ using System.Configuration;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Net;
 using System.Threading;
 using System.Windows.Forms;
 using WindowsApplication1;
@@ -11,28 +12,35 @@ using Xunit;
 
 namespace WindowsApplication1Tests
 {
-    /// <summary>Starts the program as a user does, in a copy of its folder, against the local
-    /// stand-ins (the licence service always refuses); the demo runs its snapshot in this process.</summary>
+    /// <summary>Starts the program as a user does, in a copy of its folder, against the licence and
+    /// PAN stand-ins of stubs/AdpServices (the licence service always refuses); the snapshot runs in
+    /// this process, in the window the payroll route opens.</summary>
     public class ProgramRunTests : IDisposable
     {
         private readonly string bin = AppDomain.CurrentDomain.BaseDirectory;
         private readonly string dir = Path.Combine(Path.GetTempPath(), "adp024-" + Guid.NewGuid().ToString("N"));
-        private readonly StandIns standIns = new StandIns();
+        private readonly AdpServices.Services standIns;
+        private readonly string root;
         private Process process;
 
         public ProgramRunTests()
         {
             Directory.CreateDirectory(dir);
+            File.WriteAllText(Path.Combine(dir, "pans.txt"), "");
+            standIns = new AdpServices.Services(Path.Combine(dir, "pans.txt"));
+            for (int port = new Random().Next(20000, 40000); root == null; port++)
+                try { standIns.Start(port); root = "http://127.0.0.1:" + port + "/"; }
+                catch (HttpListenerException) { standIns = new AdpServices.Services(Path.Combine(dir, "pans.txt")); }
             foreach (string f in Directory.GetFiles(bin).Where(f => f.EndsWith(".dll") || f.EndsWith(".exe") || f.EndsWith(".config") || f.EndsWith(".cfg")))
                 File.Copy(f, Path.Combine(dir, Path.GetFileName(f)));
             string config = Path.Combine(dir, "WindowsApplication1.exe.config");
-            File.WriteAllText(config, File.ReadAllText(config).Replace("http://127.0.0.1:8024/", standIns.Root).Replace("http://127.0.0.1:8025/", standIns.Root));
+            File.WriteAllText(config, File.ReadAllText(config).Replace("http://127.0.0.1:8024/", root).Replace("http://127.0.0.1:8025/", root));
         }
 
         public void Dispose()
         {
             if (process != null && !process.HasExited) process.Kill();
-            standIns.Dispose();
+            standIns.Stop();
             Directory.Delete(dir, true);
         }
 
@@ -87,35 +95,36 @@ namespace WindowsApplication1Tests
         }
 
         [Fact]
-        public void CdKeyTheLicenceServiceRefusesStartsNothing()
+        public void StatementPathWithoutLicenceIsTakenForACdKey()
         {
-            Directory.CreateDirectory(Path.Combine(dir, "Settings"));
-            File.WriteAllText(Path.Combine(dir, "Settings", "RegDefault.ini"), "700123-TEST-KEY\n152950-160000-170000\nREG-ID-1\n");
-            Run("700123-TEST-KEY");
+            // No licence file holds the machine's registration id, and the machine hash can't be
+            // made here (011's hidden strings), so the key route stops before asking the service.
+            Run(Path.Combine(bin, "Statement26Q.txt"));
             Assert.True(process.WaitForExit(30000));
-            Assert.Contains("licence GetActiveYear", standIns.Calls);
-            Assert.Contains("TDS KEY Fyear = 0", Log);
+            Assert.Contains("TDS KEY = ***", Log);
+            Assert.DoesNotContain("TDS KEY Fyear", Log);
+            Assert.Empty(standIns.Calls);
         }
 
-        /// <summary>Frm_Demo as an unregistered copy opens it, through the registration form's Demo
-        /// button, here on a UI thread of this process; the figures it shows once the snapshot is done.</summary>
-        private static Dictionary<string, string> Demo(params string[] labels)
+        /// <summary>The snapshot window that the licensed and payroll routes open (Form2), given its
+        /// statement path as they give it, and no licence year set; it runs here on a UI thread of this
+        /// process. The figures it shows once the snapshot is done.</summary>
+        private static Dictionary<string, string> Snapshot(params string[] labels)
         {
             Dictionary<string, string> shown = new Dictionary<string, string>();
             Thread ui = new Thread(() =>
             {
-                frm_register register = new frm_register();
+                Form2 snapshot = new Form2();
                 System.Windows.Forms.Timer poll = new System.Windows.Forms.Timer { Interval = 200 };
                 poll.Tick += (s, e) =>
                 {
-                    Form demo = Application.OpenForms.OfType<Frm_Demo>().FirstOrDefault();
-                    if (demo == null || demo.Controls.Find("lbl_DelayInDeposit_Interest", true)[0].Text == "") return;
+                    if (snapshot.Controls.Find("lbl_DelayInDeposit_Interest", true)[0].Text == "") return;
                     poll.Stop();
-                    foreach (string name in labels) shown[name] = demo.Controls.Find(name, true)[0].Text;
-                    demo.Close();
+                    foreach (string name in labels) shown[name] = snapshot.Controls.Find(name, true)[0].Text;
+                    snapshot.Close();
                 };
-                register.Shown += (s, e) => { poll.Start(); ((Button)register.Controls.Find("btn_Demo", true)[0]).PerformClick(); };
-                Application.Run(register);
+                snapshot.Shown += (s, e) => poll.Start();
+                Application.Run(snapshot);
             }) { IsBackground = true };
             ui.SetApartmentState(ApartmentState.STA);
             ui.Start();
@@ -124,21 +133,21 @@ namespace WindowsApplication1Tests
         }
 
         [Fact]
-        public void DemoMakesTheSnapshotAndCachesPanResults()
+        public void SnapshotOfTheStatementCachesPanResults()
         {
             // The snapshot reads defaults.cfg and keeps its PAN cache beside the program, here the test host.
             string[] made = new[] { "defaults.cfg", "Info2", "logADP.txt" }.Where(n => !File.Exists(Path.Combine(Application.StartupPath, n)) && !Directory.Exists(Path.Combine(Application.StartupPath, n))).ToArray();
             File.Copy(Path.Combine(bin, "defaults.cfg"), Path.Combine(Application.StartupPath, "defaults.cfg"), true);
             SettingsBase settings = (SettingsBase)typeof(Frm_Demo).Assembly.GetType("WindowsApplication1.Properties.Settings").GetProperty("Default").GetValue(null);
-            settings["WindowsApplication1_incometaxindiaefiling_itrvstatusService"] = standIns.Root + "e-FilingWS/ditws";
+            settings["WindowsApplication1_incometaxindiaefiling_itrvstatusService"] = root + "e-FilingWS/ditws";
             cls_static.filePath = Path.Combine(dir, "Statement26Q.txt");
             File.Copy(Path.Combine(bin, "Statement26Q.txt"), cls_static.filePath);
             File.WriteAllText(Path.Combine(dir, "TDSCSI.csi"), "header\n");
-            standIns.ValidPans.Add("BBBPB1234C");
+            File.WriteAllText(Path.Combine(dir, "pans.txt"), "BBBPB1234C ITR-V Received\n");
             string cache = Path.Combine(Application.StartupPath, "Info2", "MUMA12345B");
             try
             {
-                Dictionary<string, string> shown = Demo("lbl_TotalFee", "lbl_ChallanAmt", "lbl_NumOfChallans", "lbl_InvalidPAN_Shortfall", "lbl_InvalidPAN_NumOfRecords", "lbl_DelayInDeduction_Interest", "lbl_DelayInDeposit_Interest");
+                Dictionary<string, string> shown = Snapshot("lbl_TotalFee", "lbl_ChallanAmt", "lbl_NumOfChallans", "lbl_InvalidPAN_Shortfall", "lbl_InvalidPAN_NumOfRecords", "lbl_DelayInDeduction_Interest", "lbl_DelayInDeposit_Interest");
                 Assert.Equal("30000", shown["lbl_TotalFee"]);                   // 234E: 200 a day, capped at the tax
                 Assert.Equal("30000", shown["lbl_ChallanAmt"]);                 // the CSI file holds neither challan
                 Assert.Equal("2", shown["lbl_NumOfChallans"]);
@@ -154,7 +163,7 @@ namespace WindowsApplication1Tests
 
                 // a second run answers the PAN found valid from the cache and asks again for the other
                 lock (standIns.Calls) standIns.Calls.Clear();
-                Demo();
+                Snapshot();
                 Assert.Contains("pan CCCPC9999D", standIns.Calls);
                 Assert.DoesNotContain("pan BBBPB1234C", standIns.Calls);
             }
