@@ -3,11 +3,11 @@
 ''' online.
 ''' </summary>
 Public Class ProcessList
-    ''' <summary>True when an interface other than loopback or tunnel has a default gateway, a way out.</summary>
+    ''' <summary>True when an interface other than loopback or tunnel is up.</summary>
     Public Shared Function IsInternetAvailable() As Boolean
         Try
             For Each nic As NetworkInterface In NetworkInterface.GetAllNetworkInterfaces()
-                If nic.GetIPProperties().GatewayAddresses.Count > 0 AndAlso nic.NetworkInterfaceType <> NetworkInterfaceType.Loopback AndAlso nic.NetworkInterfaceType <> NetworkInterfaceType.Tunnel Then
+                If nic.OperationalStatus = OperationalStatus.Up AndAlso nic.NetworkInterfaceType <> NetworkInterfaceType.Loopback AndAlso nic.NetworkInterfaceType <> NetworkInterfaceType.Tunnel Then
                     Return True
                 End If
             Next

@@ -138,8 +138,6 @@ Public Class JobTests
         For Each name As String In {"Liveupdate.log", Path.Combine("Config", "RevDetail.xml")}
             File.Delete(Dir(name))
         Next
-        ' A network namespace with only loopback has no way out: give it a link and a gateway, as a LAN has.
-        If Not ProcessList.IsInternetAvailable() Then Process.Start(New ProcessStartInfo("sh", "-c ""ip link add lan019 type veth peer name lan019b && ip link set lan019b up && ip link set lan019 up && ip addr add 10.19.0.1/24 dev lan019 && ip route add default via 10.19.0.2""") With {.UseShellExecute = False}).WaitForExit()
         Try
             Using f As New Form1
                 Dim said As List(Of String) = Answer(Sub() CallPrivate(f, "CloseToolStripMenuItem_Click", f, EventArgs.Empty), DialogResult.Yes)
