@@ -77,6 +77,24 @@ Public Class DBTransactionsTests
     End Sub
 
     <Fact>
+    Public Sub TransactionalExecuteNonQueryStoresItsRows()
+        Run("dbsvc_t005", "DELETE FROM items WHERE name LIKE 'tx%'")
+        Dim r As DataRequest = Request("INSERT INTO items VALUES ('tx1', 20)")
+        r.Transactional = True
+        Assert.Equal(1S, trans.ExecuteNonQuery(r, "T005Main"))
+        r.Command = "INSERT INTO items VALUES ('tx2', 20)"
+        Assert.Equal(1S, trans.ExecuteNonQuerySpecial(r, "T005Main"))
+        Assert.Equal(2L, Convert.ToInt64(trans.ExecuteScalar(Request("SELECT COUNT(*) FROM items WHERE name LIKE 'tx%'"), "T005Main")))
+    End Sub
+
+    <Fact>
+    Public Sub ReSetGlobalConnectionPointsTheNameAtTheNewDatabase()
+        Assert.True(trans.SetGlobalConnection(Server & "Database=dbsvc_t005;", "T005Reset"))
+        Assert.True(trans.ReSetGlobalConnection("t005reset", New Data.SqlClient.SqlConnection("Server=127.0.0.1;UID=root;Password=YOUR_DB_PASSWORD;Database=dbsvc_t005b;")))
+        Assert.Equal("dbsvc_t005b", trans.ExecuteScalar(Request("SELECT DATABASE()"), "T005Reset"))
+    End Sub
+
+    <Fact>
     Public Sub ExecuteProcedureRunsTheNamedProcedure()
         Run("dbsvc_t005", "DELETE FROM items WHERE name = 'cap'")
         Assert.Equal(1S, trans.ExecuteProcedure("add_item", "T005Main"))

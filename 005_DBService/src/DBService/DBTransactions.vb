@@ -268,7 +268,7 @@ Public Class DBTransactions
     Function ReSetGlobalConnection(ByVal DatabaseName As String, ByVal Con As Data.SqlClient.SqlConnection) As Boolean
         Try
             hshDistributionDBConnection.Remove(DatabaseName.ToUpper)
-            hshDistributionDBConnection.Add(DatabaseName.ToUpper, Con)
+            hshDistributionDBConnection.Add(DatabaseName.ToUpper, Con.ConnectionString)
             Return True
         Catch ex As Exception
             Return False
@@ -421,6 +421,7 @@ Public Class DBTransactions
 
             Try
                 Result = sqlCommand.ExecuteNonQuery()
+                If request.Transactional = True Then sqlCommand.Transaction.Commit()
             Catch ex As Exception
                 connection.Close()
                 CreateErrorLogFile(sqlCommand.CommandText & ConnectionBlobHolder.GetString(360) & ex.Message, ConnectionBlobHolder.GetString(473))
@@ -488,6 +489,7 @@ Public Class DBTransactions
             Try
 
                 Result = sqlCommand.ExecuteNonQuery()
+                If request.Transactional = True Then sqlCommand.Transaction.Commit()
 
             Catch ex As Exception
 
