@@ -79,10 +79,13 @@ namespace ServiceUtility.Tests
         [Fact]
         public void ParseSalary_ReportsBadCellsAndStoresNoRowAfterAnError()
         {
-            var sheet = Sheet(SalaryAnd80C,
-                new[] { "Ravi Kumar", "E03", "CDEPK3456M", "G", "", "", "", "MAY", "", "40000", "1000", "" },
-                new[] { "Asha Rao", "E01", "", "x", "15/06/2024", "", "", "ALL MONTHS", "", "50000", "", "" },
-                new[] { "Vikram Sen", "E02", "BCDPS2345L", "S", "10/10/2024", "", "", "SEPTEMBER", "", "90000", "", "" });
+            // 15 blank heads after Basic Salary put 80C in column 26, spreadsheet letter AA.
+            var heads = SalaryAnd80C.Take(1).Concat(Enumerable.Repeat(new[] { "", "", "" }, 15)).Concat(SalaryAnd80C.Skip(1)).ToArray();
+            string[] Row(params string[] r) => r.Take(10).Concat(Enumerable.Repeat("", 15)).Concat(r.Skip(10)).ToArray();
+            var sheet = Sheet(heads,
+                Row("Ravi Kumar", "E03", "CDEPK3456M", "G", "", "", "", "MAY", "", "40000", "1000", ""),
+                Row("Asha Rao", "E01", "", "x", "15/06/2024", "", "", "ALL MONTHS", "", "50000", "", ""),
+                Row("Vikram Sen", "E02", "BCDPS2345L", "S", "10/10/2024", "", "", "SEPTEMBER", "", "90000", "", ""));
 
             var result = service.ParseSalary(sheet, null, 2024);
 
@@ -90,7 +93,7 @@ namespace ServiceUtility.Tests
                 .Select(r => $"{r["RowNumber"]} {r["ColumnNumber"]} {r["Message"]}").ToArray();
             Assert.Equal(new[]
             {
-                "4 L Please provide Limit for Deduction 80D", // no limit text in column J
+                "4 AA Please provide Limit for Deduction 80D", // no limit text in column J
                 "5 D Please Fill PAN.",
                 "5 E Invalid value in Employee Gender.",
                 "5 I Please select correct month",            // joined after 1 April

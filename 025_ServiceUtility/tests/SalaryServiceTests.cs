@@ -51,6 +51,8 @@ namespace ServiceUtility.Tests
             Assert.Equal("N", tax2["RegimeStatus"]);
             Assert.Equal(750000d, tax2["TaxableIncome"]);
             Assert.Equal(65000d, Row(result, "form24deductee", 2, "SerialNo")["NetTaxPayble"]);
+            Assert.Equal(400000d, Row(result, "form24deductee", 2, "SerialNo")["TotalDedVIA"]);
+            Assert.Equal(400000d, Row(result, "form24deductee", 2, "SerialNo")["OtherVIA"]);
         }
 
         [Fact]

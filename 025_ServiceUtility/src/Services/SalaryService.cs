@@ -421,8 +421,8 @@ namespace ServiceUtility.Services
                     Relief89 = employeeRebateSetting859,
                     Cess = newRegim ? employeeComputation.Where(e => e.HeadId == 315).FirstOrDefault().NewRegiemeAmount : employeeComputation.Where(e => e.HeadId == 315).FirstOrDefault().OldRegiemeAmount,
                     TDSSurcharge = newRegim ? employeeComputation.Where(e => e.HeadId == 16).FirstOrDefault().NewRegiemeAmount : employeeComputation.Where(e => e.HeadId == 16).FirstOrDefault().OldRegiemeAmount,
-                    OtherVIA = (newRegim ? deductionUnderVIANewRegime : deductionUnderVIANewRegime) - Amount80G - Amount80GG,
-                    TotalDedVIA = (newRegim ? deductionUnderVIANewRegime : deductionUnderVIANewRegime),
+                    OtherVIA = (newRegim ? deductionUnderVIANewRegime : deductionUnderVIAOldRegime) - Amount80G - Amount80GG,
+                    TotalDedVIA = (newRegim ? deductionUnderVIANewRegime : deductionUnderVIAOldRegime),
                     TotalTaxable = newRegim ? employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().NewRegiemeAmount : employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().OldRegiemeAmount,
                     TotalITPayble = newRegim ? employeeComputation.Where(e => e.HeadId == 17).FirstOrDefault().NewRegiemeAmount : employeeComputation.Where(e => e.HeadId == 17).FirstOrDefault().OldRegiemeAmount,
                     NetTaxPayble = newRegim ? employeeComputation.Where(e => e.HeadId == 26).FirstOrDefault().NewRegiemeAmount : employeeComputation.Where(e => e.HeadId == 26).FirstOrDefault().OldRegiemeAmount,
@@ -3270,19 +3270,15 @@ namespace ServiceUtility.Services
             return quater;
         }
 
-        /// <summary>
-        /// This is not standard spreadsheet lettering. 1 gives "B" and 26 gives "BA", because each
-        /// digit is offset from 'A' by the remainder and there is no borrow.
-        /// </summary>
         private static string ColumnIndexToLetter(int col)
         {
             string s = "";
-            while (col > 0)
+            do
             {
                 int rem = col % 26;
                 s = (Char)(65 + rem) + s;
-                col /= 26;
-            }
+                col = col / 26 - 1;
+            } while (col >= 0);
             return s;
         }
 
