@@ -179,12 +179,15 @@ namespace tdscpcutility.Tests
         }
 
         [Fact]
-        public void Pan_validation_loads_the_captcha_and_exports_the_results_to_excel()
+        public void Pan_validation_loads_the_captcha_colours_the_results_and_exports_them_to_excel()
         {
             frm_bulkpanvalidation form = new frm_bulkpanvalidation();
-            form.Show();
-            Call(form, "getproxy");
-            Assert.Equal(8, portal.LastCaptcha.Length);
+            // Load takes the captcha, then stops at the login read from the database (the ODBC
+            // driver manager, like Jet, is not there).
+            SetField(form, "blmultistatus", true);
+            string before = portal.LastCaptcha;
+            Assert.ThrowsAny<Exception>(() => Call(form, "OnLoad", EventArgs.Empty));
+            Assert.NotEqual(before, portal.LastCaptcha);
             Assert.NotNull(Field<PictureBox>(form, "piccaptcha").Image);
             DataGridView results = Field<DataGridView>(form, "dgvpanvendor");
             results.DataSource = null;
@@ -193,6 +196,11 @@ namespace tdscpcutility.Tests
             results.AllowUserToAddRows = false;
             results.Rows.Add("Valid", "ABCPS1234K", "SURESH  KUMAR PATIL", "suresh kumar patil");
             results.Rows.Add("Valid", "AAFPM5678Q", "MEERA  MOHAN", "MEERA M NAIR");
+            results.Rows.Add("Invalid", "AAAPZ9999Z", "Invalid", "RAJ PATEL");
+            results.Rows.Add("Valid", "BBBPK4321L", "KIRAN RAO", "KIRAN RAO");
+            // Painting colours each row but the last: sky blue for another name, red for an invalid PAN.
+            results.DrawToBitmap(new System.Drawing.Bitmap(results.Width, results.Height), results.ClientRectangle);
+            Assert.Equal(new[] { "0", "ff87ceeb", "ffff0000", "0" }, results.Rows.Cast<DataGridViewRow>().Select(r => r.DefaultCellStyle.BackColor.ToArgb().ToString("x")));
             string file = Path.Combine(work, "Pan Validation.xlsx");
             Answering(() => Call(form, "updatepaninfo1", results, file));
             NPOI.XSSF.UserModel.XSSFWorkbook book;
@@ -203,7 +211,7 @@ namespace tdscpcutility.Tests
             // A name that differs from the one the portal gave is marked sky blue.
             Assert.Equal(new byte[] { 135, 206, 235 }, ((NPOI.XSSF.UserModel.XSSFColor)sheet.GetRow(2).GetCell(0).CellStyle.FillForegroundColorColor).RGB);
             Assert.True(sheet.IsColumnHidden(3));
-            form.Close();
+            form.Dispose();
         }
 
         [Fact]

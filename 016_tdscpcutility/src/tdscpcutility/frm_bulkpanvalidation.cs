@@ -797,6 +797,7 @@ namespace tdscpcutility
             this.dgvpanvendor.ReadOnly = true;
             this.dgvpanvendor.Size = new System.Drawing.Size(453, 375);
             this.dgvpanvendor.TabIndex = 0;
+            this.dgvpanvendor.RowPostPaint += new System.Windows.Forms.DataGridViewRowPostPaintEventHandler(this.dgvpanvendorview_RowPostPaint);
             // 
             // lblpanid
             // 
@@ -980,6 +981,7 @@ namespace tdscpcutility
             this.Controls.Add(this.grpmain);
             this.Controls.Add(this.lblnote);
             this.Name = "frm_bulkpanvalidation";
+            this.Load += new System.EventHandler(this.frm_bulkpanvalidation_Load);
             this.grpmain.ResumeLayout(false);
             this.grpmain.PerformLayout();
             this.grppanvendor.ResumeLayout(false);
