@@ -2523,6 +2523,7 @@ namespace testRequest
                     Browser.GetElement(IWD, "form27cUserInputPlace", Elementtype.ID).SendKeys(_place);
                 }
                 catch (Exception ex) { }
+                r = true;
             }
             catch (Exception ex)
             {
