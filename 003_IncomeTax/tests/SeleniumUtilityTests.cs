@@ -15,27 +15,21 @@ namespace IncomeTaxTests
     {
         readonly IncomeTaxPortal.Portal portal = StandIn.Portal;
 
-        // The flows leave the browser open for the user; the test closes the one it opened:
-        // chromedriver (its id is the flow's BrowserHandle) and what it started.
+        // The flows leave the browser open for the user (Login_DownloadCSI ends chromedriver itself);
+        // the test closes what it opened: chromedriver (its id is the flow's BrowserHandle) and the
+        // chromium processes sent to this stand-in.
         static void CloseBrowser(SeleniumUtility selenium)
         {
-            int root = (int)typeof(SeleniumUtility).GetField("BrowserHandle", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(selenium);
-            List<int> tree = new List<int> { root };
-            for (int i = 0; i < tree.Count; i++)
+            int driver = (int)typeof(SeleniumUtility).GetField("BrowserHandle", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(selenium);
+            string rule = "MAP eportal.incometax.gov.in " + StandIn.Portal.BrowserAddress;
+            foreach (string dir in Directory.GetDirectories("/proc").Where(d => char.IsDigit(Path.GetFileName(d)[0])))
             {
-                foreach (string dir in Directory.GetDirectories("/proc").Where(d => char.IsDigit(Path.GetFileName(d)[0])))
+                try
                 {
-                    try
-                    {
-                        string stat = File.ReadAllText(dir + "/stat");
-                        if (int.Parse(stat.Substring(stat.LastIndexOf(')') + 2).Split(' ')[1]) == tree[i]) tree.Add(int.Parse(Path.GetFileName(dir)));
-                    }
-                    catch (Exception) { }
+                    int pid = int.Parse(Path.GetFileName(dir));
+                    if (pid == driver || File.ReadAllText(dir + "/cmdline").Contains(rule)) Process.GetProcessById(pid).Kill();
                 }
-            }
-            foreach (int pid in tree)
-            {
-                try { Process.GetProcessById(pid).Kill(); } catch (Exception) { }
+                catch (Exception) { }
             }
         }
 

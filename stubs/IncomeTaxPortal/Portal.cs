@@ -417,6 +417,7 @@ namespace IncomeTaxPortal
                 case "/app/getcaptcha.pngx":
                 case "/oltas/captcha.jpg":
                     lock (random) s.Captcha = LastCaptcha = random.Next(100000, 999999).ToString();
+                    Console.WriteLine("Captcha " + s.Captcha);
                     using (Bitmap bmp = new Bitmap(120, 40))
                     using (Graphics g = Graphics.FromImage(bmp))
                     using (MemoryStream png = new MemoryStream())
