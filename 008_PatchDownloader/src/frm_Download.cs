@@ -336,7 +336,7 @@ namespace PatchDownloader
             nameSetupfile = new System.IO.FileInfo(FileName).Name;
             foreach (string file in Directory.GetFiles(Application.StartupPath + "\\" + MainFolderName))
             {
-                if (file.ToLower().Trim().Contains(nameSetupfile.ToLower().Trim().Substring(0, nameSetupfile.Trim().Length - 4)))
+                if (file.ToLower().Trim().Contains(Path.GetFileNameWithoutExtension(nameSetupfile).ToLower().Trim()))
                 {
                     Process p = new Process();
                     p.StartInfo.Arguments = "\"" + file + "\"";
@@ -364,6 +364,7 @@ namespace PatchDownloader
         {
             tim_Setup.Enabled = false;
             string fileName = cmb_patch.SelectedValue.ToString().Substring(cmb_patch.SelectedValue.ToString().LastIndexOf('/') + 1).Replace("exe", "zip");
+            Directory.CreateDirectory(Application.StartupPath + "\\Files");
             StartDownload(cmb_patch.SelectedValue.ToString(), Application.StartupPath + "\\Files\\" + fileName + ".progress");            
         }
 

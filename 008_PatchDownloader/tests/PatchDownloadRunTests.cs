@@ -9,12 +9,12 @@ using Xunit;
 namespace PatchDownloaderTests
 {
     /// <summary>Runs the patch downloader as a user does, in a copy of its folder, against the
-    /// local patch service; PatchUpdater.exe is a stand-in that notes its argument.</summary>
+    /// patch service stand-in; PatchUpdater.exe is a stand-in that notes its argument.</summary>
     public class PatchDownloadRunTests : IDisposable
     {
         private readonly string bin = AppDomain.CurrentDomain.BaseDirectory;
         private readonly string dir = Path.Combine(Path.GetTempPath(), "patch008-" + Guid.NewGuid().ToString("N"));
-        private readonly PatchHost host = new PatchHost();
+        private readonly PatchServiceRun host = new PatchServiceRun();
         private readonly byte[] zip;
 
         public PatchDownloadRunTests()
@@ -32,9 +32,11 @@ namespace PatchDownloaderTests
                 z.Save(ms);
             }
             zip = ms.ToArray();
-            host.Files["/patches/TDSPatch21.exe"] = zip;
-            host.Patches.Rows.Add("TDS Patch 2.1", host.Root + "patches/TDSPatch21.exe", "TDS Patch 2.1");
-            host.Patches.Rows.Add("TDS Patch 2.0", "http://patches.example/patches/TDSPatch21.exe", "TDS Patch 2.0");
+            File.WriteAllBytes(Path.Combine(host.Folder, "TDSPatch21.exe"), zip);
+            File.WriteAllText(Path.Combine(host.Folder, "Patches.xml"), "<NewDataSet>"
+                + "<Table><version_filename>TDS Patch 2.1</version_filename><patch_file_path>" + host.Root + "patches/TDSPatch21.exe</patch_file_path><similar_patchname>TDS Patch 2.1</similar_patchname></Table>"
+                + "<Table><version_filename>TDS Patch 2.0</version_filename><patch_file_path>http://patches.example/patches/TDSPatch21.exe</patch_file_path><similar_patchname>TDS Patch 2.0</similar_patchname></Table>"
+                + "</NewDataSet>");
         }
 
         public void Dispose()
@@ -57,34 +59,50 @@ namespace PatchDownloaderTests
             return Process.Start(psi);
         }
 
+        private string UpdaterArgument()
+        {
+            string log = Path.Combine(dir, "PatchUpdater.log");
+            for (int i = 0; i < 600 && !File.Exists(log); i++) Thread.Sleep(100);
+            return File.ReadAllText(log).Trim().Replace('\\', '/').Replace("//", "/");
+        }
+
         [Fact]
         public void NamedPatchIsListedDownloadedUnzippedAndHandedToTheUpdater()
         {
             Process p = Run("N", "TDS Patch 2.1");
             Assert.True(p.WaitForExit(60000));
-            string log = Path.Combine(dir, "PatchUpdater.log");
-            for (int i = 0; i < 100 && !File.Exists(log); i++) Thread.Sleep(100);
             Assert.Contains("POST /Service1.asmx ", host.Requests);
             Assert.Equal(zip, File.ReadAllBytes(Path.Combine(dir, "Files", "TDSPatch21.zip")));
-            string updaterLog = File.ReadAllText(log).Trim();
-            Assert.Equal(Path.Combine(dir, "WebtelPatch", "TDSPatch21.exe"), updaterLog.Replace('\\', '/').Replace("//", "/"));
+            Assert.Equal(Path.Combine(dir, "WebtelPatch", "TDSPatch21.exe"), UpdaterArgument());
         }
 
         [Fact]
-        public void SetupDownloadResumesThroughTheProxyAndUnzips()
+        public void SetupDownloadInAFreshFolderStartsTheUpdater()
         {
-            Directory.CreateDirectory(Path.Combine(dir, "Settings"));
-            File.WriteAllText(Path.Combine(dir, "Settings", "proxySetting.xml"), "<root><name>127.0.0.1</name><port>" + host.ProxyPort + "</port><username></username><password></password><domain></domain></root>");
-            Directory.CreateDirectory(Path.Combine(dir, "Files"));
-            File.WriteAllBytes(Path.Combine(dir, "Files", "TDSPatch21.zip.progress"), zip.Take(1000).ToArray());
-            Process p = Run("Y", "TDS Patch 2.0", host.Root);
-            string unzipped = Path.Combine(dir, "WebtelPatch", "TDSPatch21.exe");
-            for (int i = 0; i < 600 && !File.Exists(unzipped); i++) Thread.Sleep(100);
-            Thread.Sleep(500);
+            Process p = Run("Y", "TDS Patch 2.1");
+            string updated = UpdaterArgument();
             p.Kill();
-            Assert.Contains("GET http://patches.example/patches/TDSPatch21.exe bytes=1000- via proxy", host.Requests);
-            Assert.Equal(zip, File.ReadAllBytes(Path.Combine(dir, "Files", "TDSPatch21.exe.progress")));
-            Assert.Equal(200000, new FileInfo(unzipped).Length);
+            Assert.Equal(Path.Combine(dir, "WebtelPatch", "TDSPatch21.exe"), updated);
+        }
+
+        [Fact]
+        public void SetupDownloadResumesThroughTheProxyUnzipsAndStartsTheUpdater()
+        {
+            using (PatchServiceRun proxy = new PatchServiceRun())
+            {
+                File.WriteAllBytes(Path.Combine(proxy.Folder, "TDSPatch21.exe"), zip);
+                Directory.CreateDirectory(Path.Combine(dir, "Settings"));
+                File.WriteAllText(Path.Combine(dir, "Settings", "proxySetting.xml"), "<root><name>127.0.0.1</name><port>" + proxy.Port + "</port><username></username><password></password><domain></domain></root>");
+                Directory.CreateDirectory(Path.Combine(dir, "Files"));
+                File.WriteAllBytes(Path.Combine(dir, "Files", "TDSPatch21.zip.progress"), zip.Take(1000).ToArray());
+                Process p = Run("Y", "TDS Patch 2.0", host.Root);
+                string updated = UpdaterArgument();
+                p.Kill();
+                Assert.Contains("GET http://patches.example/patches/TDSPatch21.exe bytes=1000-", proxy.Requests);
+                Assert.Equal(zip, File.ReadAllBytes(Path.Combine(dir, "Files", "TDSPatch21.exe.progress")));
+                Assert.Equal(Path.Combine(dir, "WebtelPatch", "TDSPatch21.exe"), updated);
+                Assert.Equal(200000, new FileInfo(updated).Length);
+            }
         }
 
         [Fact]

@@ -143,7 +143,7 @@ namespace Installer_DotNet4_5
                     {
                         foreach (string fPath in Directory.GetFiles(fDir))
                         {
-                            if (fPath.Contains("45"))
+                            if (Path.GetFileName(fPath).Contains("45"))
                             {
                                 lblProgressBar.Text = "Installing .Net Framework 4.5"; lblProgressBar.Refresh(); Application.DoEvents();
                                 if (obj.Install(fPath) != 5100)
@@ -225,6 +225,10 @@ namespace Installer_DotNet4_5
                 pgBar.Value = 0;
                 Downloader donC = DownloadManager.Instance.Add_BackGround(b, null, DestinationPath, GetSegement(), true);
                 while (donC.State != WebtelDownload.Core.DownloaderState.Ended && donC.State != WebtelDownload.Core.DownloaderState.EndedWithError && donC.RemoteFileInfo == null) ;
+                if (donC.RemoteFileInfo == null)
+                {
+                    return;
+                }
 
 
                 pgBar.Maximum = (int)(donC.RemoteFileInfo.FileSize / 1024);

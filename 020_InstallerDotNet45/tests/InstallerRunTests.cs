@@ -2,22 +2,20 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
-using System.Net;
 using System.Threading;
 using Ionic.Zip;
+using PatchDownloaderTests;
 using Xunit;
 
 namespace InstallerTests
 {
-    /// <summary>Runs the installer as a user does, in a copy of its folder, against a local
-    /// patch host; shutdown and the framework installer are stand-ins.</summary>
+    /// <summary>Runs the installer as a user does, in a copy of its folder, against the patch host
+    /// stand-in; shutdown and the framework installer are stand-ins.</summary>
     public class InstallerRunTests : IDisposable
     {
         private readonly string bin = AppDomain.CurrentDomain.BaseDirectory;
         private readonly string dir = Path.Combine(Path.GetTempPath(), "inst020-" + Guid.NewGuid().ToString("N"));
-        private readonly HttpListener listener = new HttpListener();
-        private byte[] zip;
-        private int requests;
+        private readonly PatchServiceRun host = new PatchServiceRun();
 
         public InstallerRunTests()
         {
@@ -26,34 +24,15 @@ namespace InstallerTests
                 File.Copy(f, Path.Combine(dir, Path.GetFileName(f)));
             File.Copy(Path.Combine(bin, "shutdown"), Path.Combine(dir, "shutdown"));
             Process.Start("chmod", "+x " + Path.Combine(dir, "shutdown")).WaitForExit();
+            string config = Path.Combine(dir, "InstallerDotNet45.exe.config");
+            File.WriteAllText(config, File.ReadAllText(config).Replace("http://127.0.0.1:8008/", host.Root));
+            File.WriteAllText(Path.Combine(dir, "DNFenabled.dll"), "");
         }
 
         public void Dispose()
         {
-            if (listener.IsListening) listener.Close();
+            host.Dispose();
             Directory.Delete(dir, true);
-        }
-
-        private void Serve()
-        {
-            int port = new Random().Next(20000, 40000);
-            for (; ; port++)
-                try { listener.Prefixes.Clear(); listener.Prefixes.Add("http://127.0.0.1:" + port + "/"); listener.Start(); break; }
-                catch (HttpListenerException) { }
-            string config = Path.Combine(dir, "InstallerDotNet45.exe.config");
-            File.WriteAllText(config, File.ReadAllText(config).Replace("http://patch.example/", "http://127.0.0.1:" + port + "/"));
-            new Thread(() =>
-            {
-                while (true)
-                {
-                    HttpListenerContext ctx;
-                    try { ctx = listener.GetContext(); } catch { return; }
-                    Interlocked.Increment(ref requests);
-                    ctx.Response.ContentLength64 = zip.Length;
-                    ctx.Response.OutputStream.Write(zip, 0, zip.Length);
-                    ctx.Response.Close();
-                }
-            }) { IsBackground = true }.Start();
         }
 
         private Process Run(string args)
@@ -73,20 +52,17 @@ namespace InstallerTests
         }
 
         [Fact]
-        public void DownloadsExtractsAndRunsTheInstaller()
+        public void DownloadsExtractsAndRunsTheInstallerOfItsFolder()
         {
-            MemoryStream ms = new MemoryStream();
             using (ZipFile z = new ZipFile())
             {
-                z.AddFile(Path.Combine(bin, "dotNetFx45_Full_x86_x64.exe"), "setup");
+                z.AddEntry("NDP45/readme.txt", "Run the installer.");
+                z.AddFile(Path.Combine(bin, "dotNetFx45_Full_x86_x64.exe"), "NDP45");
                 z.AddEntry("payload.bin", new byte[300000]);
-                z.Save(ms);
+                z.Save(Path.Combine(host.Folder, "dotNetFrameWork.zip"));
             }
-            zip = ms.ToArray();
-            Serve();
-            File.WriteAllText(Path.Combine(dir, "DNFenabled.dll"), "");
             Process p = Run("");
-            string log = Path.Combine(dir, "framework", "setup", "dotNetFx45_Full_x86_x64.log");
+            string log = Path.Combine(dir, "framework", "NDP45", "dotNetFx45_Full_x86_x64.log");
             bool installed = WaitFor(() => File.Exists(Path.Combine(dir, "ExitCode.txt")), 60);
             p.Kill();
             Assert.True(installed);
@@ -97,18 +73,26 @@ namespace InstallerTests
         [Fact]
         public void CorruptDownloadIsRetriedThreeTimesAndNotInstalled()
         {
-            zip = new byte[5000];
-            Serve();
-            File.WriteAllText(Path.Combine(dir, "DNFenabled.dll"), "");
+            File.WriteAllBytes(Path.Combine(host.Folder, "dotNetFrameWork.zip"), new byte[5000]);
             Process p = Run("");
             Assert.True(p.WaitForExit(60000));
-            Assert.Equal(4, requests);
+            Assert.Equal(4, host.Requests.Count(r => r.StartsWith("GET ")));
+            Assert.False(File.Exists(Path.Combine(dir, "ExitCode.txt")));
+        }
+
+        [Fact]
+        public void FailedDownloadEndsTheRun()
+        {
+            Process p = Run("");
+            Assert.True(p.WaitForExit(60000));
+            Assert.Contains(host.Requests, r => r.StartsWith("GET /framework/dotNetFrameWork.zip"));
             Assert.False(File.Exists(Path.Combine(dir, "ExitCode.txt")));
         }
 
         [Fact]
         public void EnableOnlyRunsNetfxOnce()
         {
+            File.Delete(Path.Combine(dir, "DNFenabled.dll"));
             string bat = Path.Combine(dir, "netfx.bat");
             File.WriteAllText(bat, "#!/bin/sh\necho ran >> netfx.log\n");
             Process.Start("chmod", "+x " + bat).WaitForExit();

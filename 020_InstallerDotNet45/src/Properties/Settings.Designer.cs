@@ -16,7 +16,7 @@ namespace Installer_DotNet4_5.Properties {
         
         [global::System.Configuration.ApplicationScopedSettingAttribute()]
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
-        [global::System.Configuration.DefaultSettingValueAttribute("http://patch.example/framework/dotNetFrameWork.zip")]
+        [global::System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8008/framework/dotNetFrameWork.zip")]
         public string UrlDownloadFile {
             get {
                 return ((string)(this["UrlDownloadFile"]));
