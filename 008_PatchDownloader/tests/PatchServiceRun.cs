@@ -12,7 +12,7 @@ namespace PatchDownloaderTests
     {
         public readonly string Folder = Path.Combine(Path.GetTempPath(), "patchservice-" + Guid.NewGuid().ToString("N"));
         public readonly List<string> Requests = new List<string>();
-        public readonly int Port = new Random().Next(20000, 40000);
+        public readonly int Port = new Random().Next(20000, 32000);
         private readonly Process process;
 
         public PatchServiceRun()
