@@ -128,8 +128,8 @@ Public Class JobTests
     Public Sub LiveUpdate_FetchesTheSiteVersionAndStartsTheUpdater()
         ' The site is the stand-in, reached through the program's proxy setting; the updater is the
         ' NetFxSetup stand-in under the name the program starts.
-        Dim site As Process = Process.Start(New ProcessStartInfo("mono", String.Join(" ", {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LiveUpdateSite.exe"),
-                                                 Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/LiveUpdateSite/Site")), "18021"})) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim site As Process = Process.Start(New ProcessStartInfo("mono", String.Join(" ", {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UpdateHost.exe"),
+                                                 Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/UpdateHost/Sites")), "18021"})) With {.UseShellExecute = False, .RedirectStandardOutput = True})
         site.StandardOutput.ReadLine()
         File.WriteAllText(Dir("Proxy.xml"), "<Proxy><Name>127.0.0.1</Name><Port>18021</Port></Proxy>")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dotNetFx45_Full_x86_x64.exe"), Dir("Liveupdate.exe"), True)
