@@ -535,11 +535,9 @@ namespace TDS_WindowsService
                 ",[Lender 1],[Lender PAN 1],[Lender 2],[Lender PAN 2],[Lender 3],[Lender PAN 3],[Lender 4],[Lender PAN 4],[Whether contributions paid by the trustees(Y/N)],[Name of the superannuation fund],[From Date of contribution],[To Date of contribution]" +
                 ",[Amount of contribution repaid],[Average rate of deduction of tax],[Amount of tax deducted on repayment],[Gross total income including contribution],[DocumentNo*],[IsModified]";
 
-                // The 24Q CSV pre-read orders by unstarred Fyear and DocumentNo headers, which
-                // differ from the starred names in the main query below.
                 if (_ExcelSheetName.EndsWith("#csv"))
                 {
-                    qry = "Select top 1 * from [" + _ExcelSheetName + "] order by Fyear,DocumentNo";
+                    qry = "Select top 1 * from [" + _ExcelSheetName + "] order by [Fyear*],[DocumentNo*]";
                     DataSet dst = GetDataSet_OLEDB(qry);
                     ConstructSchema(dst);
                 }
@@ -613,9 +611,7 @@ namespace TDS_WindowsService
                         DataSet dst = GetDataSet_OLEDB(qry);
                         ConstructSchema(dst);
                     }
-                    // The column list has no stars, but the WHERE and ORDER BY use starred names,
-                    // so the sheet must have both forms or the query fails.
-                    qry = "Select " + strColumnsExcel + "  from [" + _ExcelSheetName + "] WHERE ([Employee Name*] <> ''  OR [PAN*] <> '' ) order by [Fyear*], [DocumentNo*]";
+                    qry = "Select " + strColumnsExcel + "  from [" + _ExcelSheetName + "] WHERE ([Employee Name] <> ''  OR [PAN] <> '' ) order by [Fyear], [DocumentNo]";
                 ds = GetDataSet_OLEDB(qry);
 
                 if (ds.Tables.Count != 0)
@@ -778,7 +774,7 @@ namespace TDS_WindowsService
                 // The challan CSV also goes through ConstructSchema28.
                 if (_ExcelSheetName.EndsWith("#csv"))
                 {
-                    qry = "Select top 1 * from [" + _ExcelSheetName + "] order by Fyear,DocumentNo";
+                    qry = "Select top 1 * from [" + _ExcelSheetName + "] order by [Fyear*],[DocumentNo*]";
                     DataSet dst = GetDataSet_OLEDB(qry);
                     ConstructSchema28(dst);
                 }

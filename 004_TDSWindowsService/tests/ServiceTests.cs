@@ -38,25 +38,33 @@ namespace TDS_WindowsServiceTests
                 Directory.CreateDirectory(Path.GetDirectoryName(config));
                 File.Copy(Path.Combine(Base, "Config", "Config.xml"), config);
             }
+            MakeCompany(Company, Tan);
+            // tdsstaging, its tables and procedures: the import's first step.
+            Call("InsertDataFromExlCSV", "CreateDatabase");
+            ready = true;
+        }
+
+        /// <summary>A tdsmain.mstcompany row for tan and the company database made with 010's schema code.</summary>
+        static void MakeCompany(string database, string tan)
+        {
             Type module = Assembly.Load("ImportSingleUser").GetTypes().First(t => t.Name == "Module1");
             const BindingFlags any = BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic;
-            Run("", "DROP DATABASE IF EXISTS " + Company, "CREATE DATABASE " + Company, "CREATE DATABASE IF NOT EXISTS tdsmain",
+            Run("", "DROP DATABASE IF EXISTS " + database, "CREATE DATABASE " + database, "CREATE DATABASE IF NOT EXISTS tdsmain",
                 "CREATE TABLE IF NOT EXISTS tdsmain.mstcompany (id double NOT NULL default 0, OrgCode varchar(255) NOT NULL default '', TANNo varchar(255) NOT NULL default '', FinancialYear double NOT NULL default 0, IsCompDel double NOT NULL default 0)",
-                "DELETE FROM tdsmain.mstcompany WHERE TANNo = '" + Tan + "'",
-                "INSERT INTO tdsmain.mstcompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '_t004', '" + Tan + "', 2024, 0)");
+                "DELETE FROM tdsmain.mstcompany WHERE TANNo = '" + tan + "'",
+                "INSERT INTO tdsmain.mstcompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '" + database.Substring("tdscomp".Length) + "', '" + tan + "', 2024, 0)");
             foreach (string builder in new[] { "CreateDBxmlcombo", "CreateStateXMLcombo", "CreateIndividualXMLcombo", "createSectionDetailXMLcombo" })
             {
                 var xml = new XmlDocument();
                 xml.LoadXml((string)module.GetMethod(builder, any).Invoke(null, null));
                 foreach (XmlNode node in xml.DocumentElement.ChildNodes)
                 {
-                    try { Run(Company, node.InnerText); } catch (MySqlException) { } // the Access system tables of the script
+                    try { Run(database, node.InnerText); } catch (MySqlException) { } // the Access system tables of the script
                 }
             }
             module.GetField("Glb_TDSType", any).SetValue(null, "MULTIUSER");
             module.GetField("Glb_Portno", any).SetValue(null, "3306");
-            module.GetMethod("CreateTable", any).Invoke(null, new object[] { 2024, Company });
-            ready = true;
+            module.GetMethod("CreateTable", any).Invoke(null, new object[] { 2024, database });
         }
 
         [Fact]
@@ -74,7 +82,7 @@ namespace TDS_WindowsServiceTests
             WriteSheet(Path.Combine(folder, "late.xlsx"), Header.Split(','),
                 new object[] { "D4", "Farah Tech", "V4", "194J", "AAFCF3333P", "T004-004", null, null, Tan, 2024, 40000, "1/08/2024", 10, 4000, 0, 0, 4000, null, null, "N", "N" });
 
-            NewInternal("InsertDataFromExlCSV").GetType().GetMethod("InsertData").Invoke(NewInternal("InsertDataFromExlCSV"), null);
+            Call("InsertDataFromExlCSV", "InsertData");
 
             Assert.Single(Directory.GetFiles(Path.Combine(folder, "CompleteParty"), "*_Party26Q.csv"));
             Assert.Single(Directory.GetFiles(Path.Combine(folder, "FailedParty"), "*_late.xlsx"));
@@ -105,7 +113,7 @@ namespace TDS_WindowsServiceTests
                 + "<ReverseValue><Field>Amount</Field><Abs>1</Abs></ReverseValue>"
                 + "<Conditions><Field>Vendor</Field><Op>!= '{0}'</Op><Value>IGNORE</Value><ConOp>AND</ConOp></Conditions></Mapping>");
 
-            NewInternal("InsertDataFromExlCSV").GetType().GetMethod("InsertData").Invoke(NewInternal("InsertDataFromExlCSV"), null);
+            Call("InsertDataFromExlCSV", "InsertData");
 
             Assert.Single(Directory.GetFiles(Path.Combine(folder, "CompleteParty"), "*_acme_jul.xlsx"));
             Assert.Equal("Jai Audit|T004-201|45000.00|20240720|4500.00", Row("tdsstaging",
@@ -116,31 +124,56 @@ namespace TDS_WindowsServiceTests
         [Fact]
         public void PushWritesGoodRowsToTheCompanyAndErrorsBack()
         {
-            if (Directory.Exists(Path.Combine(Base, "Staging"))) Directory.Delete(Path.Combine(Base, "Staging"), true);
-            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'", "DELETE FROM tds_27partymaster WHERE Tan = '" + Tan + "'");
-            // The staging tables and procedures are made by the import's first step.
-            NewInternal("InsertDataFromExlCSV").GetType().GetMethod("InsertData").Invoke(NewInternal("InsertDataFromExlCSV"), null);
-            Run("tdsstaging",
-                "INSERT INTO tds_partymaster (DeducteeCode, DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, TotalDeductedAmt, IsModified) VALUES " +
-                "('D1', 'Bharat Advisors', '194J', 'AAFCB5678L', 'T004-101', '" + Tan + "', 2024, 50000, 20240620, 10, 5000, 5000, 'N'), " +
-                "('D2', 'Chandra Co', '194J', 'AAFC123', 'T004-102', '" + Tan + "', 2024, 20000, 20240625, 10, 2000, 2000, 'N')",
-                "INSERT INTO tds_27partymaster (DeducteeCode, DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, Cess, TotalDeductedAmt, GrossingUpIndicator, TDS_as_per_IT_Act_and_DTAA, Nature_Of_Remittance, Country_to_which_remittance_is_made, IsModified, ChallanNo, BSRCode, ChallanDate) VALUES " +
-                "('N1', 'Oliver Smith', '195', 'ABCPS1234Q', 'T004-701', '" + Tan + "', 2024, 200000, 20240710, 20, 40000, 1600, 41600, 'N', 'A', '6', 'UNITED KINGDOM', 'N', '00123', '0510001', 20240715)");
+            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'",
+                "INSERT INTO tds_partymaster (DeducteeCode, DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, TotalDeductedAmt, Sec194C, IsModified) VALUES " +
+                "('D1', 'Bharat Advisors', '194J', 'AAFCB5678L', 'T004-101', '" + Tan + "', 2024, 50000, 20240620, 10, 5000, 5000, 'N', 'N'), " +
+                "('D2', 'Chandra Co', '194J', 'AAFC123', 'T004-102', '" + Tan + "', 2024, 20000, 20240625, 10, 2000, 2000, 'N', 'N'), " +
+                "('D3', 'Dev Builders', '194C', 'AAFCD4321M', 'T004-103', '" + Tan + "', 2024, 30000, 20240628, 2, 600, 600, 'N', 'N')");
 
-            NewInternal("InsertDataInSFT").GetType().GetMethod("UploadData").Invoke(NewInternal("InsertDataInSFT"), null);
+            Call("InsertDataInSFT", "UploadData");
 
-            Assert.Equal(new[] { "T004-101|1|", "T004-102|0|PAN Not In Proper Structure(First 5 Is Alphabet, Next 4 Is Numeric, Last 1 Is Alphabet)" },
+            Assert.Equal(new[] { "T004-101|1|", "T004-102|0|PAN Not In Proper Structure(First 5 Is Alphabet, Next 4 Is Numeric, Last 1 Is Alphabet)", "T004-103|1|" },
                 Query("tdsstaging", "SELECT DocumentNo, IsSuccess, ErrorMsg FROM tds_partymaster WHERE Tan = '" + Tan + "' AND IsCompleted = 1 ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
             Assert.Equal("Bharat Advisors|194J|50000|5000", Row(Company, "SELECT p.PName, d.TaxSection, d.AmountPaid, d.AmtOfTax FROM DetailOfTaxDed26 d JOIN mstParty p ON p.ID = d.PartyID WHERE d.DocumentNo = 'T004-101'"));
+            Assert.Equal("Dev Builders|194C|30000|600", Row(Company, "SELECT p.PName, d.TaxSection, d.AmountPaid, d.AmtOfTax FROM DetailOfTaxDed26 d JOIN mstParty p ON p.ID = d.PartyID WHERE d.DocumentNo = 'T004-103'"));
+        }
+
+        [Fact]
+        public void Push27QReachesACompanyThatNeverHad26Q()
+        {
+            const string tan27 = "TSTQ04027Q", company27 = "tdscomp_t004q";
+            MakeCompany(company27, tan27);
             // The 27Q row goes through the InsertFrom27Staging procedure of Config\StagingProc.xml.
-            Assert.Equal("1", Row("tdsstaging", "SELECT IsSuccess FROM tds_27partymaster WHERE Tan = '" + Tan + "'"));
-            Assert.Equal("Oliver Smith|Non-Resident|UNITED KINGDOM|200000|41600|Q2|ROYALTY", Row(Company,
+            Run("tdsstaging", "DELETE FROM tds_27partymaster WHERE Tan = '" + tan27 + "'",
+                "INSERT INTO tds_27partymaster (DeducteeCode, DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, Cess, TotalDeductedAmt, GrossingUpIndicator, TDS_as_per_IT_Act_and_DTAA, Nature_Of_Remittance, Country_to_which_remittance_is_made, IsModified, ChallanNo, BSRCode, ChallanDate) VALUES " +
+                "('N1', 'Oliver Smith', '195', 'ABCPS1234Q', 'T004-701', '" + tan27 + "', 2024, 200000, 20240710, 20, 40000, 1600, 41600, 'N', 'A', '6', 'UNITED KINGDOM', 'N', '00123', '0510001', 20240715)");
+
+            Call("InsertDataInSFT", "UploadData");
+
+            Assert.Equal("1", Row("tdsstaging", "SELECT IsSuccess FROM tds_27partymaster WHERE Tan = '" + tan27 + "'"));
+            Assert.Equal("Oliver Smith|Non-Resident|UNITED KINGDOM|200000|41600|Q2|ROYALTY", Row(company27,
                 "SELECT p.PName, p.Residency, p.CountryName, d.AmountPaid, d.AmtOfTax, d.Quarter, e.NatureRemittance FROM DetailOfTaxDed27 d JOIN mstParty p ON p.ID = d.PartyID JOIN ExtDetailOfTaxDed27 e ON e.Dedid = d.ID WHERE d.DocumentNo = 'T004-701'"));
+        }
+
+        [Fact]
+        public void Push24QDeducteeWritesTheSalaryDeductionOfANewEmployee()
+        {
+            Run("tdsstaging", "DELETE FROM tds_24deductee WHERE Tan = '" + Tan + "'",
+                "INSERT INTO tds_24deductee (EmployeeName, PAN, Tan, Fyear, DateofPayment, GrossAmount, TDS, Surcharge, ECess, TotalTaxDeducted, DocumentNo, IsModified) VALUES " +
+                "('Meera Iyer', 'ABCPI1234M', '" + Tan + "', 2024, 20240630, 80000, 5000, 0, 200, 5200, 'T004-241', 'N'), " +
+                "('Meera Iyer', 'ABCPI1234M', '" + Tan + "', 2024, 20240731, 80000, 5000, 0, 200, 9999, 'T004-242', 'N')");
+
+            Call("InsertDataInSFT", "UploadData");
+
+            Assert.Equal(new[] { "T004-241|1|", "T004-242|0|Invalid Total Tax Deducted Amount." },
+                Query("tdsstaging", "SELECT DocumentNo, IsSuccess, ErrorMsg FROM tds_24deductee WHERE Tan = '" + Tan + "' AND IsCompleted = 1 ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+            Assert.Equal("Meera Iyer|6|80000|5200", Row(Company, "SELECT e.strEmpName, s.MonthofPayment, s.GrossAmount, s.TotalTax FROM salarydeducteeonly s JOIN mstEmployee e ON e.SerialNo = s.EmpID WHERE s.DocumentNo = 'T004-241'"));
         }
 
         [Fact]
         public void StartArmsTheTimerAndATickDuringARunOnlyLogs()
         {
+            if (Directory.Exists(Path.Combine(Base, "LogFolder"))) Directory.Delete(Path.Combine(Base, "LogFolder"), true);
             var service = new Service1();
             service.OnDebug();
             var timer = (System.Timers.Timer)typeof(Service1).GetField("timer1", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(service);
@@ -164,9 +197,11 @@ namespace TDS_WindowsServiceTests
             Assert.Equal(ServiceStartMode.Automatic, installer.StartType);
         }
 
-        static object NewInternal(string name)
+        /// <summary>Runs a job of the service's internal classes, as Service1's timer does.</summary>
+        static void Call(string type, string method)
         {
-            return Activator.CreateInstance(typeof(Service1).Assembly.GetType("TDS_WindowsService." + name), true);
+            object job = Activator.CreateInstance(typeof(Service1).Assembly.GetType("TDS_WindowsService." + type), true);
+            job.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic).Invoke(job, null);
         }
 
         static void Run(string database, params string[] statements)

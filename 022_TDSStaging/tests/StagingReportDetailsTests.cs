@@ -67,8 +67,9 @@ public class StagingReportDetailsTests
         return true;
     }
 
-    /// <summary>Runs action and answers each message box it shows with its first button (OK or Yes).</summary>
-    static int Answering(Action action)
+    /// <summary>Runs action and answers each message box it shows with its first button (OK or Yes),
+    /// and a save dialog by typing fileName into it and pressing Save.</summary>
+    static int Answering(Action action, string fileName = null)
     {
         int shown = 0;
         var timer = new Timer { Interval = 100 };
@@ -78,6 +79,12 @@ public class StagingReportDetailsTests
             {
                 shown++;
                 box.Controls.OfType<Button>().OrderBy(b => b.Left).First().PerformClick();
+            }
+            foreach (Form dialog in Application.OpenForms.Cast<Form>().Where(x => fileName != null && x.Modal && AllControls(x).OfType<Button>().Any(b => b.Text == "Save")).ToList())
+            {
+                shown++;
+                AllControls(dialog).OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = fileName; // "File name:"
+                AllControls(dialog).OfType<Button>().First(b => b.Text == "Save").PerformClick();
             }
         };
         timer.Start();
@@ -124,8 +131,9 @@ public class StagingReportDetailsTests
     [Fact]
     public void DeducteeAndChallanEdits_RecalculateTheirOwnTotals()
     {
-        Sql(Conn, "INSERT INTO tds_24deductee (EmployeeName,PAN,Tan,Fyear,DateofPayment,GrossAmount,TDS,Surcharge,ECess,TotalTaxDeducted,IsSuccess,IsCompleted,ErrorMsg) VALUES ('Ravi','ABCDE1234F','PNEA12345B',2024,20240331,90000,9000,0,360,9999,0,1,'Invalid Total Amount of tax deducted.')");
-        using (var f = Open("Error", "Invalid Total Amount of tax deducted.", "1", "24Q Deductee"))
+        Sql(Conn, "INSERT INTO tds_24deductee (EmployeeName,PAN,Tan,Fyear,DateofPayment,GrossAmount,TDS,Surcharge,ECess,TotalTaxDeducted,IsSuccess,IsCompleted,ErrorMsg) VALUES ('Ravi','ABCDE1234F','PNEA12345B',2024,20240331,90000,9000,0,360,9999,0,1,'Invalid Total Tax Deducted Amount.')");
+        // The message 007 writes on a 24Q deductee row whose parts don't add up to the total.
+        using (var f = Open("Error", "Invalid Total Tax Deducted Amount.", "1", "24Q Deductee"))
         {
             Assert.True(Edit(f, 1, "TDS", "9100"));
             Assert.Equal("9460.00", Cell(f, 1, "TotalTaxDeducted"));
@@ -190,10 +198,10 @@ public class StagingReportDetailsTests
     {
         Sql(Conn, "INSERT INTO tds_challanmaster (Tan,Fyear,BSRCode,TDS,IsSuccess,IsCompleted) VALUES ('PNEA12345B',2024,'0510032',5000,1,1)");
         string file = Path.Combine(Path.GetTempPath(), "tds022_export.xls");
+        File.Delete(file);
         using (var f = Open("Succeed", "", "1", "Challan"))
         {
-            var sheet = (DevExpress.XtraSpreadsheet.SpreadsheetControl)AllControls(f).First(c => c is DevExpress.XtraSpreadsheet.SpreadsheetControl);
-            sheet.Document.SaveDocument(file);
+            Answering(() => AllControls(f).OfType<Button>().First(b => b.Text == "Export to Excel").PerformClick(), file);
         }
         using (var fs = File.OpenRead(file))
         {

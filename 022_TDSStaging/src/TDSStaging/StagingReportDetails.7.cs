@@ -103,7 +103,7 @@ namespace TDSStaging
                         break;
                     // The total is made up of its parts, so Surcharge, TDS and ECess are editable
                     // along with the total itself.
-                    case "Invalid Total Amount of tax deducted.":
+                    case "Invalid Total Tax Deducted Amount.":
                         if (str1 == "Surcharge".ToUpper() || str1 == "TDS".ToUpper() || str1 == "ECess".ToUpper() || str1 == "TotalTaxDeducted".ToUpper())
                         {
                             num = e.ColumnIndex;
