@@ -6,7 +6,6 @@ using System.IO.Compression;
 using System.Linq;
 using System.Reflection;
 using System.ServiceProcess;
-using System.Xml;
 using MySql.Data.MySqlClient;
 using TDS_WindowsService;
 using Xunit;
@@ -44,7 +43,7 @@ namespace TDS_WindowsServiceTests
             ready = true;
         }
 
-        /// <summary>A tdsmain.mstcompany row for tan and the company database made with 010's schema code.</summary>
+        /// <summary>A tdsmain.mstcompany row for tan and the company database made with 010's schema code (CreateTableforTdsmain, UpdateTableNew).</summary>
         static void MakeCompany(string database, string tan)
         {
             Type module = Assembly.Load("ImportSingleUser").GetTypes().First(t => t.Name == "Module1");
@@ -53,18 +52,10 @@ namespace TDS_WindowsServiceTests
                 "CREATE TABLE IF NOT EXISTS tdsmain.mstcompany (id double NOT NULL default 0, OrgCode varchar(255) NOT NULL default '', TANNo varchar(255) NOT NULL default '', FinancialYear double NOT NULL default 0, IsCompDel double NOT NULL default 0)",
                 "DELETE FROM tdsmain.mstcompany WHERE TANNo = '" + tan + "'",
                 "INSERT INTO tdsmain.mstcompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '" + database.Substring("tdscomp".Length) + "', '" + tan + "', 2024, 0)");
-            foreach (string builder in new[] { "CreateDBxmlcombo", "CreateStateXMLcombo", "CreateIndividualXMLcombo", "createSectionDetailXMLcombo" })
-            {
-                var xml = new XmlDocument();
-                xml.LoadXml((string)module.GetMethod(builder, any).Invoke(null, null));
-                foreach (XmlNode node in xml.DocumentElement.ChildNodes)
-                {
-                    try { Run(database, node.InnerText); } catch (MySqlException) { } // the Access system tables of the script
-                }
-            }
             module.GetField("Glb_TDSType", any).SetValue(null, "MULTIUSER");
             module.GetField("Glb_Portno", any).SetValue(null, "3306");
-            module.GetMethod("CreateTable", any).Invoke(null, new object[] { 2024, database });
+            module.GetMethod("CreateTableforTdsmain", any).Invoke(null, new object[] { database, 2024 });
+            module.GetMethod("UpdateTableNew", any).Invoke(null, new object[] { database, 2024 });
         }
 
         [Fact]
