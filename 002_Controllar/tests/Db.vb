@@ -1,9 +1,9 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' Test setup (shared by 002_Controllar and 012_BLL tests): points the data layer at the MariaDB
-' on this machine through its own setting (Config\Config.xml under the start-up folder), makes a
-' company database named after the test assembly with 010's schema code, and answers the message
-' boxes a job shows.
+' on this machine through its own setting (Config\Config.xml under the start-up folder), makes
+' TdsMain with 019's server setup and a company database named after the test assembly with 010's
+' schema code, and answers the message boxes a job shows.
 Public Module Db
     ' Each test assembly has its own company (org code, database and TAN).
     Public ReadOnly Org As String = If(Assembly.GetExecutingAssembly().GetName().Name = "BLLTests", "_bllt", "_ctrlt")
@@ -21,13 +21,7 @@ Public Module Db
         End If
         MakeCompanyDatabase(Comp, FYear)
         Run(Comp, Schema("importquerydetail"))
-        ' TdsMain is shared with the other parts: tables are made only if absent.
-        Run("TdsMain", TableFor(New mstCompany, "IF NOT EXISTS mstCompany"), "CREATE TABLE IF NOT EXISTS StateCode ( StateCode double NOT NULL default 0 , StateName varchar(255) NOT NULL default '' )")
-        Try
-            Run("TdsMain", "ALTER TABLE mstCompany ADD COLUMN IF NOT EXISTS IsCompDel double NOT NULL default 0")
-        Catch ex As MySqlException
-            ' Another part's tests added it at the same moment.
-        End Try
+        ' TdsMain (made above with 019's server setup) is shared with the other parts: only this test's rows go.
         Run("TdsMain", "DELETE FROM mstCompany WHERE TANNo = '" & Tan & "'", "DELETE FROM Ministry WHERE Code = '" & Org.Substring(1, 3) & "'")
         Ready = True
     End Sub

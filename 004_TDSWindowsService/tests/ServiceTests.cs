@@ -43,13 +43,18 @@ namespace TDS_WindowsServiceTests
             ready = true;
         }
 
-        /// <summary>A tdsmain.mstcompany row for tan and the company database made with 010's schema code (CreateTableforTdsmain, UpdateTableNew).</summary>
+        /// <summary>A tdsmain.mstcompany row for tan (tdsmain made with 019's server setup) and the company database made with 010's schema code (CreateTableforTdsmain, UpdateTableNew).</summary>
         static void MakeCompany(string database, string tan)
         {
             Type module = Assembly.Load("ImportSingleUser").GetTypes().First(t => t.Name == "Module1");
             const BindingFlags any = BindingFlags.Static | BindingFlags.Public | BindingFlags.NonPublic;
-            Run("", "DROP DATABASE IF EXISTS " + database, "CREATE DATABASE " + database, "CREATE DATABASE IF NOT EXISTS tdsmain",
-                "CREATE TABLE IF NOT EXISTS tdsmain.mstcompany (id double NOT NULL default 0, OrgCode varchar(255) NOT NULL default '', TANNo varchar(255) NOT NULL default '', FinancialYear double NOT NULL default 0, IsCompDel double NOT NULL default 0)",
+            // tdsmain as the server makes it when it starts (Module1 is internal to it).
+            Type server = typeof(GalroDor.Form1).Assembly.GetType("GalroDor.Module1");
+            server.GetField("Glb_SQLPortNo", any).SetValue(null, server.GetMethod("Getportno", any).Invoke(null, null));
+            var setup = new GalroDor.clsDALC.Database_Setup();
+            Assert.True(setup.CheckTDSMain("tdsmain", "", ""));
+            setup.CreateTables((string)server.GetMethod("createTDSXML", any).Invoke(null, null), "tdsmain");
+            Run("", "DROP DATABASE IF EXISTS " + database, "CREATE DATABASE " + database,
                 "DELETE FROM tdsmain.mstcompany WHERE TANNo = '" + tan + "'",
                 "INSERT INTO tdsmain.mstcompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '" + database.Substring("tdscomp".Length) + "', '" + tan + "', 2024, 0)");
             module.GetField("Glb_TDSType", any).SetValue(null, "MULTIUSER");
