@@ -10,13 +10,20 @@ Public Class ArrearRebateTests
     Shared Sub New()
         Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("en-IN")
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
-        Exec("DROP DATABASE IF EXISTS " & Db & "; CREATE DATABASE " & Db & "; USE " & Db & ";" &
-             "CREATE TABLE mstemployee (SerialNo double, strEmpName varchar(75), strPAN varchar(255), Block varchar(255), Building varchar(255), PostOffice varchar(255), SubDiv varchar(255), City varchar(255), State varchar(255), Pin varchar(255), SeniorCitiz varchar(255), strSex varchar(255), dtpDOB double);" &
-             "CREATE TABLE employeetaxinformation (EmployeeId double, TaxableIncome double, RegimeStatus varchar(50));" &
-             "INSERT INTO mstemployee VALUES (1,'Asha Verma','ABCPV1234K','12','Lotus Court','MG Road','Shivaji Nagar','Pune','MAHARASHTRA','411005','N','F',19800515)," &
+        ' The company database is made as the suite makes one: 010's schema code (Module1, internal to
+        ' that program, reached by reflection).
+        Dim module1 As Type = Assembly.Load("ImportSingleUser").GetTypes().First(Function(t) t.Name = "Module1")
+        Const any As BindingFlags = BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+        Exec("DROP DATABASE IF EXISTS " & Db & "; CREATE DATABASE " & Db & "; CREATE DATABASE IF NOT EXISTS TdsMain")
+        module1.GetField("Glb_TDSType", any).SetValue(Nothing, "MULTIUSER")
+        module1.GetField("Glb_Portno", any).SetValue(Nothing, "3306")
+        module1.GetMethod("CreateTableforTdsmain", any).Invoke(Nothing, New Object() {Db, 2025})
+        module1.GetMethod("UpdateTableNew", any).Invoke(Nothing, New Object() {Db, 2025})
+        Exec("USE " & Db & ";" &
+             "INSERT INTO mstemployee (SerialNo, strEmpName, strPAN, Block, Building, PostOffice, SubDiv, City, State, Pin, SeniorCitiz, strSex, dtpDOB) VALUES (1,'Asha Verma','ABCPV1234K','12','Lotus Court','MG Road','Shivaji Nagar','Pune','MAHARASHTRA','411005','N','F',19800515)," &
              "(2,'Ravi Kumar','BCDPK2345L','4B','Green Towers','Ring Road','Lajpat Nagar','Delhi','DELHI','110024','N','M',19900210)," &
              "(3,'Kamla Devi','CDEPD3456M','7','Sea View','Beach Road','Adyar','Chennai','TAMILNADU','600020','Y','F',19550101);" &
-             "INSERT INTO employeetaxinformation VALUES (1,950000,'N'),(2,1400000,'Y');")
+             "INSERT INTO employeetaxinformation (EmployeeId, TaxableIncome, RegimeStatus) VALUES (1,950000,'N'),(2,1400000,'Y');")
         Global_Class.ConnectionType = 1
         Global_Class.DatbaseName = Db
         Global_Class.Global_ServerName = "127.0.0.1"

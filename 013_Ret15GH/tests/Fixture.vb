@@ -5,6 +5,7 @@
 ''' Test databases (a company in mstCompany, an empty data database) and small helpers.
 ''' </summary>
 Module Fixture
+    Private mainMade As Boolean
 
     Public Sub Sql(ByVal ParamArray statements() As String)
         Using cn As New MySqlConnection("Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;")
@@ -27,13 +28,26 @@ Module Fixture
     End Function
 
     ''' <summary>
-    ''' Settings from the test configuration, an empty data database with its tables, FY 2025.
+    ''' The company in the main database, settings from the test configuration, an empty data
+    ''' database with its tables, FY 2025.
     ''' </summary>
     Public Sub FreshDatabases()
-        Sql("DROP DATABASE IF EXISTS ret15gh_test_main", "CREATE DATABASE ret15gh_test_main",
-            "CREATE TABLE ret15gh_test_main.mstCompany (OrgCode varchar(255) NOT NULL default '', OrgName varchar(255) NOT NULL default '', TANNo varchar(255) NOT NULL default '') ENGINE=INNODB",
-            "INSERT INTO ret15gh_test_main.mstCompany VALUES ('7', 'Test Traders', 'PNEA54321C')",
-            "DROP DATABASE IF EXISTS ret15gh_test_data", "CREATE DATABASE ret15gh_test_data")
+        If Not mainMade Then
+            ' The main database and its mstCompany are made by the suite's server setup (019's
+            ' Startup: CheckTDSMain, then CreateTables), under the name that the setting DBMain
+            ' gives. Once a run: the setup keeps the connection it opened for that name.
+            Sql("DROP DATABASE IF EXISTS ret15gh_test_main")
+            Dim server As Type = GetType(GalroDor.Form1).Assembly.GetType("GalroDor.Module1")
+            Const any As Reflection.BindingFlags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+            server.GetField("DatabaseNameTDS", any).SetValue(Nothing, "ret15gh_test_main")
+            server.GetField("Glb_SQLPortNo", any).SetValue(Nothing, server.GetMethod("Getportno", any).Invoke(Nothing, Nothing))
+            Dim setup As New GalroDor.clsDALC.Database_Setup
+            Assert.True(setup.CheckTDSMain("ret15gh_test_main", "", ""))
+            setup.CreateTables(CStr(server.GetMethod("createTDSXML", any).Invoke(Nothing, Nothing)), "ret15gh_test_main")
+            Sql("INSERT INTO ret15gh_test_main.mstCompany (OrgCode, OrgName, TANNo) VALUES ('7', 'Test Traders', 'PNEA54321C')")
+            mainMade = True
+        End If
+        Sql("DROP DATABASE IF EXISTS ret15gh_test_data", "CREATE DATABASE ret15gh_test_data")
         mdl_Main.Main()
         Global_Quarter = "Q1"
         Global_FormType = "Form15G"

@@ -25,8 +25,8 @@ Public Class Ret15GHTests
 
     <Fact>
     Public Sub CheckDatabase_AddsTheNewColumnsToAnOldTable()
-        Sql("DROP TABLE ret15gh_test_data.Form15G",
-            "CREATE TABLE ret15gh_test_data.Form15G (SrNo bigint primary key auto_increment, UidNo_1 varchar(30), CompanyId double, Fyear varchar(6), Qtr varchar(2))")
+        ' A table of an older database: the first layout that CheckDatabase itself creates, without the columns its upgrade adds.
+        Sql("ALTER TABLE ret15gh_test_data.Form15G DROP COLUMN AadhaarId, DROP COLUMN Status, DROP COLUMN Substatus, DROP COLUMN PreviousYear, DROP COLUMN Country, DROP COLUMN NatureofIncome, DROP COLUMN DOB, DROP COLUMN PleaseSpecify, DROP COLUMN PostOffice")
         Call New BLL15G().CheckDatabase()
         For Each col As String In {"AadhaarId", "Substatus", "NatureofIncome", "DOB", "PostOffice"}
             Assert.Equal(1L, CLng(Scalar("select count(*) from information_schema.columns where table_schema='ret15gh_test_data' and table_name='Form15G' and column_name='" & col & "'")))

@@ -3,26 +3,31 @@ using System.Data;
 using System.IO;
 using System.Linq;
 using System.Reflection;
-using System.Text.RegularExpressions;
 using System.Windows.Forms;
 using MySql.Data.MySqlClient;
 using TDSStaging;
 using Xunit;
 
-// The staging screen on tables made from 004's own DDL, driven through its sheet as a user would.
+// The staging screen on tdsstaging as 004's import makes it, driven through its sheet as a user would.
+// The screen lists every row of a status, so each test starts from empty staging tables; the rows it
+// adds carry this test's own TAN, apart from 004's (whose tests look only at their own TAN).
 public class StagingReportDetailsTests
 {
-    const string Db = "tdsstaging_022t";
+    const string Db = "tdsstaging";
     const string Server = "server=127.0.0.1;port=3306;uid=root;pwd=YOUR_DB_PASSWORD;";
     static readonly string Conn = Server + "database=" + Db + ";";
+    static bool made;
 
     public StagingReportDetailsTests()
     {
-        // 004 creates these tables; its CREATE TABLE texts are taken from its source.
-        string src = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "../../../../004_TDSWindowsService/src/BaseDALC.cs"));
-        Sql(Server, "DROP DATABASE IF EXISTS " + Db + "; CREATE DATABASE " + Db);
-        foreach (Match m in Regex.Matches(src, "\"(CREATE TABLE[^\"]*?ENGINE = )\" \\+ \\(Glb_IsMyISAM \\? \"MyISAM\" : \"INNODB\"\\) \\+ \"([^\"]*)\""))
-            Sql(Conn, (m.Groups[1].Value + "MyISAM" + m.Groups[2].Value).Replace("`tdsstaging`.", ""));
+        if (!made)
+        {
+            // tdsstaging, its tables and procedures: the first step of 004's import.
+            object import = Activator.CreateInstance(Assembly.Load("TDS_WindowsService").GetType("TDS_WindowsService.InsertDataFromExlCSV"), true);
+            import.GetType().GetMethod("CreateDatabase", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(import, null);
+            made = true;
+        }
+        Sql(Conn, "DELETE FROM tds_partymaster; DELETE FROM tds_24partymaster; DELETE FROM tds_24deductee; DELETE FROM tds_challanmaster");
     }
 
     static object Sql(string conn, string q)
@@ -153,7 +158,7 @@ public class StagingReportDetailsTests
     [Fact]
     public void NextAndPrev_PageThroughTenThousandRowsAtATime()
     {
-        Sql(Conn, "INSERT INTO tds_partymaster (DeducteeName,Fyear,PaymentDate,IsSuccess,IsCompleted) SELECT CONCAT('D',seq),2024,20240401,0,0 FROM seq_1_to_10001");
+        Sql(Conn, "INSERT INTO tds_partymaster (DeducteeName,Tan,Fyear,PaymentDate,IsSuccess,IsCompleted) SELECT CONCAT('D',seq),'PNEA12345B',2024,20240401,0,0 FROM seq_1_to_10001");
         using (var f = Open("Pending", "", "10001", "26Q"))
         {
             Assert.Equal("D1", Cell(f, 1, "DeducteeName"));
@@ -170,7 +175,7 @@ public class StagingReportDetailsTests
     [Fact]
     public void Search_FiltersTheSheet_AndEmptyTextShowsAllAgain()
     {
-        Sql(Conn, "INSERT INTO tds_partymaster (DeducteeName,PAN,Fyear,PaymentDate,IsSuccess,IsCompleted,ErrorMsg) VALUES ('Ravi','A',2024,20240401,0,1,'Invalid PAN.'),('Anita','B',2024,20240401,0,1,'Invalid PAN.')");
+        Sql(Conn, "INSERT INTO tds_partymaster (DeducteeName,PAN,Tan,Fyear,PaymentDate,IsSuccess,IsCompleted,ErrorMsg) VALUES ('Ravi','A','PNEA12345B',2024,20240401,0,1,'Invalid PAN.'),('Anita','B','PNEA12345B',2024,20240401,0,1,'Invalid PAN.')");
         using (var f = Open("Error", "Invalid PAN.", "2", "26Q"))
         {
             var by = AllControls(f).OfType<ComboBox>().First();
@@ -217,7 +222,7 @@ public class StagingReportDetailsTests
     [Fact]
     public void DeleteAll_RemovesTheRowsOfThePage_For24QToo()
     {
-        Sql(Conn, "INSERT INTO tds_24partymaster (EmployeeName,PAN,Fyear,IsSuccess,IsCompleted) VALUES ('Ravi','A',2024,1,1),('Anita','B',2024,1,1),('Kept','C',2024,0,0)");
+        Sql(Conn, "INSERT INTO tds_24partymaster (EmployeeName,PAN,Tan,Fyear,IsSuccess,IsCompleted) VALUES ('Ravi','A','PNEA12345B',2024,1,1),('Anita','B','PNEA12345B',2024,1,1),('Kept','C','PNEA12345B',2024,0,0)");
         using (var f = Open("Succeed", "", "2", "24Q"))
         {
             Assert.Equal(2, Answering(() => Invoke(f, "cmnuDeleteAll_Click")));
