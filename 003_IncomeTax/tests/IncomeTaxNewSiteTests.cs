@@ -22,6 +22,9 @@ namespace IncomeTaxTests
             IncomeTaxPortal.Portal p = new IncomeTaxPortal.Portal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "portal.xml"));
             p.Start(18180, 18443);
             Automation.PortalStandIn.Use(p.WebAddress, p.BrowserAddress);
+            // The OTP forms and their answering timer need the display: open it once here, before
+            // any browser window starts.
+            System.Windows.Forms.Application.DoEvents();
             return p;
         }
     }
