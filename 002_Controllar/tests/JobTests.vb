@@ -243,32 +243,4 @@ Public Class JobTests
         Loop While ministries.MoveNextMinistry()
         Assert.Contains("Ctrl Test Ministry", names)
     End Sub
-
-    ' A local SMTP relay stand-in: takes one message and returns its text.
-    Private Shared Function ServeOneMail(ByVal listener As TcpListener) As String
-        Using client As TcpClient = listener.AcceptTcpClient(), stream As NetworkStream = client.GetStream()
-            Dim reader As New StreamReader(stream), writer As New StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
-            Dim data As New Text.StringBuilder
-            writer.WriteLine("220 localhost")
-            Do
-                Dim line As String = reader.ReadLine()
-                If line Is Nothing Then Exit Do
-                If line.StartsWith("DATA") Then
-                    writer.WriteLine("354 go on")
-                    Do
-                        line = reader.ReadLine()
-                        If line Is Nothing OrElse line = "." Then Exit Do
-                        data.AppendLine(line)
-                    Loop
-                    writer.WriteLine("250 queued")
-                ElseIf line.StartsWith("QUIT") Then
-                    writer.WriteLine("221 bye")
-                    Exit Do
-                Else
-                    writer.WriteLine("250 ok")
-                End If
-            Loop
-            Return data.ToString
-        End Using
-    End Function
 End Class

@@ -1,5 +1,5 @@
-' Database helpers of the 007, 012 and 002 tests. A company database is made the way the suite
-' makes one: 010_ImportSingleUser's schema code (Module1.CreateTableforTdsmain, then
+' Database helpers of the 007, 012 and 002 tests, and their local SMTP relay. A company database
+' is made the way the suite makes one: 010_ImportSingleUser's schema code (Module1.CreateTableforTdsmain, then
 ' UpdateTableNew), reached by reflection as 004's tests do (the module is internal to the program),
 ' after TdsMain made with 019's server setup.
 Public Module Company
@@ -50,5 +50,33 @@ Public Module Company
     ' A table that 007 ships as a script (Schema/*.sql).
     Public Function Schema(ByVal name As String) As String
         Return IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema", name & ".sql"))
+    End Function
+
+    ' A local SMTP relay stand-in: takes one message and returns its text.
+    Public Function ServeOneMail(ByVal listener As Net.Sockets.TcpListener) As String
+        Using client As Net.Sockets.TcpClient = listener.AcceptTcpClient(), stream As Net.Sockets.NetworkStream = client.GetStream()
+            Dim reader As New IO.StreamReader(stream), writer As New IO.StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
+            Dim data As New Text.StringBuilder
+            writer.WriteLine("220 localhost")
+            Do
+                Dim line As String = reader.ReadLine()
+                If line Is Nothing Then Exit Do
+                If line.StartsWith("DATA") Then
+                    writer.WriteLine("354 go on")
+                    Do
+                        line = reader.ReadLine()
+                        If line Is Nothing OrElse line = "." Then Exit Do
+                        data.AppendLine(line)
+                    Loop
+                    writer.WriteLine("250 queued")
+                ElseIf line.StartsWith("QUIT") Then
+                    writer.WriteLine("221 bye")
+                    Exit Do
+                Else
+                    writer.WriteLine("250 ok")
+                End If
+            Loop
+            Return data.ToString
+        End Using
     End Function
 End Module

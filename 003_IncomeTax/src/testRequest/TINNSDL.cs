@@ -14,18 +14,7 @@ namespace testRequest
     {
         public Image GetTIN_NSDL_Captcha()
         {
-            webresponse("https://tin.tin.nsdl.com/oltas/refund-status-pan.html", "GET", true, "", cookies, Accept, UserAgent, ContentType, null);
-            request = (HttpWebRequest)WebRequest.Create("https://tin.tin.nsdl.com/oltas/captcha.jpg");
-            request.CookieContainer = cookies;
-            request.Referer = prevurl;
-            response = (HttpWebResponse)request.GetResponse();
-            CaptchaStream = new MemoryStream();
-            using (Stream s = response.GetResponseStream())
-            {
-                s.CopyTo(CaptchaStream);
-            }
-            CaptchaStream.Position = 0;
-            return Image.FromStream(CaptchaStream);
+            return Captcha("https://tin.tin.nsdl.com/oltas/refund-status-pan.html", "https://tin.tin.nsdl.com/oltas/captcha.jpg");
         }
 
         /// <summary>

@@ -88,8 +88,17 @@ namespace testRequest
         /// </summary>
         public Image Getcaptcha()
         {
-            webresponse("https://www.tdscpc.gov.in/app/login.xhtml", "GET", true, "", cookies, Accept, UserAgent, ContentType, null);
-            request = (HttpWebRequest)WebRequest.Create("https://www.tdscpc.gov.in/app/getcaptcha.pngx");
+            return Captcha("https://www.tdscpc.gov.in/app/login.xhtml", "https://www.tdscpc.gov.in/app/getcaptcha.pngx");
+        }
+
+        /// <summary>
+        /// Opens page, which starts the session, and returns the captcha image that image serves
+        /// for it (kept in CaptchaStream).
+        /// </summary>
+        protected Image Captcha(string page, string image)
+        {
+            webresponse(page, "GET", true, "", cookies, Accept, UserAgent, ContentType, null);
+            request = (HttpWebRequest)WebRequest.Create(image);
             request.CookieContainer = cookies;
             request.Referer = prevurl;
             request.UserAgent = UserAgent;
