@@ -62,7 +62,8 @@ namespace PatchDownloaderTests
         private string UpdaterArgument()
         {
             string log = Path.Combine(dir, "PatchUpdater.log");
-            for (int i = 0; i < 600 && !File.Exists(log); i++) Thread.Sleep(100);
+            // the updater stand-in makes the file, then writes its argument: wait for the line
+            for (int i = 0; i < 600 && !(File.Exists(log) && File.ReadAllText(log).EndsWith("\n")); i++) Thread.Sleep(100);
             return File.ReadAllText(log).Trim().Replace('\\', '/').Replace("//", "/");
         }
 
