@@ -92,8 +92,10 @@ Public Class JobTests
         Dim employee As New CTRL_mstEmployee
         employee.Data_mstEmployee.strEmpName = "Asha Rao"
         employee.Data_mstEmployee.strPAN = "ABCPR1234K"
+        employee.Data_mstEmployee.dtpDOB = #7/5/1991#
         employee.addmstEmployee()
         employee.Data_mstEmployeeExt.EmailID = "asha@example.com"
+        employee.Data_mstEmployeeExt.dtpDOJActual = #7/5/2021#
         employee.addmstEmployeeExt()
         Assert.True(employee.Insert(FYear, Comp))
         Dim id As Integer = employee.GetEmployeeMaxID(FYear, Comp)
@@ -101,6 +103,7 @@ Public Class JobTests
         read.getData(FYear, id, Comp)
         Assert.Equal("ABCPR1234K", read.Data_mstEmployee.strPAN)
         Assert.Equal("asha@example.com", read.Data_mstEmployeeExt.EmailID)
+        Assert.Equal({#7/5/1991#, #7/5/2021#}, {read.Data_mstEmployee.dtpDOB, read.Data_mstEmployeeExt.dtpDOJActual})
 
         Dim party As New CTRL_mstParty
         party.Data_mstParty.ID = 41

@@ -51,6 +51,7 @@ namespace TDS_WindowsServiceTests
             // tdsmain as the server makes it when it starts (Module1 is internal to it).
             Type server = typeof(GalroDor.Form1).Assembly.GetType("GalroDor.Module1");
             server.GetField("Glb_SQLPortNo", any).SetValue(null, server.GetMethod("Getportno", any).Invoke(null, null));
+            server.GetField("Glb_IsMyISAM", any).SetValue(null, true);
             var setup = new GalroDor.clsDALC.Database_Setup();
             Assert.True(setup.CheckTDSMain("tdsmain", "", ""));
             setup.CreateTables((string)server.GetMethod("createTDSXML", any).Invoke(null, null), "tdsmain");

@@ -1595,9 +1595,9 @@ Public Class DALC_Login
                 XMLD.LoadXml(DecryptFile(F, DCode))
             Else
                 If IsCombo = False Then
-                    F = System.Windows.Forms.Application.StartupPath & "\Settings\Backup.dll"
+                    F = System.Windows.Forms.Application.StartupPath & "\Settings\BackUP.dll"
                 Else
-                    F = Microsoft.VisualBasic.Left(GlobalMySqlDrivepath & ":\WINDOWS\system32", 1) & ":\Program Files\MySQL\MySQL Server 5.0\Settings\Backup.dll"
+                    F = Microsoft.VisualBasic.Left(GlobalMySqlDrivepath & ":\WINDOWS\system32", 1) & ":\Program Files\MySQL\MySQL Server 5.0\Settings\BackUP.dll"
                 End If
                 XMLD.Load(F)
             End If

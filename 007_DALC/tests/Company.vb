@@ -42,6 +42,7 @@ Public Module Company
         Dim server As Type = GetType(GalroDor.Form1).Assembly.GetType("GalroDor.Module1")
         Const any As Reflection.BindingFlags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
         server.GetField("Glb_SQLPortNo", any).SetValue(Nothing, server.GetMethod("Getportno", any).Invoke(Nothing, Nothing))
+        server.GetField("Glb_IsMyISAM", any).SetValue(Nothing, True)
         Dim setup As New GalroDor.clsDALC.Database_Setup
         Assert.True(setup.CheckTDSMain("tdsmain", "", ""))
         setup.CreateTables(CStr(server.GetMethod("createTDSXML", any).Invoke(Nothing, Nothing)), "tdsmain")

@@ -41,6 +41,7 @@ Module Fixture
             Const any As Reflection.BindingFlags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
             server.GetField("DatabaseNameTDS", any).SetValue(Nothing, "ret15gh_test_main")
             server.GetField("Glb_SQLPortNo", any).SetValue(Nothing, server.GetMethod("Getportno", any).Invoke(Nothing, Nothing))
+            server.GetField("Glb_IsMyISAM", any).SetValue(Nothing, True)
             Dim setup As New GalroDor.clsDALC.Database_Setup
             Assert.True(setup.CheckTDSMain("ret15gh_test_main", "", ""))
             setup.CreateTables(CStr(server.GetMethod("createTDSXML", any).Invoke(Nothing, Nothing)), "ret15gh_test_main")

@@ -14,6 +14,8 @@ Module mdl_Functions
             End If
         ElseIf TypeOf NewVal Is Integer Or TypeOf NewVal Is Decimal Or TypeOf NewVal Is Long Or TypeOf NewVal Is Double Or TypeOf NewVal Is [Single] Or TypeOf NewVal Is Int64 Or TypeOf NewVal Is Int32 Or TypeOf NewVal Is Int16 Or TypeOf NewVal Is [SByte] Then
             Return Str(NewVal)
+        ElseIf TypeOf NewVal Is Date Then
+            Return CStr(NewVal)
         End If
     End Function
     Public Function AssignXmlSpChar(ByVal StrValue As String) As String

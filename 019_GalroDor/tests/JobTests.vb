@@ -13,6 +13,7 @@ Public Class JobTests
         ' A first start: the server holds no tdsmain yet.
         Scalar("drop database if exists tdsmain")
         M("Glb_SQLPortNo", M("Getportno"))
+        M("Glb_IsMyISAM", True)
         Dim a3 As New clsDALC.Database_Setup
         Assert.Empty(Answer(Sub() Assert.True(a3.CheckTDSMain("tdsmain", "", ""))))
         Assert.True(CLng(Scalar("select count(*) from tdsmain.statecode")) > 0)
