@@ -76,9 +76,9 @@ namespace IncomeTaxTests
             Assert.Equal("", status);
         }
 
-        static DataTable Payment()
+        static DataTable Payment(string section = "194C")
         {
-            return Table("TypeOfPayment", "Cash", "Section", "194C", "MajorHead", "(200)", "basicTax", "1500", "surcharge", "0", "cess", "60", "interest", "0", "penalty", "0", "others", "0", "BankName", "HDFC Bank");
+            return Table("TypeOfPayment", "Cash", "Section", section, "MajorHead", "(200)", "basicTax", "1500", "surcharge", "0", "cess", "60", "interest", "0", "penalty", "0", "others", "0", "BankName", "HDFC Bank");
         }
 
         [Fact]
@@ -99,10 +99,10 @@ namespace IncomeTaxTests
             if (Directory.Exists(dir)) Directory.Delete(dir, true);
             Directory.CreateDirectory(dir);
             string status = null;
-            Run(s => s.ChallanPrinting(StandIn.TAN, StandIn.Password, dir, "2025-26", Payment(), "false", out status), true);
+            Run(s => s.ChallanPrinting(StandIn.TAN, StandIn.Password, dir, "2025-26", Payment("194I"), "false", out status), true);
             var challan = portal.Records(StandIn.TAN, "generated").Last();
             Assert.Equal("Pay at Bank Counter Cash HDFC Bank", (string)challan.Attribute("mode") + " " + challan.Attribute("instrument").Value + " " + challan.Attribute("bank").Value);
-            Assert.Contains("amount 1560", File.ReadAllText(Path.Combine(dir, challan.Attribute("crn").Value + ".pdf")));
+            Assert.Contains("section 194I - Rent minor head 200 amount 1560", File.ReadAllText(Path.Combine(dir, challan.Attribute("crn").Value + ".pdf")));
         }
 
         [Fact]

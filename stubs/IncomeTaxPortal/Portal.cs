@@ -572,6 +572,9 @@ namespace IncomeTaxPortal
             if (s.User == null) { Reply(ctx, 401, "text/plain", "Login required"); return; }
             switch (path)
             {
+                case "/iec/paymentapi/sections":
+                    Json(ctx, data.Elements("section").Select(x => A(x, "code") + " - " + A(x, "name")));
+                    return;
                 case "/iec/paymentapi/challan":
                     string crn = "2510" + NewAck().Substring(4, 10);
                     s.User.Add(new XElement("generated", new XAttribute("crn", crn), json.Properties().Select(p => new XAttribute(p.Name, (string)p.Value))));
