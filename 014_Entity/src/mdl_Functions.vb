@@ -1,5 +1,6 @@
 ' The helpers that the row classes call, as 007_DALC's mdl_Functions holds them (007 references
-' this library, so its Friend module cannot serve here).
+' this library, so its Friend module cannot serve here). NullCheckString also passes a Date on as
+' its text, which the date fields' assignments convert back.
 Module mdl_Functions
     Public Function NullCheckString(ByVal NewVal As Object) As String
         If Microsoft.VisualBasic.IsDBNull(NewVal) Then
