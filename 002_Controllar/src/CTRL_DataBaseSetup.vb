@@ -10,7 +10,7 @@ Public Class CTRL_DataBaseSetup
 
     Public Function SetConnectionType(ByVal Type As String) As Boolean
         Dim bll As New BLL.BLL_DataBaseSetup
-        bll.SetConnectionType(Type)
+        Return bll.SetConnectionType(Type)
     End Function
 
     Public Function CheckConnectionMain(ByVal servername As String, ByVal dbname As String) As Boolean
