@@ -24,10 +24,11 @@ Public Class CTRL_GratuityCalculator
         row_GratuityCalculator = 0
         bll_GratuityCalculator.GetdataGratuityCalculator(EmployeeID, HeadID, FYear, alist_GratuityCalculator, DatabaseName)
         Try
-            ' When no rows come back, the out-of-range error is swallowed and the previous
-            ' Data_GratuityCalculator stays current.
+            ' When no rows come back, the out-of-range error is swallowed and a new, empty
+            ' Data_GratuityCalculator becomes current.
             Data_GratuityCalculator = alist_GratuityCalculator.Item(row_GratuityCalculator)
         Catch ex As Exception
+            Data_GratuityCalculator = New GratuityCalculator
         End Try
 
     End Sub
