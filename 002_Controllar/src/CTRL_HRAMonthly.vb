@@ -13,12 +13,13 @@ Public Class CTRL_HRAMonthly
 
     Public Sub getData(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
         row_HRAMonthly = 0
-        ' On an empty result Item(0) throws and is swallowed, so Data_HRAMonthly keeps its
-        ' previous object.
+        ' On an empty result Item(0) throws, so Data_HRAMonthly is set to a fresh
+        ' object.
         bll_HRAMonthly.GetdataHRAMonthly(EmployeeID, HeadID, FYear, AYearFrom, alist_HRAMonthly, DatabaseName)
         Try
             Data_HRAMonthly = alist_HRAMonthly.Item(row_HRAMonthly)
         Catch ex As Exception
+            Data_HRAMonthly = New HRAMonthly
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)
