@@ -75,7 +75,7 @@ Public Class ConnectionSTR
     ''' <summary>
     ''' Reads ServerName from the first TDSConfig node. If the file is missing, a blank template is
     ''' written and the value already held in ServerName is returned (empty on the first call). Any
-    ''' read or parse failure also leaves that value unchanged.
+    ''' read or parse failure is logged and also leaves that value unchanged.
     ''' </summary>
     Public Function getServerName() As String
         Dim FileName = Application.StartupPath & "\Config\Config.xml"
@@ -93,6 +93,7 @@ Public Class ConnectionSTR
 
             End If
         Catch ex As Exception
+            CreateLog(ex.Message, "ConnectionSTR", "getServerName")
         End Try
         Return ServerName
     End Function
