@@ -10,8 +10,8 @@ Public Class DALC_Accomodation
     Dim strSQL As String
     ''' <summary>
     ''' Inserts each entity with its own InsertQueryTDS call, passing an empty list. An exception
-    ''' stops the loop silently, and rows already written stay. The return value is never assigned,
-    ''' so callers always get False.
+    ''' stops the loop and is passed to the caller, and rows already written stay. Returns True
+    ''' when every entity was inserted.
     ''' </summary>
     Public Function InsertAccomodation(ByVal FYear As Integer, ByVal alist_Accomodation As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionMySQL = New DBTransactionMySQL
@@ -23,7 +23,9 @@ Public Class DALC_Accomodation
                     Dim ArrList As New ArrayList
                     obj_DBTransactionAccess.InsertQueryTDS(ArrList, obj_Accomodation, "Accomodation", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
+                Throw
             End Try
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
             Try
@@ -31,7 +33,9 @@ Public Class DALC_Accomodation
                     Dim ArrList As New ArrayList
                     obj_DBTransactionMySQL.InsertQueryTDS(ArrList, obj_Accomodation, "Accomodation", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
+                Throw
             End Try
 
         End If
@@ -65,8 +69,8 @@ Public Class DALC_Accomodation
 
     End Function
     ''' <summary>
-    ''' Returns a list holding one inner list of entities. If conversion throws, the outer list is
-    ''' empty. A failure before that returns Nothing.
+    ''' Returns a list holding one inner list of entities. A failure in the query or in conversion
+    ''' is passed to the caller.
     ''' </summary>
     Public Function GetDataAccomodation(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As ArrayList
         Dim ArrList As New ArrayList
@@ -91,17 +95,17 @@ Public Class DALC_Accomodation
                 ArrList = ConvertAccomodation(DS_Accomodation.Tables(0))
                 AlList.Add(ArrList)
             Catch ex As Exception
+                Throw
             End Try
             Return AlList
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Function
     ''' <summary>
-    ''' On the first row that fails to map, returns the entities built so far plus one blank
-    ''' Accomodation at the end, instead of throwing.
+    ''' On the first row that fails to map, the exception is passed to the caller.
     ''' </summary>
     Private Function ConvertAccomodation(ByVal DT As DataTable) As ArrayList
         Dim ArrList As New ArrayList
@@ -116,9 +120,7 @@ Public Class DALC_Accomodation
             Next
             Return ArrList
         Catch ex As Exception
-            obj_Accomodation = New Entity.Accomodation
-            ArrList.Add(obj_Accomodation)
-            Return ArrList
+            Throw
         End Try
     End Function
 
