@@ -10,7 +10,7 @@ Public Class DALC_ArrearRebate
     Dim strSQL As String
     ''' <summary>
     ''' Inserts each entity with its own InsertQueryTDS call, passing an empty list. An exception
-    ''' stops the loop and earlier rows stay. The result is never assigned, so it is always False.
+    ''' stops the loop and earlier rows stay. Returns True when every entity is inserted, else False.
     ''' </summary>
     Public Function InsertArrearRebate(ByVal FYear As Integer, ByVal alist_ArrearRebate As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
@@ -22,6 +22,7 @@ Public Class DALC_ArrearRebate
                     Dim ArrList As New ArrayList
                     obj_DBTransactionAccess.InsertQueryTDS(ArrList, obj_ArrearRebate, "ArrearRebate", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
             End Try
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
@@ -30,6 +31,7 @@ Public Class DALC_ArrearRebate
                     Dim ArrList As New ArrayList
                     obj_DBTransactionMySQL.InsertQueryTDS(ArrList, obj_ArrearRebate, "ArrearRebate", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
             End Try
 
@@ -98,8 +100,7 @@ Public Class DALC_ArrearRebate
 
     End Function
     ''' <summary>
-    ''' On the first row that fails to map, returns the entities built so far plus one blank
-    ''' ArrearRebate at the end.
+    ''' On the first row that fails to map, the error is passed on to the caller.
     ''' </summary>
     Private Function ConvertArrearRebate(ByVal DT As DataTable) As ArrayList
         Dim ArrList As New ArrayList
@@ -114,9 +115,7 @@ Public Class DALC_ArrearRebate
             Next
             Return ArrList
         Catch ex As Exception
-            obj_ArrearRebate = New Entity.ArrearRebate
-            ArrList.Add(obj_ArrearRebate)
-            Return ArrList
+            Throw
         End Try
     End Function
 
