@@ -85,8 +85,7 @@ Imports System.Data.OleDb
     End Function
 
     ''' <summary>
-    ''' On the first row that fails to map, returns the entities built so far plus one blank
-    ''' Entity_CITAddress at the end.
+    ''' On the first row that fails to map, the error is passed on to the caller.
     ''' </summary>
     Private Function ConvertCITAddress(ByVal DT As DataTable) As ArrayList
         Dim ArrList As New ArrayList
@@ -101,9 +100,7 @@ Imports System.Data.OleDb
             Next
             Return ArrList
         Catch ex As Exception
-            obj_CITAddress = New Entity.Entity_CITAddress
-            ArrList.Add(obj_CITAddress)
-            Return ArrList
+            Throw
         End Try
     End Function
     ''' <summary>
