@@ -11,7 +11,7 @@ Public Class DALC_ChilderenEducation
     ''' <summary>
     ''' Filters on AssesseeId and HeadId only, and the same SQL goes to both backends. FYear picks
     ''' the database, not the rows. The result wraps one list of entities, or is an empty outer list
-    ''' if conversion fails.
+    ''' if the query or conversion fails.
     ''' </summary>
     Public Function GetDataChilderenEducation(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As ArrayList
         Dim ArrList As New ArrayList
@@ -37,14 +37,14 @@ Public Class DALC_ChilderenEducation
             Return AlList
 
         Catch ex As Exception
-
+            Return AlList
         End Try
 
     End Function
 
     ''' <summary>
-    ''' One InsertQueryTDS call per entity, with an empty list. An exception ends the loop silently
-    ''' with earlier rows kept. The result is never assigned, so it is always False.
+    ''' One InsertQueryTDS call per entity, with an empty list. An exception ends the loop with
+    ''' earlier rows kept and returns False. Returns True once every entity is inserted.
     ''' </summary>
     Public Function InsertChilderenEducation(ByVal FYear As Integer, ByVal alist_ChilderenEducation As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
@@ -56,7 +56,9 @@ Public Class DALC_ChilderenEducation
                     Dim ArrList As New ArrayList
                     obj_DBTransactionAccess.InsertQueryTDS(ArrList, obj_ChilderenEducation, "ChilderenEducation", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
+                Return False
             End Try
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
             Try
@@ -64,7 +66,9 @@ Public Class DALC_ChilderenEducation
                     Dim ArrList As New ArrayList
                     obj_DBTransactionMySQL.InsertQueryTDS(ArrList, obj_ChilderenEducation, "ChilderenEducation", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
+                Return False
             End Try
         End If
     End Function
