@@ -29,6 +29,7 @@ Public Class DALC_Commuted_pension
                     ' Each row is inserted with its own empty parameter list.
                     obj_DBTransactionAccess.InsertQueryTDS(objParams, obj, "Commuted_pension", FYear, DatabaseName)
                 End While
+                InsertCommuted_pension = True
 
             Catch ex As Exception
             End Try
@@ -42,6 +43,7 @@ Public Class DALC_Commuted_pension
                     obj = CType(ienum.Current, Entity.Commuted_pension)
                     obj_DBTransactionMySQL.InsertQueryTDS(objParams, obj, "Commuted_pension", FYear, DatabaseName)
                 End While
+                InsertCommuted_pension = True
 
             Catch ex As Exception
             End Try
