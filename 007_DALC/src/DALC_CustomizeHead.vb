@@ -60,8 +60,8 @@ Public Class DALC_CustomizeHead
 
 #Region "INSERT Query"
     ''' <summary>
-    ''' No Return is reached, so callers always get False. A failed DirectCast or insert ends the
-    ''' loop, and earlier entities have already gone to InsertQueryTDS.
+    ''' Returns True when every entity is inserted. A failed DirectCast or insert ends the loop and
+    ''' returns False, and earlier entities have already gone to InsertQueryTDS.
     ''' </summary>
     Public Function InsertCustomizeHead(ByVal FYear As Integer, ByVal alist_CustomizeHead As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess()
@@ -77,8 +77,10 @@ Public Class DALC_CustomizeHead
                     entCustomizeHead = DirectCast(enumerate_alist_CustomizeHead.Current, CustomizeHead)
                     obj_DBTransactionAccess.InsertQueryTDS(alist_TDSData, entCustomizeHead, "CustomizeHead", FYear, DatabaseName)
                 End While
+                Return True
 
             Catch ex As Exception
+                Return False
             End Try
 
         ElseIf ConnectionType = ConType.MySQL Then
@@ -91,8 +93,10 @@ Public Class DALC_CustomizeHead
                     entCustomizeHead = DirectCast(enumerate_alist_CustomizeHead.Current, CustomizeHead)
                     obj_DBTransactionMySQL.InsertQueryTDS(alist_TDSData, entCustomizeHead, "CustomizeHead", FYear, DatabaseName)
                 End While
+                Return True
 
             Catch ex As Exception
+                Return False
             End Try
 
         End If
@@ -124,9 +128,7 @@ Public Class DALC_CustomizeHead
 
 #Region "Data Convert Function..."
     ''' <summary>
-    ''' When a row fails, the list keeps the entities converted before it and ends with one blank
-    ''' CustomizeHead. If the second of three rows throws, it holds row one and a blank, two items
-    ''' in all.
+    ''' When a row fails, the exception is passed on to the caller and no list is returned.
     ''' </summary>
     Private Function ConvertCustomizeHead(ByVal DT As DataTable) As ArrayList
         Dim CustomizeHead_ArrayList As New ArrayList()
@@ -140,9 +142,7 @@ Public Class DALC_CustomizeHead
             Next
             Return CustomizeHead_ArrayList
         Catch ex As Exception
-            RowCustomizeHead = New CustomizeHead()
-            CustomizeHead_ArrayList.Add(RowCustomizeHead)
-            Return CustomizeHead_ArrayList
+            Throw
         End Try
 
     End Function
