@@ -79,13 +79,14 @@ Public Class DALC_DataBaseSetup
 
             Try
 
-                Dim FileStreamReader As New System.IO.BinaryReader(System.IO.File.Open(_FilePath, IO.FileMode.Open, IO.FileAccess.Read))
-                FileStreamReader.BaseStream.Position = 0
+                Using FileStreamReader As New System.IO.BinaryReader(System.IO.File.Open(_FilePath, IO.FileMode.Open, IO.FileAccess.Read))
+                    FileStreamReader.BaseStream.Position = 0
 
-                _FileByte = FileStreamReader.ReadBytes(Convert.ToInt32(FileStreamReader.BaseStream.Length))
+                    _FileByte = FileStreamReader.ReadBytes(Convert.ToInt32(FileStreamReader.BaseStream.Length))
 
-                FileStreamReader.Close()
-                FileStreamReader.Dispose()
+                    FileStreamReader.Close()
+                    FileStreamReader.Dispose()
+                End Using
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
 
@@ -114,7 +115,7 @@ Public Class DALC_DataBaseSetup
                 System.IO.Directory.CreateDirectory(System.AppDomain.CurrentDomain.BaseDirectory & "NewUpdate")
 
             End If
-            System.IO.File.Create(System.AppDomain.CurrentDomain.BaseDirectory & "PortTransfer.dll")
+            System.IO.File.Create(System.AppDomain.CurrentDomain.BaseDirectory & "PortTransfer.dll").Close()
             If _filebyte IsNot Nothing Then
 
                 Call CreateLog("_filebyte available filename = " + filename + ",_filebyte.Length=" & _filebyte.Length, "DALC_DataBaseSetup", "TransferLatestFileToServer")
@@ -125,10 +126,11 @@ Public Class DALC_DataBaseSetup
                 If System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory & "NewUpdate\" & filename) Then
                     System.IO.File.Delete(System.AppDomain.CurrentDomain.BaseDirectory & "NewUpdate\" & filename)
                 End If
-                Dim fs As New System.IO.BinaryWriter(System.IO.File.Open(System.AppDomain.CurrentDomain.BaseDirectory & "NewUpdate\" & filename, IO.FileMode.CreateNew, IO.FileAccess.ReadWrite))
-                fs.Write(_filebyte)
-                fs.Close()
-                fs.Dispose()
+                Using fs As New System.IO.BinaryWriter(System.IO.File.Open(System.AppDomain.CurrentDomain.BaseDirectory & "NewUpdate\" & filename, IO.FileMode.CreateNew, IO.FileAccess.ReadWrite))
+                    fs.Write(_filebyte)
+                    fs.Close()
+                    fs.Dispose()
+                End Using
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
                 System.IO.File.SetAttributes(System.AppDomain.CurrentDomain.BaseDirectory & "NewUpdate\" & filename, IO.FileAttributes.Normal)
@@ -191,8 +193,11 @@ Public Class DALC_DataBaseSetup
 
 
 
-                fs.Write(_filebyte)
-                fs.Close()
+                Try
+                    fs.Write(_filebyte)
+                Finally
+                    fs.Close()
+                End Try
                 fs.Dispose()
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
@@ -240,7 +245,7 @@ Public Class DALC_DataBaseSetup
             End Try
 
 
-            System.IO.File.Create(System.AppDomain.CurrentDomain.BaseDirectory + "direct.txt")
+            System.IO.File.Create(System.AppDomain.CurrentDomain.BaseDirectory + "direct.txt").Close()
 
             If System.IO.File.Exists(System.AppDomain.CurrentDomain.BaseDirectory + "TDSLiveupdate.exe") Then
                 Shell(System.AppDomain.CurrentDomain.BaseDirectory + "TDSLiveupdate.exe")
