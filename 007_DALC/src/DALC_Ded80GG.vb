@@ -11,7 +11,7 @@ Public Class DALC_Ded80GG
 
 #Region "INSERT Query"
     ''' <summary>
-    ''' No Return is reached, so the result is always False. A non-Ded80GG item makes DirectCast
+    ''' Returns True once every item was sent, otherwise False. A non-Ded80GG item makes DirectCast
     ''' throw and stops the loop after earlier items were sent.
     ''' </summary>
     Public Function InsertDed80GG(ByVal FYear As Integer, ByVal alist_Ded80GG As ArrayList, ByVal DatabaseName As String) As Boolean
@@ -28,8 +28,9 @@ Public Class DALC_Ded80GG
                     entDed80GG = DirectCast(enumerate_alist_Ded80GG.Current, Ded80GG)
                     obj_DBTransactionAccess.InsertQueryTDS(alist_TDSData, entDed80GG, "Ded80GG", FYear, DatabaseName)
                 End While
-
+                Return True
             Catch ex As Exception
+                Return False
             End Try
 
         ElseIf ConnectionType = ConType.MySQL Then
@@ -42,8 +43,9 @@ Public Class DALC_Ded80GG
                     entDed80GG = DirectCast(enumerate_alist_Ded80GG.Current, Ded80GG)
                     obj_DBTransactionMySQL.InsertQueryTDS(alist_TDSData, entDed80GG, "Ded80GG", FYear, DatabaseName)
                 End While
-
+                Return True
             Catch ex As Exception
+                Return False
             End Try
 
         End If
@@ -108,7 +110,7 @@ Public Class DALC_Ded80GG
 
             Return alist_Totalist_Ded80GG
         Catch ex As Exception
-
+            Return alist_Totalist_Ded80GG
         End Try
 
     End Function
@@ -117,8 +119,7 @@ Public Class DALC_Ded80GG
 
 #Region "Data Convert Function..."
     ''' <summary>
-    ''' A failing row ends conversion. The rows converted before it are kept and one blank Ded80GG
-    ''' is appended, so a failure never yields an empty list.
+    ''' A failing row ends conversion and its exception is passed on to the caller.
     ''' </summary>
     Private Function ConvertDed80GG(ByVal DT As DataTable) As ArrayList
         Dim Ded80GG_ArrayList As New ArrayList()
@@ -132,9 +133,7 @@ Public Class DALC_Ded80GG
             Next
             Return Ded80GG_ArrayList
         Catch ex As Exception
-            RowDed80GG = New Ded80GG()
-            Ded80GG_ArrayList.Add(RowDed80GG)
-            Return Ded80GG_ArrayList
+            Throw
         End Try
 
     End Function
