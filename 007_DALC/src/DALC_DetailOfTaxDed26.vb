@@ -11,7 +11,8 @@ Public Class DALC_DetailOfTaxDed26
 
 #Region "INSERT Query"
     ''' <summary>
-    ''' No Return is reached, so callers always get False, and failures show only in the log. Each
+    ''' Returns True once every entity is passed to InsertQueryTDS, and False when an exception is
+    ''' caught or neither branch matches; failures show only in the log. Each
     ''' branch logs a start entry, and an exception entry if the loop stops.
     ''' </summary>
     Public Function InsertDetailOfTaxDed26(ByVal FYear As Integer, ByVal alist_DetailOfTaxDed26 As ArrayList, ByVal DatabaseName As String) As Boolean
@@ -30,6 +31,7 @@ Public Class DALC_DetailOfTaxDed26
                         entDetailOfTaxDed26 = DirectCast(enumerate_alist_DetailOfTaxDed26.Current, DetailOfTaxDed26)
                         obj_DBTransactionAccess.InsertQueryTDS(alist_TDSData, entDetailOfTaxDed26, "DetailOfTaxDed26", FYear, DatabaseName)
                     End While
+                    Return True
 
                 Catch ex As Exception
                     mdl_Functions.CreateLog("Exception = " & ex.Message, "DALC_DetailOfTaxDed26", "InsertDetailOfTaxDed26")
@@ -46,6 +48,7 @@ Public Class DALC_DetailOfTaxDed26
                         entDetailOfTaxDed26 = DirectCast(enumerate_alist_DetailOfTaxDed26.Current, DetailOfTaxDed26)
                         obj_DBTransactionMySQL.InsertQueryTDS(alist_TDSData, entDetailOfTaxDed26, "DetailOfTaxDed26", FYear, DatabaseName)
                     End While
+                    Return True
                 Catch ex As Exception
                     mdl_Functions.CreateLog("Exception = " & ex.Message, "DALC_DetailOfTaxDed26 11", "InsertDetailOfTaxDed26 11")
                 End Try
@@ -123,8 +126,7 @@ Public Class DALC_DetailOfTaxDed26
 
 #Region "Data Convert Function..."
     ''' <summary>
-    ''' A row failure ends conversion, keeping earlier entities and appending one blank
-    ''' DetailOfTaxDed26. Two good rows followed by a bad one give three items.
+    ''' A row failure ends conversion and is passed on to the caller.
     ''' </summary>
     Private Function ConvertDetailOfTaxDed26(ByVal DT As DataTable) As ArrayList
         Dim DetailOfTaxDed26_ArrayList As New ArrayList()
@@ -138,9 +140,7 @@ Public Class DALC_DetailOfTaxDed26
             Next
             Return DetailOfTaxDed26_ArrayList
         Catch ex As Exception
-            RowDetailOfTaxDed26 = New DetailOfTaxDed26()
-            DetailOfTaxDed26_ArrayList.Add(RowDetailOfTaxDed26)
-            Return DetailOfTaxDed26_ArrayList
+            Throw
         End Try
 
     End Function
