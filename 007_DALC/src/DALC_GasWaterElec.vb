@@ -20,6 +20,7 @@ Public Class DALC_GasWaterElec
         obj_DBTransactionMySQL = New DBTransactionMySQL()
 
         Dim obj_GasWaterElec As Entity.GasWaterElec
+        Dim isInserted As Boolean = False
 
         If ConnectionType = 0 Then
             Try
@@ -35,8 +36,9 @@ Public Class DALC_GasWaterElec
                     obj_DBTransactionAccess.InsertQueryTDS(alist_Query, obj_GasWaterElec, "GasWaterElec", FYear, DatabaseName)
 
                 Next
+                isInserted = True
             Catch ex As Exception
-
+                CreateLog(ex.Message, "DALC_GasWaterElec", "InsertGasWaterElec")
             End Try
 
         ElseIf ConnectionType = 1 Then
@@ -51,12 +53,14 @@ Public Class DALC_GasWaterElec
                     obj_DBTransactionMySQL.InsertQueryTDS(alist_Query, obj_GasWaterElec, "GasWaterElec", FYear, DatabaseName)
 
                 Next
+                isInserted = True
             Catch ex As Exception
-
+                CreateLog(ex.Message, "DALC_GasWaterElec", "InsertGasWaterElec")
             End Try
 
         End If
 
+        Return isInserted
     End Function
 
 
@@ -130,8 +134,7 @@ Public Class DALC_GasWaterElec
     End Function
 
     ''' <summary>
-    ''' If any row fails, the entities already converted are returned plus one blank entity. An
-    ''' empty table gives an empty list.
+    ''' If any row fails, the error is passed on to the caller. An empty table gives an empty list.
     ''' </summary>
     Private Function ConvertGasWaterElec(ByVal DT As DataTable) As ArrayList
         Dim alist As New ArrayList
@@ -147,10 +150,7 @@ Public Class DALC_GasWaterElec
 
             Return alist
         Catch ex As Exception
-            obj_GasWaterElec = New Entity.GasWaterElec()
-
-            alist.Add(obj_GasWaterElec)
-            Return alist
+            Throw
         End Try
 
     End Function
