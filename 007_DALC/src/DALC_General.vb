@@ -152,7 +152,9 @@ Public Class DALC_General
 			If ds_Data.Tables(0).Rows.Count > 0 Then
 				tid = CInt(ds_Data.Tables(0).Rows(0).Item(0).ToString)
 			End If
-		Catch ex As Exception
+		Catch ex As InvalidCastException
+
+		Catch ex As OverflowException
 
 		End Try
 		Return tid
