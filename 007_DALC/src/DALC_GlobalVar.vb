@@ -24,10 +24,13 @@ Public Class DALC_GlobalVar
         If Type.Trim.ToUpper = "MULTIUSER".Trim Then
             PVT_connectionType = 1
             ConnectionType = 1
+            Return True
         ElseIf Type.Trim.ToUpper = "SINGLEUSER".Trim Then
             PVT_connectionType = 0
             ConnectionType = 0
+            Return True
         End If
+        Return False
     End Function
 
     Public Function GetConnetion() As Integer
