@@ -17,6 +17,7 @@ Public Class DALC_GratuityCalculator
                     Dim parameterList As New ArrayList
                     obj_DBTransactionAccess.InsertQueryTDS(parameterList, obj_HeadOptionsEntity, "GratuityCalculator", FYear, DatabaseName)
                 Next
+                InsertGratuityCalculator = True
             Catch ex As Exception
             End Try
 
@@ -28,6 +29,7 @@ Public Class DALC_GratuityCalculator
                     Dim parameterList As New ArrayList
                     obj_DBTransactionMySQL.InsertQueryTDS(parameterList, obj_HeadOptionsEntity, "GratuityCalculator", FYear, DatabaseName)
                 Next
+                InsertGratuityCalculator = True
             Catch ex As Exception
             End Try
 
@@ -78,12 +80,13 @@ Public Class DALC_GratuityCalculator
                 listGratuityCalculator = ConvertGratuityCalculator(dsGetData.Tables(0))
                 alist_FinalDictionary.Add(listGratuityCalculator)
             Catch ex As Exception
+                Throw
             End Try
 
 
             GetDataGratuityCalculator = alist_FinalDictionary
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -99,9 +102,7 @@ Public Class DALC_GratuityCalculator
             Next
             Return alist_FinalHeadOptions
         Catch ex As Exception
-            obj_GratuityCalculator = New GratuityCalculator
-            alist_FinalHeadOptions.Add(obj_GratuityCalculator)
-            Return alist_FinalHeadOptions
+            Throw
         End Try
     End Function
 End Class
