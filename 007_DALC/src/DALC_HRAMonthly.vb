@@ -14,8 +14,8 @@ Public Class DALC_HRAMonthly
 
 
     ''' <summary>
-    ''' Items are inserted in list order. A failed cast or insert ends the loop, and earlier items
-    ''' stay written.
+    ''' Items are inserted in list order, and True is returned once all are sent. A failed cast or
+    ''' insert ends the loop and is passed on, and earlier items stay written.
     ''' </summary>
     Public Function InsertHRAMonthly(ByVal FYear As Integer, ByVal alist_HRAMonthly As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
@@ -36,8 +36,9 @@ Public Class DALC_HRAMonthly
                     obj_HRAMonthlyentity = CType(iterator.Current, HRAMonthly)
                     obj_DBTransactionAccess.InsertQueryTDS(atmp_HRAMonthly, obj_HRAMonthlyentity, "HRAMonthly", FYear, DatabaseName)
                 End While
+                Return True
             Catch ex As Exception
-
+                Throw
             End Try
 
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
@@ -50,8 +51,9 @@ Public Class DALC_HRAMonthly
                     obj_HRAMonthlyentity = CType(iterator.Current, HRAMonthly)
                     obj_DBTransactionMySQL.InsertQueryTDS(atmp_HRAMonthly, obj_HRAMonthlyentity, "HRAMonthly", FYear, DatabaseName)
                 End While
+                Return True
             Catch ex As Exception
-
+                Throw
             End Try
         End If
     End Function
@@ -75,7 +77,7 @@ Public Class DALC_HRAMonthly
                 Return obj_DBTransactionMySQL.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -118,6 +120,7 @@ Public Class DALC_HRAMonthly
             Return alist_HRAMonthly
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Function
@@ -137,11 +140,7 @@ Public Class DALC_HRAMonthly
             Next
             Return alist_HRAMonthly
         Catch ex As Exception
-            ' On a failing row the list keeps the entities already built and ends with one blank
-            ' HRAMonthly.
-            obj_HRAMonthlyentity = New HRAMonthly
-            alist_HRAMonthly.Add(obj_HRAMonthlyentity)
-            Return alist_HRAMonthly
+            Throw
         End Try
     End Function
 
