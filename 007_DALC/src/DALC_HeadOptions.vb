@@ -52,7 +52,9 @@ Public Class DALC_HeadOptions
                     strSQL = "update individual set chkstate = " & obj_HeadOptionsEntity.chkState & " where id='" & obj_HeadOptionsEntity.Headid & "'"
                     UpdateHeadOptions(strSQL, FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
+                Throw
             End Try
 
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
@@ -65,7 +67,9 @@ Public Class DALC_HeadOptions
                     strSQL = "update individual set chkstate = " & obj_HeadOptionsEntity.chkState & " where id='" & obj_HeadOptionsEntity.Headid & "'"
                     UpdateHeadOptions(strSQL, FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
+                Throw
             End Try
 
         End If
@@ -79,12 +83,13 @@ Public Class DALC_HeadOptions
                 obj_Update.ExecuteNonQuery(strSQL1, FYear, DatabaseName)
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Function
 
     Function DeleteHeadOptions(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
-            strSQL = "delete from HeadOptions where AssesseeId = " & EmployeeID & "" & ""
+            strSQL = "delete from HeadOptions where AssesseeId = " & EmployeeID & " and HeadId=" & HeadID
             If DALC_GlobalVar.ConnectionType = 0 Then
                 Dim objTDS As New DBTransactionAccess
                 DeleteHeadOptions = objTDS.DeleteQueryTDS(strSQL, FYear, DatabaseName)
@@ -109,9 +114,7 @@ Public Class DALC_HeadOptions
             Next
             Return alist_FinalHeadOptions
         Catch ex As Exception
-            obj_HeadOptions = New HeadOptions
-            alist_FinalHeadOptions.Add(obj_HeadOptions)
-            Return alist_FinalHeadOptions
+            Throw
         End Try
     End Function
 End Class
