@@ -35,8 +35,9 @@ Public Class DALC_HotelAccomodation
                     obj_HotelAccomodationentity = CType(iterator.Current, HotelAccomodation)
                     obj_DBTransactionAccess.InsertQueryTDS(atmp_HotelAccomodation, obj_HotelAccomodationentity, "HotelAccomodation", FYear, DatabaseName)
                 End While
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
 
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
@@ -49,15 +50,16 @@ Public Class DALC_HotelAccomodation
                     obj_HotelAccomodationentity = CType(iterator.Current, HotelAccomodation)
                     obj_DBTransactionMySQL.InsertQueryTDS(atmp_HotelAccomodation, obj_HotelAccomodationentity, "HotelAccomodation", FYear, DatabaseName)
                 End While
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         End If
     End Function
 
     ''' <summary>
     ''' The two backends select differently. Access removes rows whose AStartdate equals AYearFrom,
-    ''' while MySQL removes every row whose StartDate begins with the year FYear + 1.
+    ''' while MySQL removes every row whose AStartDate begins with the year FYear + 1.
     ''' </summary>
     Public Function DeleteHotelAccomodation(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
@@ -71,9 +73,9 @@ Public Class DALC_HotelAccomodation
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             ElseIf DALC_GlobalVar.ConnectionType = 1 Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
-                ' This compares the first four characters of StartDate as stored. With FYear 2023
+                ' This compares the first four characters of AStartDate as stored. With FYear 2023
                 ' it matches rows starting with 2024.
-                strSQL = "DELETE from HotelAccomodation where Assesseeid=" & EmployeeID & " and left(StartDate,4)= " & FYear + 1 & " "
+                strSQL = "DELETE from HotelAccomodation where Assesseeid=" & EmployeeID & " and left(AStartDate,4)= " & FYear + 1 & " "
                 Return obj_DBTransactionMySQL.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If
         Catch ex As Exception
@@ -98,14 +100,14 @@ Public Class DALC_HotelAccomodation
             ds = New DataSet
             If DALC_GlobalVar.ConnectionType = 0 Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
-                strSQL = "Select * from Accomodation where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "# "
+                strSQL = "Select * from HotelAccomodation where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "# "
                 htParameter.Add("HotelAccomodation", strSQL)
                 ds = obj_DBTransactionAccess.GetDataTDS(htParameter, FYear, DatabaseName)
             ElseIf DALC_GlobalVar.ConnectionType = 1 Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
-                ' StartDate is compared with GetDateNumber of both the Date value and its
+                ' AStartDate is compared with GetDateNumber of both the Date value and its
                 ' MM/dd/yyyy string, and a row equal to either value is returned.
-                strSQL = "Select * from  HotelAccomodation where Assesseeid=" & EmployeeID & " and (StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ") and HeadId=" & HeadID & ""
+                strSQL = "Select * from  HotelAccomodation where Assesseeid=" & EmployeeID & " and (AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ")"
                 htParameter.Add("HotelAccomodation", strSQL)
                 ds = obj_DBTransactionMySQL.GetDataTDS(htParameter, FYear, DatabaseName)
             End If
