@@ -43,6 +43,7 @@ Public Class DALC_LocationAllowance
             End Try
             Return alist_LocationAllowance
         Catch ex As Exception
+            Throw
         End Try
 
     End Function
@@ -69,8 +70,9 @@ Public Class DALC_LocationAllowance
                     obj_LocationAllowanceentity = CType(iterator.Current, LocationAllowance)
                     obj_DBTransactionAccess.InsertQueryTDS(atmp_LocationAllowance, obj_LocationAllowanceentity, "LocationAllowance", FYear, DatabaseName)
                 End While
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
 
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
@@ -83,8 +85,9 @@ Public Class DALC_LocationAllowance
                     obj_LocationAllowanceentity = CType(iterator.Current, LocationAllowance)
                     obj_DBTransactionMySQL.InsertQueryTDS(atmp_LocationAllowance, obj_LocationAllowanceentity, "LocationAllowance", FYear, DatabaseName)
                 End While
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         End If
     End Function
@@ -114,15 +117,19 @@ Public Class DALC_LocationAllowance
             Dim dr As DataRow
             For Each dr In DT.Rows
                 obj_LocationAllowanceentity = New LocationAllowance
-                obj_LocationAllowanceentity.DataSetToEntity(dr)
+                Try
+                    obj_LocationAllowanceentity.DataSetToEntity(dr)
+                Catch ex As Exception
+                    Continue For
+                End Try
 
                 alist_LocationAllowance.Add(obj_LocationAllowanceentity)
 
             Next
             Return alist_LocationAllowance
         Catch ex As Exception
-            ' On a failing row the list keeps the entities already built and ends with one blank
-            ' LocationAllowance. For example, 4 rows with the third failing give 3 items.
+            ' A row that fails to map is skipped. If the rows cannot be read at all, the list keeps
+            ' the entities already built and ends with one blank LocationAllowance.
             obj_LocationAllowanceentity = New LocationAllowance
             alist_LocationAllowance.Add(obj_LocationAllowanceentity)
             Return alist_LocationAllowance
