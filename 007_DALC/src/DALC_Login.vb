@@ -30,11 +30,11 @@ Public Class DALC_Login
                 arrmstCompanyList = ConvertmstCompany(DS.Tables(0))
                 arLst.Add(arrmstCompanyList)
             Catch ex As Exception
-
+                CreateLog(ex.Message.ToString, "Dalc_Login", "GetdataCompList")
             End Try
             Return arLst
         Catch ex As Exception
-
+            CreateLog(ex.Message.ToString, "Dalc_Login", "GetdataCompList")
         End Try
     End Function
 
