@@ -17,7 +17,7 @@ Public Class DALC_MedicalInIndia
         If ConnectionType = ConType.MSAccess Then
             Try
                 ' Each item must be a MedicalInIndia. The first cast or insert failure stops the
-                ' loop silently, and earlier rows stay inserted.
+                ' loop and returns False, and earlier rows stay inserted.
                 For Each obj_Item As Object In alist_MedicalInIndia
                     ' Every item gets its own fresh, empty list.
                     Dim Sqllist As New ArrayList
@@ -26,8 +26,9 @@ Public Class DALC_MedicalInIndia
 
                     obj_DBTransactionAccess.InsertQueryTDS(Sqllist, obj_MedicalInIndia, "MedicalInIndia", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         ElseIf ConnectionType = ConType.MySQL Then
             Try
@@ -37,8 +38,9 @@ Public Class DALC_MedicalInIndia
                     obj_MedicalInIndia = CType(obj_Item, MedicalInIndia)
                     obj_DBTransactionMySQL.InsertQueryTDS(Sqllist, obj_MedicalInIndia, "MedicalInIndia", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         End If
 
@@ -54,9 +56,9 @@ Public Class DALC_MedicalInIndia
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL()
-                ' The first four characters of StartDate must equal FYear + 1. For example, FYear
-                ' 2023 removes rows whose StartDate begins "2024".
-                strSQL = "DELETE from MedicalInIndia where Assesseeid=" & EmployeeID & " and left(StartDate,4)= " & (FYear + 1) & " "
+                ' The first four characters of AStartDate must equal FYear + 1. For example, FYear
+                ' 2023 removes rows whose AStartDate begins "2024".
+                strSQL = "DELETE from MedicalInIndia where Assesseeid=" & EmployeeID & " and left(AStartDate,4)= " & (FYear + 1) & " "
                 Return obj_DBTransactionMySql.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If
         Catch ex As Exception
@@ -78,9 +80,10 @@ Public Class DALC_MedicalInIndia
                 ds = obj_DBTransactionAccess.GetDataTDS(ht, FYear, DatabaseName)
             ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL()
-                ' StartDate may equal either GetDateNumber result: one from the Date, one from its
+                obj_DALC_mstCompany = New DALC_mstCompany()
+                ' AStartDate may equal either GetDateNumber result: one from the Date, one from its
                 ' MM/dd/yyyy text.
-                strSQL = "Select * from  MedicalInIndia where Assesseeid=" & EmployeeID & " and (StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ") and HeadId=" & HeadID & ""
+                strSQL = "Select * from  MedicalInIndia where Assesseeid=" & EmployeeID & " and (AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ") and HeadId=" & HeadID & ""
                 ht.Add("MedicalInIndia", strSQL)
                 ds = obj_DBTransactionMySql.GetDataTDS(ht, FYear, DatabaseName)
             End If
@@ -99,8 +102,7 @@ Public Class DALC_MedicalInIndia
         End Try
     End Function
     ''' <summary>
-    ''' If a row fails to map, the entities built so far come back with one blank MedicalInIndia
-    ''' appended.
+    ''' If a row fails to map, the error is passed on to the caller.
     ''' </summary>
     Private Function ConvertMedicalInIndia(ByVal DT As DataTable) As ArrayList
         Dim alist As New ArrayList
@@ -114,9 +116,7 @@ Public Class DALC_MedicalInIndia
             Next
             Return alist
         Catch ex As Exception
-            obj = New MedicalInIndia()
-            alist.Add(obj)
-            Return alist
+            Throw
         End Try
     End Function
 End Class
