@@ -25,7 +25,7 @@ Public Class DALC_Ministry
             End If
 
             ' Returns a one-item list holding the ministry list. It is empty if conversion throws,
-            ' and Nothing is returned if the query throws.
+            ' and the exception is passed to the caller if the query throws.
             Try
                 list1 = ConvertMinistry(ds.Tables(0))
                 list2.Add(list1)
@@ -35,7 +35,7 @@ Public Class DALC_Ministry
             Return list2
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Function
