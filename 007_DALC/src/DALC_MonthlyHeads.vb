@@ -60,8 +60,9 @@ Public Class DALC_MonthlyHeads
 
                     obj_DBTransactionAccess.InsertQueryTDS(Sqllist, obj_MonthlyHeads, "MonthlyHeads", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                CreateLog(ex.Message, "DALC_MonthlyHeads", "InsertMonthlyHeads")
             End Try
         ElseIf ConnectionType = ConType.MySQL Then
             Try
@@ -71,9 +72,9 @@ Public Class DALC_MonthlyHeads
                     obj_MonthlyHeads = CType(obj_Item, MonthlyHeads)
                     obj_DBTransactionMySql.InsertQueryTDS(Sqllist, obj_MonthlyHeads, "MonthlyHeads", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-                ' Only this branch logs, tagged with class and method name. The Access branch
-                ' records nothing.
+                ' Both branches log, tagged with class and method name.
                 CreateLog(ex.Message, "DALC_MonthlyHeads", "InsertMonthlyHeads")
             End Try
         End If
