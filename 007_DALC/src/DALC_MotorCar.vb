@@ -16,7 +16,7 @@ Public Class DALC_MotorCar
 
 #Region "Insert MotorCar"
     ''' <summary>
-    ''' There is no Return statement, so the result is always False. An exception ends the loop:
+    ''' Returns True once every item has gone to InsertQueryTDS, else False. An exception ends the loop:
     ''' items before it have already gone to InsertQueryTDS, and the rest are skipped.
     ''' </summary>
     Public Function InsertMotorCar(ByVal FYear As Integer, ByVal alist_MotorCar As ArrayList, ByVal DatabaseName As String) As Boolean
@@ -31,8 +31,9 @@ Public Class DALC_MotorCar
                     obj_Entity_MotorCar = obj_MotorCar
                     obj_DBTransactionAccess.InsertQueryTDS(alParamsCoulumnB, obj_Entity_MotorCar, "MotorCar", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
             Try
@@ -42,8 +43,9 @@ Public Class DALC_MotorCar
                     obj_Entity_MotorCar = obj_MotorCar
                     obj_DBTransactionMySql.InsertQueryTDS(alParamsCoulumnB, obj_Entity_MotorCar, "MotorCar", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         End If
 
