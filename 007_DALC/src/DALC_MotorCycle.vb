@@ -15,7 +15,7 @@ Public Class DALC_MotorCycle
     Dim strSQL As String
 #Region "Insert MotorCycle"
     ''' <summary>
-    ''' With no Return statement the result is always False. An exception stops the loop part way:
+    ''' The result is True once every item has been sent, and False otherwise. An exception stops the loop part way:
     ''' earlier items have already gone to InsertQueryTDS, and later ones are never sent.
     ''' </summary>
     Public Function InsertMotorCycle(ByVal FYear As Integer, ByVal alist_MotorCycle As ArrayList, ByVal DatabaseName As String) As Boolean
@@ -30,6 +30,7 @@ Public Class DALC_MotorCycle
                     obj_Entity_MotorCycle = obj_MotorCycle
                     obj_DBTransactionAccess.InsertQueryTDS(alParamsCoulumnB, obj_Entity_MotorCycle, "MotorCycle", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
 
             End Try
@@ -41,6 +42,7 @@ Public Class DALC_MotorCycle
                     obj_Entity_MotorCycle = obj_MotorCycle
                     obj_DBTransactionMySql.InsertQueryTDS(alParamsCoulumnB, obj_Entity_MotorCycle, "MotorCycle", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
 
             End Try
@@ -59,10 +61,10 @@ Public Class DALC_MotorCycle
                 Return DBSQLAccessProvider.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             ElseIf DALC_GlobalVar.ConnectionType = 1 Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
-                ' This branch filters on StartDate, where the Access branch uses AStartDate. FYear
-                ' 2023 removes rows whose StartDate text begins "2024". An exception or an unknown
+                ' This branch filters on AStartDate, where the Access branch uses AStartDate. FYear
+                ' 2023 removes rows whose AStartDate text begins "2024". An exception or an unknown
                 ' ConnectionType returns False.
-                strSQL = "DELETE from MotorCycle where Assesseeid=" & EmployeeID & " and left(StartDate,4)= " & FYear + 1 & " "
+                strSQL = "DELETE from MotorCycle where Assesseeid=" & EmployeeID & " and left(AStartDate,4)= " & FYear + 1 & " "
                 Return DBSQLSrvrProvider.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If
         Catch ex As Exception
@@ -86,10 +88,10 @@ Public Class DALC_MotorCycle
                 DS_mstCompany = DBSQLAccessProvider.GetDataTDS(ObjHashTable, FYear, DatabaseName)
             ElseIf DALC_GlobalVar.ConnectionType = 1 Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
-                ' StartDate may equal either of two GetDateNumber values, one built from the Date
-                ' and one from its MM/dd/yyyy text, and HeadId must also match. The Access query
-                ' does not filter on HeadID.
-                strSQL = "Select * from  MotorCycle where Assesseeid=" & EmployeeID & " and (StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ") and HeadId=" & HeadID & ""
+                ' AStartDate may equal either of two GetDateNumber values, one built from the Date
+                ' and one from its MM/dd/yyyy text.
+                obj_DALC_mstCompany = New DALC_mstCompany()
+                strSQL = "Select * from  MotorCycle where Assesseeid=" & EmployeeID & " and (AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ")"
                 ObjHashTable.Add("MotorCycle", strSQL)
                 DS_mstCompany = DBSQLSrvrProvider.GetDataTDS(ObjHashTable, FYear, DatabaseName)
             End If
