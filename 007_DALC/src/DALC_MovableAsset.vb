@@ -16,8 +16,8 @@ Public Class DALC_MovableAsset
 
 #Region "Insert MovableAsset"
     ''' <summary>
-    ''' The result is always False, since nothing is returned. An exception ends the loop: earlier
-    ''' items have already gone to InsertQueryTDS, and the remaining ones are skipped.
+    ''' The result is True once every item has been passed on. An exception ends the loop and is
+    ''' rethrown: earlier items have already gone to InsertQueryTDS, and the remaining ones are skipped.
     ''' </summary>
     Public Function InsertMovableAsset(ByVal FYear As Integer, ByVal alist_MovableAsset As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
@@ -31,8 +31,9 @@ Public Class DALC_MovableAsset
                     obj_Entity_MovableAsset = obj_MovableAsset
                     obj_DBTransactionAccess.InsertQueryTDS(alParamsCoulumnB, obj_Entity_MovableAsset, "MovableAsset", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Throw
             End Try
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
             Try
@@ -42,8 +43,9 @@ Public Class DALC_MovableAsset
                     obj_Entity_MovableAsset = obj_MovableAsset
                     obj_DBTransactionMySql.InsertQueryTDS(alParamsCoulumnB, obj_Entity_MovableAsset, "MovableAsset", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Throw
             End Try
         End If
 
@@ -61,10 +63,9 @@ Public Class DALC_MovableAsset
                 Return DBSQLAccessProvider.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             ElseIf DALC_GlobalVar.ConnectionType = 1 Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
-                ' No HeadId filter here: this removes every head's rows whose StartDate text
-                ' begins with FYear + 1 (2024 for FYear 2023), whereas the Access branch removes
-                ' by head.
-                strSQL = "DELETE from MovableAsset where Assesseeid=" & EmployeeID & " and left(StartDate,4)= " & FYear + 1 & " "
+                ' This removes the rows of this head whose AStartDate text begins with FYear + 1
+                ' (2024 for FYear 2023), whereas the Access branch removes by head in every year.
+                strSQL = "DELETE from MovableAsset where Assesseeid=" & EmployeeID & " and HeadId=" & HeadID & " and left(AStartDate,4)= " & FYear + 1 & " "
                 Return DBSQLSrvrProvider.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If
         Catch ex As Exception
@@ -92,27 +93,29 @@ Public Class DALC_MovableAsset
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
                 ' Accepts either GetDateNumber form of AYearFrom, from the Date or from its
                 ' MM/dd/yyyy text, together with HeadId.
-                strSQL = "Select * from  MovableAsset where Assesseeid=" & EmployeeID & " and (StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ") and HeadId=" & HeadID & ""
+                obj_DALC_mstCompany = New DALC_mstCompany()
+                strSQL = "Select * from  MovableAsset where Assesseeid=" & EmployeeID & " and (AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ") and HeadId=" & HeadID & ""
                 ObjHashTable.Add("MovableAsset", strSQL)
                 DS_mstCompany = DBSQLSrvrProvider.GetDataTDS(ObjHashTable, FYear, DatabaseName)
             End If
-            ' The returned outer list holds one inner list of entities. It is empty when Tables(0)
-            ' is absent, and an exception before this point returns Nothing.
+            ' The returned outer list holds one inner list of entities. Any exception is rethrown
+            ' to the caller.
             Try
                 alResults = ConvertMovableAsset(DS_mstCompany.Tables(0))
                 alAllResults.Add(alResults)
             Catch ex As Exception
+                Throw
             End Try
             Return alAllResults
         Catch ex As Exception
+            Throw
         End Try
     End Function
 #End Region
 
 #Region "Convert DataTable to ArrayList"
     ''' <summary>
-    ''' When a row throws, the result is the entities built so far plus one blank MovableAsset. For
-    ''' example, two good rows followed by a bad one give three entries, the last blank.
+    ''' When a row throws, the exception is rethrown to the caller and no list is returned.
     ''' </summary>
     Private Function ConvertMovableAsset(ByVal DT As DataTable) As ArrayList
         Dim results As New ArrayList
@@ -125,9 +128,7 @@ Public Class DALC_MovableAsset
             Next
             Return results
         Catch ex As Exception
-            Dim objMovableAsset As New Entity.MovableAsset
-            results.Add(objMovableAsset)
-            Return results
+            Throw
         End Try
     End Function
 #End Region
