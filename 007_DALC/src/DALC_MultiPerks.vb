@@ -28,8 +28,9 @@ Public Class DALC_MultiPerks
                     obj_MultiPerks = DirectCast(item, Entity.MultiPerks)
                     obj_DBTransactionAccess.InsertQueryTDS(alist, obj_MultiPerks, "MultiPerks", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Throw
             End Try
         ElseIf ConnectionType = ConType.MySQL Then
             Try
@@ -39,8 +40,9 @@ Public Class DALC_MultiPerks
                     obj_MultiPerks = DirectCast(item, Entity.MultiPerks)
                     obj_DBTransactionMySql.InsertQueryTDS(alist, obj_MultiPerks, "MultiPerks", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Throw
             End Try
         End If
     End Function
@@ -57,7 +59,7 @@ Public Class DALC_MultiPerks
                 Dim objDBTransactionMySql As New DBTransactionMySQL
                 ' Matches on the first four characters of aStartDate equal to FYear + 1. For
                 ' example, FYear 2023 matches start dates beginning with 2024.
-                strSQL = "DELETE from MultiPerks where Assesseeid=" & EmployeeID & " and left(aStartDate,4)= " & FYear + 1 & " "
+                strSQL = "DELETE from MultiPerks where Assesseeid=" & EmployeeID & " and left(aStartDate,4)= " & FYear + 1 & " and HeadId=" & HeadID & ""
                 Return objDBTransactionMySql.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If
         Catch ex As Exception
@@ -97,7 +99,7 @@ Public Class DALC_MultiPerks
 
             Return Main_List
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
