@@ -149,6 +149,7 @@ Public Class DALC_PartySpecialRate
             End Try
             Return alist_Main
         Catch exp As Exception
+            Throw
         End Try
     End Function
 
