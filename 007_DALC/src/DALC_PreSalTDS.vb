@@ -45,7 +45,9 @@ Public Class DALC_PreSalTDS
                     obj_DBTransactionAccess.InsertQueryTDS(alist, obj_PreSalTDS, "PreSalTDS", FYear, DatabaseName)
 
                 End While
+                Return True
             Catch exp As Exception
+                Return False
             End Try
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
             Try
@@ -59,7 +61,9 @@ Public Class DALC_PreSalTDS
                     obj_DBTransactionMySql.InsertQueryTDS(alist, obj_PreSalTDS, "PreSalTDS", FYear, DatabaseName)
 
                 End While
+                Return True
             Catch exp As Exception
+                Return False
             End Try
         End If
 
@@ -112,6 +116,7 @@ Public Class DALC_PreSalTDS
             End Try
             Return alist_Main
         Catch exp As Exception
+            Return alist_Main
         End Try
     End Function
 
