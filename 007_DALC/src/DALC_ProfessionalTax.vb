@@ -46,6 +46,7 @@ Public Class DALC_ProfessionalTax
             End Try
             Return alist_Main
         Catch exp As Exception
+            Throw
         End Try
     End Function
 
@@ -67,7 +68,9 @@ Public Class DALC_ProfessionalTax
                     obj_DBTransactionAccess.InsertQueryTDS(alist, obj_ProfessionalTax, "ProfessionalTax", FYear, DatabaseName)
 
                 End While
+                Return True
             Catch exp As Exception
+                Return False
             End Try
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
             Try
@@ -80,7 +83,9 @@ Public Class DALC_ProfessionalTax
                     obj_DBTransactionMySQL.InsertQueryTDS(alist, obj_ProfessionalTax, "ProfessionalTax", FYear, DatabaseName)
 
                 End While
+                Return True
             Catch exp As Exception
+                Return False
             End Try
         End If
     End Function
