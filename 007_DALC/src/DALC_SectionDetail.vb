@@ -146,7 +146,7 @@ Public Class DALC_SectionDetail
             End Try
             Return alist_Main
         Catch exp As Exception
-
+            Throw
         End Try
     End Function
 
