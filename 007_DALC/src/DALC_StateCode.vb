@@ -47,7 +47,7 @@ Public Class DALC_StateCode
             End Try
             Return alist_Main
         Catch exp As Exception
-
+            Throw
         End Try
     End Function
 
