@@ -24,6 +24,7 @@ Public Class DALC_ThreeColumns
                     ' A new empty ArrayList is passed for every record.
                     obj_DBTransactionAccess.InsertQueryTDS(alist_Record, obj_ThreeColumns, "ThreeColumns", FYear, DatabaseName)
                 Next
+                InsertThreeColumns = True
             Catch ex As Exception
 
             End Try
@@ -35,6 +36,7 @@ Public Class DALC_ThreeColumns
                     obj_ThreeColumns = CType(obj, ThreeColumns)
                     obj_DBTransactionMySQL.InsertQueryTDS(alist_Record, obj_ThreeColumns, "ThreeColumns", FYear, DatabaseName)
                 Next
+                InsertThreeColumns = True
             Catch ex As Exception
 
             End Try
@@ -91,7 +93,7 @@ Public Class DALC_ThreeColumns
             End Try
             Return alistThreeColumns
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
