@@ -51,8 +51,10 @@ Public Class DALC_mstCompany
             End Try
             alist_mstCompanyDetail = alist_Combined
         Catch ex As Exception
+            CreateLog("Exception = " & ex.Message, "Dalc_MstCompany", "GetDatamstCompany")
+            Throw
         End Try
-        ' Callers get Nothing here only if building the queries throws. Otherwise the list always
+        ' Any error while building the queries or loading the data is raised to the caller. Otherwise the list always
         ' holds two entries: index 0 is the mstCompany list and index 1 is the MstCompanyExt list.
         Return alist_mstCompanyDetail
     End Function
@@ -78,7 +80,7 @@ Public Class DALC_mstCompany
     'Generate New ID of mstCompany
     Public Function GetCompanyMaxID(ByVal DatabaseName As String) As Integer
         Dim collections As Hashtable = New Hashtable
-        ' Any error also returns 0. Callers add 1, so an existing maximum of 41 produces a new id
+        ' Any error is raised to the caller. Callers add 1, so an existing maximum of 41 produces a new id
         ' of 42.
         GetCompanyMaxID = 0
         Try
@@ -104,6 +106,8 @@ Public Class DALC_mstCompany
                 End If
             End If
         Catch ex As Exception
+            CreateLog("Exception = " & ex.Message, "Dalc_MstCompany", "GetCompanyMaxID")
+            Throw
         End Try
     End Function
 
