@@ -57,7 +57,7 @@ Public Class DALC_mstEmployee
     End Function
 
     ''' <summary>
-    ''' Returns the highest SerialNo in mstEmployee, or 0 on an empty table or on any error.
+    ''' Returns the highest SerialNo in mstEmployee, 0 on an empty table, or -1 on any error.
     ''' </summary>
     Function GetEmployeeMaxID(ByVal FYear As Integer, ByVal DatabaseName As String) As Integer
         Dim htGetData As New Hashtable
@@ -76,13 +76,13 @@ Public Class DALC_mstEmployee
                 dsEmployee = obj.GetDataTDS(htGetData, FYear, DatabaseName)
             End If
             ' With a ConnectionType other than 0 or 1 the DataSet has no tables. Tables(0) then
-            ' throws, and the function returns 0.
-            If dsEmployee.Tables(0).Rows.Count > 0 Then
+            ' throws, and the function returns -1.
+            If dsEmployee.Tables(0).Rows.Count > 0 AndAlso Not IsDBNull(dsEmployee.Tables(0).Rows(0)(0)) Then
                 GetEmployeeMaxID = dsEmployee.Tables(0).Rows(0)(0)
             End If
 
         Catch ex As Exception
-
+            GetEmployeeMaxID = -1
         End Try
     End Function
 
@@ -128,9 +128,9 @@ Public Class DALC_mstEmployee
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
         ' The new serial is one above the current highest, for example 41 becomes 42. On an empty
-        ' table the maximum comes back as DBNull, the cast throws inside GetEmployeeMaxID, 0 is
-        ' returned and the first employee gets 1.
+        ' table the maximum comes back as DBNull, 0 is returned and the first employee gets 1.
         MaxEmployeeID = GetEmployeeMaxID(FYear, DatabaseName)
+        If MaxEmployeeID < 0 Then Return False
         MaxEmployeeID = MaxEmployeeID + 1
 
         Dim objmstEmployee As Entity.mstEmployee
