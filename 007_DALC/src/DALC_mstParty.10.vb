@@ -51,7 +51,7 @@ Partial Public Class DALC_mstParty
         ElseIf Not String.IsNullOrEmpty(dr("Reason").Trim()) AndAlso Not IsReasonValid(dr("Reason").Trim()) Then
             ErrMsg = "Invalid Reason."
             Return ErrMsg
-        ElseIf dr.Table.Columns.Contains("LowerDeductionFlag") AndAlso Not String.IsNullOrEmpty(dr("LowerDeductionFlag").Trim()) AndAlso Not IsReasonValid(dr("Reason").Trim()) Then
+        ElseIf dr.Table.Columns.Contains("LowerDeductionFlag") AndAlso Not String.IsNullOrEmpty(dr("LowerDeductionFlag").Trim()) AndAlso Not IsReasonValid(dr("LowerDeductionFlag").Trim()) Then
             ErrMsg = "Invalid Flag."
             Return ErrMsg
         ElseIf String.IsNullOrEmpty(dr("Reason").Trim()) AndAlso Not String.IsNullOrEmpty(dr("CertificateNo").Trim()) Then
