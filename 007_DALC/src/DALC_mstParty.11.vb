@@ -232,7 +232,9 @@ Partial Public Class DALC_mstParty
                 If Not ErrorMsg.Contains("Invalid TDS As per IT Act And DTAA.") Then
                     ErrorMsg &= "Invalid TDS As per IT Act And DTAA." & ErrorStg
                 End If
-            ElseIf (Not String.IsNullOrEmpty(Data.EmailId)) AndAlso IsValidEmailID(Data.EmailId.Trim) = False AndAlso (Not ErrorMsg.Contains("Invalid EmailID.")) Then
+            End If
+
+            If (Not String.IsNullOrEmpty(Data.EmailId)) AndAlso IsValidEmailID(Data.EmailId.Trim) = False AndAlso (Not ErrorMsg.Contains("Invalid EmailID.")) Then
                 ErrorMsg &= "Invalid EmailID." & ErrorStg
             End If
 
