@@ -38,7 +38,7 @@ Partial Public Class DALC_mstParty
             If Not errorMessage.Contains("Invalid  Document No.") Then errorMessage += "Invalid  Document No." + nextLine
         ElseIf Not String.IsNullOrEmpty(dr.Item("Reason").Trim()) And Not IsReasonValid2728(dr.Item("Reason").Trim()) Then
             If Not errorMessage.Contains("Invalid Reason.") Then errorMessage += "Invalid Reason." + nextLine
-        ElseIf dr.Table.Columns.Contains("LowerDeductionFlag") AndAlso Not String.IsNullOrEmpty(dr.Item("LowerDeductionFlag").Trim()) AndAlso Not IsReasonValid2728(dr.Item("Reason").Trim()) Then
+        ElseIf dr.Table.Columns.Contains("LowerDeductionFlag") AndAlso Not String.IsNullOrEmpty(dr.Item("LowerDeductionFlag").Trim()) AndAlso Not IsReasonValid2728(dr.Item("LowerDeductionFlag").Trim()) Then
             If Not errorMessage.Contains("Invalid Flag.") Then errorMessage += "Invalid Flag." + nextLine
         ElseIf String.IsNullOrEmpty(dr.Item("Reason").Trim()) And Not String.IsNullOrEmpty(dr.Item("CertificateNo").Trim) Then
             If Not errorMessage.Contains("Invalid Reason.") Then errorMessage += "Invalid Reason." + nextLine
@@ -313,8 +313,8 @@ Partial Public Class DALC_mstParty
     End Function
 
     ''' <summary>
-    ''' Replaces dsEmployee for the given year. Exceptions are swallowed and leave the previous data
-    ''' in place.
+    ''' Replaces dsEmployee for the given year. Exceptions are logged and give False, leaving the
+    ''' previous data in place.
     ''' </summary>
     Function LoadEmployee(ByVal DatabaseName As String, ByVal Fyear As String) As Boolean
         Try
@@ -327,8 +327,10 @@ Partial Public Class DALC_mstParty
             If SqlQueryDict.Count > 0 Then
                 dsEmployee = BALC_GetDT.GetDataSetAll(SqlQueryDict, Fyear, "mstEmployee", DatabaseName)
             End If
+            Return True
         Catch ex As Exception
-
+            CreateLog("Exception = " + ex.Message.ToString(), "DALC_mstParty", "LoadEmployee")
+            Return False
         End Try
     End Function
 
@@ -382,7 +384,7 @@ Partial Public Class DALC_mstParty
                     ' Without a form type, mstParty is not loaded and SectionDetail carries only
                     ' four columns.
                     SqlQueryDict.Add("SectionDetail", "Select PartyId,TaxSection,Description,TaxRate from SectionDetail where PartyId = 0  order by taxrate")
-                    SqlQueryDict.Add("SectionDetailWithParty", "Select PartyId,TaxSection,Description,TaxRate from SectionDetail where PartyId > 0 and form=" + FormType + " and fyear=" + Fyear + " and CompID=" + CompID + " order by taxrate")
+                    SqlQueryDict.Add("SectionDetailWithParty", "Select PartyId,TaxSection,Description,TaxRate from SectionDetail where PartyId > 0 and fyear=" + Fyear + " and CompID=" + CompID + " order by taxrate")
                 End If
             Else
                 ' Without a company, neither sections nor parties are filtered by company or year.
@@ -412,13 +414,14 @@ Partial Public Class DALC_mstParty
                         SqlQueryDict.Add("SectionRate", "Select * from SectionRate order by taxrate")
                     End If
                     SqlQueryDict.Add("SectionDetail", "Select PartyId,TaxSection,Description,TaxRate from SectionDetail where PartyId = 0 order by taxrate")
-                    SqlQueryDict.Add("SectionDetailWithParty", "Select PartyId,TaxSection,Description,TaxRate from SectionDetail where PartyId > 0 and form=" + FormType + " order by taxrate")
+                    SqlQueryDict.Add("SectionDetailWithParty", "Select PartyId,TaxSection,Description,TaxRate from SectionDetail where PartyId > 0 order by taxrate")
                 End If
             End If
             'Get the MasterTable in DataSet
             If SqlQueryDict.Count > 0 Then
                 dsSection = BALC_GetDT.GetDataSetAll(SqlQueryDict, Fyear, "SectionDetail", DatabaseName)
             End If
+            Return True
         Catch ex As Exception
 
         End Try
