@@ -32,6 +32,7 @@ Partial Public Class DALC_mstParty
         Catch ex As Exception
 
         End Try
+        Return ds24Deductee
     End Function
 
     Public Function LoadExistingDeduction(ByVal DatabaseName As String, ByVal Fyear As String, ByVal FormType As String, ByVal CompID As String) As DataSet
