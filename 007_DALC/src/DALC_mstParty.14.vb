@@ -135,7 +135,7 @@ Partial Public Class DALC_mstParty
             HS_glbCountry.Add("ISRAEL", 118)
             HS_glbCountry.Add("ITALY", 119)
             HS_glbCountry.Add("JAMAICA", 120)
-            HS_glbCountry.Add("jan MAYEN", 121)
+            HS_glbCountry.Add("JAN MAYEN", 121)
             HS_glbCountry.Add("JAPAN", 122)
             HS_glbCountry.Add("JARVIS ISLAND", 123)
             HS_glbCountry.Add("JERSEY", 124)
@@ -204,7 +204,7 @@ Partial Public Class DALC_mstParty
             HS_glbCountry.Add("PALAU", 187)
             HS_glbCountry.Add("PALMYRA ATOLL", 188)
             HS_glbCountry.Add("PANAMA", 189)
-            HS_glbCountry.Add("PAPUA New GUINEA", 190)
+            HS_glbCountry.Add("PAPUA NEW GUINEA", 190)
             HS_glbCountry.Add("PARACEL ISLANDS", 191)
             HS_glbCountry.Add("PARAGUAY", 192)
             HS_glbCountry.Add("PERU", 193)
@@ -221,14 +221,14 @@ Partial Public Class DALC_mstParty
             HS_glbCountry.Add("RWANDA", 204)
             HS_glbCountry.Add("SAINT BARTHELEMY", 205)
             HS_glbCountry.Add("SAINT HELENA", 206)
-            HS_glbCountry.Add("SAINT KITTS And NEVIS", 207)
+            HS_glbCountry.Add("SAINT KITTS AND NEVIS", 207)
             HS_glbCountry.Add("SAINT LUCIA", 208)
             HS_glbCountry.Add("SAINT MARTIN", 209)
-            HS_glbCountry.Add("SAINT PIERRE And MIQUELON", 210)
+            HS_glbCountry.Add("SAINT PIERRE AND MIQUELON", 210)
             HS_glbCountry.Add("SAINT VINCENT AND THE GRENADINES", 211)
             HS_glbCountry.Add("SAMOA", 212)
             HS_glbCountry.Add("SANMARINO", 213)
-            HS_glbCountry.Add("SAO TOME And PRINCIPE", 214)
+            HS_glbCountry.Add("SAO TOME AND PRINCIPE", 214)
             HS_glbCountry.Add("SAUDI ARABIA", 215)
             HS_glbCountry.Add("SENEGAL", 216)
             HS_glbCountry.Add("SERBIA", 217)
@@ -284,7 +284,7 @@ Partial Public Class DALC_mstParty
             HS_glbCountry.Add("URUGUAY", 268)
             HS_glbCountry.Add("UZBEKISTAN", 269)
             HS_glbCountry.Add("VANUATU", 270)
-            HS_glbCountry.Add("VATICAN City(HOLYSEE)", 271)
+            HS_glbCountry.Add("VATICAN CITY(HOLYSEE)", 271)
             HS_glbCountry.Add("VENEZUELA", 272)
             HS_glbCountry.Add("VIETNAM", 273)
             HS_glbCountry.Add("VIRGIN ISLANDS, BRITISH", 274)
@@ -314,8 +314,9 @@ Partial Public Class DALC_mstParty
             ' must stay the same. Companies with IsCompDel other than 0 are left out. On any
             ' exception dsComp keeps its previous value, which is Nothing on the first call.
             dsComp = objDALC_GetDataSet.GetDataSet("select orgcode,TANNo,FinancialYear from mstcompany where IsCompDel=0", 0, "mstcompany", "TdsMain")
+            Return True
         Catch ex As Exception
-
+            Return False
         End Try
     End Function
     ''' <summary>
