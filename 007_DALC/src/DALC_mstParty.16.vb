@@ -178,15 +178,15 @@ Partial Public Class DALC_mstParty
                                     End If
                                 End If
                             End If
-                            drftr1 = Nothing
-                        End If
-                        If SectionTaxRate <= dr("Rate") Then
-                            rtrn = True
-                        End If
-                        If dr("PAN").ToUpper = "PANNOTAVBL" OrElse dr("PAN").ToUpper = "PANINVALID" OrElse dr("PAN").ToUpper = "PANAPPLIED" Then
-                            If dr("Rate") = 20 OrElse dr("Rate") >= SectionTaxRate Then
+                            If SectionTaxRate <= dr("Rate") Then
                                 rtrn = True
                             End If
+                            If dr("PAN").ToUpper = "PANNOTAVBL" OrElse dr("PAN").ToUpper = "PANINVALID" OrElse dr("PAN").ToUpper = "PANAPPLIED" Then
+                                If dr("Rate") = 20 OrElse dr("Rate") >= SectionTaxRate Then
+                                    rtrn = True
+                                End If
+                            End If
+                            drftr1 = Nothing
                         End If
                     End If
                 End If
