@@ -35,8 +35,8 @@ Partial Public Class DALC_mstParty
                 Dim drsrates As DataRow()
                 drsrates = dsSection.Tables("SectionRate").Select("TaxSection='" & dr("Section") & "' and FromDate<=" & dr("PaymentDate") & " and ToDate>=" & dr("PaymentDate"))
             End If
-            ' SectionTaxRate is a class field. When this block is skipped it still holds the rate
-            ' from the previous call on this instance, or 0 on the first call.
+            ' When this block is skipped no statutory rate is found, and only the zero-rate reason
+            ' rule at the end can return True.
             If dr("Fyear") <> 2020 AndAlso drs.Length > 0 Then
                 SectionTaxRate = drs(0)("TaxRate")
                 ' The rules below run in order, and a later match overwrites an earlier one. The
@@ -98,14 +98,6 @@ Partial Public Class DALC_mstParty
                     End If
                 End If
                 drs = Nothing
-            End If
-            If SectionTaxRate <= dr("Rate") Then
-                resultBool = True
-            End If
-            If dr("PAN").ToUpper = "PANNOTAVBL" OrElse dr("PAN").ToUpper = "PANINVALID" OrElse dr("PAN").ToUpper = "PANAPPLIED" Then
-                If dr("Rate") = 20 OrElse dr("Rate") >= SectionTaxRate Then
-                    resultBool = True
-                End If
             End If
         End If
         ' Applies whether or not a statutory rate was found, and turns a False result into True.
