@@ -23,6 +23,7 @@ Partial Public Class DALC_mstParty
                             ' and the special cases below accept each form. A section containing a
                             ' single quote breaks the filter expression, and Select then throws.
                             Dim ddrs As DataRow() = dsSection.Tables("SectionDetail").Select("TaxSection='" & dd.Section & "' OR SectionNewITAct='" & dd.Section & "' OR CodeNewITAct='" & dd.Section & "'")
+                            Dim blnSectionFound As Boolean = ddrs.Length > 0
                             If dd.Fyear <> 2020 Then
                                 If ddrs.Length > 0 Then
                                     ' Only the first matching row's rate is used.
@@ -59,8 +60,8 @@ Partial Public Class DALC_mstParty
 
                             ' From here on the result is only ever set to True. Each following
                             ' check widens what is accepted and never rejects.
-                            If SectionTaxRate <= dd.Rate Then bln27RateValid = True
-                            If dd.PAN.ToUpper() = "PANNOTAVBL" OrElse dd.PAN.ToUpper() = "PANINVALID" OrElse dd.PAN.ToUpper() = "PANAPPLIED" Then
+                            If blnSectionFound AndAlso SectionTaxRate <= dd.Rate Then bln27RateValid = True
+                            If blnSectionFound AndAlso (dd.PAN.ToUpper() = "PANNOTAVBL" OrElse dd.PAN.ToUpper() = "PANINVALID" OrElse dd.PAN.ToUpper() = "PANAPPLIED") Then
                                 ' With no usable PAN, exactly 20 is accepted even below the
                                 ' required rate. For example, with 30 required, 20 passes but 25
                                 ' fails.
@@ -76,6 +77,7 @@ Partial Public Class DALC_mstParty
                             Dim ddrs As DataRow() = dsSection.Tables("SectionDetail").Select("TaxSection='" & dd.Section & "'")
 
                             Dim drs As DataRow()
+                            Dim blnRateFound As Boolean = False
                             ' Only for Fyear 2020 is a rate looked up by payment date. The date is
                             ' inserted into the filter unquoted, so its text must already be a
                             ' valid filter literal.
@@ -111,10 +113,11 @@ Partial Public Class DALC_mstParty
                                         End If
                                     End If
                                     ddrs = Nothing
+                                    blnRateFound = True
                                 End If
                             End If
 
-                            If dd.Fyear <> 2020 Then
+                            If dd.Fyear = 2020 Then
                                 If drs IsNot Nothing AndAlso drs.Length > 0 Then
                                     SectionTaxRate = drs(0)("TaxRate")
 
@@ -142,12 +145,13 @@ Partial Public Class DALC_mstParty
                                         End If
                                     End If
                                     drs = Nothing
+                                    blnRateFound = True
                                 End If
                             End If
 
 
-                            If SectionTaxRate <= dd.Rate Then bln27RateValid = True
-                            If dd.PAN.ToUpper() = "PANNOTAVBL" OrElse dd.PAN.ToUpper() = "PANINVALID" OrElse dd.PAN.ToUpper() = "PANAPPLIED" Then
+                            If blnRateFound AndAlso SectionTaxRate <= dd.Rate Then bln27RateValid = True
+                            If blnRateFound AndAlso (dd.PAN.ToUpper() = "PANNOTAVBL" OrElse dd.PAN.ToUpper() = "PANINVALID" OrElse dd.PAN.ToUpper() = "PANAPPLIED") Then
                                 If dd.Rate = 20 OrElse dd.Rate >= SectionTaxRate Then bln27RateValid = True
                             End If
                             If dd.Reason.ToUpper().Trim() = "B" AndAlso dd.Rate = 0 Then bln27RateValid = True ' TDS Rate of nil for various reasons
@@ -217,7 +221,7 @@ Partial Public Class DALC_mstParty
                                 End If
                             End If
 
-                            If dr("Fyear") <> 2020 Then
+                            If dr("Fyear") = 2020 Then
                                 If drs IsNot Nothing AndAlso drs.Length > 0 Then
                                     SectionTaxRate = drs(0)("TaxRate")
 
