@@ -215,13 +215,13 @@ Partial Public Class DALC_mstParty
                             SectionTaxRate = 2.5
                         ElseIf dr("Is_Toll_Plaza").Trim = "Y" Then
                             SectionTaxRate = 2
-                        ElseIf dr("Is_Payment_for_Overseas_Tour_Package") = "Y" Then
+                        ElseIf dr("Is_Payment_for_Overseas_Tour_Package").Trim = "Y" Then
                             SectionTaxRate = 5
-                        ElseIf dr("Is_Foreign_Remittance_under_LRS_for_education") = "Y" Then
+                        ElseIf dr("Is_Foreign_Remittance_under_LRS_for_education").Trim = "Y" Then
                             SectionTaxRate = 0.5
-                        ElseIf dr("Is_Foreign_Remittance_under_LRS_in_other_cases") = "Y" Then
+                        ElseIf dr("Is_Foreign_Remittance_under_LRS_in_other_cases").Trim = "Y" Then
                             SectionTaxRate = 5
-                        ElseIf dr("Is_Receipt_on_Sale_of_other_goods") = "Y" Then
+                        ElseIf dr("Is_Receipt_on_Sale_of_other_goods").Trim = "Y" Then
                             SectionTaxRate = 0.1
                         End If
                     End If
