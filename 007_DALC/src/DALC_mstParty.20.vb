@@ -411,7 +411,7 @@ Partial Public Class DALC_mstParty
         ' letter.
         If c = "" Then Return False
         c = Asc(c)
-        If c >= 65 And c <= 97 Then
+        If c >= 65 And c <= 90 Then
             Return True
         Else
             Return False
