@@ -132,15 +132,17 @@ Partial Public Class DALC_mstParty
     Public Function Update(ByVal FYear As Integer, ByVal alist_mstParty As System.Collections.ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
+        Dim blnUpdated As Boolean = True
 
         ' 0 selects the Access store and 1 selects MySQL. Any other value writes nothing.
         If DALC_GlobalVar.ConnectionType = 0 Then
             Try
-                ' For Each casts every list item to Entity_mstParty. An item of another type
-                ' throws, and the empty Catch silently ends this pass.
-                For Each T As Entity_mstParty In alist_mstParty
+                ' Items of other types are left to the mstPartyExt pass. A failure ends this
+                ' pass and makes Update return False.
+                For Each T As Object In alist_mstParty
+                    If Not TypeOf T Is Entity_mstParty Then Continue For
                     Dim entity_mstParty As New Entity_mstParty
-                    entity_mstParty = T
+                    entity_mstParty = CType(T, Entity_mstParty)
                     Dim alist_para As New ArrayList
                     alist_para.Add("ID")
                     ' Rows are matched on the ID column, the only entry in alist_para.
@@ -148,50 +150,54 @@ Partial Public Class DALC_mstParty
 
                 Next
             Catch ex As Exception
-
+                blnUpdated = False
             End Try
             ' Kept in its own Try so a failure in the mstParty pass does not skip the mstPartyExt
             ' pass.
             Try
-                For Each T As Entity_mstPartyExt In alist_mstParty
+                For Each T As Object In alist_mstParty
+                    If Not TypeOf T Is Entity_mstPartyExt Then Continue For
                     Dim entity_mstPartyExt As New Entity_mstPartyExt
-                    entity_mstPartyExt = T
+                    entity_mstPartyExt = CType(T, Entity_mstPartyExt)
                     Dim alist_para As New ArrayList
                     alist_para.Add("ID")
                     obj_DBTransactionAccess.UpdateQueryTDS("ID", alist_para, 0, entity_mstPartyExt, "mstPartyExt", 2011, DatabaseName)
 
                 Next
             Catch ex As Exception
-
+                blnUpdated = False
             End Try
 
         ElseIf DALC_GlobalVar.ConnectionType = 1 Then
             Try
-                For Each T As Entity_mstParty In alist_mstParty
+                For Each T As Object In alist_mstParty
+                    If Not TypeOf T Is Entity_mstParty Then Continue For
                     Dim entity_mstParty As New Entity_mstParty
-                    entity_mstParty = T
+                    entity_mstParty = CType(T, Entity_mstParty)
                     Dim alist_para As New ArrayList
                     alist_para.Add("ID")
                     obj_DBTransactionMySQL.UpdateQueryTDS("ID", alist_para, 0, entity_mstParty, "mstParty", 2011, DatabaseName)
 
                 Next
             Catch ex As Exception
-
+                blnUpdated = False
             End Try
             Try
-                For Each T As Entity_mstPartyExt In alist_mstParty
+                For Each T As Object In alist_mstParty
+                    If Not TypeOf T Is Entity_mstPartyExt Then Continue For
                     Dim entity_mstPartyExt As New Entity_mstPartyExt
-                    entity_mstPartyExt = T
+                    entity_mstPartyExt = CType(T, Entity_mstPartyExt)
                     Dim alist_para As New ArrayList
                     alist_para.Add("ID")
                     obj_DBTransactionMySQL.UpdateQueryTDS("ID", alist_para, 0, entity_mstPartyExt, "mstPartyExt", 2011, DatabaseName)
 
                 Next
             Catch ex As Exception
-
+                blnUpdated = False
             End Try
 
         End If
+        Return blnUpdated
 
     End Function
 
