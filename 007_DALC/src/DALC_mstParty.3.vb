@@ -217,10 +217,15 @@ Partial Public Class DALC_mstParty
                                 ' Master section templates are the rows with PartyID=0.
                                 drSec = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=" & FormType & " and (TaxSection='" & drStagingParty("Section") & "' OR SectionNewITAct='" & drStagingParty("Section") & "' OR CodeNewITAct='" & drStagingParty("Section") & "')" & " and description='" & SectionDescription & "'")
 
-                                If CBool(drSec(0)("TaxSection") IsNot Nothing AndAlso drSec(0)("SectionNewITAct") IsNot Nothing AndAlso CBool(drSec(0)("CodeNewITAct")) AndAlso drSec.Length > 0) Then
-                                    TaxSection = drSec(0)("TaxSection")
-                                    SectionNewITAct = drSec(0)("SectionNewITAct")
-                                    CodeNewITAct = drSec(0)("CodeNewITAct")
+                                If drSec.Length > 0 Then
+                                    TaxSection = drSec(0)("TaxSection").ToString
+                                    SectionNewITAct = drSec(0)("SectionNewITAct").ToString
+                                    CodeNewITAct = drSec(0)("CodeNewITAct").ToString
+                                Else
+                                    If Not hst_ErrRecord.ContainsKey(drStagingParty("PAN") & "-" & drStagingParty(DeducteeName) & "-" & drStagingParty("Section")) Then
+                                        hst_ErrRecord.Add(drStagingParty("PAN") & "-" & drStagingParty(DeducteeName) & "-" & drStagingParty("Section"), "Section not found in master")
+                                    End If
+                                    Continue For
                                 End If
 
                                 ' Under 194C, a PAN whose fourth character is not "P" or "H" gets
@@ -316,8 +321,14 @@ Partial Public Class DALC_mstParty
                                 Dim strMaster As String = ""
                                 If Convert.ToInt32(FYear) > 2025 Then
                                     Dim drSecUpper() As DataRow = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=" & FormType & " and (TaxSection='" & drStagingParty("Section") & "' OR SectionNewITAct='" & drStagingParty("Section") & "' OR CodeNewITAct='" & drStagingParty("Section") & "' " & ") " & "and description='" & SectionDescription & "'")
-                                    Dim SectionNewITActFromDB As String = drSecUpper(0)("SectionNewITAct")
-                                    Dim CodeNewITActFromDB As String = drSecUpper(0)("CodeNewITAct")
+                                    If drSecUpper.Length = 0 Then
+                                        If Not hst_ErrRecord.ContainsKey(drStagingParty("PAN") & "-" & drStagingParty(DeducteeName) & "-" & drStagingParty("Section")) Then
+                                            hst_ErrRecord.Add(drStagingParty("PAN") & "-" & drStagingParty(DeducteeName) & "-" & drStagingParty("Section"), "Section not found in master")
+                                        End If
+                                        Continue For
+                                    End If
+                                    Dim SectionNewITActFromDB As String = drSecUpper(0)("SectionNewITAct").ToString
+                                    Dim CodeNewITActFromDB As String = drSecUpper(0)("CodeNewITAct").ToString
                                     ' The same 194C rule as for new parties applies, taken from
                                     ' the template's TaxSection.
                                     If drSecUpper(0)("TaxSection").ToString.Trim = "194C" AndAlso drStagingParty("PAN").ToString.Trim.Substring(3, 1) <> "P" AndAlso drStagingParty("PAN").ToString.Trim.Substring(3, 1) <> "H" Then
