@@ -45,7 +45,7 @@ Partial Public Class DALC_mstParty
 
                 CreateLogStaging("InsertParty_DirectImport " & " ::: " & "START " & " ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
 
-                If distview IsNot Nothing Then
+                If distview IsNot Nothing AndAlso ds.Tables.Count = 0 Then
                     ds.Tables.Add(distview)
                 End If
 
@@ -176,6 +176,12 @@ Partial Public Class DALC_mstParty
                                     dr("Section") = "393(1) [Table Sl. No. 6 (i).D(a)]"
                                 End If
                                 drr = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=" & FormType & " and (TaxSection='" & dr("Section") & "' OR SectionNewITAct='" & dr("Section") & "' OR CodeNewITAct='" & dr("Section") & "')" & " and description='" & SectionDesc & "'")
+                                If drr.Length = 0 Then
+                                    If Not hs_Errors.ContainsKey(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section")) Then
+                                        hs_Errors.Add(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section"), "Invalid Section")
+                                    End If
+                                    Continue For
+                                End If
                                 SectionID = drr(0)("TaxSection")
                                 SectionNewITAct = drr(0)("SectionNewITAct")
                                 SectionCodeNewITAct = drr(0)("CodeNewITAct")
