@@ -269,6 +269,7 @@ Partial Public Class DALC_mstParty
                     End If
                 End If
                 cnt = 1
+                Dim DeletedDocs As New HashSet(Of String)
                 'foreach Document records
                 For Each dr As DataRow In ds.Tables(0).Select("TAN='" & tan & "' and Fyear=" & FinYear)
                     sbIds.Append(dr("ID").ToString + ",")
@@ -276,8 +277,9 @@ Partial Public Class DALC_mstParty
                     ' Modified documents are queued for deletion so the insert replaces them. If
                     ' staging_allowduplicatedoc.enc sits beside the executable, the old rows stay
                     ' and the new ones are added alongside. A row is queued even if it then fails
-                    ' validation.
-                    If dr("IsModified").ToString = "Y" AndAlso System.IO.File.Exists(My.Application.Info.DirectoryPath & "\staging_allowduplicatedoc.enc") = False Then
+                    ' validation. A document is queued once, so a later batch does not delete the rows
+                    ' an earlier batch wrote for it.
+                    If dr("IsModified").ToString = "Y" AndAlso System.IO.File.Exists(My.Application.Info.DirectoryPath & "\staging_allowduplicatedoc.enc") = False AndAlso DeletedDocs.Add(dr("DocumentNo").ToString) Then
                         DocumentNos.Append("'" & SqlText(dr("DocumentNo").ToString) & "',")
                     End If
                     Dim strErrors As String = Validate28dataOnlyDededuction_Briradex(dr, CompId)
@@ -304,7 +306,7 @@ Partial Public Class DALC_mstParty
                         ' Rows with PANNOTAVBL are matched on name as well as PAN; all other rows
                         ' are matched on PAN only.
                         If dr("PAN").ToString.ToUpper.Trim = "PANNOTAVBL" Then
-                            drExistParty = dsSection.Tables("mstparty").Select("PANNo='" & dr("PAN").ToString & "' and PName='" & dr("CollecteeName").ToString & "'")
+                            drExistParty = dsSection.Tables("mstparty").Select("PANNo='" & dr("PAN").ToString & "' and PName='" & dr("CollecteeName").ToString.Replace("'", "''") & "'")
                         Else
                             drExistParty = dsSection.Tables("mstparty").Select("PANNo='" & dr("PAN").ToString & "'")
                         End If
@@ -319,6 +321,8 @@ Partial Public Class DALC_mstParty
 
                         If FinYear >= 2026 Then
                             secStr = dr("Section").ToString
+                            sectionNewItAct = ""
+                            codeNewItAct = ""
                             If dsSection.Tables.Count > 0 Then
                                 Dim drold As DataRow()
                                 ' The section is first matched strictly, by description and by any
@@ -362,7 +366,7 @@ Partial Public Class DALC_mstParty
 
                             ' A batch is flushed every 1000 validated rows. Rows without a party
                             ' still advance the counter.
-                            If cnt = 1000 Then
+                            If cnt >= 1000 Then
 
                                 If obj_DBTransactionMySQL Is Nothing Then obj_DBTransactionMySQL = New DBTransactionMySQL
 
@@ -390,6 +394,7 @@ Partial Public Class DALC_mstParty
                     End If
                     obj_DBTransactionMySQL.ExecuteNonQuery(insertstr & insertQuery.ToString.Substring(0, insertQuery.ToString.Length - 1), FinYear, CompId)
                 End If
+                DocumentNos = New System.Text.StringBuilder
 
 
                 ' Connections are released once more than 20 companies have built up, and the list
