@@ -70,6 +70,7 @@ Partial Public Class DALC_mstParty
                 mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Load All Required DT" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
                 lStringb = New System.Text.StringBuilder
                 Dim sbDoc As New System.Text.StringBuilder
+                Dim DeletedDocs As New HashSet(Of String)
                 Dim lDbl_PartyID As Double = 0
                 Dim lstrQuery = ""
 
@@ -92,7 +93,7 @@ Partial Public Class DALC_mstParty
                 iCounter = 1
                 For Each dr1 As DataRow In ds.Tables(0).Select("TAN='" & lTan & "' and Fyear=" & l_FinancialYear)
                     sbIds.Append(dr1("ID").ToString() & ",")
-                    If dr1("IsModified").ToString() = "Y" Then
+                    If dr1("IsModified").ToString() = "Y" AndAlso DeletedDocs.Add(dr1("DocumentNo").ToString) Then
                         If Not File.Exists(My.Application.Info.DirectoryPath & "\staging_allowduplicatedoc.enc") = True Then
                             sbDoc.Append("'" & SqlText(dr1("DocumentNo").ToString) & "',")
                         End If
@@ -135,10 +136,13 @@ Partial Public Class DALC_mstParty
                                 If dr1("Section").ToString().Trim() = "1024" Then
                                     dr1("Section") = "1023"
                                 End If
-                                If dr1("Section").ToString().Trim() = "393(1) [Table Sl. No. 6 (i).D(b)]".ToUpper Then
+                                If dr1("Section").ToString().Trim().ToUpper() = "393(1) [Table Sl. No. 6 (i).D(b)]".ToUpper Then
                                     dr1("Section") = "393(1) [Table Sl. No. 6 (i).D(a)]"
                                 End If
-                                rowsSec = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=26 And " & "(TaxSection ='" & dr1("Section") & "' OR SectionNewITAct='" & dr1("Section") & "' OR CodeNewITAct='" & dr1("Section") & "')" & " and description='" & lsSecDesc & "'")
+                                rowsSec = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=26 And " & "(TaxSection ='" & dr1("Section").ToString().Replace("'", "''") & "' OR SectionNewITAct='" & dr1("Section").ToString().Replace("'", "''") & "' OR CodeNewITAct='" & dr1("Section").ToString().Replace("'", "''") & "')" & " and description='" & (lsSecDesc & "").Replace("'", "''") & "'")
+                                lstrNewSection = ""
+                                lstrNewSectionCode = ""
+                                lstrNewSectionNumber = ""
                                 If rowsSec.Length > 0 Then
                                     lstrNewSection = rowsSec(0)("TaxSection")
                                     lstrNewSectionCode = rowsSec(0)("SectionNewITAct")
@@ -173,7 +177,7 @@ Partial Public Class DALC_mstParty
                                 End If
                             End If
 
-                            If iCounter = 2000 Then
+                            If iCounter >= 2000 Then
                                 If obj_DBTransactionMySQL Is Nothing Then
                                     obj_DBTransactionMySQL = New DBTransactionMySQL
                                 End If
