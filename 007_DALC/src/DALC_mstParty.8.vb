@@ -40,7 +40,7 @@ Partial Public Class DALC_mstParty
             End If
 
             CreateLogStaging("DatabaseName:" & CompName, "DALC_mstParty", "InsertChallanFromStaging")
-            Dim FilteredPushPartyMaster As List(Of Entity_PushChallanMaster) = obj_PushPartyMaster.Where(Function(p) p.Tan = TAN).ToList()
+            Dim FilteredPushPartyMaster As List(Of Entity_PushChallanMaster) = obj_PushPartyMaster.Where(Function(p) p.Tan = TAN AndAlso p.Fyear = FYear).ToList()
             LoadSection(CompName, FYear, "", dynamicid)
             For Each pm As Entity_PushChallanMaster In FilteredPushPartyMaster
                 ' Reloaded before every record, so each validation and insert works from challan
@@ -162,7 +162,7 @@ Partial Public Class DALC_mstParty
             errList = "Invalid Reason."
             Return errList
         ElseIf dr.Table.Columns.Contains("LowerDeductionFlag") AndAlso Not String.IsNullOrEmpty(dr("LowerDeductionFlag").Trim()) _
-                AndAlso Not IsReasonValid(dr("Reason").Trim()) Then
+                AndAlso Not IsReasonValid(dr("LowerDeductionFlag").Trim()) Then
             errList = "Invalid Flag."
             Return errList
         ElseIf String.IsNullOrEmpty(dr("Reason").Trim()) AndAlso _
