@@ -77,7 +77,7 @@ Partial Public Class DALC_mstParty
         ' LowerDeductionFlag is optional in the source table. Reading a missing column through the
         ' DataRow indexer throws, so every use of it is guarded.
         If dr.Table.Columns.Contains("LowerDeductionFlag") Then
-            If Not String.IsNullOrEmpty(dr("LowerDeductionFlag").Trim) Then If Not IsReasonValid(dr("Reason").Trim) AndAlso Not Msg.Contains("Invalid Flag.") Then Msg = Msg & "Invalid Flag." & Separator
+            If Not String.IsNullOrEmpty(dr("LowerDeductionFlag").Trim) Then If Not IsReasonValid(dr("LowerDeductionFlag").Trim) AndAlso Not Msg.Contains("Invalid Flag.") Then Msg = Msg & "Invalid Flag." & Separator
         End If
 
         ' A certificate number needs a reason. When a reason is given, it needs a lower-deduction
@@ -97,9 +97,9 @@ Partial Public Class DALC_mstParty
         ' Short deduction is raised when PaymentAmount × Rate / 100 exceeds TDS and its
         ' whole-number part is not TDS. For example, 10050 at 1% gives 100.5: a TDS of 100 passes
         ' and a TDS of 99 fails.
-        If Math.Round(((dr("PaymentAmount") * dr("Rate")) / 100), 2) > dr("TDS") AndAlso Math.Floor(((dr("PaymentAmount") * dr("Rate")) / 100)) <> dr("TDS") AndAlso Not Msg.Contains("Short deduction.") Then Msg = Msg & "Short deduction." & Separator
+        If Math.Round(((Val(dr("PaymentAmount")) * Val(dr("Rate"))) / 100), 2) > Val(dr("TDS")) AndAlso Math.Floor(((Val(dr("PaymentAmount")) * Val(dr("Rate"))) / 100)) <> Val(dr("TDS")) AndAlso Not Msg.Contains("Short deduction.") Then Msg = Msg & "Short deduction." & Separator
         ' The total must equal TDS + Surcharge + Cess exactly, e.g. 1000 + 0 + 40 = 1040.
-        If (dr("TDS") + dr("Surcharge") + dr("Cess") <> dr("TotalDeductedAmt")) AndAlso Not Msg.Contains("Invalid Total Deducted Amount.") Then Msg = Msg & "Invalid Total Deducted Amount." & Separator
+        If (CDec(Val(dr("TDS"))) + CDec(Val(dr("Surcharge"))) + CDec(Val(dr("Cess"))) <> CDec(Val(dr("TotalDeductedAmt")))) AndAlso Not Msg.Contains("Invalid Total Deducted Amount.") Then Msg = Msg & "Invalid Total Deducted Amount." & Separator
         If Msg.Length > 0 Then Msg = Msg.Substring(0, (Msg.Length - 1))
         Return Msg
     End Function
