@@ -273,15 +273,17 @@ Partial Public Class DALC_mstParty
                 mdl_Functions.CreateLogStaging("Insert24QDeducteeStagingByProc_New :: Load All Required DT" & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
 
                 sqlQry = New Text.StringBuilder()
-                ' sbIds is a ByRef output. It gets every staging ID of the group, valid or not,
-                ' each followed by a comma.
-                sbIds = New StringBuilder()
                 sqlQry_Update = New Text.StringBuilder()
-                objdt = New DataTable
-                objdt.Columns.Add("ID")
-                objdt.Columns.Add("Error")
-                objdt.Columns.Add("DocumentNo")
-                objdt.Columns.Add("FYear")
+                Dim DeletedDocs As New HashSet(Of String)
+                ' sbIds is a ByRef output. It gets every staging ID of every group, valid or not,
+                ' each followed by a comma.
+                If objdt.Columns.Count = 0 Then
+                    sbIds = New StringBuilder()
+                    objdt.Columns.Add("ID")
+                    objdt.Columns.Add("Error")
+                    objdt.Columns.Add("DocumentNo")
+                    objdt.Columns.Add("FYear")
+                End If
                 dsEMPID = 1
 
                 Dim InsertQuery As String = "Insert into SalaryDeducteeonly (EmpID,MonthofPayment, GrossAmount, TDS, Surcharge, Cess, TotalTax,TaxDepNo,DocumentNo) values"
@@ -298,7 +300,7 @@ Partial Public Class DALC_mstParty
                     sbIds.Append(dr__("ID").ToString() + ",")
 
                     ' Only the exact string "Y" marks a row as modified.
-                    If dr__("IsModified").ToString() = "Y" Then
+                    If dr__("IsModified").ToString() = "Y" AndAlso DeletedDocs.Add(dr__("DocumentNo").ToString()) Then
                         'modified Staging DocumentNo IDs
                         sqlQry_Update.Append("'" & EscapeSqlValue(dr__("DocumentNo").ToString()) + "',")
                     End If
