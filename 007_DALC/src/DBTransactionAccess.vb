@@ -86,19 +86,21 @@ Imports System.Text
 
 
             cmd.Connection = cmdconn
+            cmd.Transaction = cmdconn.BeginTransaction()
 
-            ' No OleDbTransaction is used. Each statement takes effect on its own, a failing one
-            ' is skipped without a log, and the rest still run. True is returned once the
-            ' connection opens, whatever the statements did.
+            ' All statements run in one OleDbTransaction. A failing one rolls back the whole
+            ' batch and False is returned; True is returned only when every statement ran.
             For Cnt = 0 To AL.Count - 1
                 cmd.CommandText = AL.Item(Cnt)
                 cmd.CommandType = CommandType.Text
                 Try
                     cmd.ExecuteNonQuery()
                 Catch ex As Exception
-
+                    cmd.Transaction.Rollback()
+                    Throw
                 End Try
             Next
+            cmd.Transaction.Commit()
 
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
@@ -159,6 +161,7 @@ Imports System.Text
             GetInsertQuery(ExcludeColumn, objEntity, cmd, TableName)
 
             cmd.ExecuteNonQuery()
+            InsertQueryTDS = True
 
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
@@ -192,6 +195,7 @@ Imports System.Text
             GetUpdateQuery(objEntity, cmd, TableName, UpdateColumnName, ExcludeColumn, UpdateColumnDatatype)
 
             cmd.ExecuteNonQuery()
+            UpdateQueryTDS = True
 
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
@@ -320,6 +324,7 @@ Imports System.Text
 
             GetUpdateQuery_MultiColumn(objEntity, cmd, TableName, ExcludeColumn, WhereCondStr)
             cmd.ExecuteNonQuery()
+            UpdateQueryTDS_MultiColumn = True
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
             End If
@@ -327,6 +332,8 @@ Imports System.Text
             cmd = Nothing
 
         Catch ex As Exception
+            Dim wstr As String = "Exception =" + ex.Message
+            CreateLog(wstr, "DBTransactionAccess", "UpdateQueryTDS_MultiColumn")
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
             End If
@@ -454,12 +461,15 @@ Imports System.Text
             cmd.Connection = cmdconn
             GetInsertQuery(ExcludeColumnName, objEntity, cmd, TableName)
             cmd.ExecuteNonQuery()
+            InsertQueryTDSMain = True
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
             End If
             cmd = Nothing
 
         Catch ex As Exception
+            Dim wstr As String = "Exception =" + ex.Message
+            CreateLog(wstr, "DBTransactionAccess", "InsertQueryTDSMain")
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
             End If
@@ -480,6 +490,7 @@ Imports System.Text
             cmd.Connection = cmdconn
             GetUpdateQuery(objEntity, cmd, TableName, UpdateColumnName, ExcludeColumn, UpdateColumnDatatype)
             cmd.ExecuteNonQuery()
+            UpdateQueryTDSMain = True
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
             End If
@@ -587,29 +598,21 @@ Imports System.Text
                 ' column.
                 If objEntity.CurrObjOleDataType = Data.OleDb.OleDbType.LongVarBinary And objEntity.CurrObjVal Is Nothing Then
                 Else
-                    ' Only the last field closes both lists, and it is written with a leading
-                    ' comma. So it is included even when named in ExcludeColumnName, at least one
-                    ' earlier field must already be written, and the entity's last field must not
-                    ' be a LongVarBinary with no value.
-                    If objEntity.IsLastItem Then
-                        stbInsert.Append(" , [" & objEntity.GetObjName & "] ) ")
-                        stbValue.Append(" , @" & objEntity.GetObjName & " ) ")
+                    ' Both lists are closed after the loop, so the last field is treated like
+                    ' any other.
+                    If CheckExcludeColumnName(objEntity.GetObjName, ExcludeColumnName) = True Then
+                        ' Continue Do jumps to the Loop While test, so MoveNext still runs and
+                        ' the excluded field is passed over.
+                        Continue Do
+                    End If
+
+                    If vCnt = 0 Then
+                        stbInsert.Append("[" & objEntity.GetObjName & "]  ")
+                        stbValue.Append("@" & objEntity.GetObjName & "  ")
+                        vCnt += 1
                     Else
-
-                        If CheckExcludeColumnName(objEntity.GetObjName, ExcludeColumnName) = True Then
-                            ' Continue Do jumps to the Loop While test, so MoveNext still runs and
-                            ' the excluded field is passed over.
-                            Continue Do
-                        End If
-
-                        If vCnt = 0 Then
-                            stbInsert.Append("[" & objEntity.GetObjName & "]  ")
-                            stbValue.Append("@" & objEntity.GetObjName & "  ")
-                            vCnt += 1
-                        Else
-                            stbInsert.Append(" , [" & objEntity.GetObjName & "]")
-                            stbValue.Append(" , @" & objEntity.GetObjName)
-                        End If
+                        stbInsert.Append(" , [" & objEntity.GetObjName & "]")
+                        stbValue.Append(" , @" & objEntity.GetObjName)
                     End If
 
                     If objEntity.CurrObjOleDataType = Data.OleDb.OleDbType.VarChar Or objEntity.CurrObjOleDataType = Data.OleDb.OleDbType.LongVarChar Then
@@ -635,6 +638,8 @@ Imports System.Text
                 End If
 
             Loop While objEntity.MoveNext
+            stbInsert.Append(" ) ")
+            stbValue.Append(" ) ")
             cmd.CommandType = CommandType.Text
             cmd.CommandText = stbInsert.ToString + " " + stbValue.ToString
             stbInsert = Nothing
@@ -812,9 +817,17 @@ Imports System.Text
             ' SchemaOnly returns column metadata without reading rows. Schema row 0 describes the
             ' first selected column, so only that column's size is returned. Any error returns 0,
             ' the Integer default.
-            Dim reader As OleDbDataReader = cmd.ExecuteReader(System.Data.CommandBehavior.SchemaOnly)
-            Dim schemaTable As DataTable = reader.GetSchemaTable()
-            Return schemaTable.Rows(0)("ColumnSize")
+            Dim reader As OleDbDataReader = Nothing
+            Try
+                reader = cmd.ExecuteReader(System.Data.CommandBehavior.SchemaOnly)
+                Dim schemaTable As DataTable = reader.GetSchemaTable()
+                Return schemaTable.Rows(0)("ColumnSize")
+            Finally
+                If reader IsNot Nothing Then
+                    reader.Close()
+                End If
+                cmdconn.Close()
+            End Try
         Catch ex As Exception
 
         End Try
@@ -1000,20 +1013,24 @@ Imports System.Text
                 cmdconn.Open()
             End If
             cmd.Connection = cmdconn
-            ' Each statement runs on its own. Failures are skipped silently, and the result only
-            ' reports whether the connection opened.
+            ' Each statement runs on its own. A failing one is logged with its text and skipped,
+            ' and False is returned once the rest have run.
+            Dim AllDone As Boolean = True
             For Cnt = 0 To AL.Count - 1
                 cmd.CommandText = AL.Item(Cnt)
                 cmd.CommandType = CommandType.Text
                 Try
                     cmd.ExecuteNonQuery()
                 Catch ex As Exception
+                    Dim wstr As String = "Exception = " + ex.Message + "Query = " + cmd.CommandText
+                    CreateLog(wstr, "DBTransactionAccess", "ExecuteNonQueryTDS_All")
+                    AllDone = False
                 End Try
             Next
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
             End If
-            Return True
+            Return AllDone
         Catch ex As Exception
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
@@ -1130,20 +1147,24 @@ Imports System.Text
                 cmdconn.Open()
             End If
             cmd.Connection = cmdconn
-            ' Each statement runs on its own. Failures are skipped silently, and the result only
-            ' reports whether the connection opened.
+            ' Each statement runs on its own. A failing one is logged with its text and skipped,
+            ' and False is returned once the rest have run.
+            Dim AllDone As Boolean = True
             For Cnt = 0 To AL.Count - 1
                 cmd.CommandText = AL.Item(Cnt)
                 cmd.CommandType = CommandType.Text
                 Try
                     cmd.ExecuteNonQuery()
                 Catch ex As Exception
+                    Dim wstr As String = "Exception = " + ex.Message + "Query = " + cmd.CommandText
+                    CreateLog(wstr, "DBTransactionAccess", "ExecuteNonQueryTDS_MultipleNew")
+                    AllDone = False
                 End Try
             Next
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
             End If
-            Return True
+            Return AllDone
         Catch ex As Exception
             If cmdconn.State = ConnectionState.Open Then
                 cmdconn.Close()
