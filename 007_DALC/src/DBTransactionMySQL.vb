@@ -42,7 +42,7 @@ Public Class DBTransactionMySQL
 
             End If
         Catch ex As Exception
-            If conn.State = ConnectionState.Open Then conn.Close()
+            If conn IsNot Nothing AndAlso conn.State = ConnectionState.Open Then conn.Close()
             CreateLog(ex.Message, "DBTransactionMySQL", "ExcecuteNonQuery")
             Succ = False
         End Try
@@ -672,6 +672,7 @@ Public Class DBTransactionMySQL
                     challandeposit = ExecuteNonQueryWithParameters(sqlText, UtilParams, FYear, DatabaseName)
                 End If
             End If
+            Succ = challandeposit
 
         Catch ex As Exception
             Dim Msg As String = ex.Message
@@ -773,8 +774,11 @@ Public Class DBTransactionMySQL
         CreateLog(QryStr, MSG, method)
 
         cmd.Connection = conn
+        Dim tran As MySql.Data.MySqlClient.MySqlTransaction = Nothing
 
         Try
+            tran = conn.BeginTransaction()
+            cmd.Transaction = tran
             method = "Execution Start Query Count = " & AL.Count
             MSG = "DBTransactionMySQL"
             QryStr = "ExecuteNonQueryTDS_Transaction"
@@ -785,6 +789,7 @@ Public Class DBTransactionMySQL
 
                 cmd.ExecuteNonQuery()
             Next
+            tran.Commit()
             QryStr = "Execution Done"
             MSG = "DBTransactionMySQL"
             method = "ExecuteNonQueryTDS_Transaction"
@@ -797,6 +802,7 @@ Public Class DBTransactionMySQL
             MSG = "DBTransactionMySQL"
             QryStr = "ExecuteNonQueryTDS_Transaction"
             CreateLog(method, MSG, QryStr)
+            If tran IsNot Nothing AndAlso conn.State = ConnectionState.Open Then tran.Rollback()
             If conn.State = ConnectionState.Open Then conn.Close()
             Succ = False
         End Try
@@ -886,6 +892,7 @@ tag:    If conn.State = ConnectionState.Closed Then
         Me.GetInsertQuery(ExcludeColumn, objEntity, cmd, TableName)
         Try
             cmd.ExecuteNonQuery()
+            InsertQueryTDS = True
             If conn.State = ConnectionState.Open Then conn.Close()
         Catch ex As Exception
             Dim str As String = ex.Message
@@ -915,6 +922,7 @@ tag:    If conn.State = ConnectionState.Closed Then
 
         Try
             cmd.ExecuteNonQuery()
+            UpdateQueryTDS = True
             If conn.State = ConnectionState.Open Then conn.Close()
         Catch ex As Exception
             Dim str As String = ex.Message
@@ -1034,6 +1042,7 @@ tag:    If conn.State = ConnectionState.Closed Then
 
         Try
             cmd.ExecuteNonQuery()
+            UpdateQueryTDS_MultiColumn = True
             If conn.State = ConnectionState.Open Then conn.Close()
         Catch ex As Exception
             Dim msg As String
@@ -1244,6 +1253,7 @@ tag:    If conn.State = ConnectionState.Closed Then
         Me.GetInsertQuery(ExcludeColumnName, objEntity, cmd, TableName)
         Try
             cmd.ExecuteNonQuery()
+            InsertQueryTDSMain = True
             If conn.State = ConnectionState.Open Then conn.Close()
         Catch ex As Exception
             Dim str As String = ex.Message
@@ -1276,6 +1286,7 @@ tag:        If conn.State = ConnectionState.Closed Then
 
             Try
                 cmd.ExecuteNonQuery()
+                UpdateQueryTDSMain = True
                 If conn.State = ConnectionState.Open Then conn.Close()
             Catch ex As Exception
                 Dim str As String = ex.Message
@@ -1388,41 +1399,31 @@ tag:        If conn.State = ConnectionState.Closed Then
         Try
             While (True)
                 If Not (objEntity.CurrObjMySQLDataType = MySql.Data.MySqlClient.MySqlDbType.Blob And objEntity.CurrObjVal() Is Nothing) Then
-                    If objEntity.IsLastItem Then
+                    If CheckExcludeColumnName(objEntity.GetObjName(), ExcludeColumnName) = True Then
+                        If Not objEntity.MoveNext() Then
+                            Exit While
+                        Else
+                            Continue While
+                        End If
+                    End If
+                    If i = 0 Then
                         If objEntity.GetObjName().ToString() = "Dec" Then
-                            insertQuery.Append(" , Decc )")
-                            InsertQueryValues.Append(" , ?Decc )")
+                            insertQuery.Append(" , Decc")
+                            InsertQueryValues.Append(" , ?Decc ")
                         Else
-                            insertQuery.Append(" , " & objEntity.GetObjName() & " ) ")
-                            InsertQueryValues.Append(" , ?" & objEntity.GetObjName() & " ) ")
+                            insertQuery.Append("" & objEntity.GetObjName() & "")
+                            InsertQueryValues.Append("?" & objEntity.GetObjName() & "  ")
                         End If
+                        i = i + 1
                     Else
-                        If CheckExcludeColumnName(objEntity.GetObjName(), ExcludeColumnName) = True Then
-                            If Not objEntity.MoveNext() Then
-                                Exit While
-                            Else
-                                Continue While
-                            End If
-                        End If
-                        If i = 0 Then
-                            If objEntity.GetObjName().ToString() = "Dec" Then
-                                insertQuery.Append(" , Decc")
-                                InsertQueryValues.Append(" , ?Decc ")
-                            Else
-                                insertQuery.Append("" & objEntity.GetObjName() & "")
-                                InsertQueryValues.Append("?" & objEntity.GetObjName() & "  ")
-                            End If
-                            i = i + 1
+                        If objEntity.GetObjName().ToString() = "Dec" Then
+                            insertQuery.Append(" , Decc")
+                            InsertQueryValues.Append(" , ?Decc")
                         Else
-                            If objEntity.GetObjName().ToString() = "Dec" Then
-                                insertQuery.Append(" , Decc")
-                                InsertQueryValues.Append(" , ?Decc")
-                            Else
-                                insertQuery.Append(" , " & objEntity.GetObjName() & "")
-                                InsertQueryValues.Append(" , ?" & objEntity.GetObjName())
-                            End If
-
+                            insertQuery.Append(" , " & objEntity.GetObjName() & "")
+                            InsertQueryValues.Append(" , ?" & objEntity.GetObjName())
                         End If
+
                     End If
                     If objEntity.CurrObjMySQLDataType = MySql.Data.MySqlClient.MySqlDbType.VarChar Or _
                         objEntity.CurrObjMySQLDataType = MySql.Data.MySqlClient.MySqlDbType.VarChar Then
@@ -1455,7 +1456,8 @@ tag:        If conn.State = ConnectionState.Closed Then
                     Exit While
                 End If
             End While
-
+            insertQuery.Append(" ) ")
+            InsertQueryValues.Append(" ) ")
 
             cmd.CommandType = CommandType.Text
             cmd.CommandText = insertQuery.ToString & " " & InsertQueryValues.ToString
@@ -1639,7 +1641,7 @@ tag:        If conn.State = ConnectionState.Closed Then
             cmd = Nothing
         Catch ex As Exception
             If conn.State = ConnectionState.Open Then conn.Close()
-
+            CreateLog(ex.Message, "DBTransactionMySQL", "Get_ColumnSize_ExecuteScalar")
         End Try
         Return lIntColumnSize
     End Function
@@ -1713,12 +1715,15 @@ tag:        If conn.State = ConnectionState.Closed Then
             MSG = "DBTransactionMySQL"
             QryStr = "ExecuteNonQueryTDS_All"
             CreateLog(method, MSG, QryStr)
+            Dim AllDone As Boolean = True
             For i = 0 To AL.Count - 1
                 cmd.CommandText = AL(i)
                 cmd.CommandType = CommandType.Text
                 Try
                     cmd.ExecuteNonQuery()
                 Catch ex As Exception
+                    CreateLog("Exception = " & ex.Message & ",Query = " & cmd.CommandText, "DBTransactionMySQL", "ExecuteNonQueryTDS_All")
+                    AllDone = False
                 End Try
 
             Next
@@ -1727,7 +1732,7 @@ tag:        If conn.State = ConnectionState.Closed Then
             method = "ExecuteNonQueryTDS_All"
             CreateLog(QryStr, MSG, method)
             If conn.State = ConnectionState.Open Then conn.Close()
-            Succ = True
+            Succ = AllDone
         Catch ex As Exception
             If conn.State = ConnectionState.Open Then conn.Close()
             method = ex.Message
@@ -1757,16 +1762,20 @@ tag:        If conn.State = ConnectionState.Closed Then
                 If sqlComm.Connection.State = ConnectionState.Closed Then
                     sqlComm.Connection.Open()
                 End If
-                For Each ky As String In sqlText.Keys
-                    sqlQRY = sqlText(ky)
-                    sqlComm.CommandText = sqlQRY
-                    Dim lObjAdp As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter
-                    lObjAdp.SelectCommand = sqlComm
-                    lObjAdp.Fill(lObjDts, ky)
-                Next
-                If sqlComm.Connection.State = ConnectionState.Open Then
-                    sqlComm.Connection.Close()
-                End If
+                Try
+                    For Each ky As String In sqlText.Keys
+                        sqlQRY = sqlText(ky)
+                        sqlComm.CommandText = sqlQRY
+                        Dim lObjAdp As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter
+                        lObjAdp.SelectCommand = sqlComm
+                        lObjAdp.Fill(lObjDts, ky)
+                    Next
+                Finally
+                    If sqlComm.Connection.State = ConnectionState.Open Then
+                        sqlComm.Connection.Close()
+                    End If
+                    sqlComm.Connection.Dispose()
+                End Try
 
                 GetDataTDSAB = lObjDts
             ElseIf DALC_GlobalVar.ConnectionType = DALC_GlobalVar.conType.MySQL Then
@@ -1874,12 +1883,15 @@ tag:        If conn.State = ConnectionState.Closed Then
             MSG = "DBTransactionMySQL"
             QryStr = "ExecuteNonQueryTDS_MultipleNew"
             CreateLog(method, MSG, QryStr)
+            Dim AllDone As Boolean = True
             For i = 0 To AL.Count - 1
                 cmd.CommandText = AL(i)
                 cmd.CommandType = CommandType.Text
                 Try
                     cmd.ExecuteNonQuery()
                 Catch ex As Exception
+                    CreateLog("Exception = " & ex.Message & ",Query = " & cmd.CommandText, "DBTransactionMySQL", "ExecuteNonQueryTDS_MultipleNew")
+                    AllDone = False
                 End Try
 
             Next
@@ -1890,7 +1902,7 @@ tag:        If conn.State = ConnectionState.Closed Then
             If conn.State = ConnectionState.Open Then
                 conn.Close()
             End If
-            Succ = True
+            Succ = AllDone
         Catch ex As Exception
             If conn.State = ConnectionState.Open Then conn.Close()
             method = ex.Message
@@ -1996,6 +2008,7 @@ tag:        If conn.State = ConnectionState.Closed Then
                     cmd.CommandType = CommandType.Text
                     cmd.ExecuteScalar()
                 Catch ex As Exception
+                    CreateLog(ex.Message, "DBTransactionMySQL", "ExecuteNonQueryTDS_Multiple27Q")
                 End Try
 
             Next
