@@ -748,7 +748,7 @@ endLine:
                  , ByVal msgport As String, ByVal msgpwd As String, ByVal msgssl As String, ByVal cc As String) As String
         sendmessage = ""
         Try
-            Dim mail As New Net.Mail.MailMessage()
+            Using mail As New Net.Mail.MailMessage()
             Dim SmtpMail As New Net.Mail.SmtpClient(msgsmtp)
             mail.From = New Net.Mail.MailAddress(msgfrom)
             mail.To.Add(msgto)
@@ -785,6 +785,7 @@ endLine:
                 SmtpMail.EnableSsl = True
             End If
             SmtpMail.Send(mail)
+            End Using
             sendmessage = "Success"
         Catch ex As Exception
             Dim innerexceptionmsg As String = ""
