@@ -252,6 +252,7 @@ Partial Public Class DBTransaction
 
             sQuery = "insert into form10e_surcharge(fyear,rstart,rend,surrate,regime) values (1985,50000,-1,0,'');"
             DBT.InsertUpdateQueryTDS(sQuery, Global_FYear)
+            Return True
 
         Catch ex As Exception
             ' sQuery still holds the statement that was running when the exception was raised, so
@@ -347,6 +348,7 @@ Partial Public Class DBTransaction
         ' 2013 is the only year whose range starts at 200000 rather than 250000.
         sQuery = "insert into form10e_rebate87(fyear,rstart,rend,rvalue,regime)values (2013,200000,500000,2000,'')"
         DBT.InsertUpdateQueryTDS(sQuery, Global_FYear)
+        Return True
 
     End Function
 
