@@ -2143,6 +2143,7 @@ Partial Public Class DBTransaction
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
             Sqlstr = "insert into form10e_incometax(fyear,rstart,rend,rate,astatus,regime)values(1985,100000,-1,50,'ss','')"
             VarLoanConn.InsertUpdateQueryTDS(Sqlstr, Global_Class.Global_FYear)
+            Return True
 
         Catch ex As System.Exception
             ' Sqlstr holds the statement that was running when the exception was raised, because
