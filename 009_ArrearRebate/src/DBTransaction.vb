@@ -72,6 +72,8 @@ Partial Public Class DBTransaction
                 Return True
             End If
         Catch ex As Exception
+            CreateLog("Exception = " & ex.Message, "DBTransaction", "InsertUpdateQueryTDS")
+            CreateLog("QueryString = " & QueryString, "DBTransaction", "InsertUpdateQueryTDS")
             Return False
         End Try
     End Function
@@ -538,6 +540,7 @@ Partial Public Class DBTransaction
 
             QueryString = "insert into form10e_education(fyear,edurate,regime) values (2004,2,'');"
             dbcls.InsertUpdateQueryTDS(QueryString, Global_FYear)
+            Return True
 
 
         Catch ex As Exception
