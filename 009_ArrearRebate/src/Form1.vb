@@ -68,7 +68,9 @@ Public Class Form1
 
                     Global_ServerName = CommandD(6)
 
-                    Global_PortNo = Val(CommandD(7))
+                    If CommandD.Length > 7 Then
+                        Global_PortNo = Val(CommandD(7))
+                    End If
 
                 End If
 
