@@ -320,6 +320,7 @@ Module Mdl_Form10E_Printing
                 System.IO.File.Copy(Application.StartupPath + "\Reports\10E\Form10E_Main" + ext, newFile, True)
                 MainTree.LoadRtfFile(newFile)
             Catch ex As Exception
+                Throw
             End Try
             For Each cnd As Net.Sgoliver.NRtfTree.Core.RtfTreeNode In MainTree.RootNode.SelectNodes("bkmkstart")
                 Try
@@ -353,6 +354,7 @@ Module Mdl_Form10E_Printing
                 System.IO.File.Copy(Application.StartupPath + "\Reports\10E\Form10E_Annexure1" + ext, newFile, True)
                 MainTree.LoadRtfFile(newFile)
             Catch ex As Exception
+                Throw
             End Try
             For Each cnd As Net.Sgoliver.NRtfTree.Core.RtfTreeNode In MainTree.RootNode.SelectNodes("bkmkstart")
                 Try
@@ -381,6 +383,7 @@ Module Mdl_Form10E_Printing
                 System.IO.File.Copy(Application.StartupPath + "\Reports\10E\Form10E_Verification" + ext, newFile, True)
                 MainTree.LoadRtfFile(newFile)
             Catch ex As Exception
+                Throw
             End Try
             For Each cnd As Net.Sgoliver.NRtfTree.Core.RtfTreeNode In MainTree.RootNode.SelectNodes("bkmkstart")
                 Try
@@ -412,6 +415,7 @@ Module Mdl_Form10E_Printing
                 System.IO.File.Copy(Application.StartupPath + "\Reports\10E\Form10E_Annexure2" + ext, newFile, True)
                 MainTree.LoadRtfFile(newFile)
             Catch ex As Exception
+                Throw
             End Try
             For Each cnd As Net.Sgoliver.NRtfTree.Core.RtfTreeNode In MainTree.RootNode.SelectNodes("bkmkstart")
                 Try
@@ -437,13 +441,13 @@ Module Mdl_Form10E_Printing
                 System.IO.File.Copy(Application.StartupPath + "\Reports\10E\Form10E_TableA" + ext, newFile, True)
                 MainTree.LoadRtfFile(newFile)
             Catch ex As Exception
+                Throw
 
             End Try
             ' The template already holds one row, so Rows.Count - 1 extra copies give one table
             ' row per GridData row. If the prior-year query returned no rows, GridData was never
-            ' added, this line throws, and the outer handler shows the generic error instead of a
-            ' report.
-            AddRows("1", MainTree, dsPrint.Tables("GridData").Rows.Count - 1)
+            ' added, so no rows are copied and the template row stays unfilled.
+            If dsPrint.Tables.Contains("GridData") Then AddRows("1", MainTree, dsPrint.Tables("GridData").Rows.Count - 1)
             Dim bkHash As New Hashtable
             For Each cnd As Net.Sgoliver.NRtfTree.Core.RtfTreeNode In MainTree.RootNode.SelectNodes("bkmkstart")
                 Try
