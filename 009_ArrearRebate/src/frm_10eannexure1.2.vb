@@ -84,7 +84,7 @@ Partial Public Class frm_10eannexure1
                 Global_Class.Glb_TaxableIncome = Val(aar(5))
                 If aar.Length > 6 Then
                     Global_Class.Global_ServerName = aar(6)
-                    Global_Class.Global_PortNo = Val(aar(7))
+                    If aar.Length > 7 Then Global_Class.Global_PortNo = Val(aar(7))
                 End If
                 File.AppendAllText(Application.StartupPath & "\\LogTDSGold.log", "Loaded Global variable")
                 Dim objDBTransaction As New DBTransaction
