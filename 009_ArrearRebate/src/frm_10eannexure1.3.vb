@@ -61,6 +61,11 @@ Partial Public Class frm_10eannexure1
                         End If
                     End If
                 End If
+            Else
+                Global_Class.Global_Assessee_Citizen = ""
+                Global_Class.Global_Assessee_Gender = ""
+                Global_Class.Global_Assessee_DOB = ""
+                MessageBox.Show("Employee not found.", "Form 10E", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         Else
             MessageBox.Show("Employee not found.", "Form 10E", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -169,6 +174,7 @@ Partial Public Class frm_10eannexure1
         Dim FNYEAR As Double = 0
         ' Only the first four characters are parsed as the year. A null or shorter value leaves
         ' FNYEAR at 0, which matches no slab rows, so the tax comes out as 0.
+        If FYEAR Is Nothing Then FYEAR = ""
         If FYEAR IsNot Nothing AndAlso FYEAR.Length > 3 Then
             FNYEAR = Convert.ToDouble(Strings.Left(FYEAR, 4))
         End If
