@@ -56,7 +56,7 @@ Partial Public Class Import_Single_user
     End Sub
 
     Private Function ImportFromSingleuser3()
-        Dim strSQl As String
+        Dim strSQl As String = ""
         Dim strsqlRow As String
 
         Dim tblName As String
@@ -75,6 +75,7 @@ Partial Public Class Import_Single_user
             End If
 
 
+            If File.Exists(Glb_TDSPath) Then Glb_TDSPath = Path.GetDirectoryName(Glb_TDSPath)
             If File.Exists(Glb_TDSPath & "\TDSMain.mdb") = True Then
                 ' If the connection fails, the import stops here without a message.
                 If Connect(Glb_TDSPath & "\TDSMain.mdb") = True Then
@@ -101,6 +102,7 @@ Partial Public Class Import_Single_user
                     Dim Strsql3 As String
                     Dim outstr As String = ""
                     Dim compExists As Boolean = False
+                    Dim allSucceeded As Boolean = True
                     ds_Company = GetDataset("Select  * From mstCompany order by ID")
                     ' Holds only companies not marked deleted from the oldest year in range
                     ' onward. The duplicate check below uses it.
@@ -116,6 +118,7 @@ Partial Public Class Import_Single_user
 
                     PBYear.Minimum = 0
                     PBYear.Maximum = 6
+                    PBYear.Value = 0
 
                     Dim directoryDeleted As Boolean = False
                     Dim strstrContains As String
@@ -161,8 +164,8 @@ Partial Public Class Import_Single_user
 
                                         lblCompany.Text = ""
                                         lblCompany.Visible = True
-                                        lblCompany.Text = "Company Name - " & drCompImport.Item("DisplayName").trim
-                                        DataBaseCompName = NullCheckString(drCompImport.Item("DisplayName").trim)
+                                        lblCompany.Text = "Company Name - " & NullCheckString(drCompImport.Item("DisplayName")).Trim
+                                        DataBaseCompName = NullCheckString(drCompImport.Item("DisplayName")).Trim
                                         PBCompany.Visible = True
                                         PBCompany.Enabled = True
                                         PBCompany.Value = PBCompany.Value + 1
@@ -170,7 +173,7 @@ Partial Public Class Import_Single_user
                                         ' holds for this year with the same DisplayName and TANNo,
                                         ' so a second run does not import it again. Quotes are
                                         ' doubled to fit DataTable.Select filter syntax.
-                                        If ds_Importcomp.Tables(0).Select("DisplayName ='" & drCompImport.Item("DisplayName").trim.Replace("'", "''") & "' and FinancialYear = " & k & " and TANNo ='" & drCompImport.Item("TANNo").trim.Replace("'", "''") & "'").Length = 0 Then
+                                        If ds_Importcomp.Tables(0).Select("DisplayName ='" & NullCheckString(drCompImport.Item("DisplayName")).Trim.Replace("'", "''") & "' and FinancialYear = " & k & " and TANNo ='" & NullCheckString(drCompImport.Item("TANNo")).Trim.Replace("'", "''") & "'").Length = 0 Then
                                             issuceed = ConnectTDScomp(Glb_TDSPath & "\" & starttimeYear & "\Comp" & Val(drCompImport.Item("OrgCode")) & ".mdb")
                                             ' The "TABLE" restriction limits the list to user
                                             ' tables, leaving out system tables and views.
@@ -208,15 +211,16 @@ Partial Public Class Import_Single_user
 
 
                                                             If drTable.Item("TABLE_NAME").trim.ToString.ToLower = "sectiondetail".ToLower Then
+                                                                Strsql2 = ""
+                                                                Strsql3 = ""
                                                                 For Each dr_Singleuser As DataRow In ds_SingleuserTable.Tables(0).Rows
-                                                                    Strsql2 = ""
                                                                     strsqlRow = ""
-                                                                    Strsql3 = ""
 
                                                                     ' In sectiondetail, rows whose PartyId is zero,
                                                                     ' negative or not numeric are not copied.
                                                                     If Val(NullCheckString(dr_Singleuser.Item("PartyId"))) > 0 Then
 
+                                                                        Strsql3 = ""
                                                                         Strsql2 = "Insert into " & drTable.Item("TABLE_NAME") & "("
 
                                                                         For i = 0 To ds_SingleuserTable.Tables(0).Columns.Count - 1
@@ -279,7 +283,7 @@ Partial Public Class Import_Single_user
                                                                 ' Collects one statement per table. The whole list
                                                                 ' runs together once every table of this company has
                                                                 ' been read.
-                                                                arrCompDefault.Add(Strsql2)
+                                                                If Strsql2.Length > 0 Then arrCompDefault.Add(Strsql2)
                                                                 strSQl = ""
                                                             Else
                                                                 For Each dr_Singleuser As DataRow In ds_SingleuserTable.Tables(0).Rows
@@ -345,6 +349,7 @@ Partial Public Class Import_Single_user
                                                 ' Runs only if at least one non-excluded table had
                                                 ' rows, and only once per company per year.
                                                 issuceed = ExecuteNonQueryTDS_MultipleNew(arrCompDefault, k, NewDataBaseComp)
+                                                If Not issuceed Then allSucceeded = False
                                                 arrCompDefault.Clear()
                                             End If
                                         End If
@@ -369,7 +374,11 @@ Partial Public Class Import_Single_user
                         PBYear.Minimum = 0
                         PBYear.Value = 0
 
-                        MsgBox("Database Import Successfully")
+                        If allSucceeded Then
+                            MsgBox("Database Import Successfully")
+                        Else
+                            MsgBox("Database Import not completed for some companies", MsgBoxStyle.Critical, "Web-e-TDS")
+                        End If
                     End If
 
 
@@ -384,6 +393,7 @@ Partial Public Class Import_Single_user
             ' Any error stops the remaining tables, companies and years. The log records the
             ' company and table being handled when it happened.
             CreateLog(ex.Message(), Me.Name, "ImportFromSingleuser :" & DataBaseCompName & " - " & tblName)
+            MsgBox("Database Import not completed" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Web-e-TDS")
             Exit Function
 
         End Try
