@@ -23,6 +23,7 @@ Partial Public Class Import_Single_user
 
 
             CreateLog("result = " & Result, Me.Name, "CheckMySqlPathDrive")
+            CheckMySqlPathDrive = Result
         Catch ex As Exception
             CreateLog("Exception = " & ex.Message, Me.Name, "CheckMySqlPathDrive")
             CheckMySqlPathDrive = False
