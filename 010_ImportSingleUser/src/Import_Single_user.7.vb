@@ -83,6 +83,7 @@ Partial Public Class Import_Single_user
                     lbl_Table.Visible = True
                     PBYear.Minimum = 0
                     PBYear.Maximum = 6
+                    PBYear.Value = 0
                     If ltv_Company.Items.Count > 0 Then
                         PBCompany.Visible = True
                         PBCompany.Enabled = True
@@ -124,7 +125,7 @@ Partial Public Class Import_Single_user
                                     Tanno = ltv_Company.Items(i).SubItems(3).Text
                                     Panno = ltv_Company.Items(i).SubItems(4).Text
                                     DR_CompanyData = DS_Singleuser.Tables(0).Select("ID = " & cid)
-                                    If Not System.IO.File.Exists(Glb_TDSPath & "\" & FromYear & " \Comp" & Val(cid).ToString & ".mdb") Then
+                                    If Not System.IO.File.Exists(Glb_TDSPath & "\" & FromYear & "\Comp" & Val(cid).ToString & ".mdb") Then
                                         Continue For
                                     End If
                                     lblCompany.Text = ""
@@ -218,7 +219,7 @@ Partial Public Class Import_Single_user
                                                             End If
 
                                                             StrInsert = StrInsert & strJoinColumn & TmpCSVCreatequery
-                                                            AL_SingleData.Add(StrInsert)
+                                                            If TmpCSVCreatequery.Length > 0 Then AL_SingleData.Add(StrInsert)
                                                             TmpCSVCreatequery = ""
                                                             If AL_SingleData.Count > 0 Then
                                                                 issuceed = ExecuteNonQueryTDS_MultipleNew(AL_SingleData, CurrentYear, NewDataBaseComp)
@@ -240,7 +241,7 @@ Partial Public Class Import_Single_user
                                                             If strIndividual.Length > 0 Then
                                                                 strIndividual = Microsoft.VisualBasic.Left(strIndividual, Len(strIndividual.Trim) - 1)
                                                             End If
-                                                            issuceed = ExecuteNonQuery("UPDATE individual SET chkState =-1 WHERE ID IN (" & strIndividual & ")", CurrentYear, NewDataBaseComp)
+                                                            If strIndividual.Length > 0 Then issuceed = ExecuteNonQuery("UPDATE individual SET chkState =-1 WHERE ID IN (" & strIndividual & ")", CurrentYear, NewDataBaseComp)
 
                                                         Else
 
@@ -286,7 +287,8 @@ Partial Public Class Import_Single_user
                                                                         Next
 
                                                                     Catch ex As Exception
-
+                                                                        CreateLog(ex.Message, Me.Name, "ImportFromSingleuser :" & strCompname & " - " & strTable & " , TDSComp : " & NewDataBaseComp)
+                                                                        Continue For
                                                                     End Try
 
 
@@ -298,7 +300,7 @@ Partial Public Class Import_Single_user
                                                                 Next
                                                             Else
 
-                                                                Dim NewCSVfilepath As String = Application.StartupPath & "\" & "TmpCSVData.csv"
+                                                                Dim NewCSVfilepath As String = Glb_TDSPath & "\" & "TmpCSVData.csv"
                                                                 If System.IO.File.Exists(Glb_TDSPath & "\" & "TmpCSVData.csv") Then
                                                                     System.IO.File.Delete(NewCSVfilepath)
                                                                 End If
@@ -416,7 +418,7 @@ Partial Public Class Import_Single_user
                                                             End If
 
                                                             StrInsert = StrInsert & strJoinColumn & TmpCSVCreatequery
-                                                            AL_SingleData.Add(StrInsert)
+                                                            If TmpCSVCreatequery.Length > 0 Then AL_SingleData.Add(StrInsert)
                                                             TmpCSVCreatequery = ""
                                                             If AL_SingleData.Count > 0 Then
                                                                 issuceed = ExecuteNonQueryTDS_MultipleNew(AL_SingleData, CurrentYear, NewDataBaseComp)
@@ -436,7 +438,7 @@ Partial Public Class Import_Single_user
                                                             If strIndividual.Length > 0 Then
                                                                 strIndividual = Microsoft.VisualBasic.Left(strIndividual, Len(strIndividual.Trim) - 1)
                                                             End If
-                                                            issuceed = ExecuteNonQuery("UPDATE individual SET chkState =-1 WHERE ID IN (" & strIndividual & ")", CurrentYear, NewDataBaseComp)
+                                                            If strIndividual.Length > 0 Then issuceed = ExecuteNonQuery("UPDATE individual SET chkState =-1 WHERE ID IN (" & strIndividual & ")", CurrentYear, NewDataBaseComp)
                                                         Else
                                                             If DS_Slave.Tables(0).Rows.Count < 4000 Then
                                                                 For Each DR_Single As DataRow In DS_Slave.Tables(0).Rows
@@ -490,12 +492,12 @@ Partial Public Class Import_Single_user
                                                                 End If
                                                             Else
 
-                                                                Dim NewCSVfilepath As String = Application.StartupPath & "\" & "TmpCSVData.csv"
+                                                                Dim NewCSVfilepath As String = Glb_TDSPath & "\" & "TmpCSVData.csv"
                                                                 If System.IO.File.Exists(Glb_TDSPath & "\" & "TmpCSVData.csv") Then
                                                                     System.IO.File.Delete(NewCSVfilepath)
                                                                 End If
 
-                                                                CreateDataCSVfile(DS_Slave, row("TABLE_NAME"), NewDataBaseComp, yr)
+                                                                CreateDataCSVfile(DS_Slave, row("TABLE_NAME"), NewDataBaseComp, CurrentYear)
 
 
                                                                 If System.IO.File.Exists(Glb_TDSPath & "\" & "TmpCSVData.csv") Then
@@ -509,7 +511,7 @@ Partial Public Class Import_Single_user
                                                     End If
                                                 End If
                                             Next
-                                            If cnt_comp < DS_Company.Tables(0).Rows.Count Then
+                                            If DS_Company.Tables.Count > 0 AndAlso cnt_comp < DS_Company.Tables(0).Rows.Count Then
                                                 Exit For
                                             End If
                                         End If
@@ -534,7 +536,7 @@ Partial Public Class Import_Single_user
                         MsgBox("Database Import Successfully")
                         If Glb_ErrorList.Trim() <> "" Then
                             Dim str As New System.Text.StringBuilder
-                            If str.Length > 0 Then
+                            If Glb_ErrorList.Length > 0 Then
                                 Dim objWriter As New System.IO.StreamWriter(Glb_TDSPath & "\" & "LogImportErrorList.log", False)
                                 objWriter.Write(Glb_ErrorList)
                                 objWriter.Close()
@@ -552,6 +554,7 @@ Partial Public Class Import_Single_user
             End If
         Catch ex As Exception
             CreateLog(ex.Message, Me.Name, "ImportFromSingleuser :" & strCompname & " - " & strTable & intTable & " , TDSComp : " & NewDataBaseComp)
+            MsgBox("Database Import not completed" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Web-e-TDS")
         End Try
 
     End Function
