@@ -15,6 +15,7 @@ Partial Public Class Import_Single_user
                 Exit Function
             End If
 
+            If File.Exists(Glb_TDSPath) Then Glb_TDSPath = Path.GetDirectoryName(Glb_TDSPath)
             If File.Exists(Glb_TDSPath & "\TDSMain.mdb") = True Then
                 If Connect(Glb_TDSPath & "\TDSMain.mdb") Then
                     Dim dsMainMultiUser As New DataSet
@@ -62,15 +63,15 @@ Partial Public Class Import_Single_user
                                     If File.Exists(Glb_TDSPath & "\" & YearRange & "\" & "Comp" & Val((rowCompany("OrgCode"))).ToString & ".mdb") Then
                                         lblCompany.Text = ""
                                         lblCompany.Visible = True
-                                        lblCompany.Text = "Company Name - " & rowCompany("DisplayName").trim
-                                        companyName = NullCheckString(rowCompany("DisplayName").trim)
+                                        lblCompany.Text = "Company Name - " & NullCheckString(rowCompany("DisplayName")).Trim
+                                        companyName = NullCheckString(rowCompany("DisplayName")).Trim
                                         If companyName.ToUpper = "EXAMPLE HOLDINGS LTD" Then
                                             lblCompany.Visible = True
                                         End If
                                         PBCompany.Visible = True
                                         PBCompany.Enabled = True
                                         PBCompany.Value = PBCompany.Value + 1
-                                        If dsMainSingleUser.Tables(0).Select("DisplayName ='" & rowCompany("DisplayName").trim.Replace("'", "''") & "' and FinancialYear = " & y & " and TANNo ='" & rowCompany("TANNo").trim & "'").Length = 0 Then
+                                        If dsMainSingleUser.Tables(0).Select("DisplayName ='" & NullCheckString(rowCompany("DisplayName")).Trim.Replace("'", "''") & "' and FinancialYear = " & y & " and TANNo ='" & NullCheckString(rowCompany("TANNo")).Trim & "'").Length = 0 Then
                                             issuceed = ConnectTDScomp(Glb_TDSPath & "\" & YearRange & "\" & "Comp" & Val((rowCompany("OrgCode"))) & ".mdb")
                                             dtSchemaTableSingle = pvt_connComp.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables,
                                                 New Object() {Nothing, Nothing, Nothing, "TABLE"})
@@ -112,7 +113,7 @@ Partial Public Class Import_Single_user
                                                                         ElseIf dsForDispalyname.Tables(0).Columns(i).DataType.Name.ToString.ToLower = "datetime" Then
                                                                             InsertValueSQL = InsertValueSQL & StrDateFormtQuery(NullCheckString(row1(i))) & " , "
                                                                         Else
-                                                                            InsertValueSQL = InsertValueSQL & datatype & NullCheckString(row1(i)) & datatype & " , "
+                                                                            InsertValueSQL = InsertValueSQL & datatype & NullCheckString(row1(i)).Replace("'", "''") & datatype & " , "
                                                                         End If
                                                                     Next
 
@@ -142,7 +143,7 @@ Partial Public Class Import_Single_user
                                                                     ElseIf dsForDispalyname.Tables(0).Columns(i).DataType.Name.ToString.ToLower = "datetime" Then
                                                                         InsertValueSQL = InsertValueSQL & StrDateFormtQuery(NullCheckString(row1(i))) & " , "
                                                                     Else
-                                                                        InsertValueSQL = InsertValueSQL & datatype & NullCheckString(row1(i)) & datatype & " , "
+                                                                        InsertValueSQL = InsertValueSQL & datatype & NullCheckString(row1(i)).Replace("'", "''") & datatype & " , "
                                                                     End If
                                                                 Next
                                                                 If FieldSplit.Length > 0 Then
@@ -185,6 +186,7 @@ Partial Public Class Import_Single_user
         Catch ex As Exception
             CreateLog(ex.Message, Me.Name,
                                "ImportFromSingleuser :" & companyName & " - " & TableName)
+            MsgBox("Database Import failed : " & ex.Message)
         End Try
     End Function
 
@@ -320,7 +322,7 @@ Partial Public Class Import_Single_user
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
