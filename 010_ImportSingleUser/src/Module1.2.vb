@@ -33,7 +33,7 @@ Partial Module Module1
                     ' All checks in this pass read the snapshot taken before any queued statement
                     ' runs. A row queued for insert here is not visible to later checks in the
                     ' same pass.
-                    drTemp = dsTemp.Tables.Item("sectiondetail").Select("Description='Rent on Machinery' and TaxRate=2 and form = 26 and (PartyId = 0 or PartyId is Null)")
+                    drTemp = dsTemp.Tables.Item("sectiondetail").Select("((Description='Rent on Machinery' and TaxRate=2 and form = 26) or (TaxSection = '194I' and Description='Rent on Machinery(After 31/05/2007)') or (Description='Rent to Machinary' and TaxRate=2)) and (PartyId = 0 or PartyId is Null)")
                     If drTemp.Length = 0 Then
                         ' Both modes insert PartyId 0 here, unlike the later inserts, which use
                         ' NULL outside MULTIUSER.
@@ -268,7 +268,7 @@ Partial Module Module1
             End If
 
 
-            If Fyear >= 2016 Then
+            If Fyear >= 2016 AndAlso Fyear < 2020 Then
                 drTemp = dsTemp.Tables.Item("sectiondetail").Select("Description='Payment in respect of Life Insurance Policy'")
                 If drTemp.Length > 0 Then
                     strSql = "Update sectiondetail set TaxRate=1 where Description='Payment in respect of Life Insurance Policy'"
@@ -289,7 +289,7 @@ Partial Module Module1
                 issuceed = ExecuteNonQueryTDS_MultipleNew(alParameters, Fyear, DatabaseComp)
             End If
         Catch ex As Exception
-
+            CreateLog("Exception= " & ex.Message, "Module1", "updatesectiondetail2010New")
         End Try
         ' Re-read after the first batch, so renames and inserts made there are seen here.
         Try
