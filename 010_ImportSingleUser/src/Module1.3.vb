@@ -74,9 +74,9 @@ Partial Module Module1
                             End If
                             AL.Add(strQuery)
                         End If
-                        ' Applies to default rows only. The call-centre 194J row is excluded so it
-                        ' keeps the 2% rate it is inserted with below.
-                        strQuery = "Update sectiondetail set TaxRate=10 where (TaxSection = '194H' or TaxSection = '194J') and form = 26 and Description <> 'Business of operation of call centre'  and (PartyId is null  or partyid=0)"
+                        ' Applies to default rows only. The call-centre and technical-services 194J
+                        ' rows are excluded so they keep the 2% rate they are inserted with below.
+                        strQuery = "Update sectiondetail set TaxRate=10 where (TaxSection = '194H' or TaxSection = '194J') and form = 26 and Description <> 'Business of operation of call centre' and Description <> 'Fees for Technical Services(not being a Professional Service)' and Description <> 'Fees for Technical Services(not being a Professional Service)/Business of operation of call centre'  and (PartyId is null  or partyid=0)"
                         AL.Add(strQuery)
                         ' Party-specific 194H/194J rows get surcharge 0 when the party's mstparty
                         ' status is one of '0', '2', '4' or '7'.
@@ -303,7 +303,7 @@ Partial Module Module1
                             If Glb_TDSType = "MULTIUSER" Then
                                 strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (i) and (ia) of sub-section (2) of section 194LC',5,27,0,0)"
                             Else
-                                strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (i) and (ia) of sub-section (2) of section 194LC',5,27,0,0)"
+                                strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (i) and (ia) of sub-section (2) of section 194LC',5,27,0,NULL)"
                             End If
                             AL.Add(strQuery)
                         End If
@@ -313,7 +313,7 @@ Partial Module Module1
                             If Glb_TDSType = "MULTIUSER" Then
                                 strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (ib) of sub-section (2) of section 194LC',4,27,0,0)"
                             Else
-                                strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (ib) of sub-section (2) of section 194LC',4,27,0,0)"
+                                strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (ib) of sub-section (2) of section 194LC',4,27,0,NULL)"
                             End If
                             AL.Add(strQuery)
                         End If
@@ -323,7 +323,7 @@ Partial Module Module1
                             If Glb_TDSType = "MULTIUSER" Then
                                 strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (ic) of sub-section (2) of section 194LC',9,27,0,0)"
                             Else
-                                strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (ic) of sub-section (2) of section 194LC',9,27,0,0)"
+                                strQuery = "insert into sectiondetail(TaxSection,Description,TaxRate,form,Surcharge,PartyId) values('194LC','Income under clause (ic) of sub-section (2) of section 194LC',9,27,0,NULL)"
                             End If
                             AL.Add(strQuery)
                         End If
@@ -538,10 +538,10 @@ Partial Module Module1
                         End If
                     End If
 
-                    ' The rename applies to every 194H row, default or party, but only when no
+                    ' The rename applies to every 194H row, default or party, but only when a
                     ' default row still reads 'Commission ( After 31/05/2002 )'.
                     dsRows = ds.Tables("sectiondetail").Select("Description ='Commission ( After 31/05/2002 )'")
-                    If dsRows.Length = 0 Then
+                    If dsRows.Length > 0 Then
                         strQuery = "Update sectiondetail set Description ='Commission' where TaxSection ='194H'"
                         AL.Add(strQuery)
                     End If
@@ -668,14 +668,14 @@ Partial Module Module1
                             AL.Add(strQuery)
                         End If
                     Else
-                        ' Touches only rows whose PartyId is NULL.
-                        AL.Add("update sectiondetail set Taxrate = 1 where Description = 'Scrap' and PartyId is NULL")
+                        ' Touches only rows whose PartyId is NULL or 0.
+                        AL.Add("update sectiondetail set Taxrate = 1 where Description = 'Scrap' and (PartyId is NULL or PartyId = 0)")
                     End If
 
                     If Fyear >= 2020 Then
-                        ' Looked up by exact description, so a row already renamed by the update
-                        ' below does not count as present.
-                        dsRows = ds.Tables("sectiondetail").Select("TaxSection = '206C' and (PartyId = 0 or PartyId is Null) and Description='Payment for Overseas Tour Package'")
+                        ' Looked up by exact description, old or renamed, so a row already renamed
+                        ' by the update below still counts as present.
+                        dsRows = ds.Tables("sectiondetail").Select("TaxSection = '206C' and (PartyId = 0 or PartyId is Null) and Description in ('Payment for Overseas Tour Package','Foreign Remittance under LRS for Overseas Tour package')")
                         If dsRows.Length = 0 Then
                             strQuery = "Insert into SectionDetail (TaxSection,Description,TaxRate,Surcharge,form,PartyId ) "
                             If Glb_TDSType = "MULTIUSER" Then
