@@ -250,10 +250,10 @@ Partial Module Module1
                 ' DOL, so both are added again on every run.
                 commandlist.Add("alter table CompReport add column DOJ double,add column DOL double")
 
-                commandlist.Add("alter table LetterAddressDetail alter column Name varchar(70)")
-                commandlist.Add("alter table LetterAddressDetail alter column Add1 varchar(70)")
-                commandlist.Add("alter table LetterAddressDetail alter column Add2 varchar(70)")
-                commandlist.Add("alter table LetterAddressDetail alter column city varchar(70)")
+                commandlist.Add("alter table LetterAddressDetail modify column Name varchar(70)")
+                commandlist.Add("alter table LetterAddressDetail modify column Add1 varchar(70)")
+                commandlist.Add("alter table LetterAddressDetail modify column Add2 varchar(70)")
+                commandlist.Add("alter table LetterAddressDetail modify column city varchar(70)")
                 commandlist.Add("Alter Table mstParty add column SurCessApply varchar(1)")
 
                 ' Existing accomodation rows get Population 0 from the default.
