@@ -309,8 +309,10 @@ Partial Module Module1
                 sqlstring = "insert into SectionRate(TaxSection,Description,TaxRate,form,Surcharge,PartyId,FromDate ,ToDate ) values('206C','Services (TDS not deducted) for which cash received exceeds 2 lacs',1,28,0,NULL," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
             End If
-            sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Payment for Overseas Tour Package',5,0,28," & fd & "," & td & ")"
-            mycmd.Add(sqlstring)
+            If FYear >= 2023 Then
+                sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Payment for Overseas Tour Package',5,0,28," & fd & "," & td & ")"
+                mycmd.Add(sqlstring)
+            End If
             sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Foreign Remittance under LRS for education through Loan from FI',0.5,0,28," & fd & "," & td & ")"
             mycmd.Add(sqlstring)
             ' From 2023 the LRS and 194LC rows get their own validity periods instead of the
@@ -320,12 +322,10 @@ Partial Module Module1
                     fd = "20230401"
                     td = "20240331"
                 Else
-                    ' CDate reads these strings with the current culture, so they give the
-                    ' intended day-first dates only on a day-first system. Elsewhere "31/03/2024"
-                    ' fails to convert, the exception is logged below, and no row is inserted,
-                    ' because the batch runs only at the end.
-                    fd = StrDateFormtQuery(CDate("01/04/2023"))
-                    td = StrDateFormtQuery(CDate("31/03/2024"))
+                    ' These dates are built from year, month and day, so the current culture
+                    ' does not affect them.
+                    fd = StrDateFormtQuery(New Date(2023, 4, 1))
+                    td = StrDateFormtQuery(New Date(2024, 3, 31))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Foreign Remittance under LRS for Medical treatment/ other education',5,0,28," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
@@ -337,8 +337,8 @@ Partial Module Module1
                     fd = "20231001"
                     td = "20240331"
                 Else
-                    fd = StrDateFormtQuery(CDate("01/10/2023"))
-                    td = StrDateFormtQuery(CDate("31/03/2024"))
+                    fd = StrDateFormtQuery(New Date(2023, 10, 1))
+                    td = StrDateFormtQuery(New Date(2024, 3, 31))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Foreign Remittance under LRS in other cases',20,0,28," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
@@ -350,8 +350,8 @@ Partial Module Module1
                     fd = "20230701"
                     td = "20240331"
                 Else
-                    fd = StrDateFormtQuery(CDate("01/07/2023"))
-                    td = StrDateFormtQuery(CDate("31/03/2024"))
+                    fd = StrDateFormtQuery(New Date(2023, 7, 1))
+                    td = StrDateFormtQuery(New Date(2024, 3, 31))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('194LC','Income under clause (i) and (ia) of sub-section (2) of section 194LC',5,0,27," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
@@ -362,8 +362,8 @@ Partial Module Module1
                     fd = "20230701"
                     td = "20240331"
                 Else
-                    fd = StrDateFormtQuery(CDate("01/07/2023"))
-                    td = StrDateFormtQuery(CDate("31/03/2024"))
+                    fd = StrDateFormtQuery(New Date(2023, 7, 1))
+                    td = StrDateFormtQuery(New Date(2024, 3, 31))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('194LC','Income under clause (ic) of sub-section (2) of section 194LC',9,0,27," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
@@ -373,8 +373,8 @@ Partial Module Module1
                     fd = "20230401"
                     td = "20230930"
                 Else
-                    fd = StrDateFormtQuery(CDate("01/04/2023"))
-                    td = StrDateFormtQuery(CDate("30/09/2023"))
+                    fd = StrDateFormtQuery(New Date(2023, 4, 1))
+                    td = StrDateFormtQuery(New Date(2023, 9, 30))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Foreign Remittance under LRS in other cases',5,0,28," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
