@@ -115,13 +115,13 @@ Partial Module Module1
             SqlTextTable.Add("VIA80CCH", "select count(*) from individual where HeadName='          Deduction Under Section 80CCH' and ID = '205'")
             SqlTextTable.Add("EmployerToPFNPS", "select count(*) from individual where HeadName='                    Contribution by employer to PF/NPS in excess of 7.5 Lakh' and ID = '133' ")
             SqlTextTable.Add("InterestOnPFNPS", "select count(*) from individual where HeadName='                    Interest on PF/NPS Contributed by employer in excess of 7.5 Lakh' and ID = '134' ")
-            SqlTextTable.Add("Interestloan", "select count(*) from individual where HeadName='                   Interest on loan taken from Company' and ID = '135' ")
+            SqlTextTable.Add("Interestloan", "select count(*) from individual where HeadName='                    Interest on loan taken from Company' and ID = '135' ")
             'for changes in 24-25
             SqlTextTable.Add("SpecialAllowance", "select count(*) from individual where HeadName='                    Special Allowance' and ID = '150' ")
             SqlTextTable.Add("OverTime", "select count(*) from individual where HeadName='                    Over Time' and ID = '151' ")
-            SqlTextTable.Add("ProductionIncentive", "select count(*) from individual where HeadName='                   Production Incentive' and ID = '152' ")
-            SqlTextTable.Add("NoticePay", "select count(*) from individual where HeadName='                   Notice Pay' and ID = '153' ")
-            SqlTextTable.Add("Otherspecialallowances", "select count(*) from individual where HeadName='                   Other special allowances under section 10(14)' and ID = '154' ")
+            SqlTextTable.Add("ProductionIncentive", "select count(*) from individual where HeadName='                    Production Incentive' and ID = '152' ")
+            SqlTextTable.Add("NoticePay", "select count(*) from individual where HeadName='                    Notice Pay' and ID = '153' ")
+            SqlTextTable.Add("Otherspecialallowances", "select count(*) from individual where HeadName='                    Other special allowances under section 10(14)' and ID = '154' ")
 
             Dim Dt_Head As New DataSet
             ' If any query fails, GetDataSetALL logs the error and returns Nothing. The Tables
@@ -228,10 +228,13 @@ Partial Module Module1
         pvt_comm_mysql.CommandType = CommandType.Text
         pvt_comm_mysql.CommandText = sqlqry
         DA_mysql = New MySqlDataAdapter(pvt_comm_mysql)
-        DA_mysql.Fill(DS_Multiuser, TableName)
-        If pvt_connmysql.State = ConnectionState.Open Then
-            pvt_connmysql.Close()
-        End If
+        Try
+            DA_mysql.Fill(DS_Multiuser, TableName)
+        Finally
+            If pvt_connmysql.State = ConnectionState.Open Then
+                pvt_connmysql.Close()
+            End If
+        End Try
         pvt_comm_mysql = Nothing
 
         Return DS_Multiuser
@@ -453,7 +456,7 @@ Partial Module Module1
                 portno = myStreamReader.ReadLine()
                 myStreamReader.Close()
                 myStreamReader.Dispose()
-                If portno.Trim = "" Then
+                If portno Is Nothing OrElse portno.Trim = "" Then
                     portno = "3306"
                 End If
             Else
