@@ -34,7 +34,7 @@ Partial Module Module1
     Public Glb_TDSType As String = "MULTIUSER"
     Public Glb_ConStr As String
     Public Glb_IsMyISAM As Boolean = True
-    Public FYearFrom As Date = "01/04/2025"
+    Public FYearFrom As Date = New Date(2025, 4, 1)
     Public MyTheme = WebControlCS.ThemeType.Sphere
     Public GlobalMySqlDrivepath As String = " "
     ''' <summary>
