@@ -15,8 +15,9 @@ Public Class BLL_Accomodation
             Try
                 Dim XMLObj As New DALC.GetRemoteClassObject
                 Try
-                    Call XMLObj.DALC_InsertAccomodation(FYear, alist_Accomodation, DatabaseName)
+                    InsertAccomodation = XMLObj.DALC_InsertAccomodation(FYear, alist_Accomodation, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
@@ -31,14 +32,15 @@ Public Class BLL_Accomodation
                     Else ExitApplication()
                 End If
             Catch ex As Exception
+                Result = Windows.Forms.DialogResult.None
                 ShowMessageError(ex, "Get Data")
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function
 
     ''' <summary>
-    ''' Deletes by employee, head and year. Errors from the delete call itself go no further than
-    ''' its own Try.
+    ''' Deletes by employee, head and year. Errors from the delete call itself are passed on to
+    ''' the outer handlers.
     ''' </summary>
     Function DeleteAccomodation(ByVal EmployeeID As Integer, _
                               ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
@@ -46,8 +48,9 @@ Public Class BLL_Accomodation
             Try
                 Dim obj As New DALC.GetRemoteClassObject
                 Try
-                    Call obj.DALC_DeleteAccomodation(EmployeeID, HeadID, FYear, DatabaseName)
+                    DeleteAccomodation = obj.DALC_DeleteAccomodation(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
@@ -58,6 +61,7 @@ Public Class BLL_Accomodation
                     Else ExitApplication()
                 End If
             Catch ex As Exception
+                Result = Windows.Forms.DialogResult.None
                 ShowMessageError(ex, "Get Data")
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
