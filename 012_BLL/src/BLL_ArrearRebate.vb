@@ -8,18 +8,19 @@ Public Class BLL_ArrearRebate
     Inherits bll_UtilFunction
     ''' <summary>
     ''' Holds the last dialog answer for this instance. It decides whether each Do loop runs again
-    ''' and is only changed by the socket handlers.
+    ''' and is set by the socket handlers and cleared by the general error handlers.
     ''' </summary>
     Dim Result As DialogResult
     Function InsertArrearRebate(ByVal FYear As Integer, ByVal alist_ArrearRebate As ArrayList, ByVal DatabaseName As String) As Boolean
         Do
             Try
                 Dim XMLObj As New DALC.GetRemoteClassObject
-                ' Errors from the insert are caught here, so the loop exits after one attempt
-                ' whatever the outcome.
+                ' Errors from the insert are passed on to the handlers below, so the loop exits
+                ' here only after a successful attempt.
                 Try
-                    Call XMLObj.DALC_InsertArrearRebate(FYear, alist_ArrearRebate, DatabaseName)
+                    InsertArrearRebate = XMLObj.DALC_InsertArrearRebate(FYear, alist_ArrearRebate, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
@@ -35,6 +36,7 @@ Public Class BLL_ArrearRebate
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function
@@ -45,8 +47,9 @@ Public Class BLL_ArrearRebate
             Try
                 Dim obj As New DALC.GetRemoteClassObject
                 Try
-                    Call obj.DALC_DeleteArrearRebate(EmployeeID, HeadID, FYear, DatabaseName)
+                    DeleteArrearRebate = obj.DALC_DeleteArrearRebate(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
@@ -58,6 +61,7 @@ Public Class BLL_ArrearRebate
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function
@@ -78,9 +82,10 @@ Public Class BLL_ArrearRebate
                                                              AYearFrom, DatabaseName)
 
                 Catch ex As Exception
+                    Throw
                 End Try
-                ' resultout is an empty list until the call succeeds, so a failed call makes this
-                ' index throw and alist_ArrearRebate keeps its incoming value.
+                ' resultout is Nothing when the data layer drops its own error, so this index
+                ' throws and alist_ArrearRebate keeps its incoming value.
                 Try
                     alist_ArrearRebate = resultout(0)
                 Catch ex As Exception
@@ -95,6 +100,7 @@ Public Class BLL_ArrearRebate
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Sub
