@@ -11,6 +11,7 @@ Public Class BLL_CITAdddress
     ''' alist_CITAddress, and on failure the caller's list is left as passed in.
     ''' </summary>
     Sub getData(ByVal SqlQry As String, ByVal Fyear As Integer, ByRef alist_CITAddress As ArrayList, ByVal DatabaseName As String)
+        Result = Windows.Forms.DialogResult.None
         Do
             Try
                 Dim obj As New DALC.GetRemoteClassObject
@@ -18,6 +19,7 @@ Public Class BLL_CITAdddress
                 Try
                     resultout = obj.DALC_GetDataCITAddress(SqlQry, Fyear, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Try
                     alist_CITAddress = resultout(0)
@@ -38,16 +40,18 @@ Public Class BLL_CITAdddress
     End Sub
 
     ''' <summary>
-    ''' Returns the data layer's result. If that call throws, execution falls through and the
-    ''' function returns False.
+    ''' Returns the data layer's result. If that call throws, the error is reported (with a
+    ''' retry prompt on connection loss) and the function returns False.
     ''' </summary>
     Function Insert(ByVal Fyear As Integer, ByVal alist_CITAddress As ArrayList, ByVal DatabaseName As String) As Boolean
+        Result = Windows.Forms.DialogResult.None
         Do
             Try
                 Dim obj As New DALC.GetRemoteClassObject
                 Try
                     Return obj.DALC_InsertCITAddress(Fyear, alist_CITAddress, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
