@@ -13,14 +13,15 @@ Public Class BLL_ChilderenEducation
     ''' </summary>
     Dim Result As DialogResult
     Function InsertChilderenEducation(ByVal FYear As Integer, ByVal alist_ChilderenEducation As ArrayList, ByVal DatabaseName As String) As Boolean
+        Result = Windows.Forms.DialogResult.None
         Do
             Try
                 Dim XMLObj As New DALC.GetRemoteClassObject
-                ' Any error from the insert call stops here, and the loop then exits after this
-                ' one attempt.
+                ' Any error from the insert call is passed on to the handlers below.
                 Try
-                    Call XMLObj.DALC_InsertChilderenEducation(FYear, alist_ChilderenEducation, DatabaseName)
+                    InsertChilderenEducation = XMLObj.DALC_InsertChilderenEducation(FYear, alist_ChilderenEducation, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
@@ -42,12 +43,14 @@ Public Class BLL_ChilderenEducation
 
     Function DeleteChilderenEducation(ByVal EmployeeID As Integer, _
                               ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
+        Result = Windows.Forms.DialogResult.None
         Do
             Try
                 Dim obj As New DALC.GetRemoteClassObject
                 Try
-                    Call obj.DALC_DeleteChilderenEducation(EmployeeID, HeadID, FYear, DatabaseName)
+                    DeleteChilderenEducation = obj.DALC_DeleteChilderenEducation(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
@@ -70,6 +73,7 @@ Public Class BLL_ChilderenEducation
     Sub GetdataChilderenEducation(ByVal EmployeeID As Integer, _
                              ByVal HeadID As Integer, ByVal FYear As Integer, _
                              ByRef alist_ChilderenEducation As ArrayList, ByVal DatabaseName As String)
+        Result = Windows.Forms.DialogResult.None
         Do
             Try
                 Dim obj As New DALC.GetRemoteClassObject
@@ -77,9 +81,10 @@ Public Class BLL_ChilderenEducation
                 Try
                     resultout = obj.DALC_GetDataChilderenEducation(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
-                ' resultout starts empty, so after a failed call this index throws and the
-                ' caller's list stays as it was passed in.
+                ' When the data layer drops its own error it returns an empty list, so this index
+                ' throws and the caller's list stays as it was passed in.
                 Try
                     alist_ChilderenEducation = resultout(0)
                 Catch ex As Exception
