@@ -15,11 +15,12 @@ Public Class BLL_CommonConnection
             Try
                 Dim obj As New DALC.GetRemoteClassObject
                 Try
-                    ' Returns the data layer's DataSet directly. If that call throws, the loop
-                    ' exits and the function returns Nothing.
+                    ' Returns the data layer's DataSet directly. A socket error goes to the retry
+                    ' prompt; any other error is shown, the loop exits and the function returns Nothing.
                     Return obj.GetDataFromOthersForCompanyList(DatabaseType, ConnectionString, parameter, FYear, DatabaseComp_Main)
                 Catch ex As Exception
-
+                    If TypeOf ex Is Net.Sockets.SocketException Then Throw
+                    ShowMessageError(ex, "GetDataFromOthersForCompanyList")
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
@@ -48,7 +49,8 @@ Public Class BLL_CommonConnection
                     ' and it also returns Nothing on failure.
                     Return obj.GetDataFromOthers(DatabaseType, ConnectionString, parameter, FYear, DatabaseComp_Main)
                 Catch ex As Exception
-
+                    If TypeOf ex Is Net.Sockets.SocketException Then Throw
+                    ShowMessageError(ex, "GetDataFromOthers")
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
@@ -69,10 +71,11 @@ Public Class BLL_CommonConnection
             Try
                 Dim obj As New DALC.GetRemoteClassObject
                 Try
-                    ' Returns the data layer's message string, or Nothing when the call throws.
+                    ' Returns the data layer's message string, or the error message when the call throws.
                     Return obj.TestConnection(DatabaseType, ConnectionString)
                 Catch ex As Exception
-
+                    If TypeOf ex Is Net.Sockets.SocketException Then Throw
+                    Return ex.Message
                 End Try
                 Exit Do
             Catch objError As Net.Sockets.SocketException
