@@ -6,8 +6,8 @@ Imports System.Windows.Forms
 Public Class BLL_Commuted_pension
     Inherits bll_UtilFunction
     ''' <summary>
-    ''' This field is shared by every call on this instance and is never reset. A Retry left from an
-    ''' earlier connection failure also makes the loop repeat after a general error.
+    ''' This field is shared by every call on this instance. The insert and delete clear it after a
+    ''' general error, so a Retry left from an earlier failure does not repeat their loops.
     ''' </summary>
     Dim Result As DialogResult
     Function InsertCommuted_pension(ByVal FYear As Integer, _
@@ -19,12 +19,12 @@ Public Class BLL_Commuted_pension
             Try
                 Dim o_GetRemoteClassObject As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
 
-                ' Every exception from the insert is swallowed here, socket errors included, and
-                ' the loop then exits. Only a failure while creating the remote object reaches the
-                ' retry prompt.
+                ' Every exception from the insert is passed on to the handlers below. Socket errors
+                ' reach the retry prompt and other errors are shown to the user.
                 Try
-                    o_GetRemoteClassObject.DALC_InsertCommuted_pension(FYear, alist_Commuted_pension, DatabaseName)
+                    InsertCommuted_pension = o_GetRemoteClassObject.DALC_InsertCommuted_pension(FYear, alist_Commuted_pension, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -42,13 +42,14 @@ Public Class BLL_Commuted_pension
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Function
 
     ''' <summary>
-    ''' Removes the row keyed by EmployeeID, HeadID, FYear and AYearFrom. Errors from the call are
-    ''' swallowed, so the caller is not told whether the delete happened.
+    ''' Removes the row keyed by EmployeeID, HeadID, FYear and AYearFrom. Returns the data layer's
+    ''' result.
     ''' </summary>
     Function DeleteCommuted_pension(ByVal EmployeeID As Integer, _
                                     ByVal HeadID As Integer, _
@@ -62,9 +63,9 @@ Public Class BLL_Commuted_pension
                 Dim o_GetRemoteClassObject As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
 
                 Try
-                    o_GetRemoteClassObject.DALC_DeleteCommuted_pension(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                    DeleteCommuted_pension = o_GetRemoteClassObject.DALC_DeleteCommuted_pension(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -79,6 +80,7 @@ Public Class BLL_Commuted_pension
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Function
