@@ -11,10 +11,11 @@ retry:
             Dim DALCObj As New GetRemoteClassObject
             Dim array_list As New ArrayList
             Try
-                ' If this throws, array_list stays empty. The read below then fails, and
-                ' alist_CompanyType keeps the caller's value.
+                ' If this throws, the exception is passed on to the handlers below,
+                ' which offer a retry or report the error.
                 array_list = DALCObj.DALC_GetDataCompanyType(DatabaseComp)
             Catch ex3 As Exception
+                Throw
             End Try
             Try
                 alist_CompanyType = array_list(0)
@@ -36,6 +37,7 @@ retry:
 
 
         Catch ex As Exception
+            Result = System.Windows.Forms.DialogResult.None
             ShowMessageError(ex, "Get Data")
         End Try
         If Result = System.Windows.Forms.DialogResult.Retry Then
