@@ -27,6 +27,7 @@ Public Class BLL_Computation
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Function
