@@ -6,8 +6,8 @@ Imports System.Windows.Forms
 Public Class BLL_CustomizeHead
     Inherits bll_UtilFunction
     ''' <summary>
-    ''' This field is shared by every call on this instance and is never reset. A Retry left from an
-    ''' earlier failure also makes the loop repeat after a general error.
+    ''' This field is shared by every call on this instance. It is cleared after a general error so
+    ''' that a Retry left from an earlier failure does not repeat the loop.
     ''' </summary>
     Dim Result As DialogResult
     ''' <summary>
@@ -30,7 +30,7 @@ Public Class BLL_CustomizeHead
                 Try
                     alist_Temp = o_GetRemoteClassObject.DALC_GetDataCustomizeHead(EmployeeID, HeadID, ParentID, FYear, DatabaseName)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 ' This throws if the result is empty or Nothing, or if its first element is not an
                 ' ArrayList. The error is dropped and the caller's list stays as passed.
@@ -52,12 +52,13 @@ Public Class BLL_CustomizeHead
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Sub
 
     ''' <summary>
-    ''' Returns the service's own Boolean. If the call throws, the error is swallowed and the
+    ''' Returns the service's own Boolean. If the call throws, the error is reported and the
     ''' function returns False.
     ''' </summary>
     Function InsertCustomizeHead(ByVal FYear As Integer, _
@@ -69,11 +70,12 @@ Public Class BLL_CustomizeHead
             Try
                 Dim o_GetRemoteClassObject As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
 
-                ' Socket errors from the insert are caught here as well. Only a failure while
-                ' creating the remote object reaches the retry prompt.
+                ' Errors from the insert are passed on, so socket errors reach the retry prompt
+                ' and other errors are reported.
                 Try
                     Return o_GetRemoteClassObject.DALC_InsertCustomizeHead(FYear, alist_CustomizeHead, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -88,12 +90,12 @@ Public Class BLL_CustomizeHead
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Function
     ''' <summary>
-    ''' Errors from the delete are swallowed, so the caller cannot tell whether anything was
-    ''' removed.
+    ''' Errors from the delete are reported through the retry prompt or an error message.
     ''' </summary>
     Sub Delete(ByVal EmployeeId As Integer, _
                          ByVal HeadID As Integer, _
@@ -108,6 +110,7 @@ Public Class BLL_CustomizeHead
                 Try
                     o_GetRemoteClassObject.DALC_DeleteCustomizeHead(EmployeeId, HeadID, ParentID, FYear, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -124,6 +127,7 @@ Public Class BLL_CustomizeHead
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Sub
