@@ -6,8 +6,8 @@ Imports System.Windows.Forms
 Public Class BLL_Ded80GG
     Inherits bll_UtilFunction
     ''' <summary>
-    ''' This field is shared by every call on this instance and is never reset. A Retry left from an
-    ''' earlier failure also makes the loop repeat after a general error.
+    ''' This field is shared by every call on this instance. It is cleared after a general error so
+    ''' that a Retry left from an earlier failure does not repeat the loop.
     ''' </summary>
     Dim Result As DialogResult
 
@@ -20,11 +20,12 @@ Public Class BLL_Ded80GG
             Try
                 Dim o_GetRemoteClassObject As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
 
-                ' Every exception from the insert is swallowed here, socket errors included. Only
-                ' a failure while creating the remote object reaches the retry prompt.
+                ' Every exception from the insert is passed on, so socket errors reach the retry
+                ' prompt and other errors are shown.
                 Try
-                    o_GetRemoteClassObject.DALC_InsertDed80GG(FYear, alist_Ded80GG, DatabaseName)
+                    InsertDed80GG = o_GetRemoteClassObject.DALC_InsertDed80GG(FYear, alist_Ded80GG, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -39,13 +40,14 @@ Public Class BLL_Ded80GG
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Function
 
     ''' <summary>
-    ''' Deletes by EmployeeID and FYear only. Errors from the call are swallowed and not reported to
-    ''' the caller.
+    ''' Deletes by EmployeeID and FYear only. Errors from the call go to the retry prompt or are
+    ''' shown as an error message.
     ''' </summary>
     Function DeleteDed80GG(ByVal EmployeeID As Integer, _
                             ByVal FYear As Integer, _
@@ -57,9 +59,9 @@ Public Class BLL_Ded80GG
                 Dim o_GetRemoteClassObject As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
 
                 Try
-                    o_GetRemoteClassObject.DALC_DeleteDed80GG(EmployeeID, FYear, DatabaseName)
+                    DeleteDed80GG = o_GetRemoteClassObject.DALC_DeleteDed80GG(EmployeeID, FYear, DatabaseName)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -74,6 +76,7 @@ Public Class BLL_Ded80GG
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Function
@@ -95,6 +98,7 @@ Public Class BLL_Ded80GG
                 Try
                     alist_Temp = o_GetRemoteClassObject.DALC_GetDataDed80GG(EmployeeID, FYear, DatabaseName)
                 Catch ex As Exception
+                    Throw
 
                 End Try
                 ' This throws if the result is empty or Nothing, or if its first element is not an
@@ -119,6 +123,7 @@ Public Class BLL_Ded80GG
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Sub
