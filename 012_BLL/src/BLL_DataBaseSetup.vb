@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 Public Class BLL_DataBaseSetup
     Public Function SetConnectionType(ByVal Type As String) As Boolean
         Dim obj As New DALC.GetRemoteClassObject
-        obj.SetConnectionType(Type)
+        Return obj.SetConnectionType(Type)
     End Function
     Public Function CheckConnectionMain(ByVal servername As String, ByVal dbname As String) As Boolean
         Dim obj1 As New DALC.GetRemoteClassObject
