@@ -4,7 +4,7 @@ Public Class BLL_Detail26Q
     Dim Result As DialogResult
     ''' <summary>
     ''' Passes SqlStr and TableName to the service unchanged and returns its DataSet. A failure in
-    ''' that call yields Nothing and shows no message.
+    ''' that call shows a message and yields Nothing.
     ''' </summary>
     Function GetData(ByVal SqlStr As String, _
                    ByVal TableName As String, _
@@ -16,11 +16,12 @@ Public Class BLL_Detail26Q
                 Dim o_GetRemoteClassObject As New DALC.GetRemoteClassObject
 
 
-                ' Socket errors from the query are caught here too. The retry prompt below only
-                ' covers creating the remote object.
+                ' Errors from the query are passed on to the handlers below, so socket errors
+                ' get the retry prompt as well.
                 Try
                     Return o_GetRemoteClassObject.DALC_Detail26Q_GetData(SqlStr, TableName, FYear, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -37,12 +38,13 @@ Public Class BLL_Detail26Q
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Function
     ''' <summary>
     ''' Same shape as GetData but calls the service's main-data method. A failed call returns
-    ''' Nothing silently.
+    ''' Nothing after showing a message.
     ''' </summary>
     Function GetDataMain(ByVal SqlStr As String, _
                    ByVal TableName As String, _
@@ -57,6 +59,7 @@ Public Class BLL_Detail26Q
                 Try
                     Return o_GetRemoteClassObject.DALC_Detail26Q_GetDataMain(SqlStr, TableName, FYear, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -71,6 +74,7 @@ Public Class BLL_Detail26Q
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Function
