@@ -4,7 +4,7 @@ Public Class BLL_Detail27Q
     Dim Result As DialogResult
     ''' <summary>
     ''' Passes SqlStr and TableName to the service unchanged and returns its DataSet. A failure in
-    ''' that call yields Nothing and shows no message.
+    ''' that call shows an error message and yields Nothing.
     ''' </summary>
     Function GetData(ByVal SqlStr As String, _
                      ByVal TableName As String, _
@@ -21,6 +21,7 @@ Public Class BLL_Detail27Q
                 Try
                     Return o_GetRemoteClassObject.DALC_Detail27Q_GetData(SqlStr, TableName, FYear, DatabaseName)
                 Catch ex As Exception
+                    ShowMessageError(ex, "Get Data")
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -41,8 +42,8 @@ Public Class BLL_Detail27Q
         Loop While Result = DialogResult.Retry
     End Function
     ''' <summary>
-    ''' Same shape as GetData but calls the service's main-data method. A failed call returns
-    ''' Nothing silently.
+    ''' Same shape as GetData but calls the service's main-data method. A failed call shows an
+    ''' error message and returns Nothing.
     ''' </summary>
     Function GetDataMain(ByVal SqlStr As String, _
                        ByVal TableName As String, _
@@ -57,6 +58,7 @@ Public Class BLL_Detail27Q
                 Try
                     Return o_GetRemoteClassObject.DALC_Detail27Q_GetDataMain(SqlStr, TableName, FYear, DatabaseName)
                 Catch ex As Exception
+                    ShowMessageError(ex, "Get Data")
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
