@@ -16,9 +16,10 @@ Public Class CTRL_Accomodation
         row_Accomodation = 0
         bll_Accomodation.GetdataAccomodation(EmployeeID, HeadID, FYear, AYearFrom, alist_Accomodation, DatabaseName)
         Try
-            ' Zero rows leaves Data_Accomodation as it was, with no error raised.
+            ' Zero rows make Data_Accomodation a new, empty record, with no error raised.
             Data_Accomodation = alist_Accomodation.Item(row_Accomodation)
         Catch ex As Exception
+            Data_Accomodation = New Entity.Accomodation
         End Try
     End Sub
 

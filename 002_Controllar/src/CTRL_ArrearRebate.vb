@@ -18,10 +18,11 @@ Public Class CTRL_ArrearRebate
         row_ArrearRebate = 0
         bll_ArrearRebate.GetdataArrearRebate(EmployeeID, HeadID, FYear, AYearFrom, alist_ArrearRebate, DatabaseName)
         Try
-            ' On an empty list the index error is swallowed, and Data_ArrearRebate keeps whatever
-            ' it held before.
+            ' On an empty list the index error is swallowed, and Data_ArrearRebate becomes a new,
+            ' empty record.
             Data_ArrearRebate = alist_ArrearRebate.Item(row_ArrearRebate)
         Catch ex As Exception
+            Data_ArrearRebate = New Entity.ArrearRebate
         End Try
 
     End Sub

@@ -17,9 +17,10 @@ Public Class CTRL_CITAddress
         bll_CITAddress.getData(SqlQry, Fyear, alist_CITAddress, DatabaseName)
 
         Try
-            ' With no rows returned, Data_CITAddress keeps its earlier value.
+            ' With no rows returned, Data_CITAddress becomes a new, empty record.
             Data_CITAddress = alist_CITAddress.Item(row_CITAddress)
         Catch ex As Exception
+            Data_CITAddress = New Entity.Entity_CITAddress
         End Try
 
     End Sub

@@ -16,10 +16,11 @@ Public Class CTRL_ChilderenEducation
         bll_ChilderenEducation.GetdataChilderenEducation(EmployeeID, HeadID, FYear, alist_ChilderenEducation, DatabaseName)
 
         Try
-            ' No rows leaves Data_ChilderenEducation unchanged, because the exception is caught
-            ' silently.
+            ' No rows makes Data_ChilderenEducation a new, empty record, set where the exception is
+            ' caught.
             Data_ChilderenEducation = alist_ChilderenEducation.Item(row_ChilderenEducation)
         Catch ex As Exception
+            Data_ChilderenEducation = New Entity.ChilderenEducation
         End Try
 
     End Sub

@@ -17,10 +17,11 @@ Public Class CTRL_Commuted_pension
         ' The cursor is reset first, so the current record after the fetch is row 0.
         bll_Commuted_pension.GetdataCommuted_pension(EmployeeID, HeadID, FYear, AYearFrom, alist_Commuted_pension, DatabaseName)
         Try
-            ' An empty result is tolerated. Data_Commuted_pension then keeps its previous
-            ' contents.
+            ' An empty result is tolerated. Data_Commuted_pension then becomes a new, empty
+            ' record.
             Data_Commuted_pension = alist_Commuted_pension.Item(row_Commuted_pension)
         Catch ex As Exception
+            Data_Commuted_pension = New Entity.Commuted_pension
         End Try
     End Sub
 

@@ -15,10 +15,11 @@ Public Class CTRL_CustomizeHead
         row_CustomizeHead = 0
         bll_CustomizeHead.GetdataCustomizeHead(EmployeeID, HeadID, ParentID, FYear, alist_CustomizeHead, DatabaseName)
         Try
-            ' When nothing is fetched, the index error is ignored and Data_CustomizeHead is left
-            ' unchanged.
+            ' When nothing is fetched, the index error is ignored and Data_CustomizeHead becomes a
+            ' new, empty record.
             Data_CustomizeHead = alist_CustomizeHead.Item(row_CustomizeHead)
         Catch ex As Exception
+            Data_CustomizeHead = New Entity.CustomizeHead
 
         End Try
     End Sub

@@ -24,10 +24,11 @@ Public Class CTRL_Ded80GG
         row_Ded80GG = 0
         bll_Ded80GG.GetdataDed80GG(EmployeeID, FYear, alist_Ded80GG, DatabaseName)
         Try
-            ' On an empty list Item(0) throws and the error is swallowed, so Data_Ded80GG keeps
-            ' whatever record it held before.
+            ' On an empty list Item(0) throws and the error is swallowed, so Data_Ded80GG becomes
+            ' a new, empty record.
             Data_Ded80GG = alist_Ded80GG.Item(row_Ded80GG)
         Catch ex As Exception
+            Data_Ded80GG = New Ded80GG
         End Try
 
     End Sub

@@ -24,10 +24,11 @@ Public Class CTRL_DetailOfTaxDed26
         row_DetailOfTaxDed26 = 0
         bll_DetailOfTaxDed26.GetdataDetailOfTaxDed26(EmployeeID, HeadID, FYear, AYearFrom, alist_DetailOfTaxDed26, DatabaseName)
         Try
-            ' An empty result makes Item(0) throw. The error is swallowed and the earlier
-            ' Data_DetailOfTaxDed26 is left in place.
+            ' An empty result makes Item(0) throw. The error is swallowed and a new, empty
+            ' Data_DetailOfTaxDed26 becomes current.
             Data_DetailOfTaxDed26 = alist_DetailOfTaxDed26.Item(row_DetailOfTaxDed26)
         Catch ex As Exception
+            Data_DetailOfTaxDed26 = New DetailOfTaxDed26
         End Try
 
     End Sub

@@ -22,10 +22,11 @@ Public Class CTRL_GasWaterElec
         row_GasWaterElec = 0
         bll_GasWaterElec.GetdataGasWaterElec(EmployeeID, HeadID, FYear, AYearFrom, alist_GasWaterElec, DatabaseName)
         Try
-            ' With no rows the read throws and is ignored, so Data_GasWaterElec keeps its former
-            ' value.
+            ' With no rows the read throws and is ignored, so Data_GasWaterElec becomes a new,
+            ' empty record.
             Data_GasWaterElec = alist_GasWaterElec.Item(row_GasWaterElec)
         Catch ex As Exception
+            Data_GasWaterElec = New GasWaterElec
         End Try
 
     End Sub

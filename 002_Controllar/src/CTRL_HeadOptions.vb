@@ -24,10 +24,11 @@ Public Class CTRL_HeadOptions
         row_HeadOptions = 0
         bll_HeadOptions.GetdataHeadOptions(EmployeeID, HeadID, FYear, alist_HeadOptions, DatabaseName)
         Try
-            ' If nothing is loaded, Item(0) throws and the error is swallowed, leaving the prior
-            ' Data_HeadOptions current.
+            ' If nothing is loaded, Item(0) throws and the error is swallowed, and a new, empty
+            ' Data_HeadOptions becomes current.
             Data_HeadOptions = alist_HeadOptions.Item(row_HeadOptions)
         Catch ex As Exception
+            Data_HeadOptions = New HeadOptions
         End Try
 
     End Sub

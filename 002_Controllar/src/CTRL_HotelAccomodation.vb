@@ -18,11 +18,12 @@ Public Class CTRL_HotelAccomodation
     Public Sub getData(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
         row_HotelAccomodation = 0
         ' The cursor is reset first so the first row becomes current. On an empty result Item(0)
-        ' throws, the exception is swallowed and Data_HotelAccomodation keeps its previous object.
+        ' throws, the exception is swallowed and Data_HotelAccomodation is set to a fresh object.
         bll_HotelAccomodation.GetdataHotelAccomodation(EmployeeID, HeadID, FYear, AYearFrom, alist_HotelAccomodation, DatabaseName)
         Try
             Data_HotelAccomodation = alist_HotelAccomodation.Item(row_HotelAccomodation)
         Catch ex As Exception
+            Data_HotelAccomodation = New HotelAccomodation
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)

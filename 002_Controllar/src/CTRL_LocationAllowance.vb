@@ -16,12 +16,13 @@ Public Class CTRL_LocationAllowance
 
     Public Sub getData(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String)
         row_LocationAllowance = 0
-        ' On an empty result Item(0) throws and is swallowed, leaving Data_LocationAllowance
-        ' unchanged.
+        ' On an empty result Item(0) throws, so Data_LocationAllowance is set to a fresh
+        ' object.
         bll_LocationAllowance.GetdataLocationAllowance(EmployeeID, HeadID, FYear, alist_LocationAllowance, DatabaseName)
         Try
             Data_LocationAllowance = alist_LocationAllowance.Item(row_LocationAllowance)
         Catch ex As Exception
+            Data_LocationAllowance = New LocationAllowance
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)

@@ -16,12 +16,13 @@ Public Class CTRL_MedicalInAbroad
 
     Public Sub getData(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
         row_MedicalInAbroad = 0
-        ' On an empty result Item(0) throws and is swallowed, so Data_MedicalInAbroad keeps its
-        ' previous object.
+        ' On an empty result Item(0) throws, so Data_MedicalInAbroad is set to a fresh
+        ' object.
         bll_MedicalInAbroad.GetdataMedicalInAbroad(EmployeeID, HeadID, FYear, AYearFrom, alist_MedicalInAbroad, DatabaseName)
         Try
             Data_MedicalInAbroad = alist_MedicalInAbroad.Item(row_MedicalInAbroad)
         Catch ex As Exception
+            Data_MedicalInAbroad = New MedicalInAbroad
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)

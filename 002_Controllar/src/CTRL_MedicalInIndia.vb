@@ -16,12 +16,13 @@ Public Class CTRL_MedicalInIndia
 
     Public Sub getData(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
         row_MedicalInIndia = 0
-        ' On an empty result Item(0) throws and is swallowed, so Data_MedicalInIndia keeps its
-        ' previous object.
+        ' On an empty result Item(0) throws, so Data_MedicalInIndia is set to a fresh
+        ' object.
         bll_MedicalInIndia.GetdataMedicalInIndia(EmployeeID, HeadID, FYear, AYearFrom, alist_MedicalInIndia, DatabaseName)
         Try
             Data_MedicalInIndia = alist_MedicalInIndia.Item(row_MedicalInIndia)
         Catch ex As Exception
+            Data_MedicalInIndia = New MedicalInIndia
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)

@@ -15,6 +15,7 @@ Public Class CTRL_Ministry
         Try
             Data_Ministry = alist_Ministry.Item(row_Ministry)
         Catch ex As Exception
+            Data_Ministry = New Ministry
         End Try
     End Sub
     Public Function CountMinistry() As Double

@@ -20,10 +20,11 @@ Public Class CTRL_MonthlyDedHead
         Me.row_MonthlyDedHead = 0
         bll_MonthlyDedHead.GetdataMonthlyDedHead(EmployeeID, HeadID, ParentID, Fyear, Me.alist_MonthlyDedHead, DatabaseName)
         Try
-            ' An empty result makes Item(0) throw, and the catch keeps the earlier
+            ' An empty result makes Item(0) throw, and the catch sets a new, empty
             ' Data_MonthlyDedHead.
             Me.Data_MonthlyDedHead = Me.alist_MonthlyDedHead.Item(Me.row_MonthlyDedHead)
         Catch ex As Exception
+            Me.Data_MonthlyDedHead = New MonthlyDedHead
 
         End Try
     End Sub

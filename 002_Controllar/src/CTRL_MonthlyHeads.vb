@@ -19,10 +19,11 @@ Public Class CTRL_MonthlyHeads
         Me.row_MonthlyHeads = 0
         bll_MonthlyHeads.GetdataMonthlyHeads(EmployeeID, HeadID, FYear, Me.alist_MonthlyHeads, DatabaseName)
         Try
-            ' With no rows, Item(0) throws, and the catch leaves the earlier Data_MonthlyHeads in
+            ' With no rows, Item(0) throws, and the catch puts a new, empty Data_MonthlyHeads in
             ' place.
             Me.Data_MonthlyHeads = Me.alist_MonthlyHeads.Item(Me.row_MonthlyHeads)
         Catch ex As Exception
+            Me.Data_MonthlyHeads = New MonthlyHeads
 
         End Try
     End Sub

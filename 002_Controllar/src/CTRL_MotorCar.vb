@@ -21,9 +21,10 @@ Public Class CTRL_MotorCar
         ' AYearFrom is part of the lookup key, and Delete takes the same key.
         bll_MotorCar.GetdataMotorCar(EmployeeID, HeadID, FYear, AYearFrom, Me.alist_MotorCar, DatabaseName)
         Try
-            ' An empty result throws here, and the earlier Data_MotorCar is kept.
+            ' An empty result throws here, and a new, empty Data_MotorCar is set.
             Me.Data_MotorCar = Me.alist_MotorCar.Item(Me.row_MotorCar)
         Catch ex As Exception
+            Me.Data_MotorCar = New MotorCar
 
         End Try
     End Sub

@@ -21,9 +21,10 @@ Public Class CTRL_MotorCycle
         ' AYearFrom is part of the key here and in Delete.
         bll_MotorCycle.GetdataMotorCycle(EmployeeID, HeadID, FYear, AYearFrom, Me.alist_MotorCycle, DatabaseName)
         Try
-            ' No rows makes Item(0) throw. The catch keeps the previous Data_MotorCycle.
+            ' No rows makes Item(0) throw. The catch sets a new, empty Data_MotorCycle.
             Me.Data_MotorCycle = Me.alist_MotorCycle.Item(Me.row_MotorCycle)
         Catch ex As Exception
+            Me.Data_MotorCycle = New MotorCycle
 
         End Try
     End Sub

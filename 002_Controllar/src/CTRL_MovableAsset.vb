@@ -21,9 +21,10 @@ Public Class CTRL_MovableAsset
         ' Loads by employee, head, year and AYearFrom, the same key Delete uses.
         bll_MovableAsset.GetdataMovableAsset(EmployeeID, HeadID, FYear, AYearFrom, Me.alist_MovableAsset, DatabaseName)
         Try
-            ' An empty result throws on Item(0), and Data_MovableAsset keeps its earlier object.
+            ' An empty result throws on Item(0), and Data_MovableAsset gets a new, empty object.
             Me.Data_MovableAsset = Me.alist_MovableAsset.Item(Me.row_MovableAsset)
         Catch ex As Exception
+            Me.Data_MovableAsset = New MovableAsset
 
         End Try
     End Sub

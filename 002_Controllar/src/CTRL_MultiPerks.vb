@@ -23,8 +23,8 @@ Public Class CTRL_MultiPerks
 
     End Sub
     ''' <summary>
-    ''' Resets the cursor first. On an empty result the swallowed index error leaves Data_MultiPerks
-    ''' unchanged.
+    ''' Resets the cursor first. On an empty result the swallowed index error leaves a new, empty
+    ''' Data_MultiPerks.
     ''' </summary>
     Public Sub getData(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
         row_MultiPerks = 0
@@ -34,6 +34,7 @@ Public Class CTRL_MultiPerks
         Try
             Data_MultiPerks = alist_MultiPerks(CInt(row_MultiPerks))
         Catch ex As Exception
+            Data_MultiPerks = New Entity.MultiPerks
         End Try
 
 

@@ -16,7 +16,7 @@ Public Class CTRL_PartySpecialRate
         Data_PartySpecialRate = New Entity.Entity_PartySpecialRate
     End Sub
     ''' <summary>
-    ''' Loads by FYear only. On an empty result Data_PartySpecialRate keeps its earlier object.
+    ''' Loads by FYear only. On an empty result Data_PartySpecialRate gets a new, empty object.
     ''' </summary>
     Public Sub getData(ByVal FYear As Integer, ByVal DatabaseName As String)
         row_PartySpecialRate = 0
@@ -25,6 +25,7 @@ Public Class CTRL_PartySpecialRate
         Try
             Data_PartySpecialRate = alist_PartySpecialRate(CInt(row_PartySpecialRate))
         Catch ex As Exception
+            Data_PartySpecialRate = New Entity.Entity_PartySpecialRate
         End Try
     End Sub
     Public Function Insert(ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean

@@ -23,7 +23,7 @@ Public Class CTRL_PreSalTDS
 
     End Sub
     ''' <summary>
-    ''' Resets the cursor before loading. On an empty result Data_PreSalTDS keeps its earlier
+    ''' Resets the cursor before loading. On an empty result Data_PreSalTDS gets a new, empty
     ''' object.
     ''' </summary>
     Public Sub getData(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String)
@@ -34,6 +34,7 @@ Public Class CTRL_PreSalTDS
         Try
             Data_PreSalTDS = alist_PreSalTDS(CInt(row_PreSalTDS))
         Catch ex As Exception
+            Data_PreSalTDS = New Entity.PreSalTDS
         End Try
 
 

@@ -18,14 +18,16 @@ Public Class CTRL_mstCompany
         Me.bll_mstCompany.GetdatamstCompany(CompanyId, Me.alist_mstCompany, Me.alist_MstCompanyExt, DatabaseName)
         Try
             ' Each list is read in its own Try, so an empty extension list does not stop the
-            ' master row loading. An empty list keeps the earlier object.
+            ' master row loading. An empty list gives a new, empty object.
             Me.Data_mstCompany = Me.alist_mstCompany.Item(Me.row_mstCompany)
         Catch ex As Exception
+            Me.Data_mstCompany = New Entity.mstCompany
 
         End Try
         Try
             Me.Data_MstCompanyExt = Me.alist_MstCompanyExt.Item(Me.row_MstCompanyExt)
         Catch ex As Exception
+            Me.Data_MstCompanyExt = New Entity.MstCompanyExt
 
         End Try
     End Sub

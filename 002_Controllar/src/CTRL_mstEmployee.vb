@@ -36,14 +36,16 @@ Public Class CTRL_mstEmployee
 
         Try
             ' On an empty list the index throws and the exception is swallowed, so
-            ' Data_mstEmployee keeps whatever object it held before.
+            ' Data_mstEmployee becomes a new, empty object.
             Data_mstEmployee = alist_mstEmployee(CInt(row_mstEmployee))
         Catch ex As Exception
+            Data_mstEmployee = New Entity.mstEmployee
         End Try
         Try
             Data_mstEmployeeExt = alist_mstEmployeeExt(CInt(row_mstEmployeeExt))
 
         Catch ex As Exception
+            Data_mstEmployeeExt = New Entity.mstEmployeeExt
         End Try
 
     End Sub

@@ -28,7 +28,7 @@ Public Class CTRL_mstParty
     End Sub
     ''' <summary>
     ''' Both cursors are reset before the load. If a list comes back empty, the swallowed index
-    ''' error leaves that Data_ field as it was.
+    ''' error leaves a new, empty object in that Data_ field.
     ''' </summary>
     Public Sub getData(ByVal Fyear As Integer, ByVal PartyID As Integer, ByVal DatabaseName As String)
         row_mstParty = 0
@@ -39,11 +39,13 @@ Public Class CTRL_mstParty
         Try
             Data_mstParty = alist_mstParty(CInt(row_mstParty))
         Catch ex As Exception
+            Data_mstParty = New Entity.Entity_mstParty
         End Try
         Try
             Data_mstPartyExt = alist_mstPartyExt(CInt(row_mstPartyExt))
 
         Catch ex As Exception
+            Data_mstPartyExt = New Entity.Entity_mstPartyExt
         End Try
 
     End Sub
