@@ -48,7 +48,7 @@ Public Class BLL_DetailOfTaxDed26
                     CreateLog("Start", "Bll_DetailOfDed26", "InsertDetailOfTaxDed26")
                     ' The inner Catch takes every exception here, SocketException included. Only a
                     ' failure while creating the remote object reaches the retry prompt.
-                    DALCobj.DALC_InsertDetailOfTaxDed26(FYear, alist_DetailOfTaxDed26, DatabaseName)
+                    InsertDetailOfTaxDed26 = DALCobj.DALC_InsertDetailOfTaxDed26(FYear, alist_DetailOfTaxDed26, DatabaseName)
                     ' Written only when the insert returned without throwing; a failure logs its
                     ' message instead.
                     CreateLog("Start Finish", "Bll_DetailOfDed26", "InsertDetailOfTaxDed26")
@@ -80,7 +80,7 @@ Public Class BLL_DetailOfTaxDed26
                 Dim DALCobj As New DALC.GetRemoteClassObject
                 Try
                     ' Delete failures are discarded without a log or message.
-                    DALCobj.DALC_DeleteDetailOfTaxDed26(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                    DeleteDetailOfTaxDed26 = DALCobj.DALC_DeleteDetailOfTaxDed26(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
                 End Try
                 Exit Do

@@ -17,7 +17,7 @@ Public Class BLL_GasWaterElec
                 Dim DALCobj As New DALC.GetRemoteClassObject
                 Try
                     ' Insert failures are discarded with no message.
-                    DALCobj.DALC_InsertGasWaterElec(FYear, alist_GasWaterElec, DatabaseName)
+                    InsertGasWaterElec = DALCobj.DALC_InsertGasWaterElec(FYear, alist_GasWaterElec, DatabaseName)
                 Catch ex As Exception
                 End Try
                 Exit Do
@@ -46,7 +46,7 @@ Public Class BLL_GasWaterElec
                 Dim DALCobj As New DALC.GetRemoteClassObject
                 Try
                     ' Delete failures are likewise discarded.
-                    DALCobj.DALC_DeleteGasWaterElec(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                    DeleteGasWaterElec = DALCobj.DALC_DeleteGasWaterElec(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
                 End Try
                 Exit Do

@@ -45,6 +45,7 @@ Public Class BLL_GetDataSet
                 File.WriteAllText("error.txt", "GetDataSet Error = " + Exp.Message + ", Inner Error =" + Convert.ToString(Exp.InnerException))
                 ' Non-socket failures are shown under this caption without offering a retry.
                 ShowMessageError(Exp, "Get Data")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function
@@ -71,6 +72,7 @@ Public Class BLL_GetDataSet
             Catch Exp As Exception
                 File.WriteAllText("error.txt", "GetDataSet Error = " + Exp.Message + ", Inner Error =" + Convert.ToString(Exp.InnerException))
                 ShowMessageError(Exp, "Get Data")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function
@@ -100,6 +102,7 @@ Public Class BLL_GetDataSet
             Catch Exp As Exception
                 File.WriteAllText("error.txt", "GetDataSet Error = " + Exp.Message + ", Inner Error =" + Convert.ToString(Exp.InnerException))
                 ShowMessageError(Exp, "Get Data")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function
@@ -123,6 +126,7 @@ Public Class BLL_GetDataSet
                 End If
             Catch Exp As Exception
                 ShowMessageError(Exp, "Get Data")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function
@@ -155,6 +159,7 @@ Public Class BLL_GetDataSet
 
             Catch Exp As Exception
                 ShowMessageError(Exp, "GetDataSetAB")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function
@@ -182,6 +187,7 @@ Public Class BLL_GetDataSet
 
             Catch Exp As Exception
                 ShowMessageError(Exp, "GetDataSetAll")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Function

@@ -18,7 +18,7 @@ Public Class BLL_GratuityCalculator
                 ' Catch. The outer handlers see only failures raised while creating obj.
                 Try
 
-                    obj.DALC_InsertGratuityCalculator(FYear, alist_GratuityCalculator, DatabaseName)
+                    InsertGratuityCalculator = obj.DALC_InsertGratuityCalculator(FYear, alist_GratuityCalculator, DatabaseName)
 
                 Catch ex As Exception
 
@@ -48,7 +48,7 @@ Public Class BLL_GratuityCalculator
             Try
                 Dim obj As New GetRemoteClassObject
                 Try
-                    obj.DALC_DeleteGratuityCalculator(EmployeeID, HeadID, FYear, DatabaseName)
+                    DeleteGratuityCalculator = obj.DALC_DeleteGratuityCalculator(EmployeeID, HeadID, FYear, DatabaseName)
 
                 Catch ex As Exception
                 End Try

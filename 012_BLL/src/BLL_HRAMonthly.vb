@@ -52,7 +52,7 @@ Public Class BLL_HRAMonthly
                 Dim remObject As New GetRemoteClassObject
                 Try
                     ' The return value is not used, and failures of the call are swallowed.
-                    remObject.DALC_InsertHRAMonthly(FYear, alist_HRAMonthly, DatabaseName)
+                    InsertHRAMonthly = remObject.DALC_InsertHRAMonthly(FYear, alist_HRAMonthly, DatabaseName)
                 Catch ex As Exception
                 End Try
                 Exit Do
@@ -81,7 +81,7 @@ Public Class BLL_HRAMonthly
                 Try
                     ' Unlike GetdataHRAMonthly, the delete takes no AYearFrom and passes only
                     ' employee, head and year.
-                    remObject.DALC_DeleteHRAMonthly(EmployeeID,HeadID, _
+                    DeleteHRAMonthly = remObject.DALC_DeleteHRAMonthly(EmployeeID,HeadID, _
                                                                   FYear, DatabaseName)
                 Catch ex As Exception
                 End Try

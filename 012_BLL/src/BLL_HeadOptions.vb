@@ -18,7 +18,7 @@ Public Class BLL_HeadOptions
                 ' Catch. The outer handlers see only failures raised while creating obj.
                 Try
 
-                    obj.DALC_InsertHeadOptions(FYear, alist_HeadOptions, DatabaseName)
+                    InsertHeadOptions = obj.DALC_InsertHeadOptions(FYear, alist_HeadOptions, DatabaseName)
 
                 Catch ex As Exception
 
@@ -46,7 +46,7 @@ Public Class BLL_HeadOptions
             Try
                 Dim obj As New GetRemoteClassObject
                 Try
-                    obj.DALC_DeleteHeadOptions(EmployeeID, HeadID, FYear, DatabaseName)
+                    DeleteHeadOptions = obj.DALC_DeleteHeadOptions(EmployeeID, HeadID, FYear, DatabaseName)
 
                 Catch ex As Exception
                 End Try

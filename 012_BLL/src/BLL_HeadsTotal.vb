@@ -17,7 +17,7 @@ Public Class BLL_HeadsTotal
                 ' Catch. The outer handlers see only failures raised while creating obj.
                 Try
 
-                    obj.DALC_InsertHeadsTotal(FYear, alist_HeadsTotal, DatabaseName)
+                    InsertHeadsTotal = obj.DALC_InsertHeadsTotal(FYear, alist_HeadsTotal, DatabaseName)
 
                 Catch ex As Exception
 
@@ -47,7 +47,7 @@ Public Class BLL_HeadsTotal
             Try
                 Dim obj As New GetRemoteClassObject
                 Try
-                    obj.DALC_DeleteHeadsTotal(EmployeeID, HeadID, FYear, DatabaseName)
+                    Delete = obj.DALC_DeleteHeadsTotal(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch ex As Exception
                 End Try
                 Exit Do

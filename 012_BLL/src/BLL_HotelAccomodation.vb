@@ -18,7 +18,7 @@ Public Class BLL_HotelAccomodation
                 ' Catch. The outer handlers see only failures raised while creating obj.
                 Try
 
-                    obj.DALC_InsertHotelAccomodation(FYear, alist_HotelAccomodation, DatabaseName)
+                    InsertHotelAccomodation = obj.DALC_InsertHotelAccomodation(FYear, alist_HotelAccomodation, DatabaseName)
 
                 Catch ex As Exception
 
@@ -49,7 +49,7 @@ Public Class BLL_HotelAccomodation
             Try
                 Dim obj As New GetRemoteClassObject
                 Try
-                    obj.DALC_DeleteHotelAccomodation(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                    DeleteHotelAccomodation = obj.DALC_DeleteHotelAccomodation(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
 
                 Catch ex As Exception
                 End Try

@@ -57,7 +57,7 @@ Public Class BLL_LocationAllowance
                 Try
                     ' The service's result is ignored, and any exception inside the call is
                     ' swallowed.
-                    remObject.DALC_InsertLocationAllowance(FYear, alist_LocationAllowance, DatabaseName)
+                    InsertLocationAllowance = remObject.DALC_InsertLocationAllowance(FYear, alist_LocationAllowance, DatabaseName)
                 Catch ex As Exception
 
                 End Try
@@ -82,7 +82,7 @@ Public Class BLL_LocationAllowance
             Try
                 Dim remObject As New GetRemoteClassObject
                 Try
-                    remObject.DALC_DeleteLocationAllowance(EmployeeID, HeadID, FYear, DatabaseName)
+                    DeleteLocationAllowance = remObject.DALC_DeleteLocationAllowance(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch ex As Exception
 
                 End Try

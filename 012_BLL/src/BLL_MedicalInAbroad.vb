@@ -58,7 +58,7 @@ Public Class BLL_MedicalInAbroad
                 Try
                     ' The return value from the service is dropped, and exceptions from it never
                     ' reach the handlers below.
-                    remObject.DALC_InsertMedicalInAbroad(FYear, alist_MedicalInAbroad, DatabaseName)
+                    InsertMedicalInAbroad = remObject.DALC_InsertMedicalInAbroad(FYear, alist_MedicalInAbroad, DatabaseName)
                 Catch ex As Exception
 
                 End Try
@@ -85,7 +85,7 @@ Public Class BLL_MedicalInAbroad
             Try
                 Dim remObject As New GetRemoteClassObject
                 Try
-                    remObject.DALC_DeleteMedicalInAbroad(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                    DeleteMedicalInAbroad = remObject.DALC_DeleteMedicalInAbroad(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
 
                 End Try

@@ -55,7 +55,7 @@ Public Class BLL_MedicalInIndia
                 Try
                     ' The service's return value is not used, and any exception raised inside the
                     ' call is swallowed.
-                    remObject.DALC_InsertMedicalInIndia(FYear, alist_MedicalInIndia, DatabaseName)
+                    InsertMedicalInIndia = remObject.DALC_InsertMedicalInIndia(FYear, alist_MedicalInIndia, DatabaseName)
                 Catch ex As Exception
                 End Try
                 Exit Do
@@ -80,7 +80,7 @@ Public Class BLL_MedicalInIndia
             Try
                 Dim remObject As New GetRemoteClassObject
                 Try
-                    remObject.DALC_DeleteMedicalInIndia(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                    DeleteMedicalInIndia = remObject.DALC_DeleteMedicalInIndia(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
                 End Try
                 Exit Do

@@ -16,7 +16,7 @@ retry:
 
             ' There is no inner handler here, so a SocketException from the insert itself reaches
             ' the retry prompt.
-            DALCObj.DALC_InsertMonthlyHeads(FYear, alist_MonthlyHeads, DatabaseName)
+            InsertMonthlyHeads = DALCObj.DALC_InsertMonthlyHeads(FYear, alist_MonthlyHeads, DatabaseName)
             Exit Function
 
         Catch ex2 As System.Net.Sockets.SocketException
@@ -34,6 +34,7 @@ retry:
 
 
         Catch ex As Exception
+            Result = System.Windows.Forms.DialogResult.None
             ShowMessageError(ex, "Get Data")
         End Try
         If Result = System.Windows.Forms.DialogResult.Retry Then
@@ -49,7 +50,7 @@ retry:
             Try
                 ' Every exception from the delete, socket errors included, ends here. Only a
                 ' failure creating the remote object reaches the handlers below.
-                DALCObj.DALC_DeleteMonthlyHeads(EmployeeID, HeadID, FYear, DatabaseName)
+                DeleteMonthlyHeads = DALCObj.DALC_DeleteMonthlyHeads(EmployeeID, HeadID, FYear, DatabaseName)
             Catch ex3 As Exception
             End Try
             Exit Function

@@ -15,7 +15,7 @@ retry:
             Try
                 ' Exceptions from the insert, socket errors included, stop here. Only a failure
                 ' creating the remote object reaches the retry prompt.
-                DALCObj.DALC_InsertMotorCar(FYear, alist_MotorCar, DatabaseName)
+                InsertMotorCar = DALCObj.DALC_InsertMotorCar(FYear, alist_MotorCar, DatabaseName)
             Catch ex3 As Exception
             End Try
             Exit Function
@@ -48,7 +48,7 @@ retry:
         Try
             Dim DALCObj As New GetRemoteClassObject
             Try
-                DALCObj.DALC_DeleteMotorCar(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                DeleteMotorCar = DALCObj.DALC_DeleteMotorCar(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
             Catch ex3 As Exception
             End Try
             Exit Function

@@ -17,7 +17,7 @@ retry:
             Try
                 ' All exceptions from the insert are swallowed here. The retry prompt below is
                 ' reached only when creating the remote object fails.
-                DALCObj.DALC_InsertMotorCycle(FYear, alist_MotorCycle, DatabaseName)
+                InsertMotorCycle = DALCObj.DALC_InsertMotorCycle(FYear, alist_MotorCycle, DatabaseName)
             Catch ex3 As Exception
             End Try
             Exit Function
@@ -51,7 +51,7 @@ retry:
 
             Dim DALCObj As New GetRemoteClassObject
             Try
-                DALCObj.DALC_DeleteMotorCycle(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                DeleteMotorCycle = DALCObj.DALC_DeleteMotorCycle(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
             Catch ex3 As Exception
             End Try
             Exit Function

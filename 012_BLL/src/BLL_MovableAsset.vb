@@ -17,7 +17,7 @@ retry:
             Try
                 ' Exceptions from this call, socket errors included, are swallowed. Only a failure
                 ' in the constructor above reaches the retry prompt.
-                DALCObj.DALC_InsertMovableAsset(FYear, alist_MovableAsset, DatabaseName)
+                InsertMovableAsset = DALCObj.DALC_InsertMovableAsset(FYear, alist_MovableAsset, DatabaseName)
             Catch ex3 As Exception
             End Try
             Exit Function
@@ -51,7 +51,7 @@ retry:
 
             Dim DALCObj As New GetRemoteClassObject
             Try
-                DALCObj.DALC_DeleteMovableAsset(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                DeleteMovableAsset = DALCObj.DALC_DeleteMovableAsset(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
             Catch ex3 As Exception
             End Try
             Exit Function

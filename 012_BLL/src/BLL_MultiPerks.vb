@@ -15,7 +15,7 @@ Public Class BLL_MultiPerks
             Try
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
                 Try
-                    obj.DALC_InsertMultiPerks(FYear, alist_MultiPerks, DatabaseName)
+                    InsertMultiPerks = obj.DALC_InsertMultiPerks(FYear, alist_MultiPerks, DatabaseName)
                 Catch e As Exception
 
                 End Try
@@ -47,7 +47,7 @@ Public Class BLL_MultiPerks
             Try
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
                 Try
-                    obj.DALC_DeleteMultiPerks(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                    DeleteMultiPerks = obj.DALC_DeleteMultiPerks(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch e As Exception
 
                 End Try

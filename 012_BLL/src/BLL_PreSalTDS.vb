@@ -45,7 +45,7 @@ Public Class BLL_PreSalTDS
             Try
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
                 Try
-                    obj.DALC_DeletePreSalTDS(EmployeeID, HeadID, FYear, DatabaseName)
+                    DeletePreSalTDS = obj.DALC_DeletePreSalTDS(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch e As Exception
 
                 End Try

@@ -15,7 +15,7 @@ Public Class BLL_ProfessionalTax
             Try
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
                 Try
-                    obj.DALC_InsertProfessionalTax(FYear, alist_ProfessionalTax, DatabaseName)
+                    InsertProfessionalTax = obj.DALC_InsertProfessionalTax(FYear, alist_ProfessionalTax, DatabaseName)
                 Catch e As Exception
 
                 End Try
@@ -47,7 +47,7 @@ Public Class BLL_ProfessionalTax
             Try
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
                 Try
-                    obj.DALC_DeleteProfessionalTax(EmployeeID, HeadID, FYear, DatabaseName)
+                    DeleteProfessionalTax = obj.DALC_DeleteProfessionalTax(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch e As Exception
 
                 End Try
