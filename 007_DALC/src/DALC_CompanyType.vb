@@ -48,11 +48,7 @@ Public Class DALC_CompanyType
             Next
             Return list
         Catch ex As Exception
-            ' On a conversion error, the rows already converted are returned with one blank entity
-            ' appended.
-            ObjCompanyType = New Entity.CompanyType
-            list.Add(ObjCompanyType)
-            Return list
+            Throw
         End Try
     End Function
 End Class

@@ -50,8 +50,8 @@ Public Class DALC_HeadsTotal
 
     End Function
     ''' <summary>
-    ''' Items are inserted one at a time. A failed cast or insert ends the loop, and items already
-    ''' inserted stay written.
+    ''' Items are inserted one at a time, and True is returned once all are sent. A failed cast or
+    ''' insert ends the loop with False, and items already inserted stay written.
     ''' </summary>
     Public Function InsertHeadsTotal(ByVal FYear As Integer, ByVal alist_HeadsTotal As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
@@ -72,6 +72,7 @@ Public Class DALC_HeadsTotal
                     obj_HeadsTotalentity = CType(iterator.Current, HeadsTotal)
                     obj_DBTransactionAccess.InsertQueryTDS(atmp_HeadsTotal, obj_HeadsTotalentity, "HeadsTotal", FYear, DatabaseName)
                 End While
+                Return True
             Catch ex As Exception
 
             End Try
@@ -86,6 +87,7 @@ Public Class DALC_HeadsTotal
                     obj_HeadsTotalentity = CType(iterator.Current, HeadsTotal)
                     obj_DBTransactionMySQL.InsertQueryTDS(atmp_HeadsTotal, obj_HeadsTotalentity, "HeadsTotal", FYear, DatabaseName)
                 End While
+                Return True
             Catch ex As Exception
 
             End Try
@@ -128,12 +130,7 @@ Public Class DALC_HeadsTotal
             Next
             Return alist_HeadsTotal
         Catch ex As Exception
-            ' On a failing row the list keeps the entities already built and ends with one blank
-            ' HeadsTotal. For example, 3 rows with the second failing give 2 items: row 1 and the
-            ' blank.
-            obj_HeadsTotalentity = New HeadsTotal
-            alist_HeadsTotal.Add(obj_HeadsTotalentity)
-            Return alist_HeadsTotal
+            Throw
         End Try
     End Function
 

@@ -17,7 +17,7 @@ Public Class DALC_MedicalInAbroad
         If ConnectionType = ConType.MSAccess Then
             Try
                 ' Each item must be a MedicalInAbroad. A cast or insert failure ends the loop
-                ' silently, and rows already inserted stay.
+                ' and returns False, and rows already inserted stay.
                 For Each obj_Item As Object In alist_MedicalInAbroad
                     ' Every item gets its own fresh, empty list.
                     Dim Sqllist As New ArrayList
@@ -26,8 +26,9 @@ Public Class DALC_MedicalInAbroad
 
                     obj_DBTransactionAccess.InsertQueryTDS(Sqllist, obj_MedicalInAbroad, "MedicalInAbroad", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         ElseIf ConnectionType = ConType.MySQL Then
             Try
@@ -37,8 +38,9 @@ Public Class DALC_MedicalInAbroad
                     obj_MedicalInAbroad = CType(obj_Item, MedicalInAbroad)
                     obj_DBTransactionMySQL.InsertQueryTDS(Sqllist, obj_MedicalInAbroad, "MedicalInAbroad", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
-
+                Return False
             End Try
         End If
 
@@ -53,9 +55,9 @@ Public Class DALC_MedicalInAbroad
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL()
-                ' Compares the first four characters of StartDate with the year after FYear. For
-                ' example, FYear 2023 matches a StartDate beginning "2024".
-                strSQL = "DELETE from MedicalInAbroad where Assesseeid=" & EmployeeID & " and left(StartDate,4)= " & (FYear + 1) & " "
+                ' Compares the first four characters of AStartDate with the year after FYear. For
+                ' example, FYear 2023 matches a AStartDate beginning "2024".
+                strSQL = "DELETE from MedicalInAbroad where Assesseeid=" & EmployeeID & " and left(AStartDate,4)= " & (FYear + 1) & " "
                 Return obj_DBTransactionMySql.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If
         Catch ex As Exception
@@ -77,9 +79,10 @@ Public Class DALC_MedicalInAbroad
                 ds = obj_DBTransactionAccess.GetDataTDS(ht, FYear, DatabaseName)
             ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL()
-                ' StartDate may equal either GetDateNumber result: one from the Date, one from its
+                ' AStartDate may equal either GetDateNumber result: one from the Date, one from its
                 ' MM/dd/yyyy text.
-                strSQL = "Select * from  MedicalInAbroad where Assesseeid=" & EmployeeID & " and (StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or StartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ") and HeadId=" & HeadID & ""
+                obj_DALC_mstCompany = New DALC_mstCompany()
+                strSQL = "Select * from  MedicalInAbroad where Assesseeid=" & EmployeeID & " and (AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom) & " or AStartDate = " & obj_DALC_mstCompany.GetDateNumber(AYearFrom.ToString("MM/dd/yyyy")) & ")"
                 ht.Add("MedicalInAbroad", strSQL)
                 ds = obj_DBTransactionMySql.GetDataTDS(ht, FYear, DatabaseName)
             End If

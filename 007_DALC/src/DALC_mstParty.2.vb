@@ -30,6 +30,11 @@ Partial Public Class DALC_mstParty
                 ds.Tables(0).Columns.Add("ChallanDate")
             End If
 
+            sbIds = New System.Text.StringBuilder
+            dt.Columns.Add("ID")
+            dt.Columns.Add("Error")
+            dt.Columns.Add("DocumentNo")
+            dt.Columns.Add("FYear")
             For Each row27 As DataRow In ds.Tables(0).DefaultView.ToTable(True, "Tan", "Fyear").Rows
                 strTan = row27("Tan").ToString()
                 Fyear = row27("Fyear").ToString()
@@ -56,14 +61,6 @@ Partial Public Class DALC_mstParty
                 LoadCountry()
                 LoadSection(strCompName, Fyear, "27", strDBSectionNewAct)
                 LoadExistingDeduction(strCompName, Fyear, "27", strDBSectionNewAct)
-
-                sbIds = New System.Text.StringBuilder
-                dt = New DataTable
-                dt = New DataTable
-                dt.Columns.Add("ID")
-                dt.Columns.Add("Error")
-                dt.Columns.Add("DocumentNo")
-                dt.Columns.Add("FYear")
 
                 Dim partyId As Double = 1
                 Dim str27Delete_PreImportCheck As String = ""

@@ -7,9 +7,8 @@ Partial Public Class DALC_mstParty
 
     ''' <summary>
     ''' Imports the staged rows for each distinct TAN and financial year, and returns one row (ID,
-    ''' Error, DocumentNo, FYear) for each staged record that failed. The returned table and sbIds
-    ''' are both rebuilt for every group, so after several groups they hold only the last group's
-    ''' results. sbIds lists every staged ID of that group, failed or not, each followed by a comma.
+    ''' Error, DocumentNo, FYear) for each staged record that failed, over all groups. sbIds lists
+    ''' every staged ID, failed or not, each followed by a comma.
     ''' </summary>
     Public Function Insert24FromStagingByProc_New(ds As DataSet, ByRef sbIds As StringBuilder, Optional IsDirectUpload As Boolean = False) As DataTable
         Dim FYear As Integer = 0
@@ -23,6 +22,11 @@ Partial Public Class DALC_mstParty
         Dim dt As New DataTable
         Dim ResCnt As Integer = 1
         Try
+            sbIds = New StringBuilder
+            dt.Columns.Add("ID")
+            dt.Columns.Add("Error")
+            dt.Columns.Add("DocumentNo")
+            dt.Columns.Add("FYear")
             ' Distinct TAN and Fyear pairs. Each pair is imported with its own employer name,
             ' employee lookup and batches.
             For Each drGC As DataRow In ds.Tables(0).DefaultView.ToTable(True, "Tan", "Fyear").Rows
@@ -56,14 +60,8 @@ Partial Public Class DALC_mstParty
                 sbQueryPerq = New StringBuilder
                 sbQueryTI = New StringBuilder
 
-                sbIds = New StringBuilder
                 Dim sbDelDocIds As New StringBuilder
-
-                dt = New DataTable
-                dt.Columns.Add("ID")
-                dt.Columns.Add("Error")
-                dt.Columns.Add("DocumentNo")
-                dt.Columns.Add("FYear")
+                Dim DeletedDocs As New HashSet(Of String)
 
                 ' Set once per group. A PAN with no mstEmployee match reuses the serial number of
                 ' the previous written row, or 1 for the first row.
@@ -88,7 +86,7 @@ Partial Public Class DALC_mstParty
                     sbIds.Append(dr("ID").ToString & ",")
                     ' A modified document is queued for deletion even when its new row fails
                     ' validation and is not inserted.
-                    If dr("IsModified").ToString = "Y" Then
+                    If dr("IsModified").ToString = "Y" AndAlso DeletedDocs.Add(dr("DocumentNo").ToString.Trim) Then
                         sbDelDocIds.Append("'" & EscapeMySqlText(dr("DocumentNo").ToString.Trim) & "',")
                     End If
                     Dim ValidErrStr As String = ValidateDataOnly24Dededuction_Multiple(dr, CName)
