@@ -114,6 +114,7 @@ Partial Public Class Import_Single_user
                     ' ArgumentOutOfRangeException, which ends the run in the outer Catch.
                     PBYear.Minimum = 0
                     PBYear.Maximum = 6
+                    PBYear.Value = 0
 
 
                     ' Everything, including the missing-folder message, sits inside this block. An
@@ -341,7 +342,7 @@ Partial Public Class Import_Single_user
                                                                                 ' The whole table is one statement, so its length
                                                                                 ' grows with rows times columns. The row limit above
                                                                                 ' also limits its size.
-                                                                                AL.Add(strMeterial)
+                                                                                If sqlstr.Length > 0 Then AL.Add(strMeterial)
                                                                                 ' sqlstr collects tuples across rows and is shared
                                                                                 ' by every table, so it must be emptied before the
                                                                                 ' next table starts.
@@ -389,7 +390,7 @@ Partial Public Class Import_Single_user
                                                                             End If
                                                                             ' -1 is the numeric value Access uses for True, so
                                                                             ' the flag keeps the same value on both sides.
-                                                                            issuceed = ExecuteNonQuery("UPDATE individual SET chkState =-1 WHERE ID IN (" & strId & ")", iFYStartyear, NewDataBaseComp)
+                                                                            If strId.Length > 0 Then issuceed = ExecuteNonQuery("UPDATE individual SET chkState =-1 WHERE ID IN (" & strId & ")", iFYStartyear, NewDataBaseComp)
                                                                         Else
                                                                             Totrec = dsmultcompany.Tables(0).Rows.Count
 
@@ -614,7 +615,7 @@ Partial Public Class Import_Single_user
                                                                                 End If
                                                                                 strMeterial = strMeterial & strcol & sqlstr
 
-                                                                                AL.Add(strMeterial)
+                                                                                If sqlstr.Length > 0 Then AL.Add(strMeterial)
                                                                                 sqlstr = ""
 
                                                                                 If AL.Count > 0 Then
@@ -646,7 +647,7 @@ Partial Public Class Import_Single_user
                                                                                 If strId.Length > 0 Then
                                                                                     strId = Strings.Left(strId, Len(strId.Trim) - 1)
                                                                                 End If
-                                                                                issuceed = ExecuteNonQuery("UPDATE individual SET chkState =-1 WHERE ID IN (" & strId & ")", iFYStartyear, NewDataBaseComp)
+                                                                                If strId.Length > 0 Then issuceed = ExecuteNonQuery("UPDATE individual SET chkState =-1 WHERE ID IN (" & strId & ")", iFYStartyear, NewDataBaseComp)
                                                                             Else
                                                                                 Totrec = dsmultcompany.Tables(0).Rows.Count
 
@@ -706,7 +707,7 @@ Partial Public Class Import_Single_user
                                                                                     If File.Exists(Glb_TDSPath & "\TmpCSVData.csv") Then
                                                                                         File.Delete(myCSVFile)
                                                                                     End If
-                                                                                    Call CreateDataCSVfile(dsmultcompany, dr("TABLE_NAME"), NewDataBaseComp, i)
+                                                                                    Call CreateDataCSVfile(dsmultcompany, dr("TABLE_NAME"), NewDataBaseComp, iFYStartyear)
                                                                                     Dim strsql_import As String = ""
                                                                                     If File.Exists(Glb_TDSPath & "\TmpCSVData.csv") Then
                                                                                         myCSVFile = myCSVFile.Replace("\", "\\")
@@ -785,6 +786,7 @@ ImportFinished:
             ' show where the run stopped. Any exception ends the whole run here, and the remaining
             ' companies and years are not processed.
             CreateLog(ex.Message, Me.Name, "ImportFromSingleuser :" & strCompname & " - " & answer & Totalrecord & " , TDSComp : " & NewDataBaseComp)
+            MsgBox("Database Import not completed" & vbNewLine & ex.Message, MsgBoxStyle.Critical, "Web-e-TDS")
         End Try
 
     End Function
