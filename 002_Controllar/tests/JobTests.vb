@@ -180,6 +180,30 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Job6_AnEmployeeWithoutGratuityOrHouseRentGetsNoneOfTheLastOnes()
+        Dim gratuity As New CTRL_GratuityCalculator
+        gratuity.Data_GratuityCalculator.Accesseeid = 63
+        gratuity.Data_GratuityCalculator.GratuityRecd = 50000
+        gratuity.addGratuityCalculator()
+        gratuity.Insert(FYear, Comp)
+        Dim rent As New CTRL_HRAMonthly
+        rent.Data_HRAMonthly = New HRAMonthly With {.AssesseeID = 63, .HeadId = 4, .StartDate = #4/1/2024#, .TotRec = 90000}
+        rent.addHRAMonthly()
+        rent.Insert(FYear, Comp)
+        ' One screen, first the employee with rows, then one without.
+        Dim screen As New CTRL_GratuityCalculator
+        screen.getData(63, 0, FYear, Comp)
+        Assert.Equal(50000.0, screen.Data_GratuityCalculator.GratuityRecd)
+        screen.getData(64, 0, FYear, Comp)
+        Assert.Equal(0.0, screen.Data_GratuityCalculator.GratuityRecd)
+        Dim rents As New CTRL_HRAMonthly
+        rents.getData(63, 4, FYear, #4/1/2024#, Comp)
+        Assert.Equal(90000.0, rents.Data_HRAMonthly.TotRec)
+        rents.getData(64, 4, FYear, #4/1/2024#, Comp)
+        Assert.Equal(0.0, rents.Data_HRAMonthly.TotRec)
+    End Sub
+
+    <Fact>
     Public Sub Job7_GathersWhatTheTaxComputationOfAnEmployeeNeeds()
         ' Head 10 is one of the company's own heads.
         Run(Comp, "INSERT INTO mstEmployee (SerialNo, strEmpName) VALUES (71, 'Vijay')", "INSERT INTO individual (ID, HeadName, Level) VALUES ('9', 'Perks', '2')",

@@ -22,6 +22,36 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub DeletesTheHeadOptionsOfOneHeadOnly()
+        Run(Comp, "DELETE FROM HeadOptions WHERE AssesseeId = 83")
+        Remote.DALC_InsertHeadOptions(FYear, New ArrayList From {New HeadOptions(83, 5, True), New HeadOptions(83, 6, False)}, Comp)
+        Remote.DALC_DeleteHeadOptions(83, 5, FYear, Comp)
+        Assert.Empty(Remote.DALC_GetDataHeadOptions(83, 5, FYear, Comp)(0))
+        Assert.Single(Remote.DALC_GetDataHeadOptions(83, 6, FYear, Comp)(0))
+    End Sub
+
+    <Fact>
+    Public Sub DeletingThePerksOfOneHeadKeepsTheOtherHeads()
+        Run(Comp, "DELETE FROM MultiPerks WHERE AssesseeId = 83")
+        Remote.DALC_InsertMultiPerks(FYear, New ArrayList From {
+            New MultiPerks With {.AssesseeId = 83, .HeadId = 1, .AStartDate = #4/1/2025#, .AEndDate = #3/31/2026#, .Taxable = 100},
+            New MultiPerks With {.AssesseeId = 83, .HeadId = 2, .AStartDate = #4/1/2025#, .AEndDate = #3/31/2026#, .Taxable = 200}}, Comp)
+        Remote.DALC_DeleteMultiPerks(83, 1, FYear, #4/1/2025#, Comp)
+        Assert.Empty(Remote.DALC_GetDataMultiPerks(83, 1, FYear, #4/1/2025#, Comp)(0))
+        Dim kept As ArrayList = Remote.DALC_GetDataMultiPerks(83, 2, FYear, #4/1/2025#, Comp)(0)
+        Assert.Equal(200.0, kept.Cast(Of MultiPerks).Single.Taxable)
+    End Sub
+
+    <Fact>
+    Public Sub SavesAndReadsBackMedicalInIndia()
+        Run(Comp, "DELETE FROM MedicalInIndia WHERE AssesseeId = 84")
+        Dim claim As New MedicalInIndia With {.AssesseeId = 84, .HeadId = 3, .AStartDate = #4/1/2024#, .AEndDate = #3/31/2025#, .GovtHospital = 500}
+        Assert.True(Remote.DALC_InsertMedicalInIndia(FYear, New ArrayList From {claim}, Comp))
+        Dim rows As ArrayList = Remote.DALC_GetDataMedicalInIndia(84, 3, FYear, #4/1/2024#, Comp)(0)
+        Assert.Equal(500.0, rows.Cast(Of MedicalInIndia).Single.GovtHospital)
+    End Sub
+
+    <Fact>
     Public Sub FormHelperReadsOnlyTheRowsOfTheYear()
         Remote.DALC_DeleteProfessionalTax(82, 9, FYear, Comp)
         Remote.DALC_InsertProfessionalTax(FYear, New ArrayList From {
@@ -93,6 +123,54 @@ Public Class JobTests
         Dim errors As List(Of Push_ErrorList) = New DALC_mstParty().Insert27FromStagingByProc(New List(Of GST_Push27PartyMaster) From {row})
         Assert.Equal("Q-1", errors.Single.DocumentNo)
         Assert.Contains("Invalid Section.", errors.Single.ErrorMessage)
+    End Sub
+
+    <Fact>
+    Public Sub DirectImportAddsEverySectionOfAParty()
+        Run(Comp, "DELETE FROM SectionDetail WHERE PartyId IN (SELECT ID FROM mstParty WHERE PANNo = 'AAACB1234C')", "DELETE FROM mstParty WHERE PANNo = 'AAACB1234C'", "DELETE FROM DetailOfTaxDed26 WHERE DocumentNo LIKE 'T-%'")
+        Dim staged As New DataTable
+        For Each column As String In {"ID", "Tan", "DeducteeName", "PAN", "Section", "CertificateNo", "Reason", "Sec194C", "Sec194I", "Sec194J", "DocumentNo", "IsModified"}
+            staged.Columns.Add(column)
+        Next
+        ' Numbers typed as in tds_partymaster.
+        For Each column As String In {"Fyear", "PaymentDate"} : staged.Columns.Add(column, GetType(Integer)) : Next
+        For Each column As String In {"Rate", "PaymentAmount", "TDS", "Surcharge", "Cess", "TotalDeductedAmt"} : staged.Columns.Add(column, GetType(Decimal)) : Next
+        ' One party in two sections: its second section is added on the import's second pass.
+        staged.Rows.Add("41", "PNED97001E", "Builders Ltd", "AAACB1234C", "194C", "", "", "N", "N", "N", "T-1", "N", 2024, 20240610, 2, 10000, 200, 0, 0, 200)
+        staged.Rows.Add("42", "PNED97001E", "Builders Ltd", "AAACB1234C", "194J", "", "", "N", "N", "N", "T-2", "N", 2024, 20240610, 10, 10000, 1000, 0, 0, 1000)
+        Dim ds As New DataSet
+        ds.Tables.Add(staged)
+        Dim errors As DataTable = New DALC_mstParty().InsertFromStagingByProc_New(ds, New Text.StringBuilder, True)
+        Assert.Equal("", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
+        Assert.Equal(2L, Scalar(Comp, "SELECT COUNT(*) FROM SectionDetail s JOIN mstParty p ON s.PartyId = p.ID WHERE p.PANNo = 'AAACB1234C'"))
+        Assert.Equal(2L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed26 WHERE DocumentNo LIKE 'T-%'"))
+    End Sub
+
+    <Fact>
+    Public Sub Reports24QDeducteesOfEveryTanAndYear()
+        Dim staged As New DataTable
+        For Each column As String In {"ID", "Tan", "Fyear", "EmployeeName", "PAN", "DateofPayment", "GrossAmount", "TDS", "Surcharge", "ECess", "TotalTaxDeducted", "DocumentNo", "IsModified"}
+            staged.Columns.Add(column)
+        Next
+        staged.Rows.Add("31", "PNED97001E", "2023", "Old Year", "ABCPO1234L", "20230515", "100", "10", "0", "0", "10", "G-1", "N")
+        staged.Rows.Add("32", "PNED97001E", "2024", "Bad Total", "ABCPB1234L", "20240515", "50000", "5000", "0", "200", "9999", "G-2", "N")
+        Dim ds As New DataSet
+        ds.Tables.Add(staged)
+        ' The first group's company is unknown: both groups' IDs and errors come back.
+        Dim ids As New Text.StringBuilder
+        Dim errors As DataTable = New DALC_mstParty().Insert24QDeducteeStagingByProc_New(ds, ids)
+        Assert.Equal("31,32,", ids.ToString)
+        Assert.Equal("Company Not Found.", errors.Select("DocumentNo = 'G-1'")(0)("Error"))
+        Assert.Equal("Invalid Total Tax Deducted Amount.", errors.Select("DocumentNo = 'G-2'")(0)("Error"))
+    End Sub
+
+    <Fact>
+    Public Sub Reports27QRowsOfAnUnknownCompanyAndTakesAnUpperCaseCountry()
+        Dim stranger As New GST_Push27PartyMaster With {.ID = 8, .Tan = "PNEZ00000Z", .Fyear = FYear, .DeducteeName = "Non Resident", .PAN = "PANNOTAVBL", .DocumentNo = "Q-2", .PaymentDate = 20240610, .Country_to_which_remittance_is_made = "PAPUA NEW GUINEA"}
+        Dim errors As List(Of Push_ErrorList) = New DALC_mstParty().Insert27FromStagingByProc(New List(Of GST_Push27PartyMaster) From {stranger})
+        ' Reported, not thrown; the country list is upper case, as the check reads it.
+        Assert.Contains("Company Not Found.", errors.Single.ErrorMessage)
+        Assert.DoesNotContain("Invalid Country.", errors.Single.ErrorMessage)
     End Sub
 
     <Fact>

@@ -180,6 +180,11 @@ Public Class ArrearRebateTests
             Assert.Contains("2023-24(Old Regime)", rtf)
             Assert.Contains("22880", rtf)
             Assert.Contains("\page", rtf)
+            ' An employee with no arrears rows still gets a report, with Table A left blank.
+            Exec("DELETE FROM " & Db & ".form10e_annexureipart2 WHERE CompanyId=2")
+            Dim other = OpenFor(2, 1400000, "A")
+            AnswerMessages(Sub() CallForm(other, "btn_print_Click", other, EventArgs.Empty))
+            Assert.Contains("BCDPK2345L", IO.File.ReadAllText(IO.Path.Combine(Application.StartupPath, "TDS_Report", "Form10ERaviKuma.rtf")))
         Finally
             For Each folder In {"TDS_Report", "RTFReporting", "Reports\10E", "Reports"}
                 Dim dir = IO.Path.Combine(Application.StartupPath, folder.Replace("\", "/"))
@@ -218,6 +223,8 @@ Public Class ArrearRebateTests
         Assert.Equal(1375400.0, frm.calculate(5010000, "2024-25(Old Regime)", steps))
         ' Full 87A rebate under the old regime at 5 lakh.
         Assert.Equal(0.0, frm.calculate(500000, "2024-25(Old Regime)", steps))
+        ' A row whose year is not chosen yet is taxed at 0.
+        Assert.Equal(0.0, frm.calculate(500000, Nothing, steps))
         ' A senior in the new regime of 2025-26 has everyone's bands: 20000 + 40000 + 45000, with cess.
         Assert.Equal(109200.0, OpenFor(3, 1500000, "C").calculate(1500000, "2025-26", steps))
     End Sub

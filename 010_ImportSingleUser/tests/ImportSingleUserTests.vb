@@ -103,18 +103,37 @@ Public Class ImportSingleUserTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ImportCreatesTheCompanyDatabaseThatTheToolsRead()
+    Private Shared Sub MakeCompany()
         SetGlobal("Glb_Portno", "3306")
         SetGlobal("Database_Main", "tdsmain9101")
         Exec("DROP DATABASE IF EXISTS tdscomp9101; DROP DATABASE IF EXISTS tdsmain9101; CREATE DATABASE tdsmain9101; CREATE DATABASE tdscomp9101")
         Call1("ReturnConstr", 9101.0)
         Call1("CreateTableforTdsmain", "tdscomp9101", 2025)
         Call1("UpdateTableNew", "tdscomp9101", 2025)
+    End Sub
+
+    <Fact>
+    Public Sub ImportCreatesTheCompanyDatabaseThatTheToolsRead()
+        MakeCompany()
         Assert.Equal(37L, CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.statecode")))
         Assert.True(CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.individual")) > 100)
         Assert.True(CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.sectionrate WHERE FromDate = 20230401")) > 0)
         Assert.Equal(1L, CLng(Exec("SELECT COUNT(*) FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='employeetaxinformation' AND column_name='RegimeStatus'")))
         Assert.Equal(1L, CLng(Exec("SELECT COUNT(*) FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='mstemployee' AND column_name='dtpDOB'")))
+        Assert.Equal(70L, CLng(Exec("SELECT CHARACTER_MAXIMUM_LENGTH FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='letteraddressdetail' AND column_name='Name'")))
+    End Sub
+
+    <Fact>
+    Public Sub UpgradingTheCompanyDatabaseAgainAddsNoHeadTwice()
+        MakeCompany()
+        Call1("UpdateTableNew", "tdscomp9101", 2025)
+        Assert.Equal(4L, CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.individual WHERE ID IN ('135','152','153','154')")))
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptyPortSettingGivesTheDefaultPort()
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "tds9101", "Empty", "Settings")).Parent.FullName
+        IO.File.WriteAllText(IO.Path.Combine(folder, "Settings", "MySqlPort.ini"), "")
+        Assert.Equal("3306", Call1("Getportno", folder))
     End Sub
 End Class

@@ -29,11 +29,11 @@ Public Class BLLTests
     Public Sub Job6_KeepsProfessionalTax()
         Dim heads As New BLL_ProfessionalTax
         Dim tax As New ProfessionalTax(62, 9, "2024-04-01", "2025-03-31", 200, 200, 200, 200, 200, 200, 200, 200, 200, 200, 200, 300, 2500, 0)
-        heads.InsertProfessionalTax(FYear, New ArrayList From {tax}, Comp)
+        Assert.True(heads.InsertProfessionalTax(FYear, New ArrayList From {tax}, Comp))
         Dim rows As New ArrayList
         heads.GetdataProfessionalTax(62, 9, FYear, rows, Comp)
         Assert.Equal(300.0, DirectCast(rows.Cast(Of ProfessionalTax).Single(), ProfessionalTax).Dec)
-        heads.DeleteProfessionalTax(62, 9, FYear, Comp)
+        Assert.True(heads.DeleteProfessionalTax(62, 9, FYear, Comp))
         heads.GetdataProfessionalTax(62, 9, FYear, rows, Comp)
         Assert.Empty(rows)
     End Sub
