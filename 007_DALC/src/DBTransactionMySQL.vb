@@ -1419,6 +1419,10 @@ tag:        If conn.State = ConnectionState.Closed Then
                         If objEntity.GetObjName().ToString() = "Dec" Then
                             insertQuery.Append(" , Decc")
                             InsertQueryValues.Append(" , ?Decc")
+                        ElseIf objEntity.GetObjName().ToString() = "Usage" Then
+                            ' USAGE is a reserved word in MySQL, so 010's MotorCycle table names the column Usage1.
+                            insertQuery.Append(" , Usage1")
+                            InsertQueryValues.Append(" , ?Usage")
                         Else
                             insertQuery.Append(" , " & objEntity.GetObjName() & "")
                             InsertQueryValues.Append(" , ?" & objEntity.GetObjName())

@@ -52,6 +52,15 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub SavesAndReadsBackAMotorCycle()
+        Run(Comp, "DELETE FROM MotorCycle WHERE AssesseeId = 85")
+        Dim bike As New MotorCycle With {.AssesseeId = 85, .AStartDate = #4/1/2024#, .AEndDate = #3/31/2025#, .Usage = "Official", .Taxable = 700}
+        Remote.DALC_InsertMotorCycle(FYear, New ArrayList From {bike}, Comp)
+        Dim rows As ArrayList = Remote.DALC_GetDataMotorCycle(85, 3, FYear, #4/1/2024#, Comp)(0)
+        Assert.Equal("Official", rows.Cast(Of MotorCycle).Single.Usage)
+    End Sub
+
+    <Fact>
     Public Sub FormHelperReadsOnlyTheRowsOfTheYear()
         Remote.DALC_DeleteProfessionalTax(82, 9, FYear, Comp)
         Remote.DALC_InsertProfessionalTax(FYear, New ArrayList From {

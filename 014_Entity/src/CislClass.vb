@@ -362,7 +362,7 @@ Public Class MotorCycle
         Catch ex As Exception
         End Try
         Try
-            PVT_Usage = NullCheckString(dr("Usage"))
+            PVT_Usage = NullCheckString(dr(If(dr.Table.Columns.Contains("Usage"), "Usage", "Usage1")))
         Catch ex As Exception
         End Try
         Try
