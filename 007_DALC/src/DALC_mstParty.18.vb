@@ -166,10 +166,10 @@ Partial Public Class DALC_mstParty
     End Function
 
     ''' <summary>
-    ''' Works like IsSectionRate27Valid but reads the fields from a DataRow through late binding. It
-    ''' has no Fyear 2026 branch, matches TaxSection only, and has no DTAA allowance. DBNull fields,
-    ''' a short PAN or a bad filter end in the Catch, so the row is reported invalid instead of
-    ''' raising.
+    ''' Works like IsSectionRate27Valid but reads the fields from a DataRow through late binding. From
+    ''' Fyear 2026 the section is also matched on SectionNewITAct and CodeNewITAct, and the special
+    ''' cases take those names too. There is no DTAA allowance. DBNull fields, a short PAN or a bad
+    ''' filter end in the Catch, so the row is reported invalid instead of raising.
     ''' </summary>
     Public Function IsSectionRate27Valid_New(ByVal dr As DataRow) As Boolean
         Dim bln27RateValid As Boolean = False
@@ -181,8 +181,9 @@ Partial Public Class DALC_mstParty
                         If dsSection.Tables("SectionDetail").Rows.Count > 0 Then
                             ' A section containing a single quote breaks this filter, and the
                             ' resulting exception is logged and returns False.
-                            Dim ddrs As DataRow() = dsSection.Tables("SectionDetail").Select("TaxSection='" & dr("Section") & "'")
+                            Dim ddrs As DataRow() = dsSection.Tables("SectionDetail").Select("TaxSection='" & dr("Section") & "'" & If(dr("Fyear") > 2025, " OR SectionNewITAct='" & dr("Section") & "' OR CodeNewITAct='" & dr("Section") & "'", ""))
                             Dim drs As DataRow()
+                            Dim blnRateFound As Boolean = False
                             If dr("Fyear") = 2020 AndAlso dsSection.Tables("SectionRate") IsNot Nothing Then
                                 drs = dsSection.Tables("SectionRate").Select("TaxSection='" & dr("Section") & "' and FromDate<=" & dr("PaymentDate") & " and ToDate>=" & dr("PaymentDate"))
                             End If
@@ -191,7 +192,7 @@ Partial Public Class DALC_mstParty
                                 If ddrs.Length > 0 Then
                                     SectionTaxRate = ddrs(0)("TaxRate")
 
-                                    If dr("Section").Trim() = "195" Then
+                                    If dr("Section").Trim() = "195" Or dr("Section").Trim().ToUpper = "393(2) [Table: Sl. No.17]".ToUpper Or dr("Section").Trim() = "1057" Then
                                         If dr("Rate") = 30 Then SectionTaxRate = 30
 
                                         If dr("Nature_Of_Remittance").Trim().ToUpper() = "FEES FOR TECHNICAL SERVICES/ FEES FOR INCLUDED SERVICES" Then
@@ -201,7 +202,7 @@ Partial Public Class DALC_mstParty
                                         ElseIf dr("Nature_Of_Remittance").Trim().ToUpper() = "ROYALTY" Then
                                             SectionTaxRate = 50
                                         End If
-                                    ElseIf dr("Section").Trim() = "194LBC" Then
+                                    ElseIf dr("Section").Trim() = "194LBC" Or dr("Section").Trim().ToUpper = "393(2) [Table: Sl. No.9]".ToUpper Or dr("Section").Trim() = "1049" Then
                                         ' The fourth PAN character decides the rate: P or H needs
                                         ' 25, anything else needs 40. A PAN under four characters
                                         ' throws into the Catch.
@@ -210,7 +211,7 @@ Partial Public Class DALC_mstParty
                                         Else
                                             SectionTaxRate = 40
                                         End If
-                                    ElseIf dr("Section").Trim() = "194LBB" Then
+                                    ElseIf dr("Section").Trim() = "194LBB" Or dr("Section").Trim().ToUpper = "393(2) [Table: Sl. No.8]".ToUpper Or dr("Section").Trim() = "1048" Then
                                         If dr("PAN").Substring(3, 1) = "P" OrElse dr("PAN").Substring(3, 1) = "H" Then
                                             SectionTaxRate = 30
                                         Else
@@ -218,6 +219,7 @@ Partial Public Class DALC_mstParty
                                         End If
                                     End If
                                     ddrs = Nothing
+                                    blnRateFound = True
                                 End If
                             End If
 
@@ -249,13 +251,14 @@ Partial Public Class DALC_mstParty
                                         End If
                                     End If
                                     drs = Nothing
+                                    blnRateFound = True
                                 End If
                             End If
 
                             ' Any True set below only adds acceptance and never overturns this
-                            ' check.
-                            If SectionTaxRate <= dr("Rate") Then bln27RateValid = True
-                            If dr("PAN").ToUpper() = "PANNOTAVBL" OrElse dr("PAN").ToUpper() = "PANINVALID" OrElse dr("PAN").ToUpper() = "PANAPPLIED" Then
+                            ' check. With no rate found for this row, only reason B can pass it.
+                            If blnRateFound AndAlso SectionTaxRate <= dr("Rate") Then bln27RateValid = True
+                            If blnRateFound AndAlso (dr("PAN").ToUpper() = "PANNOTAVBL" OrElse dr("PAN").ToUpper() = "PANINVALID" OrElse dr("PAN").ToUpper() = "PANAPPLIED") Then
                                 ' With no usable PAN, exactly 20 is accepted even when the
                                 ' required rate is higher.
                                 If dr("Rate") = 20 OrElse dr("Rate") >= SectionTaxRate Then bln27RateValid = True

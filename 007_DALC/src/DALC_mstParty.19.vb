@@ -5,13 +5,14 @@ Imports System.Windows.Forms
 Partial Public Class DALC_mstParty
     Public Function IsSectionRate28Valid(ByRef dd As Entity.GST_Push28PartyMaster) As Boolean
         Dim bRes As Boolean = False
+        Dim bRateFound As Boolean = False
         Dim sRes As DataRow()
         Dim SectionRate As DataRow()
         Try
             ' With no section master loaded, or an empty SectionDetail table, no rate is checked
             ' and the method returns False.
             If Not dsSection Is Nothing AndAlso dsSection.Tables.Count > 0 AndAlso Not dsSection.Tables("SectionDetail") Is Nothing AndAlso dsSection.Tables("SectionDetail").Rows.Count > 0 Then
-                sRes = dsSection.Tables("SectionDetail").Select("TaxSection='" + dd.Section + "'")
+                sRes = dsSection.Tables("SectionDetail").Select("TaxSection='" + dd.Section + "'" + If(dd.Fyear > 2025, " OR SectionNewITAct='" + dd.Section + "' OR CodeNewITAct='" + dd.Section + "'", ""))
                 ' SectionRate is only filled for 2020. For other years it stays Nothing, and the
                 ' 2020 block below checks for that.
                 If dd.Fyear = 2020 AndAlso Not dsSection.Tables("SectionRate") Is Nothing Then
@@ -23,6 +24,7 @@ Partial Public Class DALC_mstParty
                 If dd.Fyear <> 2020 Then
                     If sRes.Length > 0 Then
                         SectionTaxRate = sRes(0)("TaxRate")
+                        bRateFound = True
 
                         ' Only the first flag set to "Y" in this order decides the rate, so
                         ' reordering the branches changes the result for parties with several
@@ -71,6 +73,7 @@ Partial Public Class DALC_mstParty
                 ' the category flags below are not applied either.
                 If dd.Fyear = 2020 AndAlso SectionRate IsNot Nothing AndAlso SectionRate.Length > 0 Then
                     SectionTaxRate = SectionRate(0)("TaxRate")
+                    bRateFound = True
                     ' The 2020 list has no tour-package, remittance or sale-of-goods branches.
                     ' Parties flagged only for those keep the rate from SectionRate.
                     If dd.Is_Purchase_of_Coal_Lignite_or_Iron_Ore.Trim = "Y" Then
@@ -149,8 +152,9 @@ Partial Public Class DALC_mstParty
                     End If
                 End If
                 ' The party passes when its rate is at least the minimum. Example: minimum 0.75
-                ' with party rate 1 passes; minimum 1 with party rate 0.75 fails.
-                If SectionTaxRate <= dd.Rate Then
+                ' with party rate 1 passes; minimum 1 with party rate 0.75 fails. With no rate found
+                ' for this row, only reason B with a zero rate can pass it.
+                If bRateFound AndAlso SectionTaxRate <= dd.Rate Then
                     bRes = True
                 End If
                 ' Reason "B" with a zero rate passes whatever the minimum is. A nonzero rate under
@@ -172,21 +176,24 @@ Partial Public Class DALC_mstParty
     End Function
     ''' <summary>
     ''' Same check as IsSectionRate28Valid, but it reads the values from a DataRow with matching
-    ''' column names instead of the entity.
+    ''' column names instead of the entity. From Fyear 2026 the section is also matched on
+    ''' SectionNewITAct and CodeNewITAct.
     ''' </summary>
     Public Function IsSectionRate28Valid_Briradex(ByRef dr As DataRow) As Boolean
         Dim bRes As Boolean = False
+        Dim bRateFound As Boolean = False
         Dim sRes As DataRow()
         Dim SectionRate As DataRow()
         Try
             If Not dsSection Is Nothing AndAlso dsSection.Tables.Count > 0 AndAlso Not dsSection.Tables("SectionDetail") Is Nothing AndAlso dsSection.Tables("SectionDetail").Rows.Count > 0 Then
-                sRes = dsSection.Tables("SectionDetail").Select("TaxSection='" & dr("Section") & "'")
+                sRes = dsSection.Tables("SectionDetail").Select("TaxSection='" & dr("Section") & "'" & If(dr("Fyear") > 2025, " OR SectionNewITAct='" & dr("Section") & "' OR CodeNewITAct='" & dr("Section") & "'", ""))
                 If dr("Fyear") = 2020 AndAlso Not dsSection.Tables("SectionRate") Is Nothing Then
                     SectionRate = dsSection.Tables("SectionRate").Select("TaxSection='" & dr("Section") & "' and FromDate<=" & dr.Item("CollectDate") & " and ToDate>=" & dr.Item("CollectDate"))
                 End If
                 If dr("Fyear") <> 2020 Then
                     If sRes.Length > 0 Then
                         SectionTaxRate = sRes(0)("TaxRate")
+                        bRateFound = True
                         If dr("Is_Purchase_of_Coal_Lignite_or_Iron_Ore").Trim = "Y" Then
                             SectionTaxRate = 1
                         ElseIf dr("Is_Purchase_of_Bullion_or_Jewellery").Trim = "Y" Then
@@ -228,6 +235,7 @@ Partial Public Class DALC_mstParty
                 End If
                 If dr("Fyear") = 2020 AndAlso SectionRate IsNot Nothing AndAlso SectionRate.Length > 0 Then
                     SectionTaxRate = SectionRate(0)("TaxRate")
+                    bRateFound = True
                     If dr("Is_Purchase_of_Coal_Lignite_or_Iron_Ore").Trim = "Y" Then
                         If dr.Item("CollectDate") > 20200513 Then
                             SectionTaxRate = 0.75
@@ -305,8 +313,9 @@ Partial Public Class DALC_mstParty
                     End If
                 End If
                 ' Rate is compared through late binding on the row value. A DBNull or non-numeric
-                ' value ends in the catch and gives False.
-                If SectionTaxRate <= dr.Item("Rate") Then
+                ' value ends in the catch and gives False. With no rate found for this row, only
+                ' reason B with a zero rate can pass it.
+                If bRateFound AndAlso SectionTaxRate <= dr.Item("Rate") Then
                     bRes = True
                 End If
                 If dr("Reason").Trim = "B" Then
