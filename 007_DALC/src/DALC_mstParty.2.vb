@@ -107,8 +107,8 @@ Partial Public Class DALC_mstParty
                             strErrmsg = htPartyID(rowAdd("PAN").ToString() + "-" + rowAdd("DeducteeName").ToString() + "-" + rowAdd("Section").ToString())
                         End If
                     Else
-                        If htPartyID.ContainsKey(rowAdd("PAN").ToString() + "-" + rowAdd("Section").ToString()) Then
-                            strErrmsg = htPartyID(rowAdd("PAN").ToString() + "-" + rowAdd("Section").ToString())
+                        If htPartyID.ContainsKey(rowAdd("PAN").ToString() + "-" + rowAdd("DeducteeName").ToString() + "-" + rowAdd("Section").ToString()) Then
+                            strErrmsg = htPartyID(rowAdd("PAN").ToString() + "-" + rowAdd("DeducteeName").ToString() + "-" + rowAdd("Section").ToString())
                         End If
                     End If
 

@@ -284,16 +284,16 @@ Partial Public Class DALC_mstParty
                     End If
                     Dim strErrors As String = Validate28dataOnlyDededuction_Briradex(dr, CompId)
 
-                    ' Rows with PANNOTAVBL share that PAN, so their errors are keyed with the
-                    ' collectee name as well. A party error takes the place of any deduction
-                    ' error.
+                    ' The party import keys its errors by PAN, collectee name and section, for
+                    ' PANNOTAVBL rows and real PANs alike. A party error takes the place of any
+                    ' deduction error.
                     If dr("PAN").ToString.ToUpper.Trim = "PANNOTAVBL" Then
                         If hsPartyErrors.ContainsKey(dr("PAN").ToString & "-" & dr("CollecteeName").ToString & "-" & dr("Section").ToString) Then
                             strErrors = hsPartyErrors(dr("PAN").ToString & "-" & dr("CollecteeName").ToString & "-" & dr("Section").ToString)
                         End If
                     Else
-                        If hsPartyErrors.ContainsKey(dr("PAN").ToString & "-" & dr("Section").ToString) Then
-                            strErrors = hsPartyErrors(dr("PAN").ToString & "-" & dr("Section").ToString)
+                        If hsPartyErrors.ContainsKey(dr("PAN").ToString & "-" & dr("CollecteeName").ToString & "-" & dr("Section").ToString) Then
+                            strErrors = hsPartyErrors(dr("PAN").ToString & "-" & dr("CollecteeName").ToString & "-" & dr("Section").ToString)
                         End If
                     End If
 

@@ -183,6 +183,19 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub GivesA27QRowWithARealPanItsPartyError()
+        Run("tdsstaging", "DELETE FROM tds_27partymaster WHERE Tan = 'PNED97001E'")
+        Run(Comp, "DELETE FROM DetailOfTaxDed27 WHERE DocumentNo LIKE 'R-%'")
+        ' 194ZZ is in no SectionDetail row: the party check's message reaches the row, real PAN and all.
+        Run("tdsstaging", "INSERT INTO tds_27partymaster (DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, Cess, TotalDeductedAmt, GrossingUpIndicator, TDS_as_per_IT_Act_and_DTAA, Nature_Of_Remittance, Country_to_which_remittance_is_made, IsModified, ChallanNo, BSRCode, ChallanDate) VALUES " &
+            "('Oliver Smith', '193', 'ABCPS1234Q', 'R-1', 'PNED97001E', 2024, 100000, 20240710, 10, 10000, 0, 10000, 'N', 'A', 'INTEREST PAYMENT', 'UNITED KINGDOM', 'N', '', '', 0), " &
+            "('Emma Brown', '194ZZ', 'ABCPB1234R', 'R-2', 'PNED97001E', 2024, 100000, 20240710, 10, 10000, 0, 10000, 'N', 'A', 'INTEREST PAYMENT', 'UNITED KINGDOM', 'N', '', '', 0)")
+        Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE Tan = 'PNED97001E' ORDER BY DocumentNo", FYear, "Staging", "tdsstaging")
+        Dim errors As DataTable = New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder)
+        Assert.Equal("R-2:Section does Not exist In database.", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
+    End Sub
+
+    <Fact>
     Public Sub ImportsFromAnOutsideMySqlDatabase()
         Assert.Equal("Connection Established Successfull !!", Remote.TestConnection("MySQL", "Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;Database=" & Comp))
         Assert.StartsWith("Failed !!", Remote.TestConnection("Oracle", "Data Source=orcl"))
