@@ -28,8 +28,12 @@ Partial Public Class DALC_mstParty
                 End If
             Else
                 ' Any section other than 194I or 194J can match on any of its three code forms.
-                ' Only the first match's TaxRate is used.
-                drs = dsSection.Tables("SectionDetail").Select("TaxSection='" & dr("Section") & "' OR SectionNewITAct='" & dr("Section") & "' OR CodeNewITAct='" & dr("Section") & "'")
+                ' Only the first match's TaxRate is used. 1024 and D(b) share the master row of
+                ' 1023 and D(a), as in IsSectionValid; the rules below still read the row's own code.
+                Dim SectionCode As String = dr("Section").ToString.Trim
+                If SectionCode = "1024" Then SectionCode = "1023"
+                If SectionCode.ToUpper = "393(1) [Table Sl. No. 6 (i).D(b)]".ToUpper Then SectionCode = "393(1) [Table Sl. No. 6 (i).D(a)]"
+                drs = dsSection.Tables("SectionDetail").Select("TaxSection='" & SectionCode & "' OR SectionNewITAct='" & SectionCode & "' OR CodeNewITAct='" & SectionCode & "'")
             End If
             If dr("Fyear") = 2020 AndAlso dsSection.Tables("SectionRate") Is Nothing = False Then
                 Dim drsrates As DataRow()

@@ -183,6 +183,22 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub A2026ContractorUnder1024IsJudgedOnTheRuleOf194C()
+        ' 1024 has no master row of its own: it shares 1023's, as the party check maps it.
+        Run(Comp, "UPDATE SectionDetail SET CodeNewITAct = '1023' WHERE PartyId = 0 AND form = 26 AND TaxSection = '194C'")
+        Dim party As New DALC_mstParty
+        Assert.True(party.LoadSection(Comp, "2026", "26", ""))
+        Dim rows As New DataTable
+        For Each column As String In {"Section", "PAN", "Reason", "Sec194C", "Sec194I", "Sec194J"} : rows.Columns.Add(column) : Next
+        rows.Columns.Add("Fyear", GetType(Integer)) : rows.Columns.Add("PaymentDate", GetType(Integer)) : rows.Columns.Add("Rate", GetType(Decimal))
+        ' A company contractor (fourth PAN letter C) needs 2%.
+        Dim row As DataRow = rows.Rows.Add("1024", "AAACB1234C", "", "N", "N", "N", 2026, 20260610, 2)
+        Assert.True(party.IsSectionRateValid_New_2026(row))
+        row("Rate") = 1
+        Assert.False(party.IsSectionRateValid_New_2026(row))
+    End Sub
+
+    <Fact>
     Public Sub GivesA27QRowWithARealPanItsPartyError()
         Run("tdsstaging", "DELETE FROM tds_27partymaster WHERE Tan = 'PNED97001E'")
         Run(Comp, "DELETE FROM DetailOfTaxDed27 WHERE DocumentNo LIKE 'R-%'")
