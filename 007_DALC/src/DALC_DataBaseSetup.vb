@@ -84,8 +84,6 @@ Public Class DALC_DataBaseSetup
 
                     _FileByte = FileStreamReader.ReadBytes(Convert.ToInt32(FileStreamReader.BaseStream.Length))
 
-                    FileStreamReader.Close()
-                    FileStreamReader.Dispose()
                 End Using
                 GC.Collect()
                 GC.WaitForPendingFinalizers()
@@ -128,8 +126,6 @@ Public Class DALC_DataBaseSetup
                 End If
                 Using fs As New System.IO.BinaryWriter(System.IO.File.Open(System.AppDomain.CurrentDomain.BaseDirectory & "NewUpdate\" & filename, IO.FileMode.CreateNew, IO.FileAccess.ReadWrite))
                     fs.Write(_filebyte)
-                    fs.Close()
-                    fs.Dispose()
                 End Using
                 GC.Collect()
                 GC.WaitForPendingFinalizers()

@@ -3,15 +3,23 @@
 ' UpdateTableNew), reached by reflection as 004's tests do (the module is internal to the program),
 ' after TdsMain made with 019's server setup.
 Public Module Company
-    Public Sub MakeCompanyDatabase(ByVal database As String, ByVal year As Integer)
-        Dim module1 As Type = Reflection.Assembly.Load("ImportSingleUser").GetTypes().First(Function(t) t.Name = "Module1")
-        Const any As Reflection.BindingFlags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+    Private ReadOnly Import As Type = Reflection.Assembly.Load("ImportSingleUser").GetTypes().First(Function(t) t.Name = "Module1")
+    Private Const any As Reflection.BindingFlags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+
+    ' MyISAM tables unless myISAM is False, as 010 makes them for a server whose tdsmain is InnoDB.
+    Public Sub MakeCompanyDatabase(ByVal database As String, ByVal year As Integer, Optional ByVal myISAM As Boolean = True)
         Run("", "DROP DATABASE IF EXISTS " & database, "CREATE DATABASE " & database)
         MakeTdsMain()
-        module1.GetField("Glb_TDSType", any).SetValue(Nothing, "MULTIUSER")
-        module1.GetField("Glb_Portno", any).SetValue(Nothing, "3306")
-        module1.GetMethod("CreateTableforTdsmain", any).Invoke(Nothing, New Object() {database, year})
-        module1.GetMethod("UpdateTableNew", any).Invoke(Nothing, New Object() {database, year})
+        Import.GetField("Glb_TDSType", any).SetValue(Nothing, "MULTIUSER")
+        Import.GetField("Glb_Portno", any).SetValue(Nothing, "3306")
+        Import.GetField("Glb_IsMyISAM", any).SetValue(Nothing, myISAM)
+        Import.GetMethod("CreateTableforTdsmain", any).Invoke(Nothing, New Object() {database, year})
+        UpgradeCompanyDatabase(database, year)
+    End Sub
+
+    ' The upgrade that every start of the suite runs on a company database.
+    Public Sub UpgradeCompanyDatabase(ByVal database As String, ByVal year As Integer)
+        Import.GetMethod("UpdateTableNew", any).Invoke(Nothing, New Object() {database, year})
     End Sub
 
     Public Sub Run(ByVal database As String, ByVal ParamArray statements As String())
@@ -40,7 +48,6 @@ Public Module Company
     ' table already there stays as it is). Module1 is internal to the program: reached by name.
     Public Sub MakeTdsMain()
         Dim server As Type = GetType(GalroDor.Form1).Assembly.GetType("GalroDor.Module1")
-        Const any As Reflection.BindingFlags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
         server.GetField("Glb_SQLPortNo", any).SetValue(Nothing, server.GetMethod("Getportno", any).Invoke(Nothing, Nothing))
         server.GetField("Glb_IsMyISAM", any).SetValue(Nothing, True)
         Dim setup As New GalroDor.clsDALC.Database_Setup

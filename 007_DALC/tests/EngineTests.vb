@@ -48,13 +48,7 @@ Public Class EngineTests
         ' A server whose tdsmain is InnoDB gets InnoDB company tables (010's Glb_IsMyISAM), and there
         ' a failing statement takes back the ones before it.
         Const inno As String = "tdscomp_dalct_inno"
-        Dim isMyISAM As Reflection.FieldInfo = Reflection.Assembly.Load("ImportSingleUser").GetTypes().First(Function(t) t.Name = "Module1").GetField("Glb_IsMyISAM", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
-        isMyISAM.SetValue(Nothing, False)
-        Try
-            MakeCompanyDatabase(inno, FYear)
-        Finally
-            isMyISAM.SetValue(Nothing, True)
-        End Try
+        MakeCompanyDatabase(inno, FYear, myISAM:=False)
         Dim engine As New DBTransactionMySQL
         Assert.False(engine.ExecuteNonQueryTDS_Transaction(New ArrayList From {"INSERT INTO HeadsTotal (AssesseeId) VALUES (73)", "INSERT INTO NoSuchTable VALUES (1)"}, FYear, inno))
         Assert.Equal(0L, Scalar(inno, "SELECT COUNT(*) FROM HeadsTotal"))
@@ -65,8 +59,7 @@ Public Class EngineTests
     Public Sub UpgradingACompanyAgainKeepsEachDefaultSectionOnceAtItsRate()
         Const Up As String = "tdscomp_dalct_up"
         MakeCompanyDatabase(Up, 2025)
-        Dim module1 As Type = Reflection.Assembly.Load("ImportSingleUser").GetTypes().First(Function(t) t.Name = "Module1")
-        module1.GetMethod("UpdateTableNew", Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public).Invoke(Nothing, New Object() {Up, 2025})
+        UpgradeCompanyDatabase(Up, 2025)
         Assert.Equal(5.0, Scalar(Up, "SELECT TaxRate FROM sectiondetail WHERE TaxSection = '194H' AND Description = 'Commission'"))
         Assert.Equal(2.0, Scalar(Up, "SELECT TaxRate FROM sectiondetail WHERE Description = 'Fees for Technical Services(not being a Professional Service)/Business of operation of call centre'"))
         Assert.Equal(1L, Scalar(Up, "SELECT COUNT(*) FROM sectiondetail WHERE Description = 'Foreign Remittance under LRS for Overseas Tour package'"))

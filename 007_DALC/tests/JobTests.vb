@@ -43,21 +43,17 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub SavesAndReadsBackMedicalInIndia()
-        Run(Comp, "DELETE FROM MedicalInIndia WHERE AssesseeId = 84")
+    Public Sub SavesAndReadsBackMedicalClaimsAndMotorCycles()
+        Run(Comp, "DELETE FROM MedicalInIndia WHERE AssesseeId = 84", "DELETE FROM MotorCycle WHERE AssesseeId = 85")
         Dim claim As New MedicalInIndia With {.AssesseeId = 84, .HeadId = 3, .AStartDate = #4/1/2024#, .AEndDate = #3/31/2025#, .GovtHospital = 500}
         Assert.True(Remote.DALC_InsertMedicalInIndia(FYear, New ArrayList From {claim}, Comp))
-        Dim rows As ArrayList = Remote.DALC_GetDataMedicalInIndia(84, 3, FYear, #4/1/2024#, Comp)(0)
-        Assert.Equal(500.0, rows.Cast(Of MedicalInIndia).Single.GovtHospital)
-    End Sub
-
-    <Fact>
-    Public Sub SavesAndReadsBackAMotorCycle()
-        Run(Comp, "DELETE FROM MotorCycle WHERE AssesseeId = 85")
+        Dim claims As ArrayList = Remote.DALC_GetDataMedicalInIndia(84, 3, FYear, #4/1/2024#, Comp)(0)
+        Assert.Equal(500.0, claims.Cast(Of MedicalInIndia).Single.GovtHospital)
+        ' The MotorCycle table names the column Usage1.
         Dim bike As New MotorCycle With {.AssesseeId = 85, .AStartDate = #4/1/2024#, .AEndDate = #3/31/2025#, .Usage = "Official", .Taxable = 700}
         Remote.DALC_InsertMotorCycle(FYear, New ArrayList From {bike}, Comp)
-        Dim rows As ArrayList = Remote.DALC_GetDataMotorCycle(85, 3, FYear, #4/1/2024#, Comp)(0)
-        Assert.Equal("Official", rows.Cast(Of MotorCycle).Single.Usage)
+        Dim bikes As ArrayList = Remote.DALC_GetDataMotorCycle(85, 3, FYear, #4/1/2024#, Comp)(0)
+        Assert.Equal("Official", bikes.Cast(Of MotorCycle).Single.Usage)
     End Sub
 
     <Fact>
