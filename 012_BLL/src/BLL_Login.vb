@@ -31,7 +31,7 @@ Public Class BLL_Login : Inherits bll_UtilFunction
                 ArrList = New ArrayList
                 Try
                     ArrList = RemoteObject.DALC_login_GetdataCompList()
-                Catch ex As Exception
+                Catch ex As Exception When Not TypeOf ex Is Net.Sockets.SocketException
                 End Try
 
                 Try
@@ -54,9 +54,8 @@ Public Class BLL_Login : Inherits bll_UtilFunction
                 End If
                 Continue Do
             Catch ex As Exception
-                ' Result is not changed here, so this repeats only if an earlier server connection
-                ' prompt left it at Retry.
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
                 Continue Do
             End Try
             Exit Do
