@@ -16,7 +16,7 @@ Public Class BLL_Ministry
                 Try
                     alist = remObject.DALC_GetDataMinistry(DatabaseName)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Try
                     alist_Ministry = CType(alist.Item(0), ArrayList)
@@ -26,8 +26,8 @@ Public Class BLL_Ministry
 
                 Exit Do
             Catch nwException As SocketException
-                ' Exceptions from the remote call are swallowed above, so this prompt is reached
-                ' only by a SocketException raised outside the inner Try blocks.
+                ' Exceptions from the remote call are rethrown above, so a SocketException from
+                ' the remote call reaches this prompt.
                 Result = ShowMessageSrvConn()
                 If Result = System.Windows.Forms.DialogResult.Cancel Then
                     Result = ShowMessageExit()
@@ -39,6 +39,7 @@ Public Class BLL_Ministry
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = System.Windows.Forms.DialogResult.None
             End Try
         Loop While Result = System.Windows.Forms.DialogResult.Retry
     End Sub
