@@ -20,11 +20,11 @@ Public Class BLL_MonthlyDedHead
                 Dim remObject As New GetRemoteClassObject
                 Dim alist As New ArrayList
                 Try
-                    ' Any exception from the remote call is caught here, so alist stays as the
-                    ' empty list created above.
+                    ' Any exception from the remote call is passed on to the handlers of the
+                    ' outer Try.
                     alist = remObject.DALC_GetDataMonthlyDedHead(EmployeeID, HeadID, ParentID, FYear, DatabaseName)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Try
                     ' The service returns the rows as the first element of its list. On an empty
@@ -34,7 +34,7 @@ Public Class BLL_MonthlyDedHead
                 Catch ex As Exception
 
                 End Try
-                ' Reached after one attempt, whether or not the remote call succeeded.
+                ' Reached after one attempt; a failed remote call goes to the handlers below.
                 Exit Do
             Catch nwException As SocketException
                 Result = ShowMessageSrvConn()
@@ -50,6 +50,7 @@ Public Class BLL_MonthlyDedHead
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = System.Windows.Forms.DialogResult.None
             End Try
         Loop While Result = System.Windows.Forms.DialogResult.Retry
     End Sub
@@ -60,11 +61,11 @@ Public Class BLL_MonthlyDedHead
             Try
                 Dim remObject As New GetRemoteClassObject
                 Try
-                    ' Hands back the service's result. If the call throws, control reaches Exit Do
-                    ' and the function returns False.
+                    ' Hands back the service's result. If the call throws, the exception is passed
+                    ' on to the handlers of the outer Try.
                     Return remObject.DALC_InsertMonthlyDedHead(FYear, alist_MonthlyDedHead, DatabaseName)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Exit Do
             Catch nwException As SocketException
@@ -79,6 +80,7 @@ Public Class BLL_MonthlyDedHead
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = System.Windows.Forms.DialogResult.None
             End Try
         Loop While Result = System.Windows.Forms.DialogResult.Retry
     End Function
@@ -91,7 +93,7 @@ Public Class BLL_MonthlyDedHead
                     remObject.DALC_DeleteMonthlyDedHead(EmployeeId, HeadID, ParentID, FYear, DatabaseName)
 
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Exit Do
             Catch nwException As SocketException
@@ -106,6 +108,7 @@ Public Class BLL_MonthlyDedHead
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = System.Windows.Forms.DialogResult.None
             End Try
         Loop While Result = System.Windows.Forms.DialogResult.Retry
     End Sub
