@@ -21,7 +21,7 @@ Public Class BLL_PartySpecialRate
                 Dim Array As New ArrayList
                 Try
                     Array = obj.DALC_GetDataPartySpecialRate(FYear, DatabaseName)
-                Catch e As Exception
+                Catch e As Exception When Not TypeOf e Is Net.Sockets.SocketException
 
                 End Try
                 Try
@@ -58,7 +58,7 @@ Public Class BLL_PartySpecialRate
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
                 Try
                     Insert = obj.DALC_InsertPartySpecialRate(FYear, alist_PartySpecialRate, DatabaseName)
-                Catch e As Exception
+                Catch e As Exception When Not TypeOf e Is Net.Sockets.SocketException
 
                 End Try
                 Exit Do
@@ -87,7 +87,7 @@ Public Class BLL_PartySpecialRate
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
                 Try
                     Update = obj.DALC_PartySpecialRate(FYear, alist_PartySpecialRate, DatabaseName)
-                Catch e As Exception
+                Catch e As Exception When Not TypeOf e Is Net.Sockets.SocketException
 
                 End Try
                 Exit Do
