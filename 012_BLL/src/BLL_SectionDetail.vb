@@ -22,6 +22,7 @@ Public Class BLL_SectionDetail
                 Try
                     Array = obj.DALC_GetDataSectionDetail(FYear, DatabaseName)
                 Catch e As Exception
+                    ShowMessageError(e, "Get Data")
 
                 End Try
                 Try
@@ -59,6 +60,7 @@ Public Class BLL_SectionDetail
                     ' Assigning the function name sets the return value without leaving the loop.
                     Insert = obj.DALC_InsertSectionDetail(FYear, alist_SectionDetail, DatabaseName)
                 Catch e As Exception
+                    ShowMessageError(e, "Insert")
 
                 End Try
                 Exit Do
@@ -89,6 +91,7 @@ Public Class BLL_SectionDetail
                 Try
                     Update = obj.DALC_SectionDetail(StrWhere, FYear, alist_SectionDetail, DatabaseName)
                 Catch e As Exception
+                    ShowMessageError(e, "Update")
 
                 End Try
                 Exit Do
