@@ -16,7 +16,7 @@ Public Class BLL_StateCode
                 Try
                     Array = obj.DALC_GetDataStateCode(DatabaseName)
                 Catch e As Exception
-
+                    Throw
                 End Try
                 Try
                     alist_StateCode = Array(0)
@@ -38,6 +38,7 @@ Public Class BLL_StateCode
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = System.Windows.Forms.DialogResult.None
             End Try
         Loop While Result = System.Windows.Forms.DialogResult.Retry
     End Sub
