@@ -12,12 +12,13 @@ Public Class BLL_frmMultiple
             Try
                 Dim DALCobj As New DALC.GetRemoteClassObject
                 Try
-                    ' Any exception from the data layer is swallowed, so the method then returns
-                    ' Nothing; callers have to check for it.
+                    ' Any exception from the data layer is shown to the user, and the method then
+                    ' returns Nothing; callers have to check for it.
                     getDataAutofill = DALCobj.DALC_getDataAutofill(Headid, FYear, DatabaseName)
                 Catch ex As Exception
+                    ShowMessageError(ex, "Get Data")
                 End Try
-                ' Reached after success and after a swallowed failure alike, so a failed query is
+                ' Reached after success and after a reported failure alike, so a failed query is
                 ' never retried.
                 Exit Do
             Catch ex As SocketException
@@ -46,6 +47,7 @@ Public Class BLL_frmMultiple
                 Try
                     getDataSalary = DALCobj.DALC_getDataSalary(Empid, Headid, FYear, DatabaseName)
                 Catch ex As Exception
+                    ShowMessageError(ex, "Get Data")
                 End Try
                 Exit Do
             Catch ex As SocketException
@@ -70,6 +72,7 @@ Public Class BLL_frmMultiple
                 Try
                     getDataProfessionalTax = DALCobj.DALC_getDataProfessionalTax1(Empid, Headid, FYear, DatabaseName)
                 Catch ex As Exception
+                    ShowMessageError(ex, "Get Data")
                 End Try
                 Exit Do
             Catch ex As SocketException
@@ -95,6 +98,7 @@ Public Class BLL_frmMultiple
                     ' Unlike the other getters, this one takes no head ID.
                     getEmployerContribution_PF = DALCobj.DALC_getEmployerContribution_PF(Empid,  FYear, DatabaseName)
                 Catch ex As Exception
+                    ShowMessageError(ex, "Get Data")
                 End Try
                 Exit Do
             Catch ex As SocketException
