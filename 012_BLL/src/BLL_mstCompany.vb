@@ -14,10 +14,10 @@ retry:
             Dim DALCObj As New GetRemoteClassObject
             Dim array_list As New ArrayList
             Try
-                ' If this throws, array_list stays empty. Both reads below then fail, and both
-                ' ByRef lists keep their values.
+                ' If this throws, the error is passed to the handlers below.
                 array_list = DALCObj.DALC_GetDatamstCompany(CompanyId, DatabaseName)
             Catch ex5 As Exception
+                Throw
             End Try
             Try
                 alist_mstCompany = array_list(0)
@@ -42,6 +42,7 @@ retry:
             End If
 
         Catch ex As Exception
+            Result = System.Windows.Forms.DialogResult.None
             ShowMessageError(ex, "Get Data")
         End Try
         If Result = System.Windows.Forms.DialogResult.Retry Then
@@ -52,9 +53,10 @@ retry:
 
     Public Function GetCompanyMaxID(DatabaseName As String) As Integer
         Try
-            ' Any failure returns 0, the Integer default, with no message and no retry prompt.
+            ' Any failure returns -1, with no message and no retry prompt.
             GetCompanyMaxID = (New GetRemoteClassObject).DALC_GetCompanyMaxID(DatabaseName)
         Catch ex As Exception
+            GetCompanyMaxID = -1
         End Try
     End Function
 
@@ -64,10 +66,11 @@ retry:
         Try
             Dim DALCObj As New GetRemoteClassObject
             Try
-                ' This returns the data layer's result. If the call throws, the function returns
-                ' False.
+                ' This returns the data layer's result. If the call throws, the error is passed
+                ' to the handlers below.
                 InsertmstCompany = DALCObj.DALC_InsertmstCompany(FYear, alist_mstCompany, alist_MstCompanyExt, DatabaseName)
             Catch ex5 As Exception
+                Throw
             End Try
             Exit Function
         Catch ex2 As System.Net.Sockets.SocketException
@@ -83,6 +86,7 @@ retry:
 
 
         Catch ex As Exception
+            Result = System.Windows.Forms.DialogResult.None
             ShowMessageError(ex, "Get Data")
         End Try
         ' Retry is set only by the connection-failure handler, either directly or by answering No
@@ -100,10 +104,10 @@ retry:
         Try
             Dim DALCObj As New GetRemoteClassObject
             Try
-                ' As with the insert, a failed call leaves the return value False, and only
-                ' constructor failures reach the prompt.
+                ' As with the insert, a failed call is passed to the handlers below.
                 UpdatemstCompany = DALCObj.DALC_UpdatemstCompany(FYear, alist_mstCompany, alist_mstCompanyExt, CompanyID, DatabaseName)
             Catch ex5 As Exception
+                Throw
             End Try
             Exit Function
         Catch ex2 As System.Net.Sockets.SocketException
@@ -118,6 +122,7 @@ retry:
             End If
 
         Catch ex As Exception
+            Result = System.Windows.Forms.DialogResult.None
             ShowMessageError(ex, "Get Data")
         End Try
         If Result = System.Windows.Forms.DialogResult.Retry Then
