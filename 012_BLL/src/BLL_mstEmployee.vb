@@ -18,7 +18,7 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
         Dim RemoteObject As DALC.GetRemoteClassObject
         Dim ArrList As ArrayList
         ' The loop ends after a pass with no error. Continue Do goes to the Loop Until test, so it
-        ' repeats only while Result is Retry. After a general error Result is left as it was.
+        ' repeats only while Result is Retry. A general error ends the loop after its message.
         Do
             Try
                 RemoteObject = New DALC.GetRemoteClassObject
@@ -26,6 +26,7 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
                 Try
                     ArrList = RemoteObject.DALC_GetDatamstEmployee(FYear, EmployeeId, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
 
                 Try
@@ -53,10 +54,10 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
                 End If
                 Continue Do
             Catch ex As Exception
-                ' Result is unchanged here, so this loops again only if an earlier prompt left it
-                ' at Retry.
+                ' The loop ends here after the message, whatever an earlier prompt left in
+                ' Result.
                 ShowMessageError(ex, "Get Data")
-                Continue Do
+                Exit Do
             End Try
             Exit Do
         Loop Until Result <> Windows.Forms.DialogResult.Retry
@@ -70,8 +71,9 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
             RemoteObject = New DALC.GetRemoteClassObject
             IDMax = RemoteObject.DALC_GetEmployeeMaxID(FYear, DatabaseName)
         Catch ex As Exception
+            IDMax = -1
         End Try
-        ' 0 when the remote call fails.
+        ' -1 when the remote call fails, as the data layer gives on its own failure.
         GetEmployeeMaxID = IDMax
     End Function
 
@@ -96,6 +98,7 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
                 Try
                     Isstored = RemoteObject.DALC_InsertmstEmployee(FYear, alist_mstEmployee, alist_mstEmployeeExt, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
             Catch exsc As Net.Sockets.SocketException
                 Result = ShowMessageSrvConn()
@@ -110,7 +113,7 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
                 Continue Do
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
-                Continue Do
+                Exit Do
             End Try
             Exit Do
         Loop Until Result <> Windows.Forms.DialogResult.Retry
@@ -127,6 +130,7 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
                 Try
                     Isupdated = RemoteObject.DALC_UpdatemstEmployee(FYear, alist_mstEmployee, alist_mstEmployeeExt, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
             Catch exsc As Net.Sockets.SocketException
                 Result = ShowMessageSrvConn()
@@ -141,7 +145,7 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
                 Continue Do
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
-                Continue Do
+                Exit Do
             End Try
             Exit Do
         Loop Until Result <> Windows.Forms.DialogResult.Retry
@@ -159,6 +163,7 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
                 Try
                     Isupdated = RemoteObject.DALC_CopymstEmployee(FYear, alist_mstEmployee, alist_mstEmployeeExt, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
             Catch exsc As Net.Sockets.SocketException
                 Result = ShowMessageSrvConn()
@@ -175,7 +180,7 @@ Public Class BLL_mstEmployee : Inherits bll_UtilFunction
                 ' This caption differs from the other methods, so the error can be told apart in
                 ' the message.
                 ShowMessageError(ex, "CopymstEmployee")
-                Continue Do
+                Exit Do
             End Try
             Exit Do
         Loop Until Result <> Windows.Forms.DialogResult.Retry
