@@ -29,6 +29,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Try
                     ArrList = RemoteObject.DALC_GetDatamstParty(Fyear, PartyID, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
 
                 Try
@@ -56,9 +57,9 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 End If
                 Continue Do
             Catch ex As Exception
-                ' Result is unchanged here, so this loops again only if an earlier prompt left it
-                ' at Retry.
+                ' Result is cleared here, so this does not loop again on an earlier Retry answer.
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
                 Continue Do
             End Try
             Exit Do
@@ -92,6 +93,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Try
                     Isstored = RemoteObject.DALC_InsertmstParty(Fyear, alist_mstParty, alist_mstPartyExt, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
             Catch exsc As Net.Sockets.SocketException
                 Result = ShowMessageSrvConn()
@@ -106,6 +108,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Continue Do
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
                 Continue Do
             End Try
             Exit Do
@@ -128,6 +131,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
 
 
                 Catch ex As Exception
+                    Throw
                 End Try
             Catch exsc As Net.Sockets.SocketException
                 Result = ShowMessageSrvConn()
@@ -142,6 +146,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Continue Do
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
                 Continue Do
             End Try
             Exit Do
@@ -161,6 +166,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Try
                     Isstored = RemoteObject.DALC_InsertChallanFromStaging(obj_PushPartyMaster)
                 Catch ex As Exception
+                    Throw
                 End Try
             Catch exsc As Net.Sockets.SocketException
                 Result = ShowMessageSrvConn()
@@ -175,6 +181,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Continue Do
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
                 Continue Do
             End Try
             Exit Do
@@ -195,6 +202,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
 
 
                 Catch ex As Exception
+                    Throw
                 End Try
             Catch exsc As Net.Sockets.SocketException
                 Result = ShowMessageSrvConn()
@@ -209,6 +217,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Continue Do
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
                 Continue Do
             End Try
             Exit Do
@@ -226,6 +235,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Try
                     Isupdated = RemoteObject.DALC_UpdatemstParty(2011, alist_mstParty, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
             Catch exsc As Net.Sockets.SocketException
                 Result = ShowMessageSrvConn()
@@ -240,6 +250,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
                 Continue Do
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
                 Continue Do
             End Try
             Exit Do
