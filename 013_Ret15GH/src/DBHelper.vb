@@ -96,14 +96,17 @@ Public Class DBHelper
 
         connoledb = New System.Data.OleDb.OleDbConnection("provider=Microsoft.Jet.OLEDB.4.0;data source='" & ExcelPath & "';Extended Properties=""Excel 8.0;IMEX=1;""")
         connoledb.Open()
+        transoledb = Nothing
 
     End Sub
     Public Sub CloseExcelConn(ByVal IsSuccess As Boolean)
         If connoledb.State = ConnectionState.Open Then
-            If IsSuccess Then
-                transoledb.Commit()
-            Else
-                transoledb.Rollback()
+            If transoledb IsNot Nothing Then
+                If IsSuccess Then
+                    transoledb.Commit()
+                Else
+                    transoledb.Rollback()
+                End If
             End If
             connoledb.Close()
         End If
