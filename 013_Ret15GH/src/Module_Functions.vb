@@ -53,10 +53,10 @@ Module Module_Functions
             Return Date.FromOADate(1)
         Else
             ' Builds "dd/MM/yyyy" text from yyyyMMdd, so 20020130 becomes "30/01/2002". Turning
-            ' that text into a Date uses the current culture's date order.
-            Return Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Right(Number_To_Date, 4), 2) & "/" & _
+            ' that text into a Date always reads it as day, month, year, whatever the current culture.
+            Return Date.ParseExact(Microsoft.VisualBasic.Right(Microsoft.VisualBasic.Right(Number_To_Date, 4), 2) & "/" & _
                 Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Right(Number_To_Date, 4), 2) & "/" & _
-                            Microsoft.VisualBasic.Left(Number_To_Date, 4)
+                            Microsoft.VisualBasic.Left(Number_To_Date, 4), "dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
         End If
 
     End Function
@@ -196,6 +196,7 @@ Module Module_Functions
             Case "MADHYA PRADESH" : GetstateCode = "18"
             Case "MAHARASHTRA" : GetstateCode = "19"
             Case "MANIPUR" : GetstateCode = "20"
+            Case "MANPUR" : GetstateCode = "20"
             Case "MEGHALAYA" : GetstateCode = "21"
             Case "MIZORAM" : GetstateCode = "22"
             Case "NAGALAND" : GetstateCode = "23"
@@ -378,8 +379,8 @@ Module Module_Functions
             SW.WriteLine(Convert.ToString(Convert.ToString(DateTime.Now.ToString() + "--") & formName + "--") & FunctionName + "--" + Ex1.Message.ToString() + "--")
             SW.Close()
         Catch Ex As Exception
-            SW.Close()
-            SW.Dispose()
+            If SW IsNot Nothing Then SW.Close()
+            If SW IsNot Nothing Then SW.Dispose()
         End Try
     End Sub
     Public Sub CreateLog(ByVal formName As String, ByVal FunctionName As String)
@@ -389,8 +390,8 @@ Module Module_Functions
             SW.WriteLine(Convert.ToString(Convert.ToString(DateTime.Now.ToString() + "--") & formName + "--") & FunctionName + "--")
             SW.Close()
         Catch Ex As Exception
-            SW.Close()
-            SW.Dispose()
+            If SW IsNot Nothing Then SW.Close()
+            If SW IsNot Nothing Then SW.Dispose()
         End Try
     End Sub
 
@@ -434,8 +435,8 @@ Module Module_Functions
     Private Function CheckChar(ByVal pChar As String) As Boolean
         Dim lChar As Char
         lChar = Convert.ToChar(pChar)
-        ' Accepts character codes 65 through 97 inclusive.
-        If Convert.ToInt32(lChar) >= 65 And Convert.ToInt32(lChar) <= 97 Then
+        ' Accepts character codes 65 through 90 inclusive.
+        If Convert.ToInt32(lChar) >= 65 And Convert.ToInt32(lChar) <= 90 Then
             CheckChar = True
         Else
             CheckChar = False
@@ -460,7 +461,8 @@ Module Module_Functions
             ' thread.
             Application.DoEvents()
         Else
-            ' A new wait window is always shown. The earlier reference is only dropped.
+            ' A new wait window is always shown. The earlier one is closed first.
+            obj_Frm_Wait.Close()
             obj_Frm_Wait = Nothing
             obj_Frm_Wait = New Frm_Wait()
             obj_Frm_Wait.Show()
