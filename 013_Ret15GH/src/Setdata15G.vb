@@ -36,11 +36,11 @@ Public Class Setdata15G
     End Property
     ''' <summary>
     ''' The backing field is a String, so every get and set converts implicitly between String and
-    ''' Double. Set DOB before reading it, because the initial empty string cannot be converted to
-    ''' Double.
+    ''' Double. An unset DOB, still holding the initial empty string, reads as 0.
     ''' </summary>
     Public Property DOB() As Double
         Get
+            If String.IsNullOrEmpty(_DOB) Then Return 0.0#
             Return _DOB
         End Get
         Set(ByVal value As Double)
