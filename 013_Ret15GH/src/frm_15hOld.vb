@@ -11,8 +11,8 @@ Public Class frm_15hOld
     Private Sub LoadExcel()
         Try
             Dim data As Byte() = doc.GetStreamData("Workbook")
-            ' Without a "Workbook" stream nothing is loaded, and any error here is swallowed.
-            If data Is Nothing Then Exit Try
+            ' Without a "Workbook" stream nothing is loaded, and any error here is passed to the caller.
+            If data Is Nothing Then Throw New InvalidDataException("Workbook stream not found in the selected file.")
             Dim sheet As SpreadSheet.ExlWorksheet = FileFormat.ExlWorkbookDecoder.Decode(New MemoryStream(data)).Worksheets(0)
             ' The grid is sized from the last used indices so every cell position exists before
             ' writing.
@@ -49,6 +49,7 @@ Public Class frm_15hOld
             sheet = Nothing
             kvp = Nothing
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     Private Sub sFillData()
@@ -73,9 +74,9 @@ Public Class frm_15hOld
             If objOpenFileDialag.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 doc = DocumentFormat.ExlCompoundDocument.Open(objOpenFileDialag.FileName)
                 LoadExcel()
+                ' This runs only after a file is loaded, adding its rows after those already in the grid.
+                sFillData()
             End If
-            ' This runs even when the dialog is cancelled, copying whatever dgv_Emp still holds.
-            sFillData()
         Catch ex As Exception
             MessageBox.Show(ex.Message.ToString)
         End Try
