@@ -93,10 +93,13 @@ Public Class frm_Main
         dblB = New DBHelper(Global_Variable.Global_DBType, Global_Variable.Global_CompID)
         Dim DsAccount As New DataSet()
         dblB.OpenConnection(Global_Variable.DBMain)
-        ' Rows(0) throws when no mstCompany row has this orgcode. Appending "" turns a DBNull
-        ' OrgName into an empty string. Quotes in the id are doubled before it goes into the SQL.
-        str = dblB.GetDataSet("Select OrgName from mstCompany where orgcode='" & Replace(CStr(Global_Variable.Global_CompID), "'", "''") & "'").Tables(0).Rows(0).Item(0) & ""
-        dblB.CloseConnection(True)
+        Try
+            ' Rows(0) throws when no mstCompany row has this orgcode. Appending "" turns a DBNull
+            ' OrgName into an empty string. Quotes in the id are doubled before it goes into the SQL.
+            str = dblB.GetDataSet("Select OrgName from mstCompany where orgcode='" & Replace(CStr(Global_Variable.Global_CompID), "'", "''") & "'").Tables(0).Rows(0).Item(0) & ""
+        Finally
+            dblB.CloseConnection(True)
+        End Try
         Return str
     End Function
 End Class
