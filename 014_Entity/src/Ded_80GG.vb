@@ -488,7 +488,7 @@ Public Class Ded80GG
         Catch ex As Exception
         End Try
         Try
-            PVT_MonthSelection = Val(mdl_Functions.NullCheckString(dr("MonthSelection")))
+            PVT_MonthSelection = (mdl_Functions.NullCheckString(dr("MonthSelection")))
         Catch ex As Exception
         End Try
     End Sub
