@@ -954,13 +954,13 @@ Inherits Entity_BaseClass
 
         End Try
         Try
-            Me.PVT_SectionNewITAct = Val(NullCheckString(dr.Item("SectionNewITAct")))
+            Me.PVT_SectionNewITAct = NullCheckString(dr.Item("SectionNewITAct"))
 
         Catch ex As Exception
 
         End Try
         Try
-            Me.PVT_CodeNewITAct = Val(NullCheckString(dr.Item("CodeNewITAct")))
+            Me.PVT_CodeNewITAct = NullCheckString(dr.Item("CodeNewITAct"))
 
         Catch ex As Exception
 
