@@ -258,7 +258,7 @@ Public Class Entity_CITAddress
         strXml.Append("<City>" & AssignXmlSpChar(PVT_City) & "</City>")
         strXml.Append("<PinCode>" & AssignXmlSpChar(PVT_PinCode) & "</PinCode>")
         strXml.Append("<CITCol1>" & AssignXmlSpChar(PVT_CITCol1) & "</CITCol1>")
-        strXml.Append("<CITCol2>" & AssignXmlSpChar(PVT_CITCol2) & "</CITCol2>")
+        strXml.Append("<CITCol2>" & AssignXmlSpChar(PVT_CITCol2.ToString(System.Globalization.CultureInfo.InvariantCulture)) & "</CITCol2>")
         strXml.Append("</CITAddress>")
         Try
             xmlDoc.LoadXml(strXml.ToString)
@@ -287,8 +287,8 @@ Public Class Entity_CITAddress
 
         strXml.Append(" CITCol1 = """ & AssignXmlSpChar(PVT_CITCol1.ToString) & """")
 
-        ' Double.ToString follows the current culture, so 1.5 may be written as "1,5".
-        strXml.Append(" CITCol2 = """ & AssignXmlSpChar(PVT_CITCol2.ToString) & """")
+        ' The invariant culture always writes a period as the decimal point, so 1.5 is written as "1.5".
+        strXml.Append(" CITCol2 = """ & AssignXmlSpChar(PVT_CITCol2.ToString(System.Globalization.CultureInfo.InvariantCulture)) & """")
 
         strXml.Append("/>")
         Try
