@@ -241,8 +241,8 @@ Public Class Entity_SectionDetail
         XStrEntity.Append("<SectionDetail>")
         XStrEntity.Append("<TaxSection>" + AssignXmlSpChar(PVT_TaxSection) + "</TaxSection>")
         XStrEntity.Append("<Description>" + AssignXmlSpChar(PVT_Description) + "</Description>")
-        XStrEntity.Append("<TaxRate>" + AssignXmlSpChar(PVT_TaxRate) + "</TaxRate>")
-        XStrEntity.Append("<Surcharge>" + AssignXmlSpChar(PVT_Surcharge) + "</Surcharge>")
+        XStrEntity.Append("<TaxRate>" + AssignXmlSpChar(PVT_TaxRate.ToString(System.Globalization.CultureInfo.InvariantCulture)) + "</TaxRate>")
+        XStrEntity.Append("<Surcharge>" + AssignXmlSpChar(PVT_Surcharge.ToString(System.Globalization.CultureInfo.InvariantCulture)) + "</Surcharge>")
         XStrEntity.Append("<form>" + AssignXmlSpChar(PVT_form) + "</form>")
         XStrEntity.Append("<PartyId>" + AssignXmlSpChar(PVT_PartyId) + "</PartyId>")
         XStrEntity.Append("<SectionNewITAct>" + AssignXmlSpChar(SectionNewITAct) + "</SectionNewITAct>")
@@ -268,10 +268,9 @@ Public Class Entity_SectionDetail
         ' throws NullReferenceException here.
         XStrEntity.Append(" TaxSection = """ + AssignXmlSpChar(PVT_TaxSection.ToString()) + """")
         XStrEntity.Append(" Description = """ + AssignXmlSpChar(PVT_Description.ToString()) + """")
-        ' Double.ToString uses the current culture. Under a culture with a comma decimal
-        ' separator, 10.5 is written as "10,5".
-        XStrEntity.Append(" TaxRate = """ + AssignXmlSpChar(PVT_TaxRate.ToString()) + """")
-        XStrEntity.Append(" Surcharge = """ + AssignXmlSpChar(PVT_Surcharge.ToString()) + """")
+        ' The invariant culture always writes a period as the decimal point, so 10.5 is written as "10.5".
+        XStrEntity.Append(" TaxRate = """ + AssignXmlSpChar(PVT_TaxRate.ToString(System.Globalization.CultureInfo.InvariantCulture)) + """")
+        XStrEntity.Append(" Surcharge = """ + AssignXmlSpChar(PVT_Surcharge.ToString(System.Globalization.CultureInfo.InvariantCulture)) + """")
         XStrEntity.Append(" form = """ + AssignXmlSpChar(PVT_form.ToString()) + """")
         XStrEntity.Append(" PartyId = """ + AssignXmlSpChar(PVT_PartyId.ToString()) + """")
         XStrEntity.Append(" SectionNewITAct = """ + AssignXmlSpChar(SectionNewITAct.ToString()) + """")
@@ -317,11 +316,11 @@ Public Class Entity_SectionDetail
         Catch ex As Exception
         End Try
         Try
-            PVT_SectionNewITAct = Val(NullCheckString(dr("SectionNewITAct")))
+            PVT_SectionNewITAct = NullCheckString(dr("SectionNewITAct"))
         Catch ex As Exception
         End Try
         Try
-            PVT_CodeNewITAct = Val(NullCheckString(dr("CodeNewITAct")))
+            PVT_CodeNewITAct = NullCheckString(dr("CodeNewITAct"))
         Catch ex As Exception
         End Try
     End Sub
