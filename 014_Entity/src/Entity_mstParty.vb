@@ -43,6 +43,7 @@ Public Class Entity_mstParty
 		PVT_PartyDisplayName=PMT_PartyDisplayName
 		PVT_SurCessApply=PMT_SurCessApply
 		PVT_CountryName=PMT_CountryName
+		PVT_AadharNo=PMT_AadharNo
 
 	
     End Sub
@@ -71,6 +72,7 @@ Public Class Entity_mstParty
     Private PVT_PartyDisplayName as String =""
     Private PVT_SurCessApply as String =""
     Private PVT_CountryName as String =""
+    Private PVT_AadharNo as String =""
     
     
 #End Region
@@ -206,6 +208,14 @@ Public Class Entity_mstParty
             PVT_CountryName = Value
         End Set
     End Property
+    Property AadharNo() As String
+        Get
+            Return PVT_AadharNo
+        End Get
+        Set(ByVal Value As String)
+            PVT_AadharNo = Value
+        End Set
+    End Property
 
 #End Region
 
@@ -248,6 +258,8 @@ Public Class Entity_mstParty
                 Return PVT_SurCessApply
             Case "COUNTRYNAME"
                 Return PVT_CountryName
+            Case "AADHARNO"
+                Return PVT_AadharNo
 
             Case Else
                 Return ""
