@@ -493,6 +493,10 @@ Imports System.Data.OleDb
         Catch ex As Exception
         End Try
         Try
+            PVT_IsBankFinance = NullCheckString(dr("IsBankFinance"))
+        Catch ex As Exception
+        End Try
+        Try
             PVT_Banking = NullCheckString(dr("Banking"))
         Catch ex As Exception
         End Try
