@@ -633,8 +633,9 @@ Public Class mstCompany
     ''' <summary>
     ''' Each column is read in its own Try block, so a missing column or a value that fails to
     ''' convert never stops the rest of the row from loading. A field whose read fails keeps what it
-    ''' held before. On a new object that is the declared default. On a reloaded object it is the
-    ''' earlier row's value. A Nothing row therefore changes no field at all.
+    ''' held before, except AYearFrom and AYearTo, which return to their declared default. On a new
+    ''' object that is the declared default. On a reloaded object it is the earlier row's value. A
+    ''' Nothing row therefore changes no field except AYearFrom and AYearTo.
     ''' </summary>
     Public Sub DataSetToEntity(ByVal dr As System.Data.DataRow)
         Try
@@ -695,16 +696,18 @@ Public Class mstCompany
         End Try
         Try
             ' The string is converted to Date using the current culture. A string that does not
-            ' parse as a date throws here, the Catch swallows it, and AYearFrom keeps its previous
-            ' value.
+            ' parse as a date throws here, the Catch swallows it, and AYearFrom returns to its
+            ' declared default.
             PVT_AYearFrom = NullCheckString(dr("AYearFrom"))
         Catch Exp As Exception
+            PVT_AYearFrom = "01/04/1900"
         End Try
         Try
             ' AYearTo uses the same culture-dependent conversion as AYearFrom. A failed parse
-            ' leaves AYearTo unchanged.
+            ' returns AYearTo to its declared default.
             PVT_AYearTo = NullCheckString(dr("AYearTo"))
         Catch Exp As Exception
+            PVT_AYearTo = "01/04/1900"
         End Try
         Try
             PVT_PANNo = NullCheckString(dr("PANNo"))
