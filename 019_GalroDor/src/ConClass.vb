@@ -60,7 +60,8 @@ Public Class ConClass
     ''' </summary>
     Public Function Open() As Boolean
         Dim Ret As Boolean = False
-        If localcon.Length > 0 Then
+        If IsOpen Then Return True
+        If localcon IsNot Nothing AndAlso localcon.Length > 0 Then
             Try
                 CurrentCon = New MySqlConnection(localcon)
                 CurrentCon.Open()
@@ -86,7 +87,7 @@ Public Class ConClass
             End If
         Catch ex As Exception
         End Try
-        Transaction = Ret
+        If Ret Then Transaction = True
         BeginTransaction = Ret
     End Function
 
@@ -146,6 +147,7 @@ Public Class ConClass
                 CurrentCon.Dispose()
                 Ret = True
                 IsOpen = False
+                Transaction = False
             Catch ex As Exception
             End Try
         End If
@@ -155,7 +157,14 @@ Public Class ConClass
     Public Shared Function CreateConnection(ByVal DataSource As String, ByVal UserName As String, ByVal Password As String, ByVal ServerName As String) As Boolean
         ' Sets Glb_SQLPortNo as a side effect before building the string.
         Glb_SQLPortNo = Getportno()
-        Return SetGlobalConnection("Server=" & ServerName & ";Database=" & DataSource & ";User ID=" & UserName & ";Password=" & Password & "; Max Pool Size = 20 ; port = " & Glb_SQLPortNo, DataSource, True)
+        Dim csb As New MySqlConnectionStringBuilder()
+        csb("Server") = ServerName
+        csb("Database") = DataSource
+        csb("User ID") = UserName
+        csb("Password") = Password
+        csb("Max Pool Size") = 20
+        csb("port") = Glb_SQLPortNo
+        Return SetGlobalConnection(csb.ConnectionString, DataSource, True)
     End Function
 
     Private Shared Function SetGlobalConnection(ByVal conString As String, ByVal DatabaseName As String, Optional ByVal ShowErrMsg As Boolean = True) As Boolean
@@ -221,7 +230,7 @@ Public Class ConClass
         Try
             Command.Connection = Me.CurrentCon
             If TransactionStarted Then Command.Transaction = Me.TR
-            ret = Command.ExecuteNonQuery()
+            ret = CShort(Math.Min(Command.ExecuteNonQuery(), Short.MaxValue))
 
         Catch ex As Exception
         End Try
