@@ -20,6 +20,7 @@ Public Class Form1
 
     Dim LocalCurrRevNo As Double
     Dim SiteCurrRevNo As Double
+    Dim ChnlRegisterWaited As Boolean
 
 #End Region
 
@@ -428,7 +429,7 @@ Public Class Form1
 
             Using writer As StreamWriter = New StreamWriter(sFilePath, False)
                 writer.WriteLine("<root>")
-                writer.WriteLine("<a>" + tdsPath + "</a>")
+                writer.WriteLine("<a>" + System.Security.SecurityElement.Escape(tdsPath) + "</a>")
                 writer.WriteLine("</root>")
             End Using
         Catch ex As Exception
@@ -469,7 +470,7 @@ Public Class Form1
                     If Not isExist Then
                         If checkIsRoot Then
                             isExist = True
-                            writer.WriteLine("<a>" + Application.StartupPath + "\GalroDor.exe</a>")
+                            writer.WriteLine("<a>" + System.Security.SecurityElement.Escape(Application.StartupPath + "\GalroDor.exe") + "</a>")
                         End If
                     End If
                 Next
@@ -560,7 +561,11 @@ Public Class Form1
 
                 showMsg = "Step2"
                 CreateLog(showMsg, Me.Name, "Timer_Chnl_Register_Tick")
-                Thread.Sleep(50000)
+                If Not ChnlRegisterWaited Then
+                    ChnlRegisterWaited = True
+                    Timer_Chnl_Register.Interval = 50000
+                    Exit Sub
+                End If
                 Timer_Chnl_Register.Enabled = False
                 showMsg = "Step3"
                 CreateLog(showMsg, Me.Name, "Timer_Chnl_Register_Tick")
@@ -1216,7 +1221,7 @@ Public Class Form1
     Public Sub CloseServer()
         Dim myProcess As Process
         For Each myProcess In Process.GetProcesses
-            If myProcess.ProcessName = "GalroDor.exe" Then
+            If myProcess.ProcessName = "GalroDor" Then
                 myProcess.Kill()
             End If
         Next
