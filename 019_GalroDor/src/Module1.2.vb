@@ -227,13 +227,15 @@ Partial Module Module1
                 ' can clash.
                 If ds.Tables(0).Rows.Count < NoofClient Then
                     i = ds.Tables(0).Rows.Count
+                    setNumberofClients = True
                     For i = i + 1 To NoofClient
                         str = "insert into Activeuser(ID,ComputerName,Noofuser)values(" & i & ",' '," & NoofClient & ");"
-                        setNumberofClients = ObjDataSetup.updateTable(str, DatabaseNameTDS)
-                        ' The result is True whenever at least one insert runs, whatever
-                        ' updateTable returned. It stays False when the table already has
+                        ' The result is True only when every insert succeeds. It stays False
+                        ' when the table already has
                         ' NoofClient rows or more.
-                        setNumberofClients = True
+                        If ObjDataSetup.updateTable(str, DatabaseNameTDS) = False Then
+                            setNumberofClients = False
+                        End If
                     Next
                 End If
             End If
@@ -252,7 +254,7 @@ Partial Module Module1
         Dim aryProcess() As Process = Process.GetProcesses()
         For Each prcs In aryProcess
             ' ProcessName has no ".exe" extension, so the bare name is compared.
-            If prcs.ProcessName.ToLower = "TDSServer".ToLower Or prcs.ProcessName.ToLower = "TDSser~1" Then
+            If prcs.ProcessName.ToLower = "TDSServer".ToLower Or prcs.ProcessName.ToLower = "TDSser~1".ToLower Then
                 blnResult = True
                 Exit For
             End If
