@@ -316,7 +316,7 @@ Partial Module Module1
                 End If
             End If
         Catch ex As Exception
-
+            CreateLog(ex.Message, "Registration", "CreateNoOFUserForCombo-error")
         End Try
     End Function
 
