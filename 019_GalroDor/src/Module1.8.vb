@@ -311,6 +311,8 @@ Partial Module Module1
                 strhead = "inside ChkMySQLRun()-error"
                 CreateLog(msg, msgCaption, strhead)
 
+            Finally
+                targetProcess.Dispose()
             End Try
 
         Next
@@ -357,6 +359,8 @@ Partial Module Module1
                 strhead = "inside ChkMySQLRun12()-error"
                 CreateLog(msg, msgCaption, strhead)
 
+            Finally
+                targetProcess.Dispose()
             End Try
 
         Next
@@ -393,6 +397,8 @@ Partial Module Module1
                 msgCaption = "ChkMySQLRunPMS()"
                 strhead = "Mysql Database error occur."
                 CreateLog(msg, msgCaption, strhead)
+            Finally
+                targetProcess.Dispose()
             End Try
         Next
         Return False
@@ -430,6 +436,8 @@ Partial Module Module1
                 strhead = "Mysql Database error occur."
                 CreateLog(msg, msgCaption, strhead)
 
+            Finally
+                targetProcess.Dispose()
             End Try
         Next
         Return False
