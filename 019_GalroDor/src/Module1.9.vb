@@ -229,6 +229,7 @@ Partial Module Module1
             registryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
             Dim StartupPath As String = Path.GetFullPath("" & Application.StartupPath & "\GalroDor.exe")
             registryKey.SetValue("GalroDor", StartupPath)
+            registryKey.Close()
         Catch ex As Exception
 
         End Try
