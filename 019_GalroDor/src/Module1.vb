@@ -88,9 +88,9 @@ Partial Module Module1
     ''' </summary>
     Public Function GetServiceStatus(ByVal strServiceName As String, ByRef result As Boolean) As ServiceProcess.ServiceControllerStatus
         Try
-            Dim objService As New ServiceProcess.ServiceController(strServiceName)
-            GetServiceStatus = objService.Status
-            objService.Dispose()
+            Using objService As New ServiceProcess.ServiceController(strServiceName)
+                GetServiceStatus = objService.Status
+            End Using
             result = True
         Catch ex As Exception
             CreateLog("Mysqlwebtel005 Exception = " & ex.Message, "GetServiceStatus", "Modull1 ")
@@ -220,11 +220,13 @@ Step4:
     ''' Exceptions never leave this method, and on any failure the input file is removed.
     ''' </summary>
     Public Sub EncryptFile(ByVal sInputFilename As String, ByVal sOutputFilename As String, ByVal sKey As String)
+        Dim fsInput As FileStream = Nothing
+        Dim fsEncrypted As FileStream = Nothing
         Try
-            Dim fsInput As New FileStream(sInputFilename, FileMode.Open, FileAccess.Read)
+            fsInput = New FileStream(sInputFilename, FileMode.Open, FileAccess.Read)
             ' OpenOrCreate does not truncate an existing file, which is why callers delete the old
             ' output before encrypting.
-            Dim fsEncrypted As New FileStream(sOutputFilename, FileMode.OpenOrCreate, FileAccess.Write)
+            fsEncrypted = New FileStream(sOutputFilename, FileMode.OpenOrCreate, FileAccess.Write)
             Dim DES As New DESCryptoServiceProvider()
             ' DES only accepts an 8-byte key, and the same bytes also serve as the IV. A key that
             ' is not 8 ASCII characters throws here and ends in the Catch below.
@@ -246,6 +248,14 @@ Step4:
             desencrypt = Nothing
             bytearrayinput = Nothing
         Catch ex As Exception
+            Try
+                If fsInput IsNot Nothing Then fsInput.Close()
+            Catch
+            End Try
+            Try
+                If fsEncrypted IsNot Nothing Then fsEncrypted.Close()
+            Catch
+            End Try
             If System.IO.File.Exists(sInputFilename) Then
                 Try
                     System.IO.File.Delete(sInputFilename)
