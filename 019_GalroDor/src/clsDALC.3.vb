@@ -195,7 +195,10 @@ Partial Public Class clsDALC
             If Con.IsConnectionExist = False Then Exit Function
 
             If Con.Open = False Then Exit Function
-            If Con.BeginTransaction = False Then Exit Function
+            If Con.BeginTransaction = False Then
+                Con.Close()
+                Exit Function
+            End If
 
             Try
 
@@ -223,12 +226,14 @@ Partial Public Class clsDALC
                     End If
                 Next icounter
 
+                Con.Commit()
+                InsertStatements = True
+
             Catch ex As Exception
                 ' This is reached for any exception, whether from parsing or from the server.
                 Con.RollBack()
 
             Finally
-                Con.Commit()
                 ' The connection is closed on both the success and the failure path.
                 Con.Close()
             End Try
@@ -252,7 +257,10 @@ Partial Public Class clsDALC
             If Con.IsConnectionExist = False Then Exit Function
 
             If Con.Open = False Then Exit Function
-            If Con.BeginTransaction = False Then Exit Function
+            If Con.BeginTransaction = False Then
+                Con.Close()
+                Exit Function
+            End If
 
             Try
 
@@ -273,11 +281,13 @@ Partial Public Class clsDALC
                     End If
                 Next icounter
 
+                Con.Commit()
+                CreateTables = True
+
             Catch ex As Exception
                 Con.RollBack()
 
             Finally
-                Con.Commit()
                 ' The connection is closed on both the success and the failure path.
                 Con.Close()
 
