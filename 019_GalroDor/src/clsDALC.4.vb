@@ -369,11 +369,12 @@ Partial Public Class clsDALC
                             ocmd.CommandText = strSQL
                             ocmd.CommandType = CommandType.Text
                             ocls.ExecuteNonQuery(ocmd)
+                            ocls.Commit()
 
                         Catch ex As Exception
                             ocls.RollBack()
+                            Call CreateLog(ex.Message, "Database_Setup", "InsertMinistry-error")
                         Finally
-                            ocls.Commit()
                             ocls.Close()
                         End Try
 
@@ -415,6 +416,7 @@ Partial Public Class clsDALC
                                     End If
                                 End If
                             Next
+                            InsertTableValues = True
                         Catch ex As Exception
                             ocls.RollBack()
                         Finally
@@ -438,6 +440,7 @@ Partial Public Class clsDALC
                             GetTable = ocls.GetDataSet(ocmd)
                         Catch ex As Exception
                             ocls.RollBack()
+                            Call CreateLog(ex.Message, "Database_Setup", "GetTable-error")
                         Finally
                             ocls.Close()
                         End Try
@@ -460,6 +463,7 @@ Partial Public Class clsDALC
                             ocmd.CommandType = CommandType.Text
                             If ocls.ExecuteNonQuery(ocmd) > 0 Then
                                 ocls.Commit()
+                                Value_Retrun = True
                             Else
                                 ocls.RollBack()
                             End If
@@ -467,7 +471,6 @@ Partial Public Class clsDALC
                             ocls.RollBack()
                         Finally
                             ocls.Close()
-                            Value_Retrun = True
                         End Try
                         Return Value_Retrun
                     End If
@@ -536,6 +539,9 @@ Partial Public Class clsDALC
                                 End If
                                 ocls.Close()
                             End Try
+                        Else
+                            ocls.RollBack()
+                            ocls.Close()
                         End If
                     End If
                 End If
@@ -631,13 +637,14 @@ Partial Public Class clsDALC
         Function UpdateTableActivUser(ByVal str As String, ByVal ServerName As String) As Boolean
             UpdateTableActivUser = False
             Try
-                Dim Con As New MySqlConnection("Data Source=" & ServerName & ";User ID=root" & ";Password=" & "YOUR_DB_PASSWORD" & ";database=" & "tdsmain" & ";port = " & Glb_SQLPortNo)
+                Using Con As New MySqlConnection("Data Source=" & ServerName & ";User ID=root" & ";Password=" & "YOUR_DB_PASSWORD" & ";database=" & "tdsmain" & ";port = " & Glb_SQLPortNo)
                 Con.Open()
                 Dim Cmd As New MySqlCommand(str, Con)
                 Dim inNum As Integer = Cmd.ExecuteNonQuery
                 If inNum > 0 Then
                     UpdateTableActivUser = True
                 End If
+                End Using
             Catch ex As Exception
                 CreateLog(ex.Message, "ADP Add Column in DB", "UpdateTBL")
                 UpdateTableActivUser = False
