@@ -49,8 +49,14 @@ Partial Public Class clsDALC
 
                 _BackupLocation = GlobalMySqlDrivepath & ":\Program Files\MySQL\MySQL Server 5.0\Settings"
                 ' This is outside the Try below, so a decrypt or XML parse failure propagates to
-                ' the caller.
-                _BcupDoc.LoadXml(GalroDor.DecryptFile(_BackupLocation & "\BackUP.enc", _InstallingPath))
+                ' the caller after the transaction is rolled back and the connection closed.
+                Try
+                    _BcupDoc.LoadXml(GalroDor.DecryptFile(_BackupLocation & "\BackUP.enc", _InstallingPath))
+                Catch
+                    DBC.RollBack()
+                    DBC.Close()
+                    Throw
+                End Try
                 _BcupNodes = _BcupDoc.GetElementsByTagName("uln")
 
                 Try
@@ -69,11 +75,12 @@ Partial Public Class clsDALC
                             DBC.ExecuteNonQuery(dbcmd)
                         End If
                     Next j
+                    DBC.Commit()
+                    Ret = True
                 Catch ex As Exception
                     DBC.RollBack()
                     Ret = False
                 Finally
-                    DBC.Commit()
                     DBC.Close()
                 End Try
             End If
