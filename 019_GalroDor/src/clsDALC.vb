@@ -78,13 +78,13 @@ Partial Public Class clsDALC
                                 InsertMinistry(DatabaseNameTDS)
 
                                 'Insertion Of State Codes
-                                InsertStatements(GetStateCode, DatabaseNameTDS)
+                                InsertStatements(GetStateCode, databasename)
 
                                 'Insertion Of Bank Names
-                                InsertStatements(GetBankName, DatabaseNameTDS)
+                                InsertStatements(GetBankName, databasename)
 
                                 'Insertion Of Bank State
-                                InsertStatements(GetBankState, DatabaseNameTDS)
+                                InsertStatements(GetBankState, databasename)
 
 
                                 Return True
@@ -102,6 +102,8 @@ Partial Public Class clsDALC
                             ' is always closed.
                             con.Close()
                         End Try
+                    Else
+                        con.Close()
                     End If
                 End If
             End If
