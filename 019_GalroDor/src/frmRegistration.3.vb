@@ -693,7 +693,6 @@ Partial Class frmRegistration
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('BANK OF RAJASTHAN LTD','TAMIL NADU')</query>"
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('BARA BANKI GRAMIN BANK','UTTAR PRADESH')</query>"
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('BARDHAMAN GRAMIN BANK','WEST BENGAL')</query>"
-            fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank) values ('BAREILLY KSHETRIYA GRAMIN BANK')</query>"
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('BAREILLY KSHETRIYA GRAMIN BANK','UTTAR PRADESH')</query>"
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('BASTI GRAMIN BANK','UTTAR PRADESH')</query>"
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('BEGUSARI KSHETRIYA GRAMIN BANK','BIHAR')</query>"
@@ -978,7 +977,7 @@ Partial Class frmRegistration
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('BANK OF INDIA','CHHATTISGARH')</query>"
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('STATE BANK OF INDIA','BIHAR')</query>"
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('ICICI BANK LIMITED','DELHI')</query>"
-            fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('andhra bank','DELHI')</query>"
+            fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('ANDHRA BANK','DELHI')</query>"
             fetchBankname = fetchBankname & "<query>Insert into BankNames(NameofBank,BankState) values ('BANK OF INDIA','DELHI')</query>"
 
             ' Closing the root is the last step inside the Try, so a run that finishes without an
