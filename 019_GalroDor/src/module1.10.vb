@@ -233,7 +233,12 @@ Partial Module Module1
 
                     ' CopyFolder appends the source folder name, so the copy lands at
                     ' TDSDATA\MySQL Server 5.0, which the two paths above expect.
-                    CopyFolder(temp_path, temp_path_TDS)
+                    Try
+                        CopyFolder(temp_path, temp_path_TDS)
+                    Catch ex As Exception
+                        If IO.Directory.Exists(temp_path_TDS & "MySQL Server 5.0") Then IO.Directory.Delete(temp_path_TDS & "MySQL Server 5.0", True)
+                        Throw
+                    End Try
                     ' The MyISAM setup gets a freshly written my.ini. Otherwise the copied my.ini
                     ' keeps its settings and only its port and paths are rewritten.
                     If Glb_InstallMySQLMyISAM Then
@@ -294,7 +299,7 @@ Partial Module Module1
     ''' <summary>
     ''' Copies recursively and overwrites existing files. DestinationPath must end with "\" on the
     ''' first branch, because the folder name is appended directly. A file that fails to copy is
-    ''' skipped silently, and any other error ends the copy quietly.
+    ''' logged and skipped; any other error is passed on to the caller.
     ''' </summary>
     Private Sub CopyFolder(ByVal SourcePath As String, ByVal DestinationPath As String)
         Dim dir As DirectoryInfo = New DirectoryInfo(SourcePath)
@@ -307,7 +312,7 @@ Partial Module Module1
                     Try
                         filename.CopyTo(tds & "\" & filename.Name, True)
                     Catch ex As Exception
-
+                        CreateLog(ex.Message, "InstallMySql", "CopyFolder " & filename.FullName)
                     End Try
                 Next
                 For Each newdir As DirectoryInfo In dir.GetDirectories
@@ -322,7 +327,7 @@ Partial Module Module1
                     Try
                         filename.CopyTo(tds & "\" & filename.Name, True)
                     Catch ex As Exception
-
+                        CreateLog(ex.Message, "InstallMySql", "CopyFolder " & filename.FullName)
                     End Try
                 Next
                 For Each newdir As DirectoryInfo In dir.GetDirectories
@@ -331,7 +336,7 @@ Partial Module Module1
                 Next
             End If
         Catch ex As Exception
-
+            Throw
         End Try
         dir = Nothing
 
@@ -396,8 +401,10 @@ Partial Module Module1
             wiriter.Dispose()
 
         Catch ex As Exception
-            wiriter.Close()
-            wiriter.Dispose()
+            If wiriter IsNot Nothing Then
+                wiriter.Close()
+                wiriter.Dispose()
+            End If
         End Try
 
     End Sub
