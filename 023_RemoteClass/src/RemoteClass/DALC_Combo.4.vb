@@ -85,7 +85,7 @@ Partial Public Class DALC_Combo
                         End If
                     Next
                     Try
-                        System.IO.File.CreateText(System.Windows.Forms.Application.StartupPath + "/HMNK00LLN.txt")
+                        System.IO.File.CreateText(System.Windows.Forms.Application.StartupPath + "/HMNK00LLN.txt").Dispose()
                     Catch ex As Exception
 
                     End Try
@@ -159,9 +159,9 @@ Partial Public Class DALC_Combo
                 strSQL = "select 
 
 (SELECT *
-  FROM  Organization  where ID =Organization.ID
+  FROM  Organization  where ID =OuterOrg.ID
   FOR XML AUTO, ELEMENTS, ROOT('Organizations') ) AS XmlDataDetails 
-from  Organization"
+from  Organization OuterOrg"
 
                 Dim objDR As DBService.DataRequest
                 objDR = DALC_Combo.Database_Setup.CreateDataRequest
