@@ -99,7 +99,7 @@ Partial Public Class DALC_Combo
             If Trim(MyDocumentFOLDER) = "" Or MyDocumentFOLDER Is Nothing Then
                 Dim fsolder As New Scripting.FileSystemObject
                 MyDocumentFOLDER = fsolder.GetSpecialFolder(Scripting.SpecialFolderConst.WindowsFolder).Path.ToString
-                LogApplicationPath = Microsoft.VisualBasic.Left(MyDocumentFOLDER.ToLower, 2)
+                LogApplicationPath = Microsoft.VisualBasic.Left(MyDocumentFOLDER.ToLower, 3)
             Else
                 LogApplicationPath = Microsoft.VisualBasic.Left(MyDocumentFOLDER.ToLower, 3)
 
@@ -161,6 +161,8 @@ Partial Public Class DALC_Combo
                 System.IO.File.Delete(System.Windows.Forms.Application.StartupPath & "\FD.SPA")
                 Dim FS As FileStream = System.IO.File.Create(System.Windows.Forms.Application.StartupPath & "\UPGD.TXT")
                 Dim FSS As FileStream = System.IO.File.Create(System.Windows.Forms.Application.StartupPath & "\Localserver.TXT")
+                FS.Close()
+                FSS.Close()
 
                 If System.IO.File.Exists(System.Windows.Forms.Application.StartupPath & "\ImpexpServerUpdate.EXE") Then
                     Dim arrProcess() As Process = Process.GetProcesses
@@ -195,7 +197,7 @@ Partial Public Class DALC_Combo
                     LogApplicationPath = Microsoft.VisualBasic.Left(MyDocumentFOLDER.ToLower, 3)
                     OverAllCompany = LogApplicationPath & "impexp".ToLower
                 Else
-                    OverAllCompany = MyDocumentFOLDER.ToLower & "impexp".ToLower
+                    OverAllCompany = MyDocumentFOLDER.ToLower & "\" & "impexp".ToLower
                 End If
 
                 If CInt(System.IO.Directory.Exists(OverAllCompany & "\ORGCOMPANY")) And CInt(System.IO.Directory.Exists(OverAllCompany & "\YEARDATA")) Then
@@ -221,7 +223,7 @@ Partial Public Class DALC_Combo
                     LogApplicationPath = Microsoft.VisualBasic.Left(MyDocumentFOLDER.ToLower, 3)
                     OverAllCompany = LogApplicationPath & "impexp".ToLower
                 Else
-                    OverAllCompany = MyDocumentFOLDER.ToLower & "impexp".ToLower
+                    OverAllCompany = MyDocumentFOLDER.ToLower & "\" & "impexp".ToLower
                 End If
 
                 If System.IO.Directory.Exists(OverAllCompany & "\YEARDATA") = False Then
@@ -312,7 +314,7 @@ Partial Public Class DALC_Combo
                 DES.IV = System.Text.ASCIIEncoding.ASCII.GetBytes(sKey)
 
                 'Create a file stream to read the encrypted file back.
-                Dim fsread As System.IO.FileStream _
+                Using fsread As System.IO.FileStream _
                     = New System.IO.FileStream(sInputFilename, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
                 'Create a DES decryptor from the DES instance.
@@ -321,9 +323,11 @@ Partial Public Class DALC_Combo
                 'Create crypto stream set to read and do a DES decryption transform on incoming bytes.
                 Dim cryptostreamDecr As CryptoStream = New CryptoStream(fsread, desdencrypt, CryptoStreamMode.Read)
 
-                Dim strRead As StreamReader = New StreamReader(cryptostreamDecr)
+                Using strRead As StreamReader = New StreamReader(cryptostreamDecr)
 
                 Return strRead.ReadToEnd()
+                End Using
+                End Using
             Catch ex As Exception
                 WriteErrorLOG("Setup.ini file is corrupted " & ex.Message)
             End Try
