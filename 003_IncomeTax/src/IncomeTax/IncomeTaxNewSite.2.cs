@@ -41,9 +41,9 @@ namespace IncomeTax
             }
             catch (Exception ex)
             {
-                // Only the message is kept; str_pageoutput keeps its earlier value and is still
-                // parsed below.
+                // Only the message is kept and nothing further is read.
                 msg = ex.Message;
+                return;
             }
 
             content = JsonConvert.DeserializeObject(str_pageoutput);
@@ -79,6 +79,7 @@ namespace IncomeTax
                 catch (Exception ex)
                 {
                     msg = ex.Message;
+                    return;
                 }
 
                 dynamic responsedata = JsonConvert.DeserializeObject(str_pageoutput);
