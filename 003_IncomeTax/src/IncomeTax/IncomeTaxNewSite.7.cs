@@ -54,7 +54,7 @@ namespace IncomeTax {
                         // returns false.
                         postdata = "{\"formName\":\"arn\",\"attachmentAry\":[],\"data\":{\"dateOfEfiling\":\"" + FilingDate + "\",\"arn\":\"" + ackNum + "\",\"name\":\"" + content.data.entityFirstName + "\",\"nameSignatory\":\"" + content.data.pcFirstName + "\",\"entityNum\":\"" + content.data.entityNumber + "\",\"address\":\"" + content.data.entityAddrLine1Txt + "," + content.data.entityAddrLine2Txt + "," + content.data.entityLocalityDesc + "," + content.data.entityPostofficeDesc + "," + content.data.entityDistrictDesc + "," + content.data.entityStateDesc + "," + content.data.entityCountryName + "," + content.data.entityPinCd + "\",\"formNo\":\"" + FormType + "\",\"formdescription\":\"" + formdescription + "\",\"assessmentYear\":\" - \",\"financialYear\":\"" + content.data.financialYear + "-" + (Convert.ToInt32(content.data.financialYear) + 1) + "\",\"financialQtr\":\"" + content.data.financialQrtr + "\",\"filingType\":\"" + FilingType + "\",\"verifiedBy\":\"" + content.data.pcPan + "\",\"rrrNumber\":\"" + RRRNO + "\",\"financialMonth\":\"\"}}";
                     } else {
-                        postdata = "{\"formName\":\"receiptpy\",\"attachmentAry\":[],\"data\":{\"filedDt\":\"" + content.data.filedDt + "\",\"formName\":\"" + content.data.formName + "\",\"asstYear\":" + content.data.asstYear + ",\"fullName\":\"" + content.data.fullName + "\",\"userType\":\"" + content.data.userType + "\",\"userId\":\"" + content.data.userType + "\",\"ackNo\":\"" + content.data.ackNo + "\"}}";
+                        postdata = "{\"formName\":\"receiptpy\",\"attachmentAry\":[],\"data\":{\"filedDt\":\"" + content.data.filedDt + "\",\"formName\":\"" + content.data.formName + "\",\"asstYear\":" + content.data.asstYear + ",\"fullName\":\"" + content.data.fullName + "\",\"userType\":\"" + content.data.userType + "\",\"userId\":\"" + content.data.userId + "\",\"ackNo\":\"" + content.data.ackNo + "\"}}";
                     }
                     System.IO.Stream respstream = null;
                     // The receipt is requested with the same cookies, headers and referer as the
@@ -75,10 +75,11 @@ namespace IncomeTax {
                             }
                             // The file is always named with a .pdf extension, even when the
                             // response header or content type says zip.
-                            FileStream output = System.IO.File.OpenWrite(AppDomain.CurrentDomain.BaseDirectory + ackNum + ".pdf");
-                            CopyStream(respstream, output);
-                            output.Flush();
-                            output.Close();
+                            using (FileStream output = System.IO.File.OpenWrite(AppDomain.CurrentDomain.BaseDirectory + ackNum + ".pdf")) {
+                                CopyStream(respstream, output);
+                                output.Flush();
+                                output.Close();
+                            }
                             // Success means only that the file exists after the write. Its
                             // contents are not checked.
                             if (System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory + ackNum + ".pdf")) {
