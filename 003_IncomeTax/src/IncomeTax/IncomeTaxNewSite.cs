@@ -238,6 +238,7 @@ namespace IncomeTax
                     // a thread that can show Windows Forms.
                     objOTP.ShowDialog();
                     otp_value = objOTP.otp_value;
+                    objOTP.Dispose();
                     // assessmntYr here gets ay minus one, e.g. ay "2024" sends "2023".
                     postdata = "{\"serviceName\":\"verifyOtpUsingAadhar\",\"verifPan\":\"\",\"otp\":\"" + otp_value + "\",\"assessmntYr\":\"" + (Convert.ToInt32(ay) - 1) + "\",\"ackNum\":\"" + ARNNo + "\",\"moduleCode\":\"ITR\",\"selectionFlag\":\"N\",\"formCd\":\"" + formCd + "\",\"aadhaarTxnId\":\"" + result_AadhaarOTP.aadhaarTxnId + "\",\"header\":{\"formName\":\"FO-091-EVERI\"}}";
 
