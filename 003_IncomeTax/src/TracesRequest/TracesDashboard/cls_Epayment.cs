@@ -159,7 +159,7 @@ namespace TracesRequest.TracesDashboard
             {
                 result = "92A - Payment to Govt. Employees other than Union Govt. employees";
             }
-            else if (name == "192")
+            else if (name == "92B" || name == "192")
             {
                 result = "92B - Payment of Employees other than Govt. Employees";
             }
