@@ -869,19 +869,20 @@ namespace testRequest
                     try
                     {
                         ele.Submit();
-                        Frm_OTP _Otpfrm = new Frm_OTP();
-                        _Otpfrm.TopMost = true;
-                        // In this mode password holds the mobile number, so the dialog shows where
-                        // the OTP was sent.
-                        _Otpfrm.otp_Notes = "OTP sent to [" + password + "]";
-                        // Modal dialog. The automation waits here until the user closes it.
-                        _Otpfrm.ShowDialog();
-                        otp = _Otpfrm.otp_value;
                     }
                     catch (Exception)
                     {
                         ele.Click();
                     }
+                    Frm_OTP _Otpfrm = new Frm_OTP();
+                    _Otpfrm.TopMost = true;
+                    // In this mode password holds the mobile number, so the dialog shows where
+                    // the OTP was sent.
+                    _Otpfrm.otp_Notes = "OTP sent to [" + password + "]";
+                    // Modal dialog. The automation waits here until the user closes it.
+                    _Otpfrm.ShowDialog();
+                    otp = _Otpfrm.otp_value;
+                    _Otpfrm.Dispose();
                     IWebElement elemsg = null;
                     try
                     {
@@ -1062,11 +1063,12 @@ namespace testRequest
                     // The comparison is an exact match on the trimmed URL.
                     if (IWD.Url.ToString().Trim() != "https://eportal.incometax.gov.in/iec/foservices/#/dashboard/e-pay-tax/tiles")
                     {
+                        submit = null;
                         try
                         {
                             Thread.Sleep(1000);
-                            var vv = IWD.FindElements(By.ClassName("large-button-secondary")).Where(p => p.Text.Equals("New Payment")).FirstOrDefault();
-                            vv.Click();
+                            submit = IWD.FindElements(By.ClassName("large-button-secondary")).Where(p => p.Text.Equals("New Payment")).FirstOrDefault();
+                            submit.Click();
                         }
                         catch (Exception ex)
                         {
@@ -1502,6 +1504,7 @@ namespace testRequest
             if (elemsg != null && elemsg.Text != "")
             {
                 status = elemsg.Text;
+                IWD.Quit();
                 return false;
             }
             Thread.Sleep(8000);
@@ -1523,6 +1526,7 @@ namespace testRequest
             if (elemsg != null && elemsg.Text != "")
             {
                 status = elemsg.Text;
+                IWD.Quit();
                 return false;
             }
             IWebElement submit = null;
@@ -1673,14 +1677,8 @@ namespace testRequest
                 try
                 {
 
-                    // Kills every chromedriver process on the machine, including those of other
-                    // open sessions, not only this instance.
-                    Process[] chromeDriverProcesses = Process.GetProcessesByName("chromedriver");
-
-                    foreach (var chromeDriverProcess in chromeDriverProcesses)
-                    {
-                        chromeDriverProcess.Kill();
-                    }
+                    // Quits this instance's browser and its driver process.
+                    IWD.Quit();
                 }
                 catch(Exception ex)
                 {
@@ -1690,6 +1688,10 @@ namespace testRequest
                 {
                     r = true;
                 }
+            }
+            else
+            {
+                IWD.Quit();
             }
             return r;
         }
@@ -1803,10 +1805,11 @@ namespace testRequest
                         int LoginTreis = 0;
                         while (true)
                         {
+                            IWebElement vv = null;
                             try
                             {
                                 Thread.Sleep(1000);
-                                var vv = FindElemetByProperty("button", "routerlink", "/dashboard/e-pay-tax/tiles", IWD);
+                                vv = FindElemetByProperty("button", "routerlink", "/dashboard/e-pay-tax/tiles", IWD);
                                 vv.Click();
                                 Browser.CreateLog("step-10");
                                 break;
@@ -1815,9 +1818,9 @@ namespace testRequest
                             {
                                 try
                                 {
-                                    if (submit != null)
+                                    if (vv != null)
                                     {
-                                        ((IJavaScriptExecutor)IWD).ExecuteScript("arguments[0].click();", submit);
+                                        ((IJavaScriptExecutor)IWD).ExecuteScript("arguments[0].click();", vv);
                                         Browser.CreateLog("step-11");
                                     }
                                 }
@@ -2176,12 +2179,12 @@ namespace testRequest
                         break;
                     }
                     else
-                    { IWD.Close(); Browser.CreateLog("step-42"); continue; }
+                    { Browser.CreateLog("step-42"); continue; }
                 }
                 finally
                 {
                     Browser.CreateLog("step-44");
-                    IWD.Close();
+                    IWD.Quit();
                 }
             }
             return true;
@@ -2240,6 +2243,8 @@ namespace testRequest
                         }
                     }
                     catch (Exception e) { }
+                    if (r)
+                        break;
                     Thread.Sleep(1000);
                     cnt = cnt + 1;
                     if (cnt < 3)
