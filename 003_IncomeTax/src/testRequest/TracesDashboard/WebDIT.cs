@@ -595,8 +595,8 @@ class ReturnStatus : httputility
 
                     int i = 1;
                     // The POST is tried up to three times, with a one-second pause after each
-                    // failed attempt. After the third failure the loop ends silently and the
-                    // result is parsed from whatever page is current.
+                    // of the first two failed attempts. After the third failure the error is
+                    // rethrown and its message becomes _Result.
                     do
                     {
                         try
@@ -616,6 +616,8 @@ class ReturnStatus : httputility
                         }
                         catch
                         {
+                            if (i >= 3)
+                                throw;
                             System.Threading.Thread.Sleep(1000);
                         }
                         i++;
@@ -666,7 +668,7 @@ class ReturnStatus : httputility
             HtmlNodeCollection _aNodes = _htmldoc.DocumentNode.SelectNodes("//a[contains(@href,'/e-Filing/MyAccount/ViewReturnsFormsLink.html?ID=')]");
 
             // SelectNodes returns null when there is no link. The Count access then throws, and
-            // the empty catch below returns false with Status left empty.
+            // the catch below returns false with the exception message as Status.
             if (_aNodes.Count > 0)
             {
                 if (IsWWWLink)
@@ -698,7 +700,10 @@ class ReturnStatus : httputility
             }
 
         }
-        catch { }
+        catch (Exception ex)
+        {
+            Status = ex.Message;
+        }
         return result;
     }
 
@@ -768,7 +773,10 @@ class ReturnStatus : httputility
 
 
         }
-        catch { }
+        catch (Exception ex)
+        {
+            Status = ex.Message;
+        }
         return result;
     }
 
