@@ -96,10 +96,11 @@ namespace TDS_WindowsService
                 }
                 catch (Exception ex)
                 {
+                    UtilityFunction.WriteErrorLog("GetAppConnectionString Exception = " + ex.Message);
                 }
             }
 
-            // Any read or parse error is discarded and whatever applicationString held before is
+            // Any read or parse error is logged and whatever applicationString held before is
             // returned. A missing config file returns that value as well.
             return applicationString;
         }
@@ -138,6 +139,7 @@ namespace TDS_WindowsService
                 }
                 catch (Exception ex)
                 {
+                    UtilityFunction.WriteErrorLog("GetAppConnectionStringDefault Exception = " + ex.Message);
                 }
             }
             return applicationString;
@@ -339,14 +341,14 @@ namespace TDS_WindowsService
         public bool InsertNew_Dhiru(StringBuilder sb, string preV)
         {
 
-            bool _retValue = true;
+            bool _retValue = false;
             try
             {
 
                 if (mysqlcon.Open())
                 {
 
-                    // If Open or BeginTransaction returns false, nothing runs and true is still
+                    // If Open or BeginTransaction returns false, nothing runs and false is
                     // returned.
                     if (mysqlcon.BeginTransaction())
                     {
@@ -368,10 +370,13 @@ namespace TDS_WindowsService
             }
             catch (Exception ex)
             {
-                webex.DatabaseError = ex.Message;
-                webex.Message = "Failed";
-                // This rolls back only on an exception. _retValue stays true, so callers cannot
-                // tell failure from the return value and must read webex.Message.
+                _retValue = false;
+                if (webex != null)
+                {
+                    webex.DatabaseError = ex.Message;
+                    webex.Message = "Failed";
+                }
+                // This rolls back only on an exception, and false is returned.
                 mysqlcon.RollBack();
             }
             finally
@@ -707,7 +712,7 @@ namespace TDS_WindowsService
             MySqlConnection conn = new MySqlConnection(GetAppConnectionString());
             // The ID list is built from GetIdList, so only numeric IDs reach the SQL text. With no
             // valid ID the statement reads "IN ()", which the server rejects. The error is
-            // discarded and 0 is returned, with no row changed.
+            // logged and 0 is returned, with no row changed.
             MySqlCommand cmd = new MySqlCommand("Update tds_partymaster set IsSuccess=1,IsCompleted=1 ,ErrorMsg='' , ModifyDate=NOW() WHERE ID IN (" + GetIdList(allIds) + ") ", conn);
             try
             {
@@ -717,6 +722,7 @@ namespace TDS_WindowsService
             }
             catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("UpdatePartySet Exception = " + ex.Message);
             }
             finally
             {
@@ -742,6 +748,7 @@ namespace TDS_WindowsService
             }
             catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("Update24DeducteeSet Exception = " + ex.Message);
             }
             finally
             {
@@ -768,6 +775,7 @@ namespace TDS_WindowsService
             }
             catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("Update24PartySet Exception = " + ex.Message);
             }
             finally
             {
@@ -794,6 +802,7 @@ namespace TDS_WindowsService
             }
             catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("Update27PartySet Exception = " + ex.Message);
             }
             finally
             {
@@ -820,6 +829,7 @@ namespace TDS_WindowsService
             }
             catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("Update28PartySet Exception = " + ex.Message);
             }
             finally
             {
@@ -850,6 +860,7 @@ namespace TDS_WindowsService
             }
             catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("UpdateChallanSet Exception = " + ex.Message);
             }
             finally
             {
@@ -1431,7 +1442,7 @@ namespace TDS_WindowsService
                     if (ProcType == "26")
                     {
                         ServerRoot = doc.SelectSingleNode("MySQL/Proc26");
-                        // A missing node makes InnerText throw. The error is discarded, and "" is
+                        // A missing node makes InnerText throw. The error is logged, and "" is
                         // returned, as set above.
                         applicationString = ServerRoot.InnerText;
                     }
@@ -1456,7 +1467,7 @@ namespace TDS_WindowsService
                 }
                 catch (Exception ex)
                 {
-
+                    UtilityFunction.WriteErrorLog("getProcedureString Exception = " + ex.Message);
                 }
             }
             else
