@@ -61,24 +61,30 @@ namespace TDS_WindowsService
                 if (String.IsNullOrEmpty(dateString))
                     return String.Empty;
 
-                // An eight-character value is taken as already being yyyyMMdd and is returned
-                // untrimmed without any check. A value like "5/3/2023" that happens to be eight
-                // characters long also passes through unchanged.
-                if (dateString.Trim().Length == 8)
+                // An eight-character value that reads as yyyyMMdd is returned trimmed. Other
+                // eight-character values, such as "5/3/2023", go through the parsing below.
+                DateTime ymd;
+                if (dateString.Trim().Length == 8 && DateTime.TryParseExact(dateString.Trim(), "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, out ymd))
                 {
-                    return dateString;
+                    return dateString.Trim();
                 }
                 try
                 {
                     UtilityFunction.WriteErrorLog("ConvertDate() dateString = " + dateString);
-                    // This pre-pass uses the current culture to turn whatever the driver gave, for
-                    // example a DateTime.ToString() with a time part, into dd/MM/yyyy. If it
-                    // fails, only a log entry is written and the original string goes on to
+                    // This pre-pass reads the value with DateFormat, or day first when it has
+                    // dots and no DateFormat is set. Otherwise it uses the current culture to turn
+                    // whatever the driver gave, for example a DateTime.ToString() with a time
+                    // part, into dd/MM/yyyy. If it succeeds, that date is returned as yyyyMMdd. If
+                    // it fails, only a log entry is written and the original string goes on to
                     // ParseExact below.
-                    var dt = Convert.ToDateTime(dateString.Replace(".", "/"));
+                    DateTime dt;
+                    string[] exactFormats = !String.IsNullOrEmpty(dateFormat) ? new[] { dateFormat } : (dateString.Contains(".") ? new[] { "d/M/yyyy", "d/M/yy" } : null);
+                    if (exactFormats == null || !DateTime.TryParseExact(dateString.Replace(".", "/").Trim(), exactFormats, CultureInfo.InvariantCulture, DateTimeStyles.None, out dt))
+                        dt = Convert.ToDateTime(dateString.Replace(".", "/"));
                     dateString = dt.Day.ToString("D2") + "/" + dt.Month.ToString("D2") + "/" + dt.Year.ToString("D4");
 
                     UtilityFunction.WriteErrorLog("ConvertDate()  after dateString = " + dateString);
+                    return dt.ToString("yyyyMMdd");
 
                 }
                 catch (Exception exdt)
@@ -364,9 +370,9 @@ namespace TDS_WindowsService
                     if (File.Exists(returnValue + "\\" + "Schema.ini"))
                         File.Delete(returnValue + "\\" + "Schema.ini");
                     strselect = "Select top 1 * from [" + _ExcelSheetName + "] ";
-                    // The sample cached by CheckColumnExistence is reused when present, which
-                    // saves a second read of the same file.
-                    var top1ds = this.top1ds == null ? GetDataSet_OLEDB(strselect) : this.top1ds;
+                    // The sample is read again after Schema.ini is removed, so that column types
+                    // are inferred from the data rather than from a schema for an earlier file.
+                    var top1ds = GetDataSet_OLEDB(strselect);
                     // The mapped column list is passed on, probably so that the schema covers the
                     // selected columns. The decimal list comes from DecimalFieldsForSchema.
                     ConstructSchema(top1ds, dataColumns, decimalColumns);
@@ -418,8 +424,15 @@ namespace TDS_WindowsService
 
                             if (String.IsNullOrEmpty(cond))
                             {
-                                condition += String.Format(" ([{0}] {1} {2}) ", field,
-                                    String.Format(condOp, ((condOp) == "=") ? " Is null " : " Is not null"), connOp);
+                                // An empty Value tests for null when Op is an equality and for
+                                // not null otherwise, joined like any other test.
+                                string nullTest = condOp.Trim().StartsWith("=") ? "Is null" : "Is not null";
+                                if (connOp.Equals("OR"))
+                                    condition += String.Format(" ([{0}] {1} OR ", field, nullTest);
+                                else if (conditions[i]["ConOp"] != null && conditions[i]["ConOp"].InnerText == "OR")
+                                    condition += String.Format(" [{0}] {1}) AND ", field, nullTest);
+                                else
+                                    condition += String.Format(" ([{0}] {1}) AND ", field, nullTest);
                             }
                             else
                             {
@@ -434,7 +447,7 @@ namespace TDS_WindowsService
                                 {
                                     // This element continues an OR group opened by the previous
                                     // one, so it closes the parenthesis.
-                                    if (conditions[i]["ConOp"].InnerText == "OR")
+                                    if (conditions[i]["ConOp"] != null && conditions[i]["ConOp"].InnerText == "OR")
                                     {
                                         condition += String.Format(" [{0}] {1}) AND ", field, String.Format(condOp, cond));
                                     }
@@ -446,10 +459,8 @@ namespace TDS_WindowsService
                             }
 
                         }
-                        // condition always ends in "AND " (four characters) when the last test has
-                        // a value, and those four characters are cut off here. An empty Value on
-                        // the last test writes no trailing AND, so its last four characters are
-                        // cut instead.
+                        // condition always ends in "AND " (four characters) after the last test,
+                        // and those four characters are cut off here.
                         if (!String.IsNullOrEmpty(condition))
                             condition = condition.Remove(condition.Length - 4);
 
@@ -560,12 +571,11 @@ namespace TDS_WindowsService
                         if (ds.Tables[0].Columns["PaymentDate"].DataType == typeof(System.DateTime))
                         {
                             // The column is int but is filled through SetField<string>, so DataRow
-                            // converts "20230305" to 20230305. A null cell throws in
-                            // Field<DateTime>.
+                            // converts "20230305" to 20230305. A null cell stays null.
                             ds.Tables[0].Columns.Add("PaymentDateDummy", typeof(int));
                             ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                             {
-                                D.SetField<string>("PaymentDateDummy", ConvertDate(D.Field<DateTime>("PaymentDate").ToString()));
+                                D.SetField<string>("PaymentDateDummy", D.Field<DateTime?>("PaymentDate") == null ? null : ConvertDate(D.Field<DateTime?>("PaymentDate").ToString()));
                             });
                             ds.Tables[0].Columns.Remove("PaymentDate");
                             ds.Tables[0].Columns["PaymentDateDummy"].ColumnName = "PaymentDate";
@@ -589,7 +599,7 @@ namespace TDS_WindowsService
                             ds.Tables[0].Columns.Add("PaymentDateDummy", typeof(int));
                             ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                             {
-                                D.SetField<string>("PaymentDateDummy", ConvertDate(D.Field<DateTime>("PaymentDate").ToString()));
+                                D.SetField<string>("PaymentDateDummy", D.Field<DateTime?>("PaymentDate") == null ? null : ConvertDate(D.Field<DateTime?>("PaymentDate").ToString()));
                             });
                             ds.Tables[0].Columns.Remove("PaymentDate");
                             ds.Tables[0].Columns["PaymentDateDummy"].ColumnName = "PaymentDate";
@@ -803,7 +813,7 @@ namespace TDS_WindowsService
                             ds.Tables[0].Columns.Add("DOLDummy", typeof(int));
                             ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                             {
-                                D.SetField<int>("DOLDummy", Convert.ToInt32(D.Field<DateTime>("Date of Payment").ToString("yyyyMMdd")));
+                                D.SetField<int?>("DOLDummy", D.Field<DateTime?>("Date of Payment") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("Date of Payment").ToString("yyyyMMdd")));
                             });
                             ds.Tables[0].Columns.Remove("Date of Payment");
                             ds.Tables[0].Columns["DOLDummy"].ColumnName = "Date of Payment";
@@ -827,7 +837,7 @@ namespace TDS_WindowsService
                             ds.Tables[0].Columns.Add("DOLDummy", typeof(int));
                             ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                             {
-                                D.SetField<int>("DOLDummy", Convert.ToInt32(D.Field<DateTime>("Date of Payment").ToString("yyyyMMdd")));
+                                D.SetField<int?>("DOLDummy", D.Field<DateTime?>("Date of Payment") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("Date of Payment").ToString("yyyyMMdd")));
                             });
                             ds.Tables[0].Columns.Remove("Date of Payment");
                             ds.Tables[0].Columns["DOLDummy"].ColumnName = "Date of Payment";
@@ -911,7 +921,7 @@ namespace TDS_WindowsService
                             ds.Tables[0].Columns.Add("PaymentDateDummy", typeof(int));
                             ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                             {
-                                D.SetField<string>("PaymentDateDummy", ConvertDate(D.Field<DateTime>("PaymentDate").ToString()));
+                                D.SetField<string>("PaymentDateDummy", D.Field<DateTime?>("PaymentDate") == null ? null : ConvertDate(D.Field<DateTime?>("PaymentDate").ToString()));
                             });
                             ds.Tables[0].Columns.Remove("PaymentDate");
                             ds.Tables[0].Columns["PaymentDateDummy"].ColumnName = "PaymentDate";
@@ -936,7 +946,7 @@ namespace TDS_WindowsService
                                 ds.Tables[0].Columns.Add("PaymentDateDummy", typeof(int));
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<string>("PaymentDateDummy", ConvertDate(D.Field<DateTime>("PaymentDate").ToString()));
+                                    D.SetField<string>("PaymentDateDummy", D.Field<DateTime?>("PaymentDate") == null ? null : ConvertDate(D.Field<DateTime?>("PaymentDate").ToString()));
                                 });
                                 ds.Tables[0].Columns.Remove("PaymentDate");
                                 ds.Tables[0].Columns["PaymentDateDummy"].ColumnName = "PaymentDate";
@@ -962,7 +972,7 @@ namespace TDS_WindowsService
                                 ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(int));
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<string>("ChallanDateDummy", ConvertDate(D.Field<DateTime>("ChallanDate").ToString()));
+                                    D.SetField<string>("ChallanDateDummy", D.Field<DateTime?>("ChallanDate") == null ? null : ConvertDate(D.Field<DateTime?>("ChallanDate").ToString()));
                                 });
                                 ds.Tables[0].Columns.Remove("ChallanDate");
                                 ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
@@ -984,7 +994,7 @@ namespace TDS_WindowsService
                                     ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(int));
                                     ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                     {
-                                        D.SetField<string>("ChallanDateDummy", ConvertDate(D.Field<DateTime>("ChallanDate").ToString()));
+                                        D.SetField<string>("ChallanDateDummy", D.Field<DateTime?>("ChallanDate") == null ? null : ConvertDate(D.Field<DateTime?>("ChallanDate").ToString()));
                                     });
                                     ds.Tables[0].Columns.Remove("ChallanDate");
                                     ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
@@ -1201,7 +1211,7 @@ namespace TDS_WindowsService
                                 // Here the DateTime is formatted straight to yyyyMMdd and stored
                                 // as an int through SetField<int>, unlike ListParty, which goes
                                 // through ConvertDate.
-                                D.SetField<int>("PaymentDateDummy", Convert.ToInt32(D.Field<DateTime>("PaymentDate").ToString("yyyyMMdd")));
+                                D.SetField<int?>("PaymentDateDummy", D.Field<DateTime?>("PaymentDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("PaymentDate").ToString("yyyyMMdd")));
                             });
                             ds.Tables[0].Columns.Remove("PaymentDate");
                             ds.Tables[0].Columns["PaymentDateDummy"].ColumnName = "PaymentDate";
@@ -1223,7 +1233,7 @@ namespace TDS_WindowsService
                                 ds.Tables[0].Columns.Add("PaymentDateDummy", typeof(int));
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<int>("PaymentDateDummy", Convert.ToInt32(D.Field<DateTime>("PaymentDate").ToString("yyyyMMdd")));
+                                    D.SetField<int?>("PaymentDateDummy", D.Field<DateTime?>("PaymentDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("PaymentDate").ToString("yyyyMMdd")));
                                 });
                                 ds.Tables[0].Columns.Remove("PaymentDate");
                                 ds.Tables[0].Columns["PaymentDateDummy"].ColumnName = "PaymentDate";
@@ -1247,7 +1257,7 @@ namespace TDS_WindowsService
                                 ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(int));
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<int>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
+                                    D.SetField<int?>("ChallanDateDummy", D.Field<DateTime?>("ChallanDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
                                 });
                                 ds.Tables[0].Columns.Remove("ChallanDate");
                                 ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
@@ -1269,7 +1279,7 @@ namespace TDS_WindowsService
                                     ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(int));
                                     ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                     {
-                                        D.SetField<int>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
+                                        D.SetField<int?>("ChallanDateDummy", D.Field<DateTime?>("ChallanDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
                                     });
                                     ds.Tables[0].Columns.Remove("ChallanDate");
                                     ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
@@ -1440,7 +1450,7 @@ namespace TDS_WindowsService
                             ds.Tables[0].Columns.Add("CollectDateDummy", typeof(int));
                             ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                             {
-                                D.SetField<int>("CollectDateDummy", Convert.ToInt32(D.Field<DateTime>("CollectDate").ToString("yyyyMMdd")));
+                                D.SetField<int?>("CollectDateDummy", D.Field<DateTime?>("CollectDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("CollectDate").ToString("yyyyMMdd")));
                             });
                             ds.Tables[0].Columns.Remove("CollectDate");
                             ds.Tables[0].Columns["CollectDateDummy"].ColumnName = "CollectDate";
@@ -1470,7 +1480,7 @@ namespace TDS_WindowsService
                                 ds.Tables[0].Columns.Add("CollectDateDummy", typeof(int));
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<int>("CollectDateDummy", Convert.ToInt32(D.Field<DateTime>("CollectDate").ToString("yyyyMMdd")));
+                                    D.SetField<int?>("CollectDateDummy", D.Field<DateTime?>("CollectDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("CollectDate").ToString("yyyyMMdd")));
                                 });
                                 ds.Tables[0].Columns.Remove("CollectDate");
                                 ds.Tables[0].Columns["CollectDateDummy"].ColumnName = "CollectDate";
@@ -1495,7 +1505,7 @@ namespace TDS_WindowsService
                                 ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(int));
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<int>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
+                                    D.SetField<int?>("ChallanDateDummy", D.Field<DateTime?>("ChallanDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
                                 });
                                 ds.Tables[0].Columns.Remove("ChallanDate");
                                 ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
@@ -1525,7 +1535,7 @@ namespace TDS_WindowsService
                                     ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(int));
                                     ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                     {
-                                        D.SetField<int>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
+                                        D.SetField<int?>("ChallanDateDummy", D.Field<DateTime?>("ChallanDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
                                     });
                                     ds.Tables[0].Columns.Remove("ChallanDate");
                                     ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
@@ -1696,7 +1706,7 @@ namespace TDS_WindowsService
                             ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(int));
                             ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                             {
-                                D.SetField<int>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
+                                D.SetField<int?>("ChallanDateDummy", D.Field<DateTime?>("ChallanDate") == null ? (int?)null : Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd")));
                             });
                             ds.Tables[0].Columns.Remove("ChallanDate");
                             ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
