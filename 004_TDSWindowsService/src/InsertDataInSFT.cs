@@ -21,6 +21,7 @@ namespace TDS_WindowsService
     class InsertDataInSFT
     {
         private DataSet ds = null;
+        private bool upload28Failed = false;
         /// <summary>
         /// Default batch size, kept whenever the configuration file is missing, has no value, or
         /// cannot be parsed.
@@ -70,7 +71,7 @@ namespace TDS_WindowsService
         /// Unlike the other kinds, this one loops and fetches batch after batch until a fetch
         /// returns no rows. The loop can end only if each batch is marked processed in staging
         /// before the next fetch. If marking fails (for example, the error is caught and logged in
-        /// Upload28PartyData_New), the same rows can come back and the loop repeats.
+        /// Upload28PartyData_New), the loop stops and those rows are fetched again on a later run.
         /// </summary>
         private void Upload_28Party_New()
         {
@@ -87,9 +88,9 @@ namespace TDS_WindowsService
                     UtilityFunction.WriteErrorLog_New("Finish Getting Data" + " " + " ds.Tables[0].Rows.Count=" + ds.Tables[0].Rows.Count);
                     UtilityFunction.WriteErrorLog("UPLOAD DATA 28Party TOTAL RECORD COUNT " + ds.Tables[0].Rows.Count + ": END");
                     Upload28PartyData_New(ds);
-                    // Any non-zero batch size keeps the loop going. Only an empty or null result
-                    // sets Count to 0.
-                    Count = ds.Tables[0].Rows.Count;
+                    // Any non-zero batch size keeps the loop going. A failed batch, or an empty or
+                    // null result, sets Count to 0.
+                    Count = upload28Failed ? 0 : ds.Tables[0].Rows.Count;
                     ds = null;
                 }
                 else
@@ -239,6 +240,7 @@ namespace TDS_WindowsService
         /// </summary>
         public void Upload28PartyData_New(DataSet ds)
         {
+            upload28Failed = true;
             try
             {
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
@@ -258,6 +260,7 @@ namespace TDS_WindowsService
                     // Runs after the processed flag is set, as in Upload27PartyData, so the error
                     // results are written last.
                     UpdateInvalid28Parties(objErrorList);
+                    upload28Failed = false;
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : END");
 
                     objBLL = null;
