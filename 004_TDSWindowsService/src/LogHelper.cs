@@ -94,9 +94,8 @@ namespace TDS_WindowsService
                             // cutoff date at midnight. Day folders dated strictly before it are
                             // deleted, so the cutoff day itself is kept.
                             var Datelist = DateTime.ParseExact(fileDate, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);
-                            // LogFilePath is overwritten here. Later iterations of the outer loop,
-                            // including the else branch's File.Delete, use the month folder
-                            // instead of today's folder.
+                            // LogFilePath is overwritten here with the month folder. The else
+                            // branch's File.Delete uses the enumerated file path instead.
                             LogFilePath = AppDomain.CurrentDomain.BaseDirectory + delpath + PrevDate.ToString("MMMM") + "/";
                             DirectoryInfo FileDir = new DirectoryInfo(LogFilePath);
                             foreach (var dir in FileDir.GetDirectories())
@@ -117,7 +116,7 @@ namespace TDS_WindowsService
                         }
                         else
                         {
-                            File.Delete(LogFilePath + "\\" + One[One.Length - 1]);
+                            File.Delete(file);
                         }
                             
 
