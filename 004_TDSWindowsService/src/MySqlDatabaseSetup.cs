@@ -46,12 +46,12 @@ namespace TDS_WindowsService
                     {
                         if (objEntity.CurrObjVal() != null)
                         {
-                            // The last member closes both lists with " )", so the column list is
-                            // finished only when the last member holds a value.
+                            // The last member closes both lists with " )"; a null last member
+                            // closes them in the else branch below.
                             if (objEntity.IsLastItem())
                             {
-                                Query.Append(" , " + objEntity.GetObjName() + " ) ");
-                                queryval.Append(" , ?args_" + objEntity.GetObjName() + " ) ");
+                                Query.Append((i == 0 ? "" : " , ") + objEntity.GetObjName() + " ) ");
+                                queryval.Append((i == 0 ? "" : " , ") + "?args_" + objEntity.GetObjName() + " ) ");
                             }
                             else
                             {
@@ -87,6 +87,15 @@ namespace TDS_WindowsService
                                 Value = objEntity.CurrObjVal();
                             }
                             cmd.Parameters.Add(AddParameter("?args_" + objEntity.GetObjName(), Value, objEntity.CurrObjMySqlDbType()));
+                        }
+                        else
+                        {
+                            // A null last member still has to close both open parentheses.
+                            if (objEntity.IsLastItem())
+                            {
+                                Query.Append(" ) ");
+                                queryval.Append(" ) ");
+                            }
                         }
                     }
                     while (objEntity.MoveNext());
@@ -240,8 +249,8 @@ namespace TDS_WindowsService
                         {
                             if (objEntity.IsLastItem())
                             {
-                                Query.Append(" , " + objEntity.GetObjectName() + " ) ");
-                                queryval.Append(" , ?args_" + objEntity.GetObjectName() + " ) ");
+                                Query.Append((i == 0 ? "" : " , ") + objEntity.GetObjectName() + " ) ");
+                                queryval.Append((i == 0 ? "" : " , ") + "?args_" + objEntity.GetObjectName() + " ) ");
                             }
                             else
                             {
