@@ -540,8 +540,10 @@ namespace TDS_WindowsService
 
                 dsOriginalData.Tables[0].AcceptChanges();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("Error Occoured at BLL GetDrCrAdjusted_Data() : " + ex.Message);
+                throw;
             }
             return dsOriginalData;
         }
@@ -737,8 +739,10 @@ namespace TDS_WindowsService
 
                 dsOriginalData.Tables[0].AcceptChanges();
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("Error Occoured at BLL GetDrCrAdjusted_Data_Syrodex() : " + ex.Message);
+                throw;
             }
             return dsOriginalData;
         }
@@ -962,8 +966,9 @@ namespace TDS_WindowsService
                 BaseDALC objBaseDALC = new BaseDALC();
                 count = objBaseDALC.UpdatePartyResult(objErrorList);
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("UpdatePartyResult BLL Exception = " + ex.Message);
                 count = 0;
             }
             return count;
@@ -981,8 +986,9 @@ namespace TDS_WindowsService
                 BaseDALC objBaseDALC = new BaseDALC();
                 count = objBaseDALC.UpdatePartyResult(dt);
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                UtilityFunction.WriteErrorLog("UpdatePartyResult BLL Exception = " + ex.Message);
                 count = 0;
             }
             return count;
@@ -1215,8 +1221,9 @@ namespace TDS_WindowsService
                 status = objpartyDalc.InsertPartyMaster_DALC(PartyMasterList, ref webexception);
 
             }
-            catch (SocketException)
+            catch (SocketException ex)
             {
+                webexception.DatabaseError = ex.Message;
             }
             return status;
         }
