@@ -15,6 +15,8 @@ namespace TDS_WindowsService
         /// </summary>
         private Timer timer1 = null;
         private int _isRunning = 0;
+        private readonly object _timerLock = new object();
+        private bool _stopped = false;
         string ServiceOption = string.Empty;
         public Service1()
         {
@@ -30,7 +32,11 @@ namespace TDS_WindowsService
         protected override void OnStart(string[] args)
         {
             UtilityFunction.WriteErrorLog("Service : On Start Called");
-            timer1.Enabled = true;
+            lock (_timerLock)
+            {
+                _stopped = false;
+                timer1.Enabled = true;
+            }
             UtilityFunction.WriteErrorLog(string.Format("OnStart Timer Enabled: {0}", timer1.Enabled));
         }
 
@@ -38,7 +44,7 @@ namespace TDS_WindowsService
         {
             UtilityFunction.WriteErrorLog("Call timer tick");
             // Reentry guard: a tick that arrives while a run is in progress only logs and returns.
-            if (_isRunning == 1)
+            if (System.Threading.Interlocked.CompareExchange(ref _isRunning, 1, 0) == 1)
             {
                 UtilityFunction.WriteErrorLog("timer tick running");
             }
@@ -73,7 +79,11 @@ namespace TDS_WindowsService
                     // does not stop the service.
                     _isRunning = 0;
                     UtilityFunction.WriteErrorLog("Service : timer start after complete");
-                    timer1.Enabled = true;
+                    lock (_timerLock)
+                    {
+                        if (!_stopped)
+                            timer1.Enabled = true;
+                    }
                     UtilityFunction.WriteErrorLog(string.Format("timer1_Tick finally Timer Enabled: {0}", timer1.Enabled));
                 }
             }
@@ -103,7 +113,11 @@ namespace TDS_WindowsService
         protected override void OnStop()
         {
             UtilityFunction.WriteErrorLog("Windows Service Stopped");
-            timer1.Enabled = false;
+            lock (_timerLock)
+            {
+                _stopped = true;
+                timer1.Enabled = false;
+            }
         }
 
         /// <summary>
