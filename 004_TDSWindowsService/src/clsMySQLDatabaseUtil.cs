@@ -99,8 +99,12 @@ namespace TDS_WindowsService
                 try
                 {
                     // Each call creates a fresh connection, and a connection from an earlier Open
-                    // is not closed here. Because pooling is on in the string, Close returns it to
+                    // is closed first. Because pooling is on in the string, Close returns it to
                     // the pool instead of ending it.
+                    if (this.IsOpen == true)
+                    {
+                        this.Close();
+                    }
                     this.CurrentCon = new MySql.Data.MySqlClient.MySqlConnection(localcon);
                     this.CurrentCon.Open();
                     IsConOpen = true;
@@ -123,8 +127,8 @@ namespace TDS_WindowsService
                 if (this.ConOpened == true)
                 {
                     // TR is replaced each time. If a transaction is already running, the provider
-                    // raises an error here, which is recorded, and then Transaction becomes false
-                    // even though the first transaction is still open.
+                    // raises an error here, which is recorded, and Transaction stays true while
+                    // the first transaction is still open.
                     this.TR = this.CurrentCon.BeginTransaction();
                     retVal = true;
                 }
@@ -139,7 +143,7 @@ namespace TDS_WindowsService
             }
             // This flag decides whether the query methods attach TR to their commands. If the
             // start fails, later commands run outside any transaction.
-            Transaction = retVal;
+            Transaction = retVal || (Transaction && this.ConOpened);
             return retVal;
         }
 
@@ -277,8 +281,9 @@ namespace TDS_WindowsService
                         constr = "Server=" + serverip + ";Database=" + Database + ";User ID=" + User + ";Password=" + Password + ";Pooling=true;Max Pool Size=30;Min Pool Size=5;Port=" + Port + "";
                     }
                 }
-                catch (Exception)
+                catch (Exception ex)
                 {
+                    UtilityFunction.WriteErrorLog("GetMySqlConnectionString Exception = " + ex.Message);
                 }
             }
             return constr;
@@ -516,9 +521,9 @@ namespace TDS_WindowsService
         /// <returns></returns>
         public object ExecuteScalar(MySqlCommand Command)
         {
-            // On failure the caller gets this placeholder object instead of null. When the query
-            // returns no rows, ExecuteScalar itself returns null.
-            object RetVal = new object();
+            // On failure the caller gets null. When the query returns no rows, ExecuteScalar
+            // itself returns null.
+            object RetVal = null;
             try
             {
                 // CommandTimeout is not set here, so the command keeps whatever timeout it already
