@@ -10,8 +10,8 @@ namespace tdscpcutility
     public partial class CSIFromToDateNew : Form
     {
         /// <summary>
-        /// Persists across calls to CheckValidCSIFile1 and is returned unchanged when no branch
-        /// sets it.
+        /// Reset at the start of each call to CheckValidCSIFile1 and returned as false when no
+        /// branch sets it.
         /// </summary>
         bool csiResult;
         IContainer components = null;
@@ -63,7 +63,7 @@ namespace tdscpcutility
                 }
                 else if (AppSettings.selectedCategory == "Monthly")
                 {
-                    dtpToMonYr.Value = Convert.ToDateTime("29-02-" + AppSettings.periodCode);
+                    dtpToMonYr.Value = Convert.ToDateTime("01-03-" + AppSettings.periodCode).AddDays(-1);
                     dtpFromMonYr.Value = Convert.ToDateTime("31-03-" + AppSettings.periodCode);
                 }
 
@@ -255,9 +255,8 @@ namespace tdscpcutility
             }
             foreach (IfacesEnumsStructsClasses.IHTMLElement link_elmnt in exweb1.GetElementsByTagName(true, "input"))
             {
-                // The type is read after the name and replaces it. The name is used only when
-                // reading the type throws, for example when the attribute is missing and ToString
-                // fails on null.
+                // The type is appended to the name after a space. A part whose read throws, for
+                // example when the attribute is missing and ToString fails on null, is left out.
                 string eleType = "";
                 try
                 {
@@ -268,7 +267,7 @@ namespace tdscpcutility
                 }
                 try
                 {
-                    eleType = link_elmnt.getAttribute("type", 0).ToString();
+                    eleType = eleType + " " + link_elmnt.getAttribute("type", 0).ToString();
                 }
                 catch (Exception e1)
                 {
@@ -346,10 +345,11 @@ namespace tdscpcutility
         /// A downloaded file that contains "tan" is treated as a failed result. The marker file
         /// CSIFileCreated.txt is recreated, and the downloaded file is removed. Any other existing
         /// file is saved as the local copy for this TAN. If str_filepath does not exist, the method
-        /// returns whatever csiResult held from an earlier call, which starts as false.
+        /// returns false.
         /// </summary>
         public bool CheckValidCSIFile1(string str_filepath, string Path, string strtan)
         {
+            csiResult = false;
             if (File.Exists(str_filepath))
             {
                 if (File.ReadAllText(str_filepath).Contains("tan"))
@@ -444,7 +444,8 @@ namespace tdscpcutility
             { File.Copy(source, destination, true); }
         }
         /// <summary>
-        /// Returns true only when the saved file exists and contains both "tan" and the TAN itself.
+        /// Returns true only when the saved file exists, does not contain "tan" and contains the
+        /// TAN itself.
         /// An empty or unrelated file counts as absent.
         /// </summary>
         public bool IsLocalCSIExist(string strTAN)
@@ -458,7 +459,7 @@ namespace tdscpcutility
                     {
                         string str = string.Empty;
                         str = File.ReadAllText(Application.StartupPath + "\\01. CSI\\" + strTAN + "\\tanDetails.txt");
-                        if (str.Contains("tan"))
+                        if (!str.Contains("tan"))
                         {
                             if (str.Contains(strTAN))
                             {
