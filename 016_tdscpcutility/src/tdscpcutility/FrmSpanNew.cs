@@ -124,14 +124,13 @@ namespace tdscpcutility
                 getLinkResultbtn.click();
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印3：跳转『搜索结果』页\r\n");
                 Thread.Sleep(Convert.ToInt32(500));
-                // This waits for the same preferences URL as the previous loop, not a results URL,
-                // so it can exit as soon as that URL is still current and complete after the
-                // click; the HTML parsed below is whatever page is loaded at that moment.
+                // This waits until the browser has left the preferences URL and the next page has
+                // finished loading; the HTML parsed below is that page.
                 targetUrl = "http://www.google.co.jp/setprefs?sig=0_A7l1H1aN7iC8FYGRJdM0XWnUcCIY=&hl=ja&prev=http://www.google.co.jp/&submit2=%E4%BF%9D%E5%AD%98&suggon=0";
                 while (true)
                 {
                     Application.DoEvents();
-                    if ((int)this.browser.ReadyState == Convert.ToInt32(4) && targetUrl == this.browser.LocationUrl)
+                    if ((int)this.browser.ReadyState == Convert.ToInt32(4) && targetUrl != this.browser.LocationUrl)
                     {
                         break;
                     }
@@ -165,12 +164,11 @@ namespace tdscpcutility
                         try
                         {
                             File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印2：获得编码长度，保存txt文件(写入)开始\r\n");
-                            // The file is opened with OpenOrCreate before the existence check, so
+                            // The file is opened in Append mode before the existence check, so
                             // the check below always finds the file and the first branch does not
-                            // run. OpenOrCreate does not truncate, so writing starts at offset 0
-                            // and overwrites the start of an older, longer file rather than
-                            // appending.
-                            StreamWriter writer = new StreamWriter(File.Open(summaryPath, FileMode.OpenOrCreate, FileAccess.Write), Encoding.Default);
+                            // run. Append mode creates the file if needed and writes after any
+                            // existing content.
+                            StreamWriter writer = new StreamWriter(File.Open(summaryPath, FileMode.Append, FileAccess.Write), Encoding.Default);
                             if (!File.Exists(summaryPath))
                             {
                                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印1：获得编码长度，保存txt文件(写入)，不存在该路径，进行创建\r\n");
@@ -199,9 +197,12 @@ namespace tdscpcutility
             }
             catch (Exception error)
             {
-                // Every failure in the search sequence ends here, is only logged, and leaves the
-                // controls hidden or disabled.
+                // Every failure in the search sequence ends here, is logged and shown, and the
+                // search button and text box are made usable again.
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "异常操作：" + error.Message.ToString());
+                this.SearchButton.Enabled = Convert.ToBoolean(1);
+                this.KeywordTextBox.Visible = Convert.ToBoolean(1);
+                MessageBox.Show("异常操作：" + error.Message.ToString());
             }
         }
 
@@ -268,14 +269,15 @@ namespace tdscpcutility
         /// </summary>
         private void ReadKeywords()
         {
+            this.keywordData.Clear();
             if (!useOdbc)
             {
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印8：DataSet数据集中取值 -> 当Program.useOdbc为false值情况，执行OleDb.取值操作开始\r\n");
                 OleDbConnection connection = new OleDbConnection("Provider=Microsoft.Ace.OLEDB.12.0;Data Source=" + accessDataSource + "" + "");
                 OleDbDataAdapter adapter = new OleDbDataAdapter(new OleDbCommand("Select Keyword, Keyword2, Keyword3 From Kwdbase;") { Connection = connection });
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印9：使用OleDB执行取数据操作[执行OledB数据取值填充，到DataTable操作(Sql语句) -> DataSet结构 -> Table 表 -> Rows行 -> Columns列]\r\n");
-                // Fill adds to the same DataSet on every refresh. Tables[0] keeps its earlier
-                // rows, so Rows[0] stays the first row ever loaded unless the DataSet is cleared.
+                // The DataSet is cleared at the start of ReadKeywords, so Rows[0] is the first
+                // row of this read.
                 int res = adapter.Fill(this.keywordData);
                 if (this.keywordData.Tables.Count > 0 && this.keywordData.Tables[0].Rows.Count > 0)
                 {
