@@ -171,9 +171,12 @@ Public Class frm_select
         objDB = New DBHelper(Global_DBType, Global_CompID)
         Dim _TmpDS As New DataSet
         objDB.OpenConnection(DBMain)
-        ' Expects at least one company row. Appending "" turns a null name into empty text.
-        _CompanyName = objDB.GetDataSet("Select OrgName from mstCompany where orgcode='" & Global_CompID & "'").Tables(0).Rows(0).Item(0) & ""
-        objDB.CloseConnection(True)
+        Try
+            ' Expects at least one company row. Appending "" turns a null name into empty text.
+            _CompanyName = objDB.GetDataSet("Select OrgName from mstCompany where orgcode='" & Global_CompID & "'").Tables(0).Rows(0).Item(0) & ""
+        Finally
+            objDB.CloseConnection(True)
+        End Try
         Return _CompanyName
     End Function
 End Class
