@@ -89,6 +89,8 @@ Public Class Ret15GHTests
         Dim dgv = Grid15G("Ravi Kumar", "Bad Pan")
         dgv.Rows(1).Cells("PanofAs_3").Value = "12345ABCDE"
         Assert.Equal("Row 2: PAN '12345ABCDE' is not valid.", CheckRows(dgv))
+        dgv.Rows(1).Cells("PanofAs_3").Value = "BCDP_2345M"
+        Assert.Equal("Row 2: PAN 'BCDP_2345M' is not valid.", CheckRows(dgv))
         dgv.Rows(1).Cells("PanofAs_3").Value = "bcdpd2345m"
         Assert.Equal("", CheckRows(dgv))
     End Sub
@@ -156,6 +158,8 @@ Public Class Ret15GHTests
         Directory.CreateDirectory(Path.Combine(Application.StartupPath, "Import"))
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Import", "15G.xls"), Path.Combine(Application.StartupPath, "Import", "15G.xls"), True)
         Dim dgv = Grid15G("Ravi Kumar", "Sita Devi")
+        ' An export into a folder that doesn't exist fails and leaves its wait window; the next export closes it.
+        Answering(Sub() ExcelExport1(dgv, Path.Combine(Path.GetTempPath(), "ret15gh_no_dir", "out.xls")))
         dgv.Rows(1).Cells(1).Style.BackColor = System.Drawing.Color.Red
         dgv.Rows(1).Cells("AadhaarId").Value = "234567890123"
         dgv.Rows(1).Cells("RdStLane_8").Value = "MG Road"
@@ -170,6 +174,19 @@ Public Class Ret15GHTests
                      {4, 7, 10, 14, 22, 26, 28, 29}.Select(Function(c) sh.GetRow(3).GetCell(c).ToString()))
         Assert.Equal(NPOI.HSSF.Util.HSSFColor.Red.Index, sh.GetRow(3).GetCell(1).CellStyle.FillForegroundColor)
         Assert.False(File.Exists(Path.Combine(Application.StartupPath, "15G.xls")))
+        Assert.Empty(Application.OpenForms.OfType(Of Frm_Wait)())
+    End Sub
+
+    <Fact>
+    Public Sub GetDataSet_ComesBackWhenTheLogCannotBeWritten()
+        ' The program's first log line of the run, with the log file held by another writer.
+        GetType(DBHelper).Assembly.GetType("Ret15GH.Module_Functions").GetField("SW", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).SetValue(Nothing, Nothing)
+        Using held As New FileStream(Path.Combine(Application.StartupPath, "LogTDSRet15GH.log"), FileMode.Append, FileAccess.Write, FileShare.None)
+            Dim db As New DBHelper(1, 7)
+            db.OpenConnection("ret15gh_test_data")
+            Assert.Equal(0, db.GetDataSet("select * from NoSuchTable").Tables.Count)
+            db.CloseConnection(False)
+        End Using
     End Sub
 
     <Fact>
