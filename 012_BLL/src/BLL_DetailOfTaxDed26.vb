@@ -79,7 +79,7 @@ Public Class BLL_DetailOfTaxDed26
             Try
                 Dim DALCobj As New DALC.GetRemoteClassObject
                 Try
-                    ' Delete failures are discarded without a log or message.
+                    ' A failed delete comes back as False.
                     DeleteDetailOfTaxDed26 = DALCobj.DALC_DeleteDetailOfTaxDed26(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
                 End Try

@@ -16,7 +16,7 @@ Public Class BLL_GasWaterElec
             Try
                 Dim DALCobj As New DALC.GetRemoteClassObject
                 Try
-                    ' Insert failures are discarded with no message.
+                    ' A failed insert comes back as False.
                     InsertGasWaterElec = DALCobj.DALC_InsertGasWaterElec(FYear, alist_GasWaterElec, DatabaseName)
                 Catch ex As Exception
                 End Try
@@ -45,7 +45,7 @@ Public Class BLL_GasWaterElec
             Try
                 Dim DALCobj As New DALC.GetRemoteClassObject
                 Try
-                    ' Delete failures are likewise discarded.
+                    ' A failed delete likewise comes back as False.
                     DeleteGasWaterElec = DALCobj.DALC_DeleteGasWaterElec(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
                 End Try

@@ -51,7 +51,7 @@ Public Class BLL_HRAMonthly
             Try
                 Dim remObject As New GetRemoteClassObject
                 Try
-                    ' The return value is not used, and failures of the call are swallowed.
+                    ' Failures of the call are swallowed, and the function then returns False.
                     InsertHRAMonthly = remObject.DALC_InsertHRAMonthly(FYear, alist_HRAMonthly, DatabaseName)
                 Catch ex As Exception
                 End Try

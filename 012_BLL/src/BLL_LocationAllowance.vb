@@ -55,8 +55,8 @@ Public Class BLL_LocationAllowance
             Try
                 Dim remObject As New GetRemoteClassObject
                 Try
-                    ' The service's result is ignored, and any exception inside the call is
-                    ' swallowed.
+                    ' Returns the service's result. An exception inside the call is swallowed, and
+                    ' the function then returns False.
                     InsertLocationAllowance = remObject.DALC_InsertLocationAllowance(FYear, alist_LocationAllowance, DatabaseName)
                 Catch ex As Exception
 

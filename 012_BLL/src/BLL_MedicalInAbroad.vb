@@ -56,8 +56,8 @@ Public Class BLL_MedicalInAbroad
             Try
                 Dim remObject As New GetRemoteClassObject
                 Try
-                    ' The return value from the service is dropped, and exceptions from it never
-                    ' reach the handlers below.
+                    ' Returns the service's result. Exceptions from it never reach the handlers
+                    ' below; the function then returns False.
                     InsertMedicalInAbroad = remObject.DALC_InsertMedicalInAbroad(FYear, alist_MedicalInAbroad, DatabaseName)
                 Catch ex As Exception
 

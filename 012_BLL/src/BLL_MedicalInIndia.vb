@@ -53,8 +53,8 @@ Public Class BLL_MedicalInIndia
             Try
                 Dim remObject As New GetRemoteClassObject
                 Try
-                    ' The service's return value is not used, and any exception raised inside the
-                    ' call is swallowed.
+                    ' Returns the service's result. Any exception raised inside the call is
+                    ' swallowed, and the function then returns False.
                     InsertMedicalInIndia = remObject.DALC_InsertMedicalInIndia(FYear, alist_MedicalInIndia, DatabaseName)
                 Catch ex As Exception
                 End Try

@@ -14,7 +14,7 @@ Public Class BLL_PreSalTDS
             Try
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
                 Try
-                    obj.DALC_InsertPreSalTDS(FYear, alist_PreSalTDS, DatabaseName)
+                    InsertPreSalTDS = obj.DALC_InsertPreSalTDS(FYear, alist_PreSalTDS, DatabaseName)
                 Catch e As Exception
 
                 End Try
