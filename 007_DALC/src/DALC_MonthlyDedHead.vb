@@ -55,7 +55,7 @@ Public Class DALC_MonthlyDedHead
         If ConnectionType = ConType.MSAccess Then
             Try
                 ' Items must be MonthlyDedHead. The first cast or insert failure stops the loop
-                ' without notice, leaving earlier rows inserted.
+                ' and gives False, leaving earlier rows inserted.
                 For Each obj_Item As Object In alist_MonthlyDedHead
                     ' Every item gets its own fresh, empty list.
                     Dim Sqllist As New ArrayList
@@ -64,6 +64,7 @@ Public Class DALC_MonthlyDedHead
 
                     obj_DBTransactionAccess.InsertQueryTDS(Sqllist, obj_LeaveIncashment, "MonthlyDedHead", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
 
             End Try
@@ -75,6 +76,7 @@ Public Class DALC_MonthlyDedHead
                     obj_LeaveIncashment = CType(obj_Item, MonthlyDedHead)
                     obj_DBTransactionMySQL.InsertQueryTDS(Sqllist, obj_LeaveIncashment, "MonthlyDedHead", FYear, DatabaseName)
                 Next
+                Return True
             Catch ex As Exception
 
             End Try
