@@ -123,6 +123,8 @@ namespace IncomeTaxTests
 
             site.RegisterDSC("ePass2003", "9999", certificates, 0, StandIn.PAN, site.FullName, out msg);
             Assert.Equal("Incorrect token password", msg);
+            site.RegisterDSC("ePass2003", "12\"34", certificates, 0, StandIn.PAN, site.FullName, out msg);
+            Assert.Equal("Incorrect token password", msg);
             site.RegisterDSC("ePass2003", StandIn.TokenPass, certificates, 0, StandIn.PAN, site.FullName, out msg);
             Assert.Contains("DSC registered successfully", msg);
 

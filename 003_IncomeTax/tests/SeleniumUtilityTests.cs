@@ -15,12 +15,12 @@ namespace IncomeTaxTests
     {
         readonly IncomeTaxPortal.Portal portal = StandIn.Portal;
 
-        // The flows leave the browser open for the user (Login_DownloadCSI ends chromedriver itself);
+        // The flows leave the browser open for the user (Login_DownloadCSI and ChallanPrinting quit theirs);
         // the test closes what it opened: chromedriver (its id is the flow's BrowserHandle) and the
         // chromium processes sent to this stand-in.
         static void CloseBrowser(SeleniumUtility selenium)
         {
-            int driver = (int)typeof(SeleniumUtility).GetField("BrowserHandle", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(selenium);
+            int driver = Driver(selenium);
             string rule = "MAP eportal.incometax.gov.in " + StandIn.Portal.BrowserAddress;
             foreach (string dir in Directory.GetDirectories("/proc").Where(d => char.IsDigit(Path.GetFileName(d)[0])))
             {
@@ -30,6 +30,23 @@ namespace IncomeTaxTests
                     if (pid == driver || File.ReadAllText(dir + "/cmdline").Contains(rule)) Process.GetProcessById(pid).Kill();
                 }
                 catch (Exception) { }
+            }
+        }
+
+        static int Driver(SeleniumUtility selenium)
+        {
+            return (int)typeof(SeleniumUtility).GetField("BrowserHandle", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(selenium);
+        }
+
+        // Whether the process still runs (a zombie has ended), waiting up to wait ms for it to end.
+        static bool Running(int pid, int wait = 0)
+        {
+            for (DateTime end = DateTime.Now.AddMilliseconds(wait); ; System.Threading.Thread.Sleep(200))
+            {
+                bool running;
+                try { running = !File.ReadAllText("/proc/" + pid + "/stat").Split(')')[1].TrimStart().StartsWith("Z"); }
+                catch (Exception) { running = false; }
+                if (!running || DateTime.Now > end) return running;
             }
         }
 
@@ -99,21 +116,31 @@ namespace IncomeTaxTests
             if (Directory.Exists(dir)) Directory.Delete(dir, true);
             Directory.CreateDirectory(dir);
             string status = null;
-            Run(s => s.ChallanPrinting(StandIn.TAN, StandIn.Password, dir, "2025-26", Payment("194I"), "false", out status), true);
+            Run(s => { bool ok = s.ChallanPrinting(StandIn.TAN, StandIn.Password, dir, "2025-26", Payment("194I"), "false", out status); Assert.False(Running(Driver(s), 10000)); return ok; }, true);
             var challan = portal.Records(StandIn.TAN, "generated").Last();
             Assert.Equal("Pay at Bank Counter Cash HDFC Bank", (string)challan.Attribute("mode") + " " + challan.Attribute("instrument").Value + " " + challan.Attribute("bank").Value);
             Assert.Contains("section 194I - Rent minor head 200 amount 1560", File.ReadAllText(Path.Combine(dir, challan.Attribute("crn").Value + ".pdf")));
         }
 
         [Fact]
-        public void Login_DownloadCSI_SavesTheChallansOfThePeriod()
+        public void Login_DownloadCSI_SavesTheChallansOfThePeriod_EndsOnlyItsOwnDriver()
         {
             string path = Path.Combine(Path.GetTempPath(), "csi", "challans.csi");
             Directory.CreateDirectory(Path.GetDirectoryName(path));
             File.Delete(path);
             string status = null;
-            Run(s => s.Login_DownloadCSI(StandIn.TAN, StandIn.Password, "01-05-2024", "30-06-2024", path, out status), true);
-            Assert.Equal("0510308^07052024^10233^15400.00^MUMA12345B\r\n0510308^06062024^10871^18250.00^MUMA12345B\r\n", File.ReadAllText(path));
+            SeleniumUtility other = new SeleniumUtility();
+            try
+            {
+                Assert.True(other.Loginonly(StandIn.TAN, StandIn.Password, "", out status));
+                Run(s => s.Login_DownloadCSI(StandIn.TAN, StandIn.Password, "01-05-2024", "30-06-2024", path, out status), true);
+                Assert.Equal("0510308^07052024^10233^15400.00^MUMA12345B\r\n0510308^06062024^10871^18250.00^MUMA12345B\r\n", File.ReadAllText(path));
+                Assert.True(Running(Driver(other)));
+            }
+            finally { CloseBrowser(other); }
+
+            Run(s => { bool ok = s.Login_DownloadCSI(StandIn.TAN, "wrong", "01-05-2024", "30-06-2024", path, out status); Assert.False(Running(Driver(s), 10000)); return ok; }, false);
+            Assert.Equal("Invalid Password, Please retry.", status);
         }
 
         [Fact]
