@@ -69,6 +69,38 @@ Public Class EntityJobsTests
         Dim proc As New XmlDocument
         proc.LoadXml(address.ToXMLForProcedure().ToString)
         Assert.Equal("1 Main ""Road""", proc.DocumentElement.GetAttribute("Address"))
+        ' Under a culture with a comma decimal, the amounts and rates still carry a period.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim fraction As New Entity_CITAddress(4, "Ward 3", "Road", "Pune", "411001", "x", 1.5)
+            proc.LoadXml(fraction.ToXMLForProcedure().ToString)
+            Assert.Equal("1.5", proc.DocumentElement.GetAttribute("CITCol2"))
+            Assert.Equal("1.5", fraction.ToXML().SelectSingleNode("CITAddress/CITCol2").InnerText)
+            Dim section As New Entity_SectionDetail With {.TaxRate = 7.5}
+            proc.LoadXml(section.ToXMLForProcedure().ToString)
+            Assert.Equal("7.5", proc.DocumentElement.GetAttribute("TaxRate"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoadsTextColumnsAsStored()
+        ' Section codes of the new act hold brackets and words; they must not pass through Val.
+        Dim code As String = "393(1) [Table Sl. No. 6 (i).D(b)]"
+        Dim section As New Entity_SectionDetail
+        section.DataSetToEntity(Row("TaxSection", "194C", "SectionNewITAct", code, "CodeNewITAct", "1024"))
+        Assert.Equal(code, section.SectionNewITAct)
+        Dim deduction As New DetailOfTaxDed26
+        deduction.DataSetToEntity(Row("TaxSection", "194C", "SectionNewITAct", code, "CodeNewITAct", "1024"))
+        Assert.Equal(code, deduction.SectionNewITAct)
+        Dim rent As New Ded80GG
+        rent.DataSetToEntity(Row("NoOfMonth", 3.0, "MonthSelection", "Apr,May,Jun"))
+        Assert.Equal("Apr,May,Jun", rent.MonthSelection)
+        Dim ext As New MstCompanyExt
+        ext.DataSetToEntity(Row("MinistryCode", "12", "IsBankFinance", "Y", "Banking", "N"))
+        Assert.Equal("Y", ext.IsBankFinance)
     End Sub
 
     <Fact>
