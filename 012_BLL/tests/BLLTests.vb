@@ -39,11 +39,29 @@ Public Class BLLTests
     End Sub
 
     <Fact>
+    Public Sub Job6_KeepsPreviousSalaryTax()
+        Dim previous As New BLL_PreSalTDS
+        Assert.True(previous.InsertPreSalTDS(FYear, New ArrayList From {New PreSalTDS(0, 64, 80000, 800, 0, 0)}, Comp))
+        Dim rows As New ArrayList
+        previous.GetdataPreSalTDS(64, 0, FYear, rows, Comp)
+        Assert.Equal(800.0, DirectCast(rows.Cast(Of PreSalTDS).Single(), PreSalTDS).TDS)
+    End Sub
+
+    <Fact>
     Public Sub AFailedCallIsShownToTheUserAndGivesNoData()
         Dim queries As New BLL_GetDataSet
         Dim ds As DataSet = Nothing
         Dim shown As List(Of String) = Answer(Sub() ds = queries.GetDataSetAll(Nothing, FYear, "X", Comp))
         Assert.Null(ds)
         Assert.Contains("null", shown.Single())
+    End Sub
+
+    <Fact>
+    Public Sub AFailedSectionReadIsShownAndKeepsTheList()
+        Run("", "DROP DATABASE IF EXISTS tdscomp_bllgone")
+        Dim sections As New ArrayList From {"kept"}
+        Dim shown As List(Of String) = Answer(Sub() Call New BLL_SectionDetail().getData(FYear, sections, "tdscomp_bllgone"))
+        Assert.Contains("tdscomp_bllgone", shown.Single())
+        Assert.Equal("kept", sections.Cast(Of String).Single())
     End Sub
 End Class
