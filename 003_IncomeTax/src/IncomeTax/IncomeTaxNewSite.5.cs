@@ -13,6 +13,7 @@ using System.Linq;
 using System.Net;
 using System.Runtime.CompilerServices;
 using System.Security.Cryptography.X509Certificates;
+using System.Web;
 
 using TracesRequest;
 
@@ -36,7 +37,7 @@ namespace IncomeTax
 			{
 				// certificateindex must be a valid index into certificatetag.certificateList. An
 				// index outside the list throws inside the try block and ends up as msg.
-				this.postdata = "{\"header\":{\"formName\":\"FO-052-RDSCT\"},\"tokenName\":\"" + tokenName + "\",\"tokenPass\":\"" + tokenpwd + "\",\"certificateId\":\"" + certificatetag.certificateList[certificateindex].certificateId + "\",\"userInfo\":\"" + UserPAN + "\",\"loggedInUserInfo\":\"\",\"commonName\":\"" + certificatetag.certificateList[certificateindex].commonName + "\",\"certClass\":\"" + certificatetag.certificateList[certificateindex].certClass + "\",\"serviceName\":\"pkcsSignService\"}";
+				this.postdata = "{\"header\":{\"formName\":\"FO-052-RDSCT\"},\"tokenName\":\"" + HttpUtility.JavaScriptStringEncode(tokenName) + "\",\"tokenPass\":\"" + HttpUtility.JavaScriptStringEncode(tokenpwd) + "\",\"certificateId\":\"" + HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].certificateId)) + "\",\"userInfo\":\"" + HttpUtility.JavaScriptStringEncode(UserPAN) + "\",\"loggedInUserInfo\":\"\",\"commonName\":\"" + HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].commonName)) + "\",\"certClass\":\"" + HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].certClass)) + "\",\"serviceName\":\"pkcsSignService\"}";
 				this.str_pageoutput = this.webresponse("https://eportal.incometax.gov.in/iec/dscservices/auth/saveEntity", "POST", true, "https://eportal.incometax.gov.in/iec/foservices/", this.ck, this.accept, this.useragent, this.contenttype, this.postdata, new string[0]);
 				bool flag = this.response.StatusCode == HttpStatusCode.OK;
 				if (flag)
@@ -71,15 +72,15 @@ namespace IncomeTax
 							this.postdata = string.Concat(new object[]
 							{
 								"{\"header\":{\"formName\":\"FO-052-RDSCT\"},\"responseData\":\"" + content.responseData + "\",\"tokenName\":\"",
-								tokenName,
+								HttpUtility.JavaScriptStringEncode(tokenName),
 								"\",\"certificateId\":\"",
-								certificatetag.certificateList[certificateindex].certificateId,
+								HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].certificateId)),
 								"\",\"userInfo\":\"",
-								UserPAN,
+								HttpUtility.JavaScriptStringEncode(UserPAN),
 								"\",\"foreignEmailId\":\"\",\"IpAddress\":\"\",\"commonName\":\"",
-								certificatetag.certificateList[certificateindex].commonName,
+								HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].commonName)),
 								"\",\"certClass\":\"",
-								certificatetag.certificateList[certificateindex].certClass,
+								HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].certClass)),
 								"\",\"mobNo\":\"",
 								MobNo,
 								"\",\"emailId\":\"",
