@@ -35,6 +35,9 @@ Public Class JobTests
         Assert.False(File.Exists(StartupFile("FD.SPA")))
         Assert.True(File.Exists(StartupFile("UPGD.TXT")))
         Assert.True(File.Exists(StartupFile("Localserver.TXT")))
+        ' Both markers are closed, so the updater can take them.
+        File.Open(StartupFile("UPGD.TXT"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+        File.Open(StartupFile("Localserver.TXT"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         File.Delete(StartupFile("UPGD.TXT"))
         File.Delete(StartupFile("Localserver.TXT"))
     End Sub
@@ -52,6 +55,21 @@ Public Class JobTests
             Assert.Equal(Environment.MachineName.ToUpper, File.ReadAllLines(StartupFile("ClientMa.txt")).Single())
         Finally
             File.Delete(StartupFile("ClientMa.txt"))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CompanyFoldersAreFoundInTheDocumentsFolder()
+        Dim setup As DALC_Combo.Database_Setup = Server.DatabaseSetup_DALC_Object()
+        Dim root As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "impexp")
+        Dim made As Boolean = Not Directory.Exists(root)
+        Try
+            Directory.CreateDirectory(Path.Combine(root, "YEARDATA"))
+            Assert.True(setup.CheckCompFolder())
+            Directory.CreateDirectory(Path.Combine(root, "ORGCOMPANY"))
+            Assert.True(setup.CheckOrgCompFolder())
+        Finally
+            If made Then Directory.Delete(root, True)
         End Try
     End Sub
 
@@ -74,6 +92,8 @@ Public Class JobTests
         Dim setup As DALC_Combo.Database_Setup = Server.DatabaseSetup_DALC_Object()
         Try
             Assert.True(setup.CreateOrganisationTable())
+            ' A script is closed once read.
+            File.Open(StartupFile("ORGCOMPANY.SET"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         Finally
             File.Delete(StartupFile("ORGCOMPANY.SET"))
             File.Delete(StartupFile("YEARDATA.SET"))
@@ -104,5 +124,14 @@ Public Class JobTests
         ' The latest year among rows marked latest=1 is 2024; the name's quote is doubled.
         Assert.Equal(2.0, orgs.GetIDForTDSCompany("O'Neil Traders", "T023Org"))
         Assert.Equal(2023.0, orgs.GetdataTDSForCompany("O'Neil Traders", 2023, "T023Org"))
+    End Sub
+
+    <Fact>
+    Public Sub OrganisationXmlKeepsAmpersandsAndBrackets()
+        Dim org As New Entity.Organisation(7, "a&b@x.in", "22", "Plot <5> & 6, Pune", "Shah & Sons", "p&1", "u", 1, 12.36D, "ST&1")
+        Dim doc As New System.Xml.XmlDocument
+        doc.LoadXml(org.ToXMLString())
+        Assert.Equal("Shah & Sons", doc.SelectSingleNode("/Organisation/OrgName").InnerText)
+        Assert.Equal("Plot <5> & 6, Pune", org.ToXML().SelectSingleNode("/Organisation/OrgAdd").InnerText)
     End Sub
 End Class
