@@ -6,6 +6,8 @@ using System.IO.Compression;
 using System.Linq;
 using System.Reflection;
 using System.ServiceProcess;
+using System.Threading;
+using System.Threading.Tasks;
 using MySql.Data.MySqlClient;
 using TDS_WindowsService;
 using Xunit;
@@ -119,6 +121,28 @@ namespace TDS_WindowsServiceTests
         }
 
         [Fact]
+        public void ImportReadsTheDatesOfAMappedSheet()
+        {
+            string folder = Path.Combine(Base, "Staging", "26Q_Party");
+            if (Directory.Exists(folder)) Directory.Delete(folder, true);
+            Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
+            Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
+            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
+            string[] header = Header.Replace("*", "").Split(',').Take(21).ToArray();
+            object[] Line(string doc, object date) => new object[] { "D5", "Lata Works", "V5", "194J", "AAFCL5555Q", doc, null, null, Tan, 2024, 50000, date, 10, 5000, 0, 0, 5000, "N", "N", "N", "N" };
+            // Day-first dates written with dots, in full and short; then date cells, one of them empty.
+            WriteSheet(Path.Combine(folder, "acme_text.xlsx"), header, Line("T004-301", "05.07.2024"), Line("T004-302", "5.7.2024"));
+            WriteSheet(Path.Combine(folder, "acme_cells.xlsx"), header, Line("T004-303", new DateTime(2024, 7, 20)), Line("T004-304", null));
+            File.WriteAllText(Path.Combine(folder, "acme_map.xml"), "<Mapping>" + string.Concat(header.Select(h => "<col><key>" + h + "</key><value>" + h + "</value></col>")) + "</Mapping>");
+
+            Call("InsertDataFromExlCSV", "InsertData");
+
+            Assert.Equal(2, Directory.GetFiles(Path.Combine(folder, "CompleteParty")).Length);
+            Assert.Equal(new[] { "T004-301|20240705", "T004-302|20240705", "T004-303|20240720", "T004-304|0" },
+                Query("tdsstaging", "SELECT DocumentNo, PaymentDate FROM tds_partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+        }
+
+        [Fact]
         public void PushWritesGoodRowsToTheCompanyAndErrorsBack()
         {
             Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'",
@@ -168,6 +192,24 @@ namespace TDS_WindowsServiceTests
         }
 
         [Fact]
+        public async Task PushEndsWhenA28BatchFails()
+        {
+            // A TCS row without a year makes the data layer fail before it marks any row done.
+            Run("tdsstaging", "DELETE FROM tds_28partymaster WHERE Tan = '" + Tan + "'",
+                "INSERT INTO tds_28partymaster (CollecteeName, Section, PAN, DocumentNo, Tan, Fyear, CollectAmount, CollectDate, Rate, TCS, TotalCollectedAmt, IsModified) VALUES " +
+                "('Kiran Traders', '206C', 'AAFCK1234L', 'T004-281', '" + Tan + "', NULL, 100000, 20240710, 1, 1000, 1000, 'N')");
+            try
+            {
+                Task push = Task.Run(() => Call("InsertDataInSFT", "UploadData"));
+                Assert.Same(push, await Task.WhenAny(push, Task.Delay(TimeSpan.FromMinutes(2))));
+            }
+            finally
+            {
+                Run("tdsstaging", "DELETE FROM tds_28partymaster WHERE Tan = '" + Tan + "'");
+            }
+        }
+
+        [Fact]
         public void StartArmsTheTimerAndATickDuringARunOnlyLogs()
         {
             if (Directory.Exists(Path.Combine(Base, "LogFolder"))) Directory.Delete(Path.Combine(Base, "LogFolder"), true);
@@ -180,6 +222,22 @@ namespace TDS_WindowsServiceTests
             service.timer1_Tick(null, null);
             Assert.True(timer.Enabled);
             Assert.EndsWith("timer tick running", File.ReadAllLines(Directory.GetFiles(Path.Combine(Base, "LogFolder"), "LogFile_????????.txt", SearchOption.AllDirectories).Single()).Last());
+            timer.Enabled = false;
+        }
+
+        [Fact]
+        public async Task StopDuringARunKeepsTheTimerOffUntilTheNextStart()
+        {
+            var service = new Service1();
+            const BindingFlags member = BindingFlags.Instance | BindingFlags.NonPublic;
+            var timer = (System.Timers.Timer)typeof(Service1).GetField("timer1", member).GetValue(service);
+            Task run = Task.Run(() => service.timer1_Tick(null, null));
+            while ((int)typeof(Service1).GetField("_isRunning", member).GetValue(service) == 0 && !run.IsCompleted) Thread.Sleep(1);
+            typeof(Service1).GetMethod("OnStop", member).Invoke(service, null);
+            await run;
+            Assert.False(timer.Enabled);
+            service.OnDebug();
+            Assert.True(timer.Enabled);
             timer.Enabled = false;
         }
 
@@ -225,19 +283,20 @@ namespace TDS_WindowsServiceTests
             return table.Rows.Count == 0 ? null : string.Join("|", table.Rows[0].ItemArray);
         }
 
-        /// <summary>A one-sheet .xlsx: text cells inline, numbers as numbers.</summary>
+        /// <summary>A one-sheet .xlsx: text cells inline, numbers as numbers, dates as date cells.</summary>
         static void WriteSheet(string path, string[] header, params object[][] rows)
         {
-            string Cell(object v) => v == null ? "<c/>" : v is string ? "<c t=\"inlineStr\"><is><t>" + System.Security.SecurityElement.Escape((string)v) + "</t></is></c>" : "<c><v>" + Convert.ToString(v, System.Globalization.CultureInfo.InvariantCulture) + "</v></c>";
+            string Cell(object v) => v == null ? "<c/>" : v is DateTime ? "<c s=\"1\"><v>" + ((DateTime)v).ToOADate().ToString(System.Globalization.CultureInfo.InvariantCulture) + "</v></c>" : v is string ? "<c t=\"inlineStr\"><is><t>" + System.Security.SecurityElement.Escape((string)v) + "</t></is></c>" : "<c><v>" + Convert.ToString(v, System.Globalization.CultureInfo.InvariantCulture) + "</v></c>";
             string data = string.Concat(new object[][] { header }.Concat(rows).Select(r => "<row>" + string.Concat(r.Select(Cell)) + "</row>"));
             const string ns = "http://schemas.openxmlformats.org/";
             using (var zip = ZipFile.Open(path, ZipArchiveMode.Create))
             {
                 void Part(string name, string xml) { using (var w = new StreamWriter(zip.CreateEntry(name).Open())) w.Write("<?xml version=\"1.0\" encoding=\"UTF-8\"?>" + xml); }
-                Part("[Content_Types].xml", "<Types xmlns=\"" + ns + "package/2006/content-types\"><Default Extension=\"rels\" ContentType=\"application/vnd.openxmlformats-package.relationships+xml\"/><Default Extension=\"xml\" ContentType=\"application/xml\"/><Override PartName=\"/xl/workbook.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml\"/><Override PartName=\"/xl/worksheets/sheet1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/></Types>");
+                Part("[Content_Types].xml", "<Types xmlns=\"" + ns + "package/2006/content-types\"><Default Extension=\"rels\" ContentType=\"application/vnd.openxmlformats-package.relationships+xml\"/><Default Extension=\"xml\" ContentType=\"application/xml\"/><Override PartName=\"/xl/workbook.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml\"/><Override PartName=\"/xl/worksheets/sheet1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/><Override PartName=\"/xl/styles.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.styles+xml\"/></Types>");
                 Part("_rels/.rels", "<Relationships xmlns=\"" + ns + "package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"" + ns + "officeDocument/2006/relationships/officeDocument\" Target=\"xl/workbook.xml\"/></Relationships>");
                 Part("xl/workbook.xml", "<workbook xmlns=\"" + ns + "spreadsheetml/2006/main\" xmlns:r=\"" + ns + "officeDocument/2006/relationships\"><sheets><sheet name=\"Sheet1\" sheetId=\"1\" r:id=\"rId1\"/></sheets></workbook>");
-                Part("xl/_rels/workbook.xml.rels", "<Relationships xmlns=\"" + ns + "package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"" + ns + "officeDocument/2006/relationships/worksheet\" Target=\"worksheets/sheet1.xml\"/></Relationships>");
+                Part("xl/_rels/workbook.xml.rels", "<Relationships xmlns=\"" + ns + "package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"" + ns + "officeDocument/2006/relationships/worksheet\" Target=\"worksheets/sheet1.xml\"/><Relationship Id=\"rId2\" Type=\"" + ns + "officeDocument/2006/relationships/styles\" Target=\"styles.xml\"/></Relationships>");
+                Part("xl/styles.xml", "<styleSheet xmlns=\"" + ns + "spreadsheetml/2006/main\"><cellXfs count=\"2\"><xf numFmtId=\"0\"/><xf numFmtId=\"14\" applyNumberFormat=\"1\"/></cellXfs></styleSheet>");
                 Part("xl/worksheets/sheet1.xml", "<worksheet xmlns=\"" + ns + "spreadsheetml/2006/main\"><sheetData>" + data + "</sheetData></worksheet>");
             }
         }
