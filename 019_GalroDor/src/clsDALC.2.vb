@@ -733,7 +733,6 @@ Partial Public Class clsDALC
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('BANK OF RAJASTHAN LTD','TAMIL NADU')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('BARA BANKI GRAMIN BANK','UTTAR PRADESH')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('BARDHAMAN GRAMIN BANK','WEST BENGAL')</strSQL> ")
-            objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank) values ('BAREILLY KSHETRIYA GRAMIN BANK')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('BAREILLY KSHETRIYA GRAMIN BANK','UTTAR PRADESH')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('BASTI GRAMIN BANK','UTTAR PRADESH')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('BEGUSARI KSHETRIYA GRAMIN BANK','BIHAR')</strSQL> ")
@@ -1027,7 +1026,7 @@ Partial Public Class clsDALC
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('BANK OF INDIA','CHHATTISGARH')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('STATE BANK OF INDIA','BIHAR')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('ICICI BANK LIMITED','DELHI')</strSQL> ")
-            objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('andhra bank','DELHI')</strSQL> ")
+            objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('ANDHRA BANK','DELHI')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('BANK OF INDIA','DELHI')</strSQL> ")
             ' This closing tag must stay after the last row. A row appended below it would fall
             ' outside the single root element.
