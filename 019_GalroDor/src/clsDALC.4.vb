@@ -390,7 +390,7 @@ Partial Public Class clsDALC
 
             If ocls.IsConnectionExist Then
                 If ocls.Open = True Then
-                    If ocls.BeginTransaction Then
+                    ' Each row is committed in its own transaction.
                         Try
                             Dim XMLDoc As XmlDocument = New XmlDocument
 
@@ -422,7 +422,6 @@ Partial Public Class clsDALC
                         Finally
                             ocls.Close()
                         End Try
-                    End If
                 End If
             End If
         End Function
