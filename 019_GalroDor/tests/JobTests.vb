@@ -37,6 +37,29 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub DatabaseSetup_SeedsTheDatabaseItCreatesAndReportsWhatAnUpdateDid()
+        Scalar("drop database if exists tds019rows")
+        M("Glb_SQLPortNo", M("Getportno"))
+        Dim setup As New clsDALC.Database_Setup
+        Try
+            Assert.Empty(Answer(Sub() Assert.True(setup.CheckTDSMain("tds019rows", "", ""))))
+            Assert.True(CLng(Scalar("select count(*) from tds019rows.statecode")) > 0)
+            ' The seed lists of a registration insert each row.
+            Assert.True(setup.InsertTableValues("<root><query>insert into statecode(StateCode,StateName) values (-7,'Q')</query><query>insert into statecode(StateCode,StateName) values (-8,'R')</query></root>", "tds019rows"))
+            Assert.Equal(2L, CLng(Scalar("select count(*) from tds019rows.statecode where StateCode < -6")))
+
+            ' More rows than a Short holds are changed and kept; a statement that matches no row
+            ' reports False.
+            Scalar("insert into tds019rows.statecode(StateCode,StateName) select seq, 'X' from tds019rows.seq_1_to_40000")
+            Assert.True(setup.updateTable("update statecode set StateName = 'Y'", "tds019rows"))
+            Assert.Equal(CLng(Scalar("select count(*) from tds019rows.statecode")), CLng(Scalar("select count(*) from tds019rows.statecode where StateName = 'Y'")))
+            Assert.False(setup.updateTable("update statecode set StateName = 'Z' where StateCode = -5", "tds019rows"))
+        Finally
+            Scalar("drop database if exists tds019rows")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TrayMenu_ListsTheClientsAndSavesTheProxy()
         Using f As New Form1
             Dim menu As ContextMenuStrip = CType(Ctl(f, "ContextMenuStrip1"), ContextMenuStrip)
