@@ -49,6 +49,7 @@ Public Class JobTests
         Assert.True(Remote.DALC_InsertMedicalInIndia(FYear, New ArrayList From {claim}, Comp))
         Dim claims As ArrayList = Remote.DALC_GetDataMedicalInIndia(84, 3, FYear, #4/1/2024#, Comp)(0)
         Assert.Equal(500.0, claims.Cast(Of MedicalInIndia).Single.GovtHospital)
+        Assert.Equal(#4/1/2024#, claims.Cast(Of MedicalInIndia).Single.AStartDate)
         ' The MotorCycle table names the column Usage1.
         Dim bike As New MotorCycle With {.AssesseeId = 85, .AStartDate = #4/1/2024#, .AEndDate = #3/31/2025#, .Usage = "Official", .Taxable = 700}
         Remote.DALC_InsertMotorCycle(FYear, New ArrayList From {bike}, Comp)

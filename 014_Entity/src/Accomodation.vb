@@ -510,19 +510,19 @@ Public Class Accomodation
             ' The text is converted to a Date using the current culture. If it cannot be parsed,
             ' the catch keeps the earlier value, which on a new object is the default from the
             ' declarations.
-            PVT_AStartDate = NullCheckString(dr("AStartDate"))
+            PVT_AStartDate = NullCheckDate(dr("AStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_AEndDate = NullCheckString(dr("AEndDate"))
+            PVT_AEndDate = NullCheckDate(dr("AEndDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FStartDate = NullCheckString(dr("FStartDate"))
+            PVT_FStartDate = NullCheckDate(dr("FStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FEndDate = NullCheckString(dr("FEndDate"))
+            PVT_FEndDate = NullCheckDate(dr("FEndDate"))
         Catch ex As Exception
         End Try
         Try

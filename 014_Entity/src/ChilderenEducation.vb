@@ -910,14 +910,14 @@ Imports System.Data.OleDb
             ' The string is converted to Date under the current culture, so "01/04/2020" can load
             ' as January 4 or April 1 depending on the machine's date format. A string that cannot
             ' convert throws, is caught, and leaves StartDate unchanged.
-            PVT_StartDate = NullCheckString(dr("StartDate"))
+            PVT_StartDate = NullCheckDate(dr("StartDate"))
         Catch ex As Exception
 
         End Try
 
         Try
             ' Same culture-dependent conversion and keep-previous fallback as StartDate.
-            PVT_EndDate = NullCheckString(dr("EndDate"))
+            PVT_EndDate = NullCheckDate(dr("EndDate"))
         Catch ex As Exception
 
         End Try

@@ -333,19 +333,19 @@ Public Class MotorCycle
         Try
             ' Implicit String to Date conversion uses the current culture; text that is not a date
             ' throws, and the catch keeps the previous date.
-            PVT_AStartDate = NullCheckString(dr("AStartDate"))
+            PVT_AStartDate = NullCheckDate(dr("AStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_AEndDate = NullCheckString(dr("AEndDate"))
+            PVT_AEndDate = NullCheckDate(dr("AEndDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FStartDate = NullCheckString(dr("FStartDate"))
+            PVT_FStartDate = NullCheckDate(dr("FStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FEndDate = NullCheckString(dr("FEndDate"))
+            PVT_FEndDate = NullCheckDate(dr("FEndDate"))
         Catch ex As Exception
         End Try
         Try
@@ -645,11 +645,11 @@ Public Class MovableAsset
         Try
             ' Implicit String to Date conversion uses the current culture; text that is not a date
             ' throws, and the catch keeps the previous date.
-            PVT_AStartDate = NullCheckString(dr("AStartDate"))
+            PVT_AStartDate = NullCheckDate(dr("AStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_AEndDate = NullCheckString(dr("AEndDate"))
+            PVT_AEndDate = NullCheckDate(dr("AEndDate"))
         Catch ex As Exception
         End Try
         Try

@@ -322,7 +322,7 @@ Public Class Commuted_pension
         Try
             ' The text is converted to a Date using the current culture. If it does not convert,
             ' the field keeps its earlier value, which is the 1900 default on a new object.
-            PVT_JoiningDate = NullCheckString(dr("JoiningDate"))
+            PVT_JoiningDate = NullCheckDate(dr("JoiningDate"))
         Catch ex As Exception
 
         End Try

@@ -796,7 +796,7 @@ Inherits Entity_BaseClass
         Try
             ' The text is converted to a date using the current culture. If it cannot be read, the
             ' field keeps its earlier value, which is 1 Jan 1999 on a new record.
-            Me.PVT_DteAmountPaid = NullCheckString(dr.Item("DteAmountPaid"))
+            Me.PVT_DteAmountPaid = NullCheckDate(dr.Item("DteAmountPaid"))
 
         Catch ex As Exception
 
@@ -814,13 +814,13 @@ Inherits Entity_BaseClass
 
         End Try
         Try
-            Me.PVT_DteOfDeduction = NullCheckString(dr.Item("DteOfDeduction"))
+            Me.PVT_DteOfDeduction = NullCheckDate(dr.Item("DteOfDeduction"))
 
         Catch ex As Exception
 
         End Try
         Try
-            Me.PVT_DteOfDeposit = NullCheckString(dr.Item("DteOfDeposit"))
+            Me.PVT_DteOfDeposit = NullCheckDate(dr.Item("DteOfDeposit"))
 
         Catch ex As Exception
 
@@ -838,7 +838,7 @@ Inherits Entity_BaseClass
 
         End Try
         Try
-            Me.PVT_DteIssCerti = NullCheckString(dr.Item("DteIssCerti"))
+            Me.PVT_DteIssCerti = NullCheckDate(dr.Item("DteIssCerti"))
 
         Catch ex As Exception
 
@@ -862,7 +862,7 @@ Inherits Entity_BaseClass
 
         End Try
         Try
-            Me.PVT_DOTDSIssue = NullCheckString(dr.Item("DOTDSIssue"))
+            Me.PVT_DOTDSIssue = NullCheckDate(dr.Item("DOTDSIssue"))
 
         Catch ex As Exception
 

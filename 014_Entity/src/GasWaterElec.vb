@@ -296,19 +296,19 @@ Public Class GasWaterElec
         Try
             ' The date column goes through a string and is parsed back using the current culture.
             ' If it cannot be parsed, the field keeps its earlier value.
-            PVT_AStartDate = NullCheckString(dr("AStartDate"))
+            PVT_AStartDate = NullCheckDate(dr("AStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_AEndDate = NullCheckString(dr("AEndDate"))
+            PVT_AEndDate = NullCheckDate(dr("AEndDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FStartDate = NullCheckString(dr("FStartDate"))
+            PVT_FStartDate = NullCheckDate(dr("FStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FEndDate = NullCheckString(dr("FEndDate"))
+            PVT_FEndDate = NullCheckDate(dr("FEndDate"))
         Catch ex As Exception
         End Try
         Try

@@ -886,11 +886,11 @@ Public Class HRAMonthly  : Inherits Entity_BaseClass
 	Try 
 		' The text is converted to a Date with the usual string-to-Date rules. If that conversion
 		' throws, the field keeps whatever value it held before this call.
-		PVT_StartDate = NullCheckString(dr.Item ("StartDate"))
+		PVT_StartDate = NullCheckDate(dr.Item ("StartDate"))
 	Catch ex As Exception
 	End Try
 	Try 
-		PVT_EndDate = NullCheckString(dr.Item ("EndDate"))
+		PVT_EndDate = NullCheckDate(dr.Item ("EndDate"))
 	Catch ex As Exception
 	End Try
 	Try 

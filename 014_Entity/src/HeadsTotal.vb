@@ -195,19 +195,19 @@ Public Class HeadsTotal
         Catch ex As Exception
         End Try
         Try
-            PVT_AStartDate = NullCheckString(dr("AStartDate"))
+            PVT_AStartDate = NullCheckDate(dr("AStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_AEndDate = NullCheckString(dr("AEndDate"))
+            PVT_AEndDate = NullCheckDate(dr("AEndDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FStartDate = NullCheckString(dr("FStartDate"))
+            PVT_FStartDate = NullCheckDate(dr("FStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FEndDate = NullCheckString(dr("FEndDate"))
+            PVT_FEndDate = NullCheckDate(dr("FEndDate"))
         Catch ex As Exception
         End Try
         Try

@@ -223,22 +223,22 @@ Public Class HotelAccomodation
         Try
             ' The text is converted to a Date using the current culture. If it cannot be parsed,
             ' the exception is swallowed and the field keeps its old date.
-            PVT_AstartDate = NullCheckString(dr("AstartDate"))
+            PVT_AstartDate = NullCheckDate(dr("AstartDate"))
         Catch ex As Exception
 
         End Try
         Try
-            PVT_AEndDate = NullCheckString(dr("AEndDate"))
+            PVT_AEndDate = NullCheckDate(dr("AEndDate"))
         Catch ex As Exception
 
         End Try
         Try
-            PVT_FStartDate = NullCheckString(dr("FStartDate"))
+            PVT_FStartDate = NullCheckDate(dr("FStartDate"))
         Catch ex As Exception
 
         End Try
         Try
-            PVT_FEndDate = NullCheckString(dr("FEndDate"))
+            PVT_FEndDate = NullCheckDate(dr("FEndDate"))
         Catch ex As Exception
 
         End Try

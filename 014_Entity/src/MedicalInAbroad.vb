@@ -342,19 +342,19 @@ Public Class MedicalInAbroad
         Try
             ' The string is converted to a Date using the current culture. If the conversion
             ' fails, the field keeps the value it already had.
-            PVT_AStartDate = NullCheckString(dr("AStartDate"))
+            PVT_AStartDate = NullCheckDate(dr("AStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_AEndDate = NullCheckString(dr("AEndDate"))
+            PVT_AEndDate = NullCheckDate(dr("AEndDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FStartDate = NullCheckString(dr("FStartDate"))
+            PVT_FStartDate = NullCheckDate(dr("FStartDate"))
         Catch ex As Exception
         End Try
         Try
-            PVT_FEndDate = NullCheckString(dr("FEndDate"))
+            PVT_FEndDate = NullCheckDate(dr("FEndDate"))
         Catch ex As Exception
         End Try
         Try

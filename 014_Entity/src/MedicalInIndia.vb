@@ -275,22 +275,22 @@ Imports System.Data.OleDb
         Try
             ' The text is converted to Date with the current culture. If that fails, the field
             ' keeps its earlier value.
-            PVT_AStartDate = NullCheckString(dr.Item("AStartDate"))
+            PVT_AStartDate = NullCheckDate(dr.Item("AStartDate"))
         Catch ex As Exception
 
         End Try
         Try
-            PVT_AEndDate = NullCheckString(dr.Item("AEndDate"))
+            PVT_AEndDate = NullCheckDate(dr.Item("AEndDate"))
         Catch ex As Exception
 
         End Try
         Try
-            PVT_FStartDate = NullCheckString(dr.Item("FStartDate"))
+            PVT_FStartDate = NullCheckDate(dr.Item("FStartDate"))
         Catch ex As Exception
 
         End Try
         Try
-            PVT_FEndDate = NullCheckString(dr.Item("FEndDate"))
+            PVT_FEndDate = NullCheckDate(dr.Item("FEndDate"))
         Catch ex As Exception
 
         End Try

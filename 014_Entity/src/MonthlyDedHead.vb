@@ -751,8 +751,8 @@ Public Class MonthlyDedHead : Inherits Entity_BaseClass
         ' The column value passes through a string and is parsed back into a DateTime under the
         ' current culture. If that parse fails, the catch keeps the earlier date, which is the
         ' initializer value on a new object.
-        Try : PVT_StartDate = NullCheckString(dr("StartDate")) : Catch ex As Exception : End Try
-        Try : PVT_EndDate = NullCheckString(dr("EndDate")) : Catch ex As Exception : End Try
+        Try : PVT_StartDate = NullCheckDate(dr("StartDate")) : Catch ex As Exception : End Try
+        Try : PVT_EndDate = NullCheckDate(dr("EndDate")) : Catch ex As Exception : End Try
         ' Val reads only "." as the decimal point and stops at the first character it can't use.
         ' For example, "1250.75" gives 1250.75, but "1,250.75" gives 1 and "12abc" gives 12, all
         ' without an exception.

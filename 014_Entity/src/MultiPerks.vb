@@ -357,19 +357,19 @@ Public Class MultiPerks
         Try
             ' CDate parses the text by the current culture. Text it cannot parse raises, and the
             ' field keeps the value it had.
-            Me.PVT_AStartDate = CDate(NullCheckString(dr("AStartDate")))
+            Me.PVT_AStartDate = CDate(NullCheckDate(dr("AStartDate")))
         Catch ex As Exception
         End Try
         Try
-            Me.PVT_AEndDate = CDate(NullCheckString(dr("AEndDate")))
+            Me.PVT_AEndDate = CDate(NullCheckDate(dr("AEndDate")))
         Catch ex As Exception
         End Try
         Try
-            Me.PVT_FStartDate = CDate(NullCheckString(dr("FStartDate")))
+            Me.PVT_FStartDate = CDate(NullCheckDate(dr("FStartDate")))
         Catch ex As Exception
         End Try
         Try
-            Me.PVT_FEndDate = CDate(NullCheckString(dr("FEndDate")))
+            Me.PVT_FEndDate = CDate(NullCheckDate(dr("FEndDate")))
         Catch ex As Exception
         End Try
         Try

@@ -717,12 +717,12 @@ Public Class ThreeColumns
             ' The string is converted to a Date using the current culture's date order, so the
             ' same text can load a different day and month on another machine. If it cannot be
             ' parsed, the exception is caught and StartDate keeps its previous value.
-            PVT_StartDate = NullCheckString(dr("StartDate"))
+            PVT_StartDate = NullCheckDate(dr("StartDate"))
         Catch ex As Exception
 
         End Try
         Try
-            PVT_EndDate = NullCheckString(dr("EndDate"))
+            PVT_EndDate = NullCheckDate(dr("EndDate"))
         Catch ex As Exception
 
         End Try

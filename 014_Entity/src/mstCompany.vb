@@ -698,14 +698,14 @@ Public Class mstCompany
             ' The string is converted to Date using the current culture. A string that does not
             ' parse as a date throws here, the Catch swallows it, and AYearFrom returns to its
             ' declared default.
-            PVT_AYearFrom = NullCheckString(dr("AYearFrom"))
+            PVT_AYearFrom = NullCheckDate(dr("AYearFrom"))
         Catch Exp As Exception
             PVT_AYearFrom = "01/04/1900"
         End Try
         Try
             ' AYearTo uses the same culture-dependent conversion as AYearFrom. A failed parse
             ' returns AYearTo to its declared default.
-            PVT_AYearTo = NullCheckString(dr("AYearTo"))
+            PVT_AYearTo = NullCheckDate(dr("AYearTo"))
         Catch Exp As Exception
             PVT_AYearTo = "01/04/1900"
         End Try
