@@ -856,10 +856,10 @@ namespace TDS_WindowsService
             try
             {
                 if (string.IsNullOrEmpty(dateString)) return string.Empty;
-                // An eight-character value is taken to be yyyyMMdd already and is returned as it
-                // is, without checks. A date like "5/4/2023" that happens to be eight characters
-                // long also takes this path.
-                if (dateString.Trim().Length == 8) { return dateString;}
+                // An eight-character value that reads as yyyyMMdd is returned trimmed. Other
+                // eight-character values, such as "5/4/2023", go through the reading below.
+                DateTime ymd;
+                if (dateString.Trim().Length == 8 && DateTime.TryParseExact(dateString.Trim(), "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, out ymd)) { return dateString.Trim();}
                 // With no format set, the text is read by position as dd/MM/yyyy: day from chars
                 // 0-1, month from 3-4, year from 6-9. "05/04/2023" gives 2023-04-05. A
                 // single-digit day or month shifts the positions and throws.
