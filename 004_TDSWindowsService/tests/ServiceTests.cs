@@ -69,11 +69,7 @@ namespace TDS_WindowsServiceTests
         [Fact]
         public void ImportStagesGoodFilesAndSetsAsideFailedOnes()
         {
-            string folder = Path.Combine(Base, "Staging", "26Q_Party");
-            if (Directory.Exists(folder)) Directory.Delete(folder, true);
-            Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
-            Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
-            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
+            string folder = EmptyPartyFolder();
             File.WriteAllLines(Path.Combine(folder, "Party26Q.csv"), new[] { Header,
                 "D1,Asha Consultants,V1,194J,AAFCA1234K,T004-001,,," + Tan + ",2024,100000,15/06/2024,10,10000,0,0,10000,,,N,N,,,",
                 "D2,Esha Design,V2,194J,AAFCE2222N,T004-002,,," + Tan + ",2024,-30000,20240801,10,-3000,0,0,-3000,,,N,N,,,",
@@ -94,11 +90,7 @@ namespace TDS_WindowsServiceTests
         [Fact]
         public void ImportReadsACompanyLayoutThroughTheMappingFileBesideIt()
         {
-            string folder = Path.Combine(Base, "Staging", "26Q_Party");
-            if (Directory.Exists(folder)) Directory.Delete(folder, true);
-            Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
-            Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
-            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
+            string folder = EmptyPartyFolder();
             WriteSheet(Path.Combine(folder, "acme_jul.xlsx"), new[] { "Vendor", "Sec", "PAN No", "Voucher", "TAN", "FY", "Amount", "Date", "Rate", "Tax" },
                 new object[] { "Jai Audit", "194J", "AAFCJ7777T", "T004-201", Tan, 2024, -45000, "20/07/2024", 10, 4500 },
                 new object[] { "IGNORE", "194J", "AAFCK8888U", "T004-202", Tan, 2024, 1000, "21/07/2024", 10, 100 });
@@ -123,11 +115,7 @@ namespace TDS_WindowsServiceTests
         [Fact]
         public void ImportReadsTheDatesOfAMappedSheet()
         {
-            string folder = Path.Combine(Base, "Staging", "26Q_Party");
-            if (Directory.Exists(folder)) Directory.Delete(folder, true);
-            Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
-            Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
-            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
+            string folder = EmptyPartyFolder();
             string[] header = Header.Replace("*", "").Split(',').Take(21).ToArray();
             object[] Line(string doc, object date) => new object[] { "D5", "Lata Works", "V5", "194J", "AAFCL5555Q", doc, null, null, Tan, 2024, 50000, date, 10, 5000, 0, 0, 5000, "N", "N", "N", "N" };
             // Day-first dates written with dots, in full and short; then date cells, one of them empty.
@@ -257,6 +245,17 @@ namespace TDS_WindowsServiceTests
         {
             object job = Activator.CreateInstance(typeof(Service1).Assembly.GetType("TDS_WindowsService." + type), true);
             job.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic).Invoke(job, null);
+        }
+
+        /// <summary>The 26Q party folder with its two result folders, empty, and no staged row of this TAN.</summary>
+        static string EmptyPartyFolder()
+        {
+            string folder = Path.Combine(Base, "Staging", "26Q_Party");
+            if (Directory.Exists(folder)) Directory.Delete(folder, true);
+            Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
+            Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
+            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
+            return folder;
         }
 
         static void Run(string database, params string[] statements)

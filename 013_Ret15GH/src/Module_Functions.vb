@@ -379,7 +379,6 @@ Module Module_Functions
             SW.WriteLine(Convert.ToString(Convert.ToString(DateTime.Now.ToString() + "--") & formName + "--") & FunctionName + "--" + Ex1.Message.ToString() + "--")
             SW.Close()
         Catch Ex As Exception
-            If SW IsNot Nothing Then SW.Close()
             If SW IsNot Nothing Then SW.Dispose()
         End Try
     End Sub
@@ -390,7 +389,6 @@ Module Module_Functions
             SW.WriteLine(Convert.ToString(Convert.ToString(DateTime.Now.ToString() + "--") & formName + "--") & FunctionName + "--")
             SW.Close()
         Catch Ex As Exception
-            If SW IsNot Nothing Then SW.Close()
             If SW IsNot Nothing Then SW.Dispose()
         End Try
     End Sub

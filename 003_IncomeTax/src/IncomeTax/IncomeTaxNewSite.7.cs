@@ -78,7 +78,6 @@ namespace IncomeTax {
                             using (FileStream output = System.IO.File.OpenWrite(AppDomain.CurrentDomain.BaseDirectory + ackNum + ".pdf")) {
                                 CopyStream(respstream, output);
                                 output.Flush();
-                                output.Close();
                             }
                             // Success means only that the file exists after the write. Its
                             // contents are not checked.
