@@ -157,7 +157,7 @@ namespace tdscpcutility
             }
         }
 
-        private void fnOpenPortal()
+        private bool fnOpenPortal()
         {
             string logFile = Application.StartupPath + ResourceLoader2.oy(742);
             try
@@ -171,7 +171,7 @@ namespace tdscpcutility
                     || localMachine.GetValue(ResourceLoader2.oy(28165)).ToString().Trim().StartsWith(ResourceLoader2.oy(28183)))
                 {
                     MessageBox.Show(ResourceLoader2.oy(28186));
-                    return;
+                    return false;
                 }
                 File.AppendAllText(logFile, ResourceLoader2.oy(28378));
                 Uri portalUri = new Uri(ResourceLoader2.oy(8099));
@@ -199,10 +199,13 @@ namespace tdscpcutility
                 this.IE1.Visible = ResourceLoader.lt(7896) != 0;
                 SetForegroundWindow(FindWindow(null, ResourceLoader2.oy(28561)));
                 File.AppendAllText(logFile, ResourceLoader2.oy(28602));
+                return true;
             }
             catch (Exception exception)
             {
                 File.AppendAllText(logFile, ResourceLoader2.oy(28633) + exception.Message.ToString());
+                MessageBox.Show(exception.Message);
+                return false;
             }
         }
 
@@ -352,6 +355,10 @@ namespace tdscpcutility
             this.loadData();
             File.AppendAllText(logFile, ResourceLoader2.oy(30105));
             this.getdataforregistration();
+            if ((this.Posting.Trim() == "") || (this.infocommpost.Trim() == ""))
+            {
+                return;
+            }
             File.AppendAllText(logFile, ResourceLoader2.oy(30154));
             string path = string.Concat(new object[] { Application.StartupPath, ResourceLoader2.oy(11606), AppSettings.periodCode, ResourceLoader2.oy(11609), AppSettings.periodNumber, ResourceLoader2.oy(11620) });
             string odbcText = string.Concat(new object[] { ResourceLoader2.oy(11629), AppSettings.databaseServer, ResourceLoader2.oy(11708), AppSettings.databasePath, ResourceLoader2.oy(11721), AppSettings.periodNumber, ResourceLoader2.oy(11756) });
@@ -524,44 +531,51 @@ namespace tdscpcutility
                 OleDbConnection connection = new OleDbConnection(ResourceLoader2.oy(8225) + this.strUdlFile);
                 OleDbCommand command = new OleDbCommand();
                 command.Connection = connection;
-                File.AppendAllText(logFile, ResourceLoader2.oy(31046));
-                if (connection.State == ConnectionState.Closed)
+                try
                 {
-                    connection.Open();
+                    File.AppendAllText(logFile, ResourceLoader2.oy(31046));
+                    if (connection.State == ConnectionState.Closed)
+                    {
+                        connection.Open();
+                    }
+                    File.AppendAllText(logFile, ResourceLoader2.oy(31113));
+                    this.desgid = this.fnAccessId(this.PrimaryCombo.Text);
+                    this.postdesgId = this.fnAccessId(this.SecondaryCombo.Text);
+                    if (this.propUsers.Tables[0].Rows.Count > 0)
+                    {
+                        command.CommandText = string.Concat(new object[] {
+                            ResourceLoader2.oy(31180), fnSqlText(this.UserNameBox.Text.Trim()),
+                            ResourceLoader2.oy(31251), this.desgid,
+                            ResourceLoader2.oy(31280), fnSqlText(this.PasswordBox.Text.Trim()),
+                            ResourceLoader2.oy(31303), this.postdesgId,
+                            ResourceLoader2.oy(31330), fnSqlText(this.EmailBox.Text.Trim()),
+                            ResourceLoader2.oy(31353), fnSqlText(this.ConfirmBox.Text.Trim()),
+                            ResourceLoader2.oy(31376), fnSqlText(this.ThirdBox.Text.Trim()),
+                            ResourceLoader2.oy(31403), fnSqlText(this.AddressBox.Text.Trim()),
+                            ResourceLoader2.oy(31426), AppSettings.periodNumber });
+                        command.ExecuteNonQuery();
+                        saved = true;
+                    }
+                    else
+                    {
+                        command.CommandText = string.Concat(new object[] {
+                            ResourceLoader2.oy(31461), AppSettings.periodNumber,
+                            ResourceLoader2.oy(31691), fnSqlText(this.UserNameBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), this.desgid,
+                            ResourceLoader2.oy(27142), fnSqlText(this.PasswordBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), this.postdesgId,
+                            ResourceLoader2.oy(27142), fnSqlText(this.EmailBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), fnSqlText(this.ConfirmBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), fnSqlText(this.ThirdBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), fnSqlText(this.AddressBox.Text.Trim()),
+                            ResourceLoader2.oy(27202) });
+                        command.ExecuteNonQuery();
+                        saved = true;
+                    }
                 }
-                File.AppendAllText(logFile, ResourceLoader2.oy(31113));
-                this.desgid = this.fnAccessId(this.PrimaryCombo.Text);
-                this.postdesgId = this.fnAccessId(this.SecondaryCombo.Text);
-                if (this.propUsers.Tables[0].Rows.Count > 0)
+                finally
                 {
-                    command.CommandText = string.Concat(new object[] {
-                        ResourceLoader2.oy(31180), fnSqlText(this.UserNameBox.Text.Trim()),
-                        ResourceLoader2.oy(31251), this.desgid,
-                        ResourceLoader2.oy(31280), fnSqlText(this.PasswordBox.Text.Trim()),
-                        ResourceLoader2.oy(31303), this.postdesgId,
-                        ResourceLoader2.oy(31330), fnSqlText(this.EmailBox.Text.Trim()),
-                        ResourceLoader2.oy(31353), fnSqlText(this.ConfirmBox.Text.Trim()),
-                        ResourceLoader2.oy(31376), fnSqlText(this.ThirdBox.Text.Trim()),
-                        ResourceLoader2.oy(31403), fnSqlText(this.AddressBox.Text.Trim()),
-                        ResourceLoader2.oy(31426), AppSettings.periodNumber });
-                    command.ExecuteNonQuery();
-                    saved = true;
-                }
-                else
-                {
-                    command.CommandText = string.Concat(new object[] {
-                        ResourceLoader2.oy(31461), AppSettings.periodNumber,
-                        ResourceLoader2.oy(31691), fnSqlText(this.UserNameBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), this.desgid,
-                        ResourceLoader2.oy(27142), fnSqlText(this.PasswordBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), this.postdesgId,
-                        ResourceLoader2.oy(27142), fnSqlText(this.EmailBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), fnSqlText(this.ConfirmBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), fnSqlText(this.ThirdBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), fnSqlText(this.AddressBox.Text.Trim()),
-                        ResourceLoader2.oy(27202) });
-                    command.ExecuteNonQuery();
-                    saved = true;
+                    connection.Close();
                 }
             }
             else
@@ -570,58 +584,64 @@ namespace tdscpcutility
                 OdbcConnection odbcconnection = new OdbcConnection(this.StrUseInt);
                 OdbcCommand odbcCommand = new OdbcCommand();
                 odbcCommand.Connection = odbcconnection;
-                File.AppendAllText(logFile, ResourceLoader2.oy(31759));
-                if (odbcconnection.State == ConnectionState.Closed)
+                try
                 {
-                    odbcconnection.Open();
+                    File.AppendAllText(logFile, ResourceLoader2.oy(31759));
+                    if (odbcconnection.State == ConnectionState.Closed)
+                    {
+                        odbcconnection.Open();
+                    }
+                    File.AppendAllText(logFile, ResourceLoader2.oy(31822));
+                    this.desgid = this.fnAccessId(this.PrimaryCombo.Text);
+                    this.postdesgId = this.fnAccessId(this.SecondaryCombo.Text);
+                    if (this.propUsers.Tables[0].Rows.Count > 0)
+                    {
+                        File.AppendAllText(logFile, ResourceLoader2.oy(31885));
+                        odbcCommand.CommandText = string.Concat(new object[] {
+                            ResourceLoader2.oy(31180), fnSqlText(this.UserNameBox.Text.Trim()),
+                            ResourceLoader2.oy(31251), this.desgid,
+                            ResourceLoader2.oy(31280), fnSqlText(this.PasswordBox.Text.Trim()),
+                            ResourceLoader2.oy(31303), this.postdesgId,
+                            ResourceLoader2.oy(31330), fnSqlText(this.EmailBox.Text.Trim()),
+                            ResourceLoader2.oy(31353), fnSqlText(this.ConfirmBox.Text.Trim()),
+                            ResourceLoader2.oy(31376), fnSqlText(this.ThirdBox.Text.Trim()),
+                            ResourceLoader2.oy(31403), fnSqlText(this.AddressBox.Text.Trim()),
+                            ResourceLoader2.oy(31426), AppSettings.periodNumber });
+                        File.AppendAllText(logFile, ResourceLoader2.oy(31962));
+                        int rows = odbcCommand.ExecuteNonQuery();
+                        saved = true;
+                        File.AppendAllText(logFile, ResourceLoader2.oy(32047) + rows);
+                    }
+                    else
+                    {
+                        File.AppendAllText(logFile, ResourceLoader2.oy(32124));
+                        odbcCommand.CommandText = string.Concat(new object[] {
+                            ResourceLoader2.oy(31461), AppSettings.periodNumber,
+                            ResourceLoader2.oy(31691), fnSqlText(this.UserNameBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), this.desgid,
+                            ResourceLoader2.oy(27142), fnSqlText(this.PasswordBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), this.postdesgId,
+                            ResourceLoader2.oy(27142), fnSqlText(this.EmailBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), fnSqlText(this.ConfirmBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), fnSqlText(this.ThirdBox.Text.Trim()),
+                            ResourceLoader2.oy(27142), fnSqlText(this.AddressBox.Text.Trim()),
+                            ResourceLoader2.oy(27202) });
+                        File.AppendAllText(logFile, ResourceLoader2.oy(31962));
+                        int rows = odbcCommand.ExecuteNonQuery();
+                        saved = true;
+                        File.AppendAllText(logFile, ResourceLoader2.oy(32201) + rows);
+                    }
                 }
-                File.AppendAllText(logFile, ResourceLoader2.oy(31822));
-                this.desgid = this.fnAccessId(this.PrimaryCombo.Text);
-                this.postdesgId = this.fnAccessId(this.SecondaryCombo.Text);
-                if (this.propUsers.Tables[0].Rows.Count > 0)
+                finally
                 {
-                    File.AppendAllText(logFile, ResourceLoader2.oy(31885));
-                    odbcCommand.CommandText = string.Concat(new object[] {
-                        ResourceLoader2.oy(31180), fnSqlText(this.UserNameBox.Text.Trim()),
-                        ResourceLoader2.oy(31251), this.desgid,
-                        ResourceLoader2.oy(31280), fnSqlText(this.PasswordBox.Text.Trim()),
-                        ResourceLoader2.oy(31303), this.postdesgId,
-                        ResourceLoader2.oy(31330), fnSqlText(this.EmailBox.Text.Trim()),
-                        ResourceLoader2.oy(31353), fnSqlText(this.ConfirmBox.Text.Trim()),
-                        ResourceLoader2.oy(31376), fnSqlText(this.ThirdBox.Text.Trim()),
-                        ResourceLoader2.oy(31403), fnSqlText(this.AddressBox.Text.Trim()),
-                        ResourceLoader2.oy(31426), AppSettings.periodNumber });
-                    File.AppendAllText(logFile, ResourceLoader2.oy(31962));
-                    int rows = odbcCommand.ExecuteNonQuery();
-                    saved = true;
-                    File.AppendAllText(logFile, ResourceLoader2.oy(32047) + rows);
-                }
-                else
-                {
-                    File.AppendAllText(logFile, ResourceLoader2.oy(32124));
-                    odbcCommand.CommandText = string.Concat(new object[] {
-                        ResourceLoader2.oy(31461), AppSettings.periodNumber,
-                        ResourceLoader2.oy(31691), fnSqlText(this.UserNameBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), this.desgid,
-                        ResourceLoader2.oy(27142), fnSqlText(this.PasswordBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), this.postdesgId,
-                        ResourceLoader2.oy(27142), fnSqlText(this.EmailBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), fnSqlText(this.ConfirmBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), fnSqlText(this.ThirdBox.Text.Trim()),
-                        ResourceLoader2.oy(27142), fnSqlText(this.AddressBox.Text.Trim()),
-                        ResourceLoader2.oy(27202) });
-                    File.AppendAllText(logFile, ResourceLoader2.oy(31962));
-                    int rows = odbcCommand.ExecuteNonQuery();
-                    saved = true;
-                    File.AppendAllText(logFile, ResourceLoader2.oy(32201) + rows);
+                    odbcconnection.Close();
                 }
             }
             File.AppendAllText(logFile, ResourceLoader2.oy(32278) + saved.ToString());
             saved = true;
             if (saved)
             {
-                this.fnOpenPortal();
-                this.CaptchaGroupBox.Visible = true;
+                this.CaptchaGroupBox.Visible = this.fnOpenPortal();
             }
         }
 
@@ -647,6 +667,7 @@ namespace tdscpcutility
                     {
                         MessageBox.Show(ResourceLoader2.oy(32456));
                         this.Close();
+                        return;
                     }
                 }
                 else
@@ -677,6 +698,7 @@ namespace tdscpcutility
                     {
                         MessageBox.Show(ResourceLoader2.oy(32456));
                         this.Close();
+                        return;
                     }
                 }
                 else
@@ -737,14 +759,19 @@ namespace tdscpcutility
             pWebRequest.Accept = "image/gif, image/jpeg, image/pjpeg, image/pjpeg, application/x-shockwave-flash, application/vnd.ms-excel, application/vnd.ms-powerpoint, application/msword, application/QVOD, */*";
             pWebRequest.UserAgent = this.StrUserAgent;
             pWebRequest.ContentType = "application/x-www-form-urlencoded";
-            HttpWebResponse response = (HttpWebResponse)pWebRequest.GetResponse();
-            this.msg_sourceURL = response.ResponseUri.ToString();
-            if (this.msg_sourceURL == ResourceLoader2.oy(8099))
+            using (HttpWebResponse response = (HttpWebResponse)pWebRequest.GetResponse())
             {
-                MessageBox.Show("Your session have been timed out. Please login again.");
-                return "";
+                this.msg_sourceURL = response.ResponseUri.ToString();
+                if (this.msg_sourceURL == ResourceLoader2.oy(8099))
+                {
+                    MessageBox.Show("Your session have been timed out. Please login again.");
+                    return "";
+                }
+                using (StreamReader reader = new StreamReader(response.GetResponseStream()))
+                {
+                    this.responsehtml = reader.ReadToEnd();
+                }
             }
-            this.responsehtml = new StreamReader(response.GetResponseStream()).ReadToEnd();
             return this.responsehtml;
         }
 
@@ -861,6 +888,7 @@ namespace tdscpcutility
             catch (Exception exception)
             {
                 File.AppendAllText(logFile, ResourceLoader2.oy(34649) + exception.Message.ToString());
+                MessageBox.Show(exception.Message);
             }
         }
 
