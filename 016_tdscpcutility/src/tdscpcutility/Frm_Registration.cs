@@ -23,15 +23,18 @@ namespace tdscpcutility
         private void Frm_Registration_Load(object sender, EventArgs e)
         {
             //if production registry
-            RegistryKey key = Microsoft.Win32.Registry.LocalMachine;
-            key = key.OpenSubKey("SOFTWARE");
-            key = key.OpenSubKey("Wow6432Node");
-            key = key.OpenSubKey("PELTEBEX");    
+            string release;
+            using (RegistryKey software = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE"))
+            using (RegistryKey wow = software == null ? null : software.OpenSubKey("Wow6432Node"))
+            using (RegistryKey key = wow == null ? null : wow.OpenSubKey("PELTEBEX"))
+            {
+                object value = key == null ? null : key.GetValue("Release");
+                release = value == null ? "" : value.ToString();
+            }
             
             // Any Release value starting with PRODUCTION stops the form before a browser is
-            // opened. A missing key or value throws here instead of being treated as
-            // non-production.
-            if (key.GetValue("Release").ToString().Trim().StartsWith("PRODUCTION"))
+            // opened. A missing key or value is treated as non-production.
+            if (release.Trim().StartsWith("PRODUCTION"))
             {
                 DialogResult msg=MessageBox.Show("This feature is not for Production environment ");
                 return;
@@ -49,7 +52,7 @@ namespace tdscpcutility
 
             // This check repeats the one above without Trim, so a value with leading spaces passes
             // the first check and reaches this one.
-            if (key.GetValue("Release").ToString().StartsWith("PRODUCTION"))
+            if (release.StartsWith("PRODUCTION"))
             {
                 var handler = new CertificateWarningHandler(CertificateWarningHandler.ButtonsEnum.Yes);
                 ie.DialogWatcher.Add(handler);
