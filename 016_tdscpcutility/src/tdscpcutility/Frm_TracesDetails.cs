@@ -169,10 +169,16 @@ namespace tdscpcutility
                             {
                                 oleDbConnection.Open();
                             }
-                            oleDbCommand.ExecuteNonQuery();
-                            // Closing after each command matters because the connection object is
-                            // created per click and is not disposed anywhere else.
-                            oleDbConnection.Close();
+                            try
+                            {
+                                oleDbCommand.ExecuteNonQuery();
+                            }
+                            finally
+                            {
+                                // Closing after each command matters because the connection object is
+                                // created per click and is not disposed anywhere else.
+                                oleDbConnection.Close();
+                            }
                             System.Windows.Forms.MessageBox.Show(ResourceLoader2.oy(43211));
                         }
                         else
@@ -185,8 +191,14 @@ namespace tdscpcutility
                             {
                                 oleDbConnection.Open();
                             }
-                            oleDbCommand2.ExecuteNonQuery();
-                            oleDbConnection.Close();
+                            try
+                            {
+                                oleDbCommand2.ExecuteNonQuery();
+                            }
+                            finally
+                            {
+                                oleDbConnection.Close();
+                            }
                             System.Windows.Forms.MessageBox.Show(ResourceLoader2.oy(43211));
                         }
                     }
@@ -214,8 +226,14 @@ namespace tdscpcutility
                             {
                                 odbcConnection.Open();
                             }
-                            odbcCommand2.ExecuteNonQuery();
-                            odbcConnection.Close();
+                            try
+                            {
+                                odbcCommand2.ExecuteNonQuery();
+                            }
+                            finally
+                            {
+                                odbcConnection.Close();
+                            }
                             System.Windows.Forms.MessageBox.Show(ResourceLoader2.oy(43211));
                         }
                         else
@@ -229,8 +247,14 @@ namespace tdscpcutility
                             {
                                 odbcConnection.Open();
                             }
-                            odbcCommand3.ExecuteNonQuery();
-                            odbcConnection.Close();
+                            try
+                            {
+                                odbcCommand3.ExecuteNonQuery();
+                            }
+                            finally
+                            {
+                                odbcConnection.Close();
+                            }
                             System.Windows.Forms.MessageBox.Show(ResourceLoader2.oy(43211));
                         }
                     }
