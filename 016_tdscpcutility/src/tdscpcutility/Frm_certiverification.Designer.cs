@@ -122,10 +122,15 @@ public partial class Frm_certiverification : Form {
     this.request.UserAgent = this.userAgent;
     this.request.CookieContainer = this.cookies;
     this.response = (HttpWebResponse) this.request.GetResponse();
-    Stream responseStream = this.response.GetResponseStream();
-    if (responseStream == null)
-      return;
-    this.captchaPictureBox.Image = Image.FromStream(responseStream);
+    try {
+      Stream responseStream = this.response.GetResponseStream();
+      if (responseStream == null)
+        return;
+      using (Image image = Image.FromStream(responseStream))
+        this.captchaPictureBox.Image = new Bitmap(image);
+    } finally {
+      this.response.Close();
+    }
   }
 
   void VerifyCertificates() {
@@ -156,6 +161,9 @@ public partial class Frm_certiverification : Form {
     this.resultGrid.DataSource = null;
     if (this.yearComboBox.SelectedIndex <= ResourceLoader.lt(6708)) {
       MessageBox.Show(ResourceLoader2.oy(26126));
+      // Load presets the year from periodCode; a preset that the list does not hold is still sent.
+      if (this.yearComboBox.Text == "" || this.yearComboBox.Text != AppSettings.periodCode)
+        return;
     }
     if (!this.loggedIn) {
       Application.DoEvents();
@@ -191,6 +199,7 @@ public partial class Frm_certiverification : Form {
       this.yearComboBox.Enabled = ResourceLoader.lt(6764) != 0;
       this.loggedIn = (ResourceLoader.lt(6768) != 0);
       this.pageHtml = new StreamReader(this.response.GetResponseStream()).ReadToEnd();
+      this.response.Close();
     }
     string startYear = this.yearComboBox.Text.Split(ResourceLoader2.oy(19925).ToCharArray())[ResourceLoader.lt(6772)];
     this.pageUrl = ResourceLoader2.oy(26199);
@@ -203,11 +212,14 @@ public partial class Frm_certiverification : Form {
     this.request.CookieContainer = this.cookies;
     this.response = (HttpWebResponse) this.request.GetResponse();
     if (this.response.ResponseUri.ToString() == ResourceLoader2.oy(8099)) {
+      this.response.Close();
       MessageBox.Show(ResourceLoader2.oy(10593));
       this.Frm_certiverification_Load(new object(), null);
       return;
     }
-    this.pageHtml = new StreamReader(this.response.GetResponseStream()).ReadToEnd();
+    using (StreamReader reader = new StreamReader(this.response.GetResponseStream()))
+      this.pageHtml = reader.ReadToEnd();
+    this.response.Close();
     this.referer = this.pageUrl;
     this.postData = ResourceLoader2.oy(26318) + DateTime.Now.Ticks.ToString() + ResourceLoader2.oy(26353);
     string requestPageUrl = ResourceLoader2.oy(26416) + this.outputFolder + 
@@ -270,7 +282,6 @@ public partial class Frm_certiverification : Form {
         odbcCommand.CommandText = str;
         odbcCommand.ExecuteNonQuery();
         this.completed = (ResourceLoader.lt(7000) != 0);
-        return;
       }
       MessageBox.Show(ResourceLoader2.oy(25466));
       if ((int) odbcConnection.State != ResourceLoader.lt(7004))
@@ -317,7 +328,6 @@ public partial class Frm_certiverification : Form {
         oleDbCommand.CommandText = str;
         oleDbCommand.ExecuteNonQuery();
         this.completed = (ResourceLoader.lt(7192) != 0);
-        return;
       }
       MessageBox.Show(ResourceLoader2.oy(25466));
       if ((int) oleDbConnection.State != ResourceLoader.lt(7196))
