@@ -76,14 +76,17 @@ public partial class Frm_certiverification : Form {
     string str1 = string.Empty;
     this.responseUrl = "";
     try {
-      HttpWebResponse webResponse = this.GetWebResponse(Url, Referer, Method, Accept, ccCookie, ResourceLoader2.oy(25601), PostData, ResourceLoader.lt(6584) != 0);
+      HttpWebResponse webResponse = this.GetWebResponse(Url, Referer, Method, Accept, ccCookie, string.IsNullOrEmpty(ContentType) ? ResourceLoader2.oy(25601) : ContentType, PostData, ResourceLoader.lt(6584) != 0);
       try {
         // Reading the final URI has its own guard, so if it fails responseUrl stays empty and the
         // body is still returned.
         this.responseUrl = webResponse.ResponseUri.AbsoluteUri;
       }
       catch {}
-      string str2 = new StreamReader(webResponse.GetResponseStream()).ReadToEnd();
+      string str2;
+      using (webResponse)
+      using (StreamReader streamReader = new StreamReader(webResponse.GetResponseStream()))
+        str2 = streamReader.ReadToEnd();
       str1 = str2;
     }
     catch (Exception ex) {
@@ -208,6 +211,7 @@ public partial class Frm_certiverification : Form {
     this.request.CookieContainer = this.cookies;
     this.response = (HttpWebResponse) this.request.GetResponse();
     this.pageHtml = new StreamReader(this.response.GetResponseStream()).ReadToEnd();
+    this.response.Close();
     this.pageUrl = ResourceLoader2.oy(7876);
     this.request = (HttpWebRequest) WebRequest.Create(this.pageUrl);
     if (address.Trim().Length > ResourceLoader.lt(6680))
@@ -220,7 +224,9 @@ public partial class Frm_certiverification : Form {
     Stream responseStream = this.response.GetResponseStream();
     if (responseStream == null)
       return;
-    this.captchaPictureBox.Image = Image.FromStream(responseStream);
+    using (Image image = Image.FromStream(responseStream))
+      this.captchaPictureBox.Image = new Bitmap(image);
+    this.response.Close();
   }
 
   /// <summary>
