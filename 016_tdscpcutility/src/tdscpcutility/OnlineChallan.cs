@@ -47,9 +47,9 @@ namespace tdscpcutility
         
         public System.Drawing.Image LoadCaptcha(out string status)
         {
-            // Retries on any exception; the attempt count lives in a field and is never reset, so
-            // after about six failures over the object's lifetime every later call fails at once
-            // with null.
+            // Retries on any exception; the attempt count lives in a field and is reset at the
+            // start of each call, so each call gets about six attempts before it returns null.
+            iLoop = 0;
             do
             {
 
@@ -115,6 +115,7 @@ namespace tdscpcutility
                     // This first response is only fetched for its session cookies; its body is not
                     // read.
                     response = (HttpWebResponse)request.GetResponse();
+                    response.Close();
                     sURL = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/tapsn/NSDL_TAN_Correction_Intermediatory1.xhtml");
                     request = (HttpWebRequest)HttpWebRequest.Create(sURL);
                     if (proxyName.Trim().Length > 0)
@@ -127,7 +128,13 @@ namespace tdscpcutility
                     // The captcha bound to the session in the cookie container is decoded from
                     // this second response; the answer typed for it must be sent with the same
                     // container.
-                    captchaImage = Image.FromStream(response.GetResponseStream());
+                    MemoryStream imageStream = new MemoryStream();
+                    using (response)
+                    {
+                        CopyStream(response.GetResponseStream(), imageStream);
+                    }
+                    imageStream.Position = 0;
+                    captchaImage = Image.FromStream(imageStream);
                     status = "";
                     return captchaImage;
                 }
@@ -168,8 +175,8 @@ namespace tdscpcutility
                     }
                     try
                     {
-                        // ToInt16 fails above 32767, which leaves the port at 0.
-                        port = System.Convert.ToInt16(XMLDoc.SelectSingleNode("Proxy/Port").InnerXml);
+                        // A value that does not parse leaves the port at 0.
+                        port = System.Convert.ToInt32(XMLDoc.SelectSingleNode("Proxy/Port").InnerXml);
                     }
                     catch (Exception)
                     {
@@ -307,7 +314,11 @@ namespace tdscpcutility
 
                         response = (HttpWebResponse)request.GetResponse();
 
-                        htmlresult = new StreamReader(response.GetResponseStream()).ReadToEnd();
+                        using (response)
+                        using (StreamReader firstReader = new StreamReader(response.GetResponseStream()))
+                        {
+                            htmlresult = firstReader.ReadToEnd();
+                        }
 
                         ServicePointManager.ServerCertificateValidationCallback = null;
                     }
@@ -358,15 +369,18 @@ namespace tdscpcutility
                     string strFilePath="";
                     strFilePath = Path + ".txt";
 
-                // OpenWrite does not truncate, so if an older file is longer, its leftover bytes
-                // remain after the new content.
-                using (Stream fileStream = File.OpenWrite(strFilePath))
+                // File.Create truncates any older file, so no leftover bytes remain after the new
+                // content.
+                using (response)
+                using (responseStream)
+                using (Stream fileStream = File.Create(strFilePath))
                 {
                     CopyStream(responseStream, fileStream);
                 }
 
-                // Sets the flag field only on success; a failed check leaves it as it was, so an
-                // earlier success on this instance can still make this call return true.
+                // Sets the flag field only on success; it is cleared first, so a failed check
+                // leaves it false.
+                flag = false;
                 CheckValidCSIFile1(strFilePath, Path, sTAN);
                 
                     request.Abort();
