@@ -2,6 +2,7 @@ namespace tdscpcutility
 {
     using System;
     using System.ComponentModel;
+    using System.Globalization;
     using System.Windows.Forms;
     using App.Resources;
     using WebControl;
@@ -40,27 +41,28 @@ namespace tdscpcutility
             tan.Focus();
             if (AppSettings.selectedCategory == "A")
             {
-                // The strings are parsed by Convert.ToDateTime, which uses the current culture.
+                // The strings are parsed as day-month-year, whatever the current culture.
                 // For example, category "A" with periodCode "2023" gives 20 Aug 2023 to 10 Oct
-                // 2023, provided the culture reads day first.
-                dateTimePicker1.Value = Convert.ToDateTime("20-08-" + AppSettings.periodCode);
-                dateTimePicker2.Value = Convert.ToDateTime("10-10-" + AppSettings.periodCode);
+                // 2023.
+                dateTimePicker1.Value = DateTime.ParseExact("20-08-" + AppSettings.periodCode, "dd-MM-yyyy", CultureInfo.InvariantCulture);
+                dateTimePicker2.Value = DateTime.ParseExact("10-10-" + AppSettings.periodCode, "dd-MM-yyyy", CultureInfo.InvariantCulture);
             }
             else if (AppSettings.selectedCategory == "B")
             {
-                dateTimePicker1.Value = Convert.ToDateTime("20-11-" + AppSettings.periodCode);
-                dateTimePicker2.Value = Convert.ToDateTime("10-01-" + AppSettings.periodCode);
+                // This range crosses the year end: 20 Nov of periodCode to 10 Jan of the next year.
+                dateTimePicker1.Value = DateTime.ParseExact("20-11-" + AppSettings.periodCode, "dd-MM-yyyy", CultureInfo.InvariantCulture);
+                dateTimePicker2.Value = DateTime.ParseExact("10-01-" + AppSettings.periodCode, "dd-MM-yyyy", CultureInfo.InvariantCulture).AddYears(1);
             }
             else if (AppSettings.selectedCategory == "C")
             {
-                dateTimePicker1.Value = Convert.ToDateTime("20-02-" + AppSettings.periodCode);
-                dateTimePicker2.Value = Convert.ToDateTime("10-04-" + AppSettings.periodCode);
+                dateTimePicker1.Value = DateTime.ParseExact("20-02-" + AppSettings.periodCode, "dd-MM-yyyy", CultureInfo.InvariantCulture);
+                dateTimePicker2.Value = DateTime.ParseExact("10-04-" + AppSettings.periodCode, "dd-MM-yyyy", CultureInfo.InvariantCulture);
             }
             else if (AppSettings.selectedCategory == "D")
             {
                 // Only this branch appends a time part to the parsed string.
-                dateTimePicker1.Value = Convert.ToDateTime("20-05-" + AppSettings.periodCode + " 00:00:000");
-                dateTimePicker2.Value = Convert.ToDateTime("10-07-" + AppSettings.periodCode + " 00:00:000");
+                dateTimePicker1.Value = DateTime.ParseExact("20-05-" + AppSettings.periodCode + " 00:00:000", "dd-MM-yyyy HH:mm:fff", CultureInfo.InvariantCulture);
+                dateTimePicker2.Value = DateTime.ParseExact("10-07-" + AppSettings.periodCode + " 00:00:000", "dd-MM-yyyy HH:mm:fff", CultureInfo.InvariantCulture);
             }
             // The end date is capped at the current moment, so the range never ends in the future.
             if (DateTime.Now < dateTimePicker2.Value)
@@ -139,11 +141,11 @@ namespace tdscpcutility
                     }
                 }
             }
-            // The "/" in a custom format string becomes the culture's date separator. Both arrays
-            // hold day, month and year only when that separator is "/". For example, "20/08/2023"
+            // The dates are formatted with the invariant culture, so the separator is always "/".
+            // Both arrays hold day, month and year. For example, "20/08/2023"
             // splits to {"20","08","2023"}.
-            string[] strArray = dateTimePicker1.Value.ToString("dd/MM/yyyy").Split(new char[] { Convert.ToChar("/") });
-            string[] strArray2 = dateTimePicker2.Value.ToString("dd/MM/yyyy").Split(new char[] { Convert.ToChar("/") });
+            string[] strArray = dateTimePicker1.Value.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture).Split(new char[] { Convert.ToChar("/") });
+            string[] strArray2 = dateTimePicker2.Value.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture).Split(new char[] { Convert.ToChar("/") });
             webBrowser1.Document.GetElementById("deductorTan").SetAttribute("value", strArray[0]);
             webBrowser1.Document.GetElementById("ddlMonth").SetAttribute("value", strArray[1].ToUpper());
             webBrowser1.Document.GetElementById("ddlYear").SetAttribute("value", strArray[2]);
