@@ -361,6 +361,7 @@ namespace tdscpcutility
             this.cancelButton.TabIndex = 7;
             this.cancelButton.Text = "Cancel";
             this.cancelButton.UseVisualStyleBackColor = true;
+            this.cancelButton.Click += new System.EventHandler(this.btncan_Click);
             // 
             // loginButton
             // 
