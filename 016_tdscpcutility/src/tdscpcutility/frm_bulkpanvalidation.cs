@@ -58,6 +58,7 @@ namespace tdscpcutility
         string postDataNew1 = "";
         int maxsize;
         bool cntCValues;
+        bool blexportstatus;
         DataTable dt = new DataTable();
         
         public frm_bulkpanvalidation()
@@ -252,6 +253,7 @@ namespace tdscpcutility
 
                 System.Net.ServicePointManager.ServerCertificateValidationCallback = (sender, certificate, chain, sslPolicyErrors) => sslPolicyErrors == SslPolicyErrors.None;
                 cookies = new CookieContainer();
+                cntCValues = false;
 
                 url = AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-Filing/UserLogin/LoginHome.html");
                 request = (HttpWebRequest)WebRequest.Create(url);
@@ -414,15 +416,16 @@ namespace tdscpcutility
 
         public bool updatepaninfo(string panno, string name)
         {
+            OleDbConnection cnqryupdate = null;
             try
             {
-                OleDbConnection cnqryupdate = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + strCds);
+                cnqryupdate = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + strCds);
                 OleDbCommand cmdqryupdate = new OleDbCommand("insert into panvalidation ([pan], [panvalidstatuserrmsg]) values (@pan, @panvalidstatuserrmsg)");
                 cmdqryupdate.Parameters.AddWithValue("@pan", panno);
                 OleDbParameter quantityParameter3 = cmdqryupdate.Parameters.AddWithValue("@panvalidstatuserrmsg", name);
                 cmdqryupdate.Connection = cnqryupdate;
-                // A new connection is opened for each insert. It is closed only when a row was
-                // written.
+                // A new connection is opened for each insert and is disposed after it, whether or
+                // not a row was written.
                 if (cnqryupdate.State == System.Data.ConnectionState.Closed) { cnqryupdate.Open(); }
                 if (cmdqryupdate.ExecuteNonQuery() > 0)
                 {
@@ -435,14 +438,19 @@ namespace tdscpcutility
             {
                 DialogResult danresult = MessageBox.Show(ex.Message);
             }
+            finally
+            {
+                if (cnqryupdate != null) cnqryupdate.Dispose();
+            }
             return false;
 
         }
         public bool updatemultiuserpaninfo(string panno, string name)
         {
+            OdbcConnection cnqryupdate = null;
             try
             {
-                OdbcConnection cnqryupdate = new OdbcConnection(strLcse);
+                cnqryupdate = new OdbcConnection(strLcse);
                 OdbcCommand cmdqryupdate = new OdbcCommand("insert into [panvalidation] ([pan], [panvalidstatuserrmsg]) values (?, ?)");
 
                 OdbcParameter quantityParameter1 = cmdqryupdate.Parameters.Add("@pan", OdbcType.VarChar);
@@ -464,11 +472,16 @@ namespace tdscpcutility
             {
                 MessageBox.Show(ex.Message);
             }
+            finally
+            {
+                if (cnqryupdate != null) cnqryupdate.Dispose();
+            }
             return false;
         }
 
         private void updatepaninfo1(System.Windows.Forms.DataGridView dv112, string filename)
         {
+            blexportstatus = false;
             try
             {
                 object miss = System.Reflection.Missing.Value;
@@ -544,6 +557,7 @@ namespace tdscpcutility
                 // The .xlsx suffix is removed from the chosen name because the default workbook
                 // format supplies the extension.
                 excelWorkBook.SaveAs(Path.GetFullPath(filename.Remove(filename.IndexOf(".xlsx"))), Microsoft.Office.Interop.Excel.XlFileFormat.xlWorkbookDefault, miss, miss, miss, miss, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlExclusive, miss, miss, miss, miss, miss);
+                blexportstatus = true;
 
                 // The workbook is closed and Excel quit before the COM objects are released;
                 // otherwise a background Excel process can stay alive.
@@ -1063,8 +1077,8 @@ namespace tdscpcutility
             try
             {
                 btnsavetodb.Visible = false;
-                // The login post runs only once per form instance. Later clicks reuse the cookies
-                // in the shared container and skip straight to the PAN loop.
+                // The login post runs once for each session started by getproxy. The PAN loop then
+                // reuses the cookies in the shared container.
                 if (!cntCValues)
                 {
                     this.UseWaitCursor = true;
@@ -1095,7 +1109,7 @@ namespace tdscpcutility
                     request.UserAgent = strBrowser301;
                     request.ContentType = "application/x-www-form-urlencoded; charset=UTF-8";
 
-                    postDataNew1 = "userName=" + userid + "&a=" + siCaptcha1 + "&password=" + password + "&panNum=" + key + "&submittedCaptcha=" + txtcaptcha.Text;
+                    postDataNew1 = "userName=" + userid + "&a=" + siCaptcha1 + "&password=" + HttpUtility.UrlEncode(password) + "&panNum=" + key + "&submittedCaptcha=" + txtcaptcha.Text;
 
                     using (Stream stream3 = request.GetRequestStream())
                     {
@@ -1113,6 +1127,7 @@ namespace tdscpcutility
                     // captcha.
                     if (responseFromServerurl != AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-FilingGS/Services/TANPANStatusSearchHistoryAction.do?actionParam=tanPanStatusSearch"))
                     {
+                        response.Close();
                         DialogResult dg = MessageBox.Show("Captcha Image is Invalid !!! Kindly try again. Process is being stopped");
                         loadData();
                         getproxy();
@@ -1220,16 +1235,13 @@ namespace tdscpcutility
                         nameresult = doc.DocumentNode.SelectSingleNode(string.Format(@"//span[contains(@class, '{0}')]", "errMsg"));
                         if (nameresult != null)
                         {
-                            if (nameresult.InnerText != "Invalid Pan. Please Enter valid pan.")
+                            if (!blmultistatus)
                             {
-                                if (!blmultistatus)
-                                {
-                                    updatepaninfo(txtpanno, nameresult.InnerText);
-                                }
-                                else
-                                {
-                                    updatemultiuserpaninfo(txtpanno, nameresult.InnerText);
-                                }
+                                updatepaninfo(txtpanno, nameresult.InnerText);
+                            }
+                            else
+                            {
+                                updatemultiuserpaninfo(txtpanno, nameresult.InnerText);
                             }
                         }
                         else if (!blmultistatus)
@@ -1308,7 +1320,10 @@ namespace tdscpcutility
             if (sv.ShowDialog() == DialogResult.OK)
             {
                 updatepaninfo1(dgvpanvendor, sv.FileName);
-                DialogResult danresult2 = MessageBox.Show("File exported");
+                if (blexportstatus)
+                {
+                    DialogResult danresult2 = MessageBox.Show("File exported");
+                }
             }
         }
 
