@@ -40,7 +40,8 @@ namespace Installer_DotNet4_5
                     while (true)
                     {
                         utilcls.WriteLog(AppDomain.CurrentDomain.BaseDirectory + @"shortpath.txt", frameworkPath, count == 0 ? false : true);
-                        Process proc1 = new Process();
+                        using (Process proc1 = new Process())
+                        {
                         proc1.StartInfo.FileName = frameworkPath;
                         proc1.StartInfo.Arguments = "/passive /norestart";
                         proc1.StartInfo.UseShellExecute = true;
@@ -49,6 +50,7 @@ namespace Installer_DotNet4_5
                         proc1.Start();
                         proc1.WaitForExit();
                         Res = proc1.ExitCode;
+                        }
                         utilcls.WriteLog(AppDomain.CurrentDomain.BaseDirectory + @"\ExitCode.txt", Res.ToString(), count == 0 ? false : true);
                         if (Res == 5100 && count < 4)
                         {
