@@ -247,7 +247,13 @@ namespace Installer_DotNet4_5
                             break;
                         }
                     }
-                    catch { }
+                    catch
+                    {
+                        if (donC.State == WebtelDownload.Core.DownloaderState.Ended || donC.State == WebtelDownload.Core.DownloaderState.EndedWithError)
+                        {
+                            break;
+                        }
+                    }
                 }
 
                 if (utilcls.IsZipCorrepted(DestinationPath) && count < 3)
