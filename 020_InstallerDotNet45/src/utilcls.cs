@@ -36,7 +36,7 @@ namespace Installer_DotNet4_5
            bool Extracted = true;
            try
            {
-               ZipFile zip = new ZipFile(SourcePath);
+               using (ZipFile zip = new ZipFile(SourcePath))
                foreach (ZipEntry entry in zip.Entries)
                {
                    if (entry.IsDirectory)
@@ -92,7 +92,8 @@ namespace Installer_DotNet4_5
                proc.StartInfo.UseShellExecute = true;
                proc.StartInfo.Verb = "runas";
                proc.Start();
-               proc.WaitForExit(30 * 60 * 1000);
+               if (!proc.WaitForExit(30 * 60 * 1000) || proc.ExitCode != 0)
+                   return false;
                success = true;
                File.WriteAllText(flagFile, string.Empty);
 
@@ -254,6 +255,7 @@ namespace Installer_DotNet4_5
                 if (rkey != null)
                 {
                     found = true;
+                    rkey.Close();
                 }
             }
             catch (Exception ex) { utilcls.WriteLog(CommonLogFile, "IsGSTInstalled Exception = " + ex.Message, true); }
@@ -269,6 +271,7 @@ namespace Installer_DotNet4_5
                 if (rkey != null)
                 {
                     object val = rkey.GetValue("Framework");
+                    rkey.Close();
                     if (val != null && val.ToString() == "4.5")
                     {
                         found = true;
@@ -287,8 +290,12 @@ namespace Installer_DotNet4_5
                 RegistryKey rKey_FwInstalled = rKey_Soft.OpenSubKey("fwInstalled");
                 if (rKey_FwInstalled == null)
                 {
-                    Registry.CurrentUser.CreateSubKey("Software\\fwInstalled").SetValue("Framework", "4.5", RegistryValueKind.String);
+                    using (RegistryKey rKey_New = Registry.CurrentUser.CreateSubKey("Software\\fwInstalled"))
+                        rKey_New.SetValue("Framework", "4.5", RegistryValueKind.String);
                 }
+                else
+                    rKey_FwInstalled.Close();
+                rKey_Soft.Close();
             }
             catch (Exception ex) { utilcls.WriteLog(CommonLogFile, "SetInstallation_InRegistry Exception = " + ex.Message, true); }
         }
