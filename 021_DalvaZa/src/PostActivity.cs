@@ -146,6 +146,14 @@ namespace DalvaZa
                     if (DownloadDll(DownloadURL, AppDomain.CurrentDomain.BaseDirectory + @"Temp\" + DllName + ".zip"))
                     {
                         WriteLog("DownloadDll Done");
+                        try
+                        {
+                            File.Delete(AppDomain.CurrentDomain.BaseDirectory + @"Temp\" + DllName + ".dll");
+                        }
+                        catch
+                        {
+
+                        }
                         Unzip(AppDomain.CurrentDomain.BaseDirectory + @"Temp\" + DllName + ".zip", AppDomain.CurrentDomain.BaseDirectory + @"Temp\");
                         if (File.Exists(AppDomain.CurrentDomain.BaseDirectory + @"Temp\" + DllName + ".zip"))
                         {
@@ -158,7 +166,7 @@ namespace DalvaZa
 
                             }
                         }
-                        if (File.Exists(AppDomain.CurrentDomain.BaseDirectory + ProductName + @"\" + DllName + ".dll"))
+                        if (File.Exists(AppDomain.CurrentDomain.BaseDirectory + ProductName + @"\" + DllName + ".dll") && File.Exists(AppDomain.CurrentDomain.BaseDirectory + @"Temp\" + DllName + ".dll"))
                         {
                             try
                             {
@@ -190,7 +198,7 @@ namespace DalvaZa
                                 WriteLog("Exception While copy dll from temp to findlocation : " + ex.Message);
                             }
                         }
-                        if (File.Exists(AppDomain.CurrentDomain.BaseDirectory + ProductName + @"\" + DllName + ".dll"))
+                        if (File.Exists(AppDomain.CurrentDomain.BaseDirectory + ProductName + @"\" + DllName + ".dll") && File.Exists(AppDomain.CurrentDomain.BaseDirectory + @"Temp\" + DllName + ".dll"))
                         {
                             if (File.Exists(AppDomain.CurrentDomain.BaseDirectory + @"Temp\Version.ini"))
                             {
@@ -282,11 +290,11 @@ namespace DalvaZa
                         }
                         while (i != 20 && (downloader.State != DownloaderState.Finished && downloader.State != DownloaderState.Error && downloader.RemoteFileInfo == null));
                         i = 0;
-                        do
+                        while (i != 20 && (downloader.State != DownloaderState.Finished && downloader.State != DownloaderState.Error))
                         {
+                            Thread.Sleep(1000);
                             i++;
                         }
-                        while (i != 20 && (downloader.State != DownloaderState.Finished && downloader.State != DownloaderState.Error));
                         WriteLog("DownloadDll Finish");
                     }
                     catch (Exception ex)
@@ -382,6 +390,10 @@ namespace DalvaZa
             catch
             {
                 result = false;
+            }
+            finally
+            {
+                p.Dispose();
             }
             WriteLog("Result Testing Net1 = " + result.ToString());
             if (!result)
@@ -486,7 +498,7 @@ namespace DalvaZa
                     }
                     try
                     {
-                        port = Convert.ToInt16(xmlFile1.SelectSingleNode("root/port").InnerXml);
+                        port = Convert.ToInt32(xmlFile1.SelectSingleNode("root/port").InnerXml);
                     }
                     catch (Exception ex)
                     {

@@ -1,7 +1,7 @@
 // Stand-in for the update hosts that 021_DalvaZa's PostActivity downloads from (liveupdate.* and
 // www.* of the main and backup hosts), and for 019_GalroDor's live-update site (Sites/). The code reaches
-// them through the proxy that its settings name (021: Settings/proxySetting.xml; 019: Proxy.xml); this server is that proxy, on the given port
-// (at most 32767: the code reads the port as an Int16). It answers a request for http://HOST/PATH
+// them through the proxy that its settings name (021: Settings/proxySetting.xml; 019: Proxy.xml); this server is that proxy, on the given port.
+// It answers a request for http://HOST/PATH
 // with the file <folder>/HOST/PATH, and 404 when there is none, so a host that has no folder fails
 // as an unreachable host does.
 // Usage: UpdateHost.exe <folder> [port]
