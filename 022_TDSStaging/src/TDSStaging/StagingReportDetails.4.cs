@@ -253,7 +253,7 @@ namespace TDSStaging
 
             // The range shown is one-based. For example, StartRecord 0 with 250 rows reads "1 to
             // 250", and the total comes from lblCountText.
-            lblPagging.Text = "Showing record " + (StartRecord + 1) + " to " + (StartRecord + dataSet.Tables[0].Rows.Count) + " out of " + (lblCountText.Text);
+            lblPagging.Text = "Showing record " + (StartRecord + 1) + " to " + (StartRecord + (dataSet != null && dataSet.Tables.Count > 0 && dataSet.Tables[0] != null ? dataSet.Tables[0].Rows.Count : 0)) + " out of " + (lblCountText.Text);
             Application.DoEvents();
         }
         #endregion
