@@ -103,8 +103,8 @@ namespace TDSStaging
 
             }
 
-            // Everything up to the binding is skipped when there are no rows, so the sheet keeps
-            // whatever the previous load put on it.
+            // Everything up to the binding is skipped when there are no rows, and the sheet is
+            // then cleared instead.
             if (this.dataSet != null && this.dataSet.Tables.Count > 0 && this.dataSet.Tables[0] != null && this.dataSet.Tables[0].Rows.Count > 0)
             {
 
@@ -173,8 +173,13 @@ namespace TDSStaging
                 // Freezes the header row (index 0) so it stays visible while scrolling.
                 Dest_worksheet.FreezeRows(0);
             }
+            else
+            {
+                spreadsheetControl1.Document.Worksheets[0].Cells.Clear();
+            }
 
-            // Items are added on every call without clearing, so repeated loads grow the list.
+            // Clearing first keeps the search fields from being listed twice on a reload.
+            cmbSearchBy.Items.Clear();
             cmbSearchBy.Items.Add("DocumentNo");
             cmbSearchBy.Items.Add("DeducteeCode");
             cmbSearchBy.Items.Add("DeducteeName");
@@ -183,7 +188,7 @@ namespace TDSStaging
             // Shows a 1-based range for this page, for example StartRecord 10000 with 10000 rows
             // gives "10001 to 20000". The total comes from lblCountText as already set by the
             // caller.
-            this.lblPagging.Text = "Showing record " + (StartRecord + 1) + " to " + (this.StartRecord + this.dataSet.Tables[0].Rows.Count) + " out of " + this.lblCountText.Text;
+            this.lblPagging.Text = "Showing record " + (StartRecord + 1) + " to " + (this.StartRecord + (this.dataSet != null && this.dataSet.Tables.Count > 0 ? this.dataSet.Tables[0].Rows.Count : 0)) + " out of " + this.lblCountText.Text;
             Application.DoEvents();
         }
 
@@ -350,7 +355,7 @@ namespace TDSStaging
             cmbSearchBy.Items.Add("PAN");
             cmbSearchBy.Items.Add("TAN");
             // The range shown is StartRecord + 1 through StartRecord plus the rows on this page.
-            this.lblPagging.Text = "Showing record " + (StartRecord + 1) + " to " + (this.StartRecord + this.dataSet.Tables[0].Rows.Count) + " out of " + this.lblCountText.Text;
+            this.lblPagging.Text = "Showing record " + (StartRecord + 1) + " to " + (this.StartRecord + (this.dataSet != null && this.dataSet.Tables.Count > 0 ? this.dataSet.Tables[0].Rows.Count : 0)) + " out of " + this.lblCountText.Text;
             Application.DoEvents();
         }
     }
