@@ -63,11 +63,6 @@ namespace TDSStaging
                     dataSet.Tables.Add(dtnew.Copy());
                 }
 
-                // This reads header text from row 0 of the sheet, yet it runs before the headers
-                // are cleared and rewritten below. Right alignment is therefore matched against
-                // whatever headers the sheet held at this point.
-                SetGridAlignment();
-
                 var Worksheet = this.spreadsheetControl1.Document.Worksheets[0];
                 Worksheet.Cells.Clear();
 
@@ -87,6 +82,10 @@ namespace TDSStaging
                         Worksheet.Columns[i].Width = 400;
                     }
                 }
+
+                // This reads header text from row 0 of the sheet, after the headers above are
+                // written, so right alignment is matched against the current headers.
+                SetGridAlignment();
 
                 // The binding starts at row 1, column 0, under the header row written above. The
                 // header cells therefore have to line up one-to-one with the table's column order.
@@ -305,7 +304,7 @@ namespace TDSStaging
                     // Single quotes are doubled so the search text stays inside the LIKE literal.
                     // The column name comes from cmbSearchBy unquoted, so it must be a real column
                     // name in the table.
-                    foundRows = dataSet.Tables[0].Select(string.Format("{0} like '%" + this.txtSearchValue.Text.Replace("'", "''") + "%'", this.cmbSearchBy.Text));
+                    foundRows = dataSet.Tables[0].Select(string.Format("{0} like '%{1}%'", this.cmbSearchBy.Text, EscapeLikeValue(this.txtSearchValue.Text)));
                     if (foundRows != null && foundRows.Length > 0)
                         dt = foundRows.CopyToDataTable();
 
@@ -315,11 +314,10 @@ namespace TDSStaging
                     {
                         this.spreadsheetControl1.Document.Worksheets[0].DataBindings.Clear();
                         DevExpress.Spreadsheet.Range used1 = this.spreadsheetControl1.Document.Worksheets[0].GetUsedRange();
-                        // The range string is built by string concatenation, so BottomRowIndex and
-                        // 1 are appended as text rather than added: a bottom row index of 57 gives
-                        // "A2:AZ571", not "A2:AZ58". Only columns A to AZ are cleared, so a table
+                        // The range ends at the row number BottomRowIndex + 1: a bottom row index of
+                        // 57 gives "A2:AZ58". Only columns A to AZ are cleared, so a table
                         // wider than 52 columns keeps stale cells.
-                        this.spreadsheetControl1.Document.Worksheets[0].Clear(this.spreadsheetControl1.Document.Worksheets[0]["A2:AZ" + used1.CurrentRegion.BottomRowIndex + 1]);
+                        this.spreadsheetControl1.Document.Worksheets[0].Clear(this.spreadsheetControl1.Document.Worksheets[0]["A2:AZ" + (used1.CurrentRegion.BottomRowIndex + 1)]);
                         this.spreadsheetControl1.Document.Worksheets[0].DataBindings.BindToDataSource(dt, 1, 0);
                         // FilterIDs holds the Ids of the rows currently shown. It is cleared when
                         // the search box is emptied.
@@ -334,10 +332,10 @@ namespace TDSStaging
                     FilterIDs.Clear();
                     this.spreadsheetControl1.Document.Worksheets[0].DataBindings.Clear();
                     DevExpress.Spreadsheet.Range used1 = this.spreadsheetControl1.Document.Worksheets[0].GetUsedRange();
-                    // The range string is built the same way as in the filtered branch: the digit
-                    // 1 is appended to the bottom row index, not added to it. Row 1 is left out so
+                    // The range string is built the same way as in the filtered branch: 1 is
+                    // added to the bottom row index. Row 1 is left out so
                     // the header row written by the loader survives the rebind.
-                    this.spreadsheetControl1.Document.Worksheets[0].Clear(this.spreadsheetControl1.Document.Worksheets[0]["A2:AZ" + used1.CurrentRegion.BottomRowIndex + 1]);
+                    this.spreadsheetControl1.Document.Worksheets[0].Clear(this.spreadsheetControl1.Document.Worksheets[0]["A2:AZ" + (used1.CurrentRegion.BottomRowIndex + 1)]);
                     this.spreadsheetControl1.Document.Worksheets[0].DataBindings.BindToDataSource(dataSet.Tables[0], 1, 0);
                 }
 
@@ -347,6 +345,11 @@ namespace TDSStaging
                 MessageBox.Show(ex.Message);
                 return;
             }
+        }
+
+        private static string EscapeLikeValue(string value)
+        {
+            return string.Concat(value.Select(c => c == '\'' ? "''" : (c == '*' || c == '%' || c == '[' || c == ']') ? "[" + c + "]" : c.ToString()));
         }
 
         private void cmbSearchBy_SelectedIndexChanged(object sender, EventArgs e)
