@@ -7,27 +7,28 @@ namespace WindowsApplication1
 {
     public class EncriptDecript
     {
-        private static byte[] webendscbytes;
-
         public static string Decrypt(string cryptedString, string key)
         {           
-            webendscbytes = Encoding.ASCII.GetBytes(key);
+            byte[] webendscbytes = Encoding.ASCII.GetBytes(key);
 
             if (string.IsNullOrEmpty(cryptedString))
             {
                 return " ";
             }
 
-            DESCryptoServiceProvider key1 = new DESCryptoServiceProvider();
-            MemoryStream stream1 = new MemoryStream(Convert.FromBase64String(cryptedString));
-            CryptoStream stream2 = new CryptoStream(stream1, key1.CreateDecryptor(webendscbytes, webendscbytes), CryptoStreamMode.Read);
-            StreamReader reader1 = new StreamReader(stream2);
-            return reader1.ReadToEnd();
+            using (DESCryptoServiceProvider key1 = new DESCryptoServiceProvider())
+            using (ICryptoTransform transform1 = key1.CreateDecryptor(webendscbytes, webendscbytes))
+            using (MemoryStream stream1 = new MemoryStream(Convert.FromBase64String(cryptedString)))
+            using (CryptoStream stream2 = new CryptoStream(stream1, transform1, CryptoStreamMode.Read))
+            using (StreamReader reader1 = new StreamReader(stream2))
+            {
+                return reader1.ReadToEnd();
+            }
         }
 
         public static string Encrypt(string originalString, string key)
         {
-            webendscbytes = Encoding.ASCII.GetBytes(key);
+            byte[] webendscbytes = Encoding.ASCII.GetBytes(key);
 
             if (string.IsNullOrEmpty(originalString))
             {
