@@ -154,7 +154,7 @@ namespace WindowsApplication1
                         {
                             System.IO.File.Copy(Application.StartupPath + "\\defaults.cfg",
                                 Path.GetDirectoryName(cls_static.filePath) + "\\DS" +
-                                _MainDs.Tables[1].Rows[0]["NameOFDeductor"].ToString().Replace(" ", "").Substring(0, 6)
+                                Microsoft.VisualBasic.Strings.Left(_MainDs.Tables[1].Rows[0]["NameOFDeductor"].ToString().Replace(" ", ""), 6)
                                 + _MainDs.Tables[1].Rows[0]["FileType"].ToString() +
                                 _MainDs.Tables[1].Rows[0]["Period"].ToString() + "-" +
                                 _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString() +
@@ -162,15 +162,20 @@ namespace WindowsApplication1
                             // The path is recorded only after the copy succeeds, so it always
                             // names a file this run created.
                             defconfigPath = Path.GetDirectoryName(cls_static.filePath) + "\\DS" +
-                                _MainDs.Tables[1].Rows[0]["NameOFDeductor"].ToString().Replace(" ", "").Substring(0, 6)
+                                Microsoft.VisualBasic.Strings.Left(_MainDs.Tables[1].Rows[0]["NameOFDeductor"].ToString().Replace(" ", ""), 6)
                                 + _MainDs.Tables[1].Rows[0]["FileType"].ToString() +
                                 _MainDs.Tables[1].Rows[0]["Period"].ToString() + "-" +
                                 _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString() +
                                 (ij > 0 ? "(" + ij.ToString() + ")" : "") + ".xls";
                         }
-                        catch
+                        catch (IOException excp) when (excp.GetType() == typeof(IOException))
                         {
+                            // The name is taken: try the next "(n)". Any other error is shown once.
                             continue;
+                        }
+                        catch (Exception excp)
+                        {
+                            MessageBox.Show(excp.Message, "WEB-TDS ADP");
                         }
 
                         break;
@@ -583,6 +588,11 @@ namespace WindowsApplication1
                                                             dr2["IsValidPAN"] = true;
                                                             dtPan.Rows.Add(dr2);
                                                             dtPan.AcceptChanges();
+                                                        }
+                                                        else if (excp.Message == "The operation has timed out" || excp.Message == "Unable to connect to the remote server")
+                                                        {
+                                                            SrvUnav.Add(dr["PANNo"].ToString());
+                                                            srvFail = true;
                                                         }
 
                                                     }
@@ -1021,7 +1031,8 @@ namespace WindowsApplication1
                 string DepositAmt = Microsoft.VisualBasic.Strings.Format(DepositAmountAsPerChallan, ".00");
                 string stringToBeHashed = key1 + BankBranchCode + DateOfChallanNo + BankChallanNo + TAN + DepositAmt + key2;
 
-                StreamReader rf = new StreamReader(CsiFilePath);
+                using (StreamReader rf = new StreamReader(CsiFilePath))
+                {
                 // The first line of the CSI file is a header. It is read and discarded so that it
                 // is never compared with a hash.
                 string headLine = rf.ReadLine();
@@ -1042,6 +1053,7 @@ namespace WindowsApplication1
                 }
                 rf.Close();
                 return false;
+                }
             }
             catch (Exception e)
             {
@@ -1443,6 +1455,7 @@ namespace WindowsApplication1
 
                         int cpy = _MainDs.Tables[3].DefaultView.ToTable(true, "PANNo").Rows.Count;
                         progressBar1.Maximum = cpy;
+                        progressBar1.Value = 0;
                         foreach (DataRow dr in _MainDs.Tables[3].DefaultView.ToTable(true, "PANNo").Rows)
                         {
 
