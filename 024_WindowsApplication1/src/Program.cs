@@ -68,13 +68,14 @@ namespace WindowsApplication1
 
                     }
                 }
-                File.Copy(Application.StartupPath + "\\ADPLiveupdate1.exe", Application.StartupPath + "\\ADPLiveupdate.exe", true);
                 try
                 {
+                    File.Copy(Application.StartupPath + "\\ADPLiveupdate1.exe", Application.StartupPath + "\\ADPLiveupdate.exe", true);
                     File.Delete(Application.StartupPath + "\\ADPLiveupdate1.exe");
                 }
-                catch
+                catch (Exception ex)
                 {
+                    cls_static.WriteLog("ADPLiveupdate copy Error:" + ex.Message);
 
 
                 }
