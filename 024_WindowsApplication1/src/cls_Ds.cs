@@ -421,7 +421,7 @@ namespace WindowsApplication1
                 // the tax is recomputed.
                 if (IsPanNotAvailable(row["PANNo"].ToString()))
                 {
-                    ApplyNoPanRate(row, fileType, fields[32]);
+                    ApplyNoPanRate(row, fileType, rateSection);
                 }
                 row["CorrectAmtOfTax"] = CalculateCorrectTax(row);
             }
@@ -436,7 +436,7 @@ namespace WindowsApplication1
             if (row["DteOfDeduction"].ToString().Length > 0)
                 deductionDate = ParseDate(row["DteOfDeduction"].ToString());
             // For reason "Y" the delay is measured from the deduction date, not the payment date.
-            if (fields[29] == "Y")
+            if (reasonCode == "Y")
                 paidDate = deductionDate;
 
             // Due date is the 7th of the month after deduction. For example, a deduction on 10 Jan
@@ -502,11 +502,11 @@ namespace WindowsApplication1
             StoreDelays(row, depositDelay, deductionDelay, deductionDate);
             Application.DoEvents();
 
-            // Reason is always read from fields[29], whatever the layout.
-            row["Reason"] = fields[29];
+            // Reason is read from the position that matches the layout.
+            row["Reason"] = reasonCode;
             if (fileType == "27Q" || fileType == "144")
             {
-                bool panNotAvailable = IsPanNotAvailable(fields[9]);
+                bool panNotAvailable = IsPanNotAvailable(row["PANNo"].ToString());
                 // A blank remittance code is stored as written only for placeholder PANs. Any
                 // other blank code becomes 0.
                 if (fields[35].Trim().Length == 0)
