@@ -105,8 +105,8 @@ namespace tdscpcutility
 
         /// <summary>
         /// Each field falls back on its own. A missing node throws on InnerXml and gets its
-        /// default. A port that is not numeric or is above 32767 becomes 80. If the file cannot be
-        /// loaded, the outer catch leaves the ref values as they came in.
+        /// default. A port that is not numeric becomes 80. If the file cannot be loaded, the outer
+        /// catch leaves the ref values as they came in.
         /// </summary>
         public static void getproxySetting(string path, ref string name, ref int port, ref string uname, ref string pwd)
         {
@@ -128,7 +128,7 @@ namespace tdscpcutility
                     }
                     try
                     {
-                        port = Convert.ToInt16(doc.SelectSingleNode("//Data/Proxy_Port").InnerXml);
+                        port = Convert.ToInt32(doc.SelectSingleNode("//Data/Proxy_Port").InnerXml);
                     }
                     catch (Exception)
                     {
