@@ -63,8 +63,8 @@ namespace tdscpcutility
                 }
                 else if (AppSettings.selectedCategory == "Monthly")
                 {
-                    dtpToMonYr.Value = Convert.ToDateTime("01-03-" + AppSettings.periodCode).AddDays(-1);
-                    dtpFromMonYr.Value = Convert.ToDateTime("31-03-" + AppSettings.periodCode);
+                    dtpToMonYr.Value = DateTime.ParseExact("01-03-" + AppSettings.periodCode, "dd-MM-yyyy", System.Globalization.CultureInfo.InvariantCulture).AddDays(-1);
+                    dtpFromMonYr.Value = DateTime.ParseExact("31-03-" + AppSettings.periodCode, "dd-MM-yyyy", System.Globalization.CultureInfo.InvariantCulture);
                 }
 
                 // The later bound is capped at today, so a period that ends in the future ends
