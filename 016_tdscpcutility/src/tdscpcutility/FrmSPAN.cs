@@ -212,8 +212,9 @@ namespace tdscpcutility
 
 
             if (s != null)
-                picCaptcha.Image = Image.FromStream(s);
-
+                using (Image image = Image.FromStream(s))
+                    picCaptcha.Image = new Bitmap(image);
+            http_QqWebResp.Close();
         }
 
         /// <summary>

@@ -735,7 +735,9 @@ namespace tdscpcutility {
       this._httpWResp = (HttpWebResponse)this._httpWReq.GetResponse();
       Stream responseStream = this._httpWResp.GetResponseStream();
       if (responseStream != null)
-      pictureBox2.Image = Image.FromStream(responseStream);
+      using (Image image = Image.FromStream(responseStream))
+      pictureBox2.Image = new Bitmap(image);
+      this._httpWResp.Close();
     }
 
     private void groupBox1_Enter(object sender, EventArgs e) {
