@@ -262,7 +262,7 @@ namespace tdscpcutility {
             this._httpWReq.Accept = "text/html, application/xhtml+xml, */*";
             this._httpWReq.UserAgent = this._useragent;
             this._httpWReq.ContentType = "application/x-www-form-urlencoded";
-            this._XMLpans = "AJAXREQUEST=_viewRoot&loginFrm=loginFrm&loginFrm%3AglobalUserId=" + this._tannumber + "&loginFrm%3AuserId=" + value + "&loginFrm%3Apassword=" + this._tanname + "&loginFrm%3Apan=" + this._tanpassword + "&loginFrm%3Acaptcha=" + this.txt_tanno.Text;
+            this._XMLpans = "AJAXREQUEST=_viewRoot&loginFrm=loginFrm&loginFrm%3AglobalUserId=" + this._tannumber + "&loginFrm%3AuserId=" + value + "&loginFrm%3Apassword=" + System.Web.HttpUtility.UrlEncode(this._tanname) + "&loginFrm%3Apan=" + this._tanpassword + "&loginFrm%3Acaptcha=" + this.txt_tanno.Text;
             using (Stream requestStream = this._httpWReq.GetRequestStream()) {
               this._data = Encoding.ASCII.GetBytes(this._XMLpans);
               requestStream.Write(this._data, 0, this._data.Length);

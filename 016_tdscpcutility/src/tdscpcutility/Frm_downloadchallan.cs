@@ -212,8 +212,8 @@ namespace tdscpcutility
                 request.KeepAlive = true; ;
 
 
-                // The password goes into the form body as it is, in ASCII.
-                params1 = "class=hlLink&filler4=" + finalpassword + "&cbqrystate=MH&cbBranchCd=PNEPS2070E&filler5=";
+                // The password goes into the form body form-encoded, in ASCII.
+                params1 = "class=hlLink&filler4=" + System.Web.HttpUtility.UrlEncode(finalpassword) + "&cbqrystate=MH&cbBranchCd=PNEPS2070E&filler5=";
 
                 using (Stream stream = request.GetRequestStream())
                 {
