@@ -25,6 +25,7 @@ namespace Installer_DotNet4_5
                 {
                     WebZipFile zfile = new WebZipFile(PhysicalPath);
                     CooruptedFile = !zfile.TestArchive(true);
+                    zfile.Close();
 
                 }
                 catch { }
