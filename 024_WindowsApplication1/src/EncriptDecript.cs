@@ -35,15 +35,18 @@ namespace WindowsApplication1
                return " ";
             }
 
-            DESCryptoServiceProvider key1 = new DESCryptoServiceProvider();
-            MemoryStream stream1 = new MemoryStream();
-            CryptoStream stream2 = new CryptoStream(stream1, key1.CreateEncryptor(webendscbytes, webendscbytes), CryptoStreamMode.Write);
-            StreamWriter writer1 = new StreamWriter(stream2);
-            writer1.Write(originalString);
-            writer1.Flush();
-            stream2.FlushFinalBlock();
-            writer1.Flush();
-            return Convert.ToBase64String(stream1.GetBuffer(), 0, (int)stream1.Length);
+            using (DESCryptoServiceProvider key1 = new DESCryptoServiceProvider())
+            using (ICryptoTransform transform1 = key1.CreateEncryptor(webendscbytes, webendscbytes))
+            using (MemoryStream stream1 = new MemoryStream())
+            using (CryptoStream stream2 = new CryptoStream(stream1, transform1, CryptoStreamMode.Write))
+            using (StreamWriter writer1 = new StreamWriter(stream2))
+            {
+                writer1.Write(originalString);
+                writer1.Flush();
+                stream2.FlushFinalBlock();
+                writer1.Flush();
+                return Convert.ToBase64String(stream1.GetBuffer(), 0, (int)stream1.Length);
+            }
         }
     }
 }
