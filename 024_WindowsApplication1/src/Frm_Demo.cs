@@ -673,7 +673,11 @@ namespace WindowsApplication1
                                             {
                                                 if (excp.Message == "No e-Return has been filed for this PAN and Assessment Year.")
                                                     flagPan = true;
-
+                                                else if (excp.Message == "The operation has timed out" || excp.Message == "Unable to connect to the remote server")
+                                                {
+                                                    SrvUnav.Add(dr["PANNo"].ToString());
+                                                    srvFail = true;
+                                                }
                                             }
                                         }
                                         else
@@ -1283,12 +1287,16 @@ namespace WindowsApplication1
                     {
                         try
                         {
-                            System.IO.File.Copy(Application.StartupPath + "\\defaults.cfg", Path.GetDirectoryName(dlg.FileName) + "\\DS" + _MainDs.Tables[1].Rows[0]["NameOFDeductor"].ToString().Replace(" ", "").Substring(0, 6) + _MainDs.Tables[1].Rows[0]["FileType"].ToString() + _MainDs.Tables[1].Rows[0]["Period"].ToString() + "-" + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString() + (ij > 0 ? "(" + ij.ToString() + ")" : "") + ".xls");
-                            defconfigPath = Path.GetDirectoryName(dlg.FileName) + "\\DS" + _MainDs.Tables[1].Rows[0]["NameOFDeductor"].ToString().Replace(" ", "").Substring(0, 6) + _MainDs.Tables[1].Rows[0]["FileType"].ToString() + _MainDs.Tables[1].Rows[0]["Period"].ToString() + "-" + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString() + (ij > 0 ? "(" + ij.ToString() + ")" : "") + ".xls";
+                            System.IO.File.Copy(Application.StartupPath + "\\defaults.cfg", Path.GetDirectoryName(dlg.FileName) + "\\DS" + Microsoft.VisualBasic.Strings.Left(_MainDs.Tables[1].Rows[0]["NameOFDeductor"].ToString().Replace(" ", ""), 6) + _MainDs.Tables[1].Rows[0]["FileType"].ToString() + _MainDs.Tables[1].Rows[0]["Period"].ToString() + "-" + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString() + (ij > 0 ? "(" + ij.ToString() + ")" : "") + ".xls");
+                            defconfigPath = Path.GetDirectoryName(dlg.FileName) + "\\DS" + Microsoft.VisualBasic.Strings.Left(_MainDs.Tables[1].Rows[0]["NameOFDeductor"].ToString().Replace(" ", ""), 6) + _MainDs.Tables[1].Rows[0]["FileType"].ToString() + _MainDs.Tables[1].Rows[0]["Period"].ToString() + "-" + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString() + (ij > 0 ? "(" + ij.ToString() + ")" : "") + ".xls";
                         }
-                        catch
+                        catch (IOException excp) when (excp.GetType() == typeof(IOException))
                         {
                             continue;
+                        }
+                        catch (Exception excp)
+                        {
+                            MessageBox.Show(excp.Message, "WEB-TDS ADP");
                         }
                         break;
                     }
