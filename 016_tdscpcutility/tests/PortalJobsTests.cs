@@ -114,6 +114,8 @@ namespace tdscpcutility.Tests
         public void Csi_download_saves_the_challans_of_the_period_and_caches_them()
         {
             string output = Path.Combine(work, "CSI");
+            // An earlier download with more challans lies at the same path; the new file replaces it whole.
+            File.WriteAllLines(output + ".txt", Enumerable.Repeat("TAN/PAN: " + Tan + "^^10001^older challan", 40));
             CSIFromToDate form = OpenCsiForm(output);
             Field<WebControl.WebTextBox>(form, "txtCaptcha").Text = portal.LastCaptcha;
             List<string> boxes = Answering(() => Field<Button>(form, "OK").PerformClick());
