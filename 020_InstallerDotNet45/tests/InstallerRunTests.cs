@@ -90,6 +90,28 @@ namespace InstallerTests
         }
 
         [Fact]
+        public void DownloadUnder1KBEndsTheRun()
+        {
+            File.WriteAllBytes(Path.Combine(host.Folder, "dotNetFrameWork.zip"), new byte[500]);
+            Process p = Run("");
+            Assert.True(p.WaitForExit(60000));
+            Assert.False(File.Exists(Path.Combine(dir, "ExitCode.txt")));
+        }
+
+        [Fact]
+        public void FailedNetfxIsRunAgainAtTheNextStart()
+        {
+            File.Delete(Path.Combine(dir, "DNFenabled.dll"));
+            string bat = Path.Combine(dir, "netfx.bat");
+            File.WriteAllText(bat, "#!/bin/sh\necho ran >> netfx.log\nexit 1\n");
+            Process.Start("chmod", "+x " + bat).WaitForExit();
+            Assert.True(Run("FrameworkEnableOnly").WaitForExit(30000));
+            Assert.True(Run("FrameworkEnableOnly").WaitForExit(30000));
+            Assert.False(File.Exists(Path.Combine(dir, "DNFenabled.dll")));
+            Assert.Equal("ran\nran\n", File.ReadAllText(Path.Combine(dir, "netfx.log")));
+        }
+
+        [Fact]
         public void EnableOnlyRunsNetfxOnce()
         {
             File.Delete(Path.Combine(dir, "DNFenabled.dll"));
