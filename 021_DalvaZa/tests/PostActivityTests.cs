@@ -43,13 +43,13 @@ namespace DalvaZaTests
         private readonly string folder = Path.Combine(Path.GetTempPath(), "updatehost-" + Guid.NewGuid().ToString("N"));
         private readonly UpdateHost.Host host;
 
-        /// <summary>Starts the update host stand-in (stubs/UpdateHost) on a port the code can read as an
-        /// Int16 and points the proxy setting beside the program at it.</summary>
+        /// <summary>Starts the update host stand-in (stubs/UpdateHost) on a port above 32767 and points
+        /// the proxy setting beside the program at it.</summary>
         public PostActivityTests()
         {
             if (Directory.Exists(baseDir + Product)) Directory.Delete(baseDir + Product, true);
             Put("www.updates-main.example/LiveUpdate/CheckNet.xml", Encoding.ASCII.GetBytes("<ok/>"));
-            int port = new Random().Next(20000, 32000);
+            int port = new Random().Next(40000, 60000);
             for (host = new UpdateHost.Host(folder); ; port++, host = new UpdateHost.Host(folder))
                 try { host.Start(port); break; } catch (System.Net.HttpListenerException) { }
             Directory.CreateDirectory(Path.Combine(baseDir, "Settings"));
@@ -113,6 +113,19 @@ namespace DalvaZaTests
             lock (host.Requests) host.Requests.Clear();
             Assert.Equal("Hello B", Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "B" }));
             Assert.DoesNotContain("liveupdate.updates-main.example/liveupdate/BrasatiaPost/" + Product + "/" + Dll + ".zip", host.Requests);
+        }
+
+        [Fact]
+        public void IncompleteZipKeepsTheInstalledDllAndVersion()
+        {
+            Publish("liveupdate.updates-main.example", "1");
+            Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "D" });
+            Publish("liveupdate.updates-main.example", "2");
+            byte[] zip = PluginZip();
+            Array.Resize(ref zip, zip.Length / 2);
+            Put("liveupdate.updates-main.example/liveupdate/BrasatiaPost/" + Product + "/" + Dll + ".zip", zip);
+            Assert.Equal("Hello D", Host.Create().Run(Dll, "DalvaZaTests.Greeter", Product, "Hello", new object[] { "D" }));
+            Assert.Equal("1", File.ReadAllText(baseDir + Product + "/Version.ini"));
         }
     }
 }
