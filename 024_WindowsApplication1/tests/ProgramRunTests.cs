@@ -163,9 +163,11 @@ namespace WindowsApplication1Tests
 
                 // a second run answers the PAN found valid from the cache and asks again for the other
                 lock (standIns.Calls) standIns.Calls.Clear();
+                File.WriteAllText(cls_static.filePath, File.ReadAllText(cls_static.filePath).Replace("ACME TRADERS LTD", "ACME"));
                 Snapshot();
                 Assert.Contains("pan CCCPC9999D", standIns.Calls);
                 Assert.DoesNotContain("pan BBBPB1234C", standIns.Calls);
+                Assert.True(File.Exists(Path.Combine(dir, "DSACME26QQ1-202425.xls")));   // a deductor name shorter than six letters
             }
             finally
             {
