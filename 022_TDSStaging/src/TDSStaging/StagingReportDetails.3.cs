@@ -235,7 +235,7 @@ namespace TDSStaging
 
         /// <summary>
         /// Loads up to 10000 rows starting at StartRecord for the selected status and puts them
-        /// into the first worksheet. It does nothing when the query returns no rows.
+        /// into the first worksheet. It clears the worksheet when the query returns no rows.
         /// </summary>
         private void LoadData24Deductee()
         {
@@ -282,7 +282,6 @@ namespace TDSStaging
                     dataSet.Tables.Remove(dataSet.Tables[0]);
                     dataSet.Tables.Add(dtClone.Copy());
                 }
-                SetGridAlignment();
                 Worksheet worksheet = spreadsheetControl1.Document.Worksheets[0];
                 worksheet.Cells.Clear();
                 for (int col = 0; col < dataSet.Tables[0].Columns.Count; col++)
@@ -310,6 +309,7 @@ namespace TDSStaging
                         }
                     }
                 }
+                SetGridAlignment();
                 worksheet.DataBindings.Clear();
                 // Binding starts at row 1, column 0, directly under the headers, so that the sheet
                 // columns line up with the table columns.
@@ -320,6 +320,10 @@ namespace TDSStaging
                 // AutoFit runs after the fixed widths above, so it replaces them.
                 worksheet.Columns.AutoFit(0, dataSet.Tables[0].Columns.Count);
                 worksheet.FreezeRows(0);
+            }
+            else
+            {
+                spreadsheetControl1.Document.Worksheets[0].Cells.Clear();
             }
         }
 

@@ -46,7 +46,7 @@ namespace TDSStaging
             }
 
             // The grid is rebuilt only when a first table with at least one row exists. Otherwise
-            // the previous page stays on screen.
+            // the sheet is cleared.
             if (dataSet != null && dataSet.Tables.Count > 0 && dataSet.Tables[0] != null && dataSet.Tables[0].Rows.Count > 0)
             {
                 // PaymentDate can come back as an Int32 day number. A DataTable column's type
@@ -121,6 +121,10 @@ namespace TDSStaging
                 // FreezeRows(0) keeps the header row in view while the data scrolls.
                 worksheet.FreezeRows(0);
 
+            }
+            else
+            {
+                spreadsheetControl1.Document.Worksheets[0].Cells.Clear();
             }
         }
         #endregion
@@ -204,7 +208,6 @@ namespace TDSStaging
                     dataSet.Tables.Add(dt.Copy());
                 }
 
-                SetGridAlignment();
                 Worksheet worksheet = spreadsheetControl1.Document.Worksheets[0];
                 worksheet.Cells.Clear();
 
@@ -236,6 +239,7 @@ namespace TDSStaging
                         }
                     }
                 }
+                SetGridAlignment();
                 worksheet.DataBindings.Clear();
 
                 worksheet.DataBindings.BindToDataSource(dataSet.Tables[0], 1, 0);
@@ -244,7 +248,12 @@ namespace TDSStaging
                 worksheet.FreezeRows(0);
 
             }
+            else
+            {
+                spreadsheetControl1.Document.Worksheets[0].Cells.Clear();
+            }
             // These are the fields offered for searching the loaded records.
+            cmbSearchBy.Items.Clear();
             cmbSearchBy.Items.Add("DocumentNo");
             cmbSearchBy.Items.Add("DeducteeCode");
             cmbSearchBy.Items.Add("DeducteeName");

@@ -132,8 +132,6 @@ namespace TDSStaging
                     this.dataSet.Tables.Add(dtTable.Copy());
                 }
 
-                SetGridAlignment();
-
                 Worksheet Dest_worksheet = spreadsheetControl1.Document.Worksheets[0];
                 Dest_worksheet.Cells.Clear();
 
@@ -161,6 +159,7 @@ namespace TDSStaging
                         Dest_worksheet.Columns[i].Width = 400;
                     }
                 }
+                SetGridAlignment();
 
                 #endregion
 
@@ -287,7 +286,7 @@ namespace TDSStaging
 
             }
 
-            // With no rows, the worksheet and the header colours are left untouched.
+            // With no rows, the worksheet is cleared instead.
             if (this.dataSet != null && this.dataSet.Tables.Count > 0 && this.dataSet.Tables[0] != null && this.dataSet.Tables[0].Rows.Count > 0)
             {
 
@@ -308,8 +307,6 @@ namespace TDSStaging
                     this.dataSet.Tables.Remove(this.dataSet.Tables[0]);
                     this.dataSet.Tables.Add(dtTable.Copy());
                 }
-
-                SetGridAlignment();
 
                 Worksheet Dest_worksheet = spreadsheetControl1.Document.Worksheets[0];
                 Dest_worksheet.Cells.Clear();
@@ -335,6 +332,7 @@ namespace TDSStaging
                         Dest_worksheet.Columns[i].Width = 400;
                     }
                 }
+                SetGridAlignment();
 
                 #endregion
 
@@ -345,6 +343,10 @@ namespace TDSStaging
                 Dest_worksheet.Columns.AutoFit(0, dataSet.Tables[0].Columns.Count);
                 // Keeps the header row in view while scrolling.
                 Dest_worksheet.FreezeRows(0);
+            }
+            else
+            {
+                spreadsheetControl1.Document.Worksheets[0].Cells.Clear();
             }
 
             // Clearing first keeps the search fields from being listed twice on a reload.

@@ -35,7 +35,7 @@ namespace TDSStaging
             }
 
             // Rows are bound only when the query returned at least one row. With no rows, the
-            // sheet keeps whatever it showed before, but the search list below is still filled.
+            // sheet is cleared, and the search list below is still filled.
             if (dataSet != null && dataSet.Tables.Count > 0 && dataSet.Tables[0] != null && dataSet.Tables[0].Rows.Count > 0)
             {
                 //Set Challan Number as Date 
@@ -94,6 +94,10 @@ namespace TDSStaging
                 // collect FilterIDs, but it is not shown in the sheet.
                 Worksheet.Columns[0].Visible = false;
                 Worksheet.FreezeRows(0);
+            }
+            else
+            {
+                this.spreadsheetControl1.Document.Worksheets[0].Cells.Clear();
             }
 
             this.cmbSearchBy.Items.Clear();
