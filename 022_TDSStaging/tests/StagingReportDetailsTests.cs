@@ -226,6 +226,7 @@ public class StagingReportDetailsTests
         using (var f = Open("Succeed", "", "2", "24Q"))
         {
             Assert.Equal(2, Answering(() => Invoke(f, "cmnuDeleteAll_Click")));
+            Assert.Equal("", Convert.ToString(Grid(f)[1, 1].Value)); // the deleted rows leave the sheet
         }
         Assert.Equal("Kept", Sql(Conn, "SELECT GROUP_CONCAT(EmployeeName) FROM tds_24partymaster"));
     }
