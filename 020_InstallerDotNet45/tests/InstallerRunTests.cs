@@ -45,6 +45,15 @@ namespace InstallerTests
             return Process.Start(psi);
         }
 
+        /// <summary>Removes the flag and puts a netfx.bat that logs each run and ends with the given lines.</summary>
+        private void Netfx(string end)
+        {
+            File.Delete(Path.Combine(dir, "DNFenabled.dll"));
+            string bat = Path.Combine(dir, "netfx.bat");
+            File.WriteAllText(bat, "#!/bin/sh\necho ran >> netfx.log\n" + end);
+            Process.Start("chmod", "+x " + bat).WaitForExit();
+        }
+
         private static bool WaitFor(Func<bool> done, int seconds)
         {
             for (int i = 0; i < seconds * 10 && !done(); i++) Thread.Sleep(100);
@@ -101,10 +110,7 @@ namespace InstallerTests
         [Fact]
         public void FailedNetfxIsRunAgainAtTheNextStart()
         {
-            File.Delete(Path.Combine(dir, "DNFenabled.dll"));
-            string bat = Path.Combine(dir, "netfx.bat");
-            File.WriteAllText(bat, "#!/bin/sh\necho ran >> netfx.log\nexit 1\n");
-            Process.Start("chmod", "+x " + bat).WaitForExit();
+            Netfx("exit 1\n");
             Assert.True(Run("FrameworkEnableOnly").WaitForExit(30000));
             Assert.True(Run("FrameworkEnableOnly").WaitForExit(30000));
             Assert.False(File.Exists(Path.Combine(dir, "DNFenabled.dll")));
@@ -114,10 +120,7 @@ namespace InstallerTests
         [Fact]
         public void EnableOnlyRunsNetfxOnce()
         {
-            File.Delete(Path.Combine(dir, "DNFenabled.dll"));
-            string bat = Path.Combine(dir, "netfx.bat");
-            File.WriteAllText(bat, "#!/bin/sh\necho ran >> netfx.log\n");
-            Process.Start("chmod", "+x " + bat).WaitForExit();
+            Netfx("");
             Assert.True(Run("FrameworkEnableOnly").WaitForExit(30000));
             Assert.True(File.Exists(Path.Combine(dir, "DNFenabled.dll")));
             Assert.True(Run("FrameworkEnableOnly").WaitForExit(30000));
