@@ -1,6 +1,5 @@
 Imports Entity
 Imports MySql.Data.MySqlClient
-Imports Web.Ziper
 Imports System.Data.SqlClient
 Imports System.Data
 Imports Oracle.ManagedDataAccess.Client

@@ -825,7 +825,7 @@ Public Overrides Function InitializeLifetimeService() As Object
         Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
         bf.Binder = New StringDictionaryBinder
         Dim ms As New System.IO.MemoryStream(bData)
-        Dim CompressedMs As New Web.Ziper.BZip2.WebBinaryZipInStream(ms)
+        Dim CompressedMs As New ICSharpCode.SharpZipLib.BZip2.BZip2InputStream(ms)
         Dim dt As Dictionary(Of String, String) = bf.Deserialize(CompressedMs)
         Return dt
     End Function

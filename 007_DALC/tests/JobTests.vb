@@ -99,7 +99,7 @@ Public Class JobTests
 
     Private Shared Function Pack(ByVal queries As Dictionary(Of String, String)) As Byte()
         Dim ms As New MemoryStream
-        Dim zip As New Web.Ziper.BZip2.WebBinaryZipOutStream(ms)
+        Dim zip As New ICSharpCode.SharpZipLib.BZip2.BZip2OutputStream(ms)
         Call New BinaryFormatter().Serialize(zip, queries)
         zip.Close()
         Return ms.ToArray

@@ -200,14 +200,14 @@ Public Class BLL_GetDataSet
     Public Function GetListByte(ByVal LST As Dictionary(Of String, String)) As Byte()
         Dim _BinaryFormatter As BinaryFormatter = New BinaryFormatter()
         Dim _MemoryStream As MemoryStream = New MemoryStream()
-        Dim _WebBinaryZipOutStream As New Web.Ziper.BZip2.WebBinaryZipOutStream(_MemoryStream)
+        Dim _BZip2OutputStream As New ICSharpCode.SharpZipLib.BZip2.BZip2OutputStream(_MemoryStream)
         Dim obj As Object
         obj = LST
-        Call _BinaryFormatter.Serialize(_WebBinaryZipOutStream, obj)
-        Call _WebBinaryZipOutStream.Flush()
+        Call _BinaryFormatter.Serialize(_BZip2OutputStream, obj)
+        Call _BZip2OutputStream.Flush()
         ' Close comes before ToArray so the compressed stream has written its final block.
         ' MemoryStream.ToArray still returns the bytes after the stream is closed.
-        Call _WebBinaryZipOutStream.Close()
+        Call _BZip2OutputStream.Close()
         GetListByte = _MemoryStream.ToArray()
     End Function
 End Class

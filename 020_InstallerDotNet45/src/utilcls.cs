@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using System.IO;
 using Ionic.Zip;
-using Web.Ziper.Zip;
 using System.Diagnostics;
 using Microsoft.Win32;
 
@@ -23,7 +22,7 @@ namespace Installer_DotNet4_5
             {
                 try
                 {
-                    WebZipFile zfile = new WebZipFile(PhysicalPath);
+                    ICSharpCode.SharpZipLib.Zip.ZipFile zfile = new ICSharpCode.SharpZipLib.Zip.ZipFile(PhysicalPath);
                     CooruptedFile = !zfile.TestArchive(true);
                     zfile.Close();
 
