@@ -83,12 +83,11 @@ Module Module_Functions
         If Number_To_Date < 16000101 Then
             Return CDate(Nothing)
         End If
-        ' Despite their names, sdd holds the year and syy holds the day. Example: 20020130 gives
-        ' year 2002, month 1 and day 30.
-        Dim sdd As Integer = Val(Microsoft.VisualBasic.Left(Number_To_Date, 4))
+        ' Example: 20020130 gives year 2002, month 1 and day 30.
+        Dim syyyy As Integer = Val(Microsoft.VisualBasic.Left(Number_To_Date, 4))
         Dim sMM As Integer = Val(Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Right(Number_To_Date, 4), 2))
-        Dim syy As Integer = Val(Microsoft.VisualBasic.Right(Number_To_Date, 2))
-        Dim st As Date = New Date(sdd, sMM, syy)
+        Dim sdd As Integer = Val(Microsoft.VisualBasic.Right(Number_To_Date, 2))
+        Dim st As Date = New Date(syyyy, sMM, sdd)
         Return st
     End Function
     Public Function GetStateName(ByVal StateCode As Integer) As String
