@@ -396,23 +396,23 @@ Partial Public Class DALC_Combo
                 Return False
             End If
         End Function
-        Private Function CheckDatabaseExists(ByVal i As String, ByVal o As String, ByVal GetRegisteredClinet As String, ByVal DatabaseName As String) As Boolean
-            If CheckMasterDatabaseExists(trans, DatabaseName, i, o, GetRegisteredClinet) = True Then
+        Private Function CheckDatabaseExists(ByVal UserName As String, ByVal Password As String, ByVal ServerName As String, ByVal DatabaseName As String) As Boolean
+            If CheckMasterDatabaseExists(trans, DatabaseName, UserName, Password, ServerName) = True Then
                 Return True
             Else
                 Return False
             End If
         End Function
-        Private Function CheckDatabaseUser(ByVal i As String, ByVal o As String, ByVal GetRegisteredClinet As String, ByVal DatabaseName As String) As Boolean
-            If CheckDATABASEEXISTWITHSERVERNAMEinRemoteServer(trans, DatabaseName, i, o, GetRegisteredClinet) = True Then
+        Private Function CheckDatabaseUser(ByVal UserName As String, ByVal Password As String, ByVal ServerName As String, ByVal DatabaseName As String) As Boolean
+            If CheckDATABASEEXISTWITHSERVERNAMEinRemoteServer(trans, DatabaseName, UserName, Password, ServerName) = True Then
                 Return True
             Else
                 Return False
             End If
         End Function
-        Private Function CheckDatabaseExistsSafely(ByVal i As String, ByVal o As String, ByVal GetRegisteredClinet As String, ByVal DatabaseName As String) As Boolean
+        Private Function CheckDatabaseExistsSafely(ByVal UserName As String, ByVal Password As String, ByVal ServerName As String, ByVal DatabaseName As String) As Boolean
             Try
-                If CheckMasterDatabaseExists(trans, DatabaseName, i, o, GetRegisteredClinet) = True Then
+                If CheckMasterDatabaseExists(trans, DatabaseName, UserName, Password, ServerName) = True Then
                     Return True
                 End If
             Catch ex As Exception
