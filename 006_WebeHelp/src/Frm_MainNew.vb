@@ -94,7 +94,7 @@ Public Class Frm_MainNew
     Private Sub Frm_Main_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_MainNew_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ClearLog()
         Try
 
@@ -540,9 +540,9 @@ Public Class Frm_MainNew
     End Sub
 
     ''' <summary>
-    ''' Despite its name, this runs on Leave, not on each keystroke. Column 0 is the topic text.
+    ''' Column 0 is the topic text.
     ''' </summary>
-    Private Sub txt_Search_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Search.Leave
+    Private Sub txt_Search_SearchOnLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Search.Leave
         txt_Search.SearchColumnIndex = 0
         txt_Search.SearchName(Me.txt_Search.Text)
 
