@@ -300,12 +300,12 @@ namespace PatchDownloader
                 Application.DoEvents();
                 cnt += size;
                 mb = Microsoft.VisualBasic.Conversion.Val(cnt / (Math.Pow(1024, 2))); // setting progress message value
-                string aa = mb.ToString("0.00");
+                string downloadedText = mb.ToString("0.00");
                 string bb = " of ";
                 mb = Microsoft.VisualBasic.Conversion.Val(
                     ((fileLength) + (startPoint))
                     / (Math.Pow(1024, 2)));
-                GeneralModule.UpdateDownloadStatus(aa + bb + mb.ToString("0.00") + " MB Downloaded...", Convert.ToInt32(
+                GeneralModule.UpdateDownloadStatus(downloadedText + bb + mb.ToString("0.00") + " MB Downloaded...", Convert.ToInt32(
                     Microsoft.VisualBasic.Conversion.Val(cnt / (1024))
                         ));
                 fileStream.Write(buffer, 0, size);

@@ -7,55 +7,55 @@ namespace PatchDownloader.com.lansavia.www
     [System.Web.Services.WebServiceBindingAttribute(Name="Service1Soap", Namespace="http://tempuri.org/")]
     public partial class Service1 : System.Web.Services.Protocols.SoapHttpClientProtocol {
 
-        private getPayrollActivationDateCompletedEventHandler hg;
+        private getPayrollActivationDateCompletedEventHandler getPayrollActivationDateCompletedHandlers;
 
-        private getPayrollActiveModuleCompletedEventHandler hh;
+        private getPayrollActiveModuleCompletedEventHandler getPayrollActiveModuleCompletedHandlers;
 
-        private getHeaderByIDCompletedEventHandler hi;
+        private getHeaderByIDCompletedEventHandler getHeaderByIDCompletedHandlers;
 
-        private getCustomerIDCompletedEventHandler hj;
+        private getCustomerIDCompletedEventHandler getCustomerIDCompletedHandlers;
 
-        private VerifyADPCompletedEventHandler hk;
+        private VerifyADPCompletedEventHandler verifyADPCompletedHandlers;
 
-        private GetGSTReturnDueDateCompletedEventHandler hl;
+        private GetGSTReturnDueDateCompletedEventHandler getGSTReturnDueDateCompletedHandlers;
 
-        private GetActiveYearCompletedEventHandler hm;
+        private GetActiveYearCompletedEventHandler getActiveYearCompletedHandlers;
 
-        private ChangeCDKeyGSTCompletedEventHandler hn;
+        private ChangeCDKeyGSTCompletedEventHandler changeCDKeyGSTCompletedHandlers;
 
-        private CalculateTaxCompletedEventHandler ho;
+        private CalculateTaxCompletedEventHandler calculateTaxCompletedHandlers;
 
-        private HelloWorldCompletedEventHandler hp;
+        private HelloWorldCompletedEventHandler helloWorldCompletedHandlers;
 
-        private CHKSTCompletedEventHandler hq;
+        private CHKSTCompletedEventHandler chkstCompletedHandlers;
 
-        private GetOGCompletedEventHandler hr;
+        private GetOGCompletedEventHandler getOGCompletedHandlers;
 
-        private CheckCDKeyGSTCompletedEventHandler hs;
+        private CheckCDKeyGSTCompletedEventHandler checkCDKeyGSTCompletedHandlers;
 
-        private SendMailwithAttachmentCompletedEventHandler ht;
+        private SendMailwithAttachmentCompletedEventHandler sendMailwithAttachmentCompletedHandlers;
 
-        private BindPatchProductMasterCompletedEventHandler hu;
+        private BindPatchProductMasterCompletedEventHandler bindPatchProductMasterCompletedHandlers;
 
-        private SendMailCompletedEventHandler hv;
+        private SendMailCompletedEventHandler sendMailCompletedHandlers;
 
-        private UpdateSetupDownloadRequestCompletedEventHandler hw;
+        private UpdateSetupDownloadRequestCompletedEventHandler updateSetupDownloadRequestCompletedHandlers;
 
-        private SaveDetailExtCompletedEventHandler hx;
+        private SaveDetailExtCompletedEventHandler saveDetailExtCompletedHandlers;
 
-        private SaveDetailCompletedEventHandler hy;
+        private SaveDetailCompletedEventHandler saveDetailCompletedHandlers;
 
-        private CheckDCompletedEventHandler hz;
+        private CheckDCompletedEventHandler checkDCompletedHandlers;
 
-        private CreateSetupDownloadRequestCompletedEventHandler ia;
+        private CreateSetupDownloadRequestCompletedEventHandler createSetupDownloadRequestCompletedHandlers;
 
-        private CheckRequestCompletedEventHandler ib;
+        private CheckRequestCompletedEventHandler checkRequestCompletedHandlers;
 
-        private GetSrvDateCompletedEventHandler ic;
+        private GetSrvDateCompletedEventHandler getSrvDateCompletedHandlers;
 
-        private CheckLicPeriodCompletedEventHandler id;
+        private CheckLicPeriodCompletedEventHandler checkLicPeriodCompletedHandlers;
 
-        private CheckModuleCompletedEventHandler ie;
+        private CheckModuleCompletedEventHandler checkModuleCompletedHandlers;
 
         private AuthHeader authHeaderValueField;
 

@@ -9,169 +9,173 @@ namespace PatchDownloader.com.lansavia.www
 
         /// <remarks/>
         public event getPayrollActivationDateCompletedEventHandler getPayrollActivationDateCompleted {
-            // Explicit add/remove accessors keep this event's handlers in the field hg, so firing
-            // the notice means invoking hg directly; hg is null until the first handler is added
-            // and again after the last is removed.
-            add { hg += value; }
-            // Removing a handler that was never added leaves hg unchanged, and a handler added
-            // twice runs twice until it is removed twice.
-            remove { hg -= value; }
+            // Explicit add/remove accessors keep this event's handlers in the field
+            // getPayrollActivationDateCompletedHandlers, so firing the notice means invoking that
+            // field directly; it is null until the first handler is added and again after the last
+            // is removed.
+            add { getPayrollActivationDateCompletedHandlers += value; }
+            // Removing a handler that was never added leaves the field unchanged, and a handler
+            // added twice runs twice until it is removed twice.
+            remove { getPayrollActivationDateCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event getPayrollActiveModuleCompletedEventHandler getPayrollActiveModuleCompleted {
             // Each event has its own backing field; pointing two events at one field would deliver
             // one call's completion to both sets of subscribers.
-            add { hh += value; }
-            remove { hh -= value; }
+            add { getPayrollActiveModuleCompletedHandlers += value; }
+            remove { getPayrollActiveModuleCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event getHeaderByIDCompletedEventHandler getHeaderByIDCompleted {
-            add { hi += value; }
-            remove { hi -= value; }
+            add { getHeaderByIDCompletedHandlers += value; }
+            remove { getHeaderByIDCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event getCustomerIDCompletedEventHandler getCustomerIDCompleted {
-            add { hj += value; }
-            remove { hj -= value; }
+            add { getCustomerIDCompletedHandlers += value; }
+            remove { getCustomerIDCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event VerifyADPCompletedEventHandler VerifyADPCompleted {
             // Delegate += and -= on a field are not atomic, so subscribing from several threads at
             // once can lose a handler.
-            add { hk += value; }
-            remove { hk -= value; }
+            add { verifyADPCompletedHandlers += value; }
+            remove { verifyADPCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event GetGSTReturnDueDateCompletedEventHandler GetGSTReturnDueDateCompleted {
-            add { hl += value; }
-            remove { hl -= value; }
+            add { getGSTReturnDueDateCompletedHandlers += value; }
+            remove { getGSTReturnDueDateCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event GetActiveYearCompletedEventHandler GetActiveYearCompleted {
-            add { hm += value; }
-            remove { hm -= value; }
+            add { getActiveYearCompletedHandlers += value; }
+            remove { getActiveYearCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event ChangeCDKeyGSTCompletedEventHandler ChangeCDKeyGSTCompleted {
-            add { hn += value; }
-            remove { hn -= value; }
+            add { changeCDKeyGSTCompletedHandlers += value; }
+            remove { changeCDKeyGSTCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event CalculateTaxCompletedEventHandler CalculateTaxCompleted {
-            add { ho += value; }
-            remove { ho -= value; }
+            add { calculateTaxCompletedHandlers += value; }
+            remove { calculateTaxCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event HelloWorldCompletedEventHandler HelloWorldCompleted {
-            add { hp += value; }
-            remove { hp -= value; }
+            add { helloWorldCompletedHandlers += value; }
+            remove { helloWorldCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event CHKSTCompletedEventHandler CHKSTCompleted {
-            add { hq += value; }
-            remove { hq -= value; }
+            add { chkstCompletedHandlers += value; }
+            remove { chkstCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event GetOGCompletedEventHandler GetOGCompleted {
-            add { hr += value; }
-            remove { hr -= value; }
+            add { getOGCompletedHandlers += value; }
+            remove { getOGCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event CheckCDKeyGSTCompletedEventHandler CheckCDKeyGSTCompleted {
-            // CheckCDKeyGSTCompleted keeps its handlers in hs, apart from ChangeCDKeyGSTCompleted
-            // in hn, so the two licence-key calls report separately.
-            add { hs += value; }
-            remove { hs -= value; }
+            // CheckCDKeyGSTCompleted keeps its handlers in checkCDKeyGSTCompletedHandlers, apart
+            // from ChangeCDKeyGSTCompleted in changeCDKeyGSTCompletedHandlers, so the two
+            // licence-key calls report separately.
+            add { checkCDKeyGSTCompletedHandlers += value; }
+            remove { checkCDKeyGSTCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event SendMailwithAttachmentCompletedEventHandler SendMailwithAttachmentCompleted {
-            add { ht += value; }
-            remove { ht -= value; }
+            add { sendMailwithAttachmentCompletedHandlers += value; }
+            remove { sendMailwithAttachmentCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event BindPatchProductMasterCompletedEventHandler BindPatchProductMasterCompleted {
-            add { hu += value; }
-            remove { hu -= value; }
+            add { bindPatchProductMasterCompletedHandlers += value; }
+            remove { bindPatchProductMasterCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event SendMailCompletedEventHandler SendMailCompleted {
-            add { hv += value; }
-            remove { hv -= value; }
+            add { sendMailCompletedHandlers += value; }
+            remove { sendMailCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event UpdateSetupDownloadRequestCompletedEventHandler UpdateSetupDownloadRequestCompleted {
-            // UpdateSetupDownloadRequestCompleted uses hw and CreateSetupDownloadRequestCompleted
-            // uses ia, keeping the two download-request notices apart.
-            add { hw += value; }
-            remove { hw -= value; }
+            // UpdateSetupDownloadRequestCompleted uses updateSetupDownloadRequestCompletedHandlers
+            // and CreateSetupDownloadRequestCompleted uses
+            // createSetupDownloadRequestCompletedHandlers, keeping the two download-request
+            // notices apart.
+            add { updateSetupDownloadRequestCompletedHandlers += value; }
+            remove { updateSetupDownloadRequestCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event SaveDetailExtCompletedEventHandler SaveDetailExtCompleted {
-            add { hx += value; }
-            remove { hx -= value; }
+            add { saveDetailExtCompletedHandlers += value; }
+            remove { saveDetailExtCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event SaveDetailCompletedEventHandler SaveDetailCompleted {
-            add { hy += value; }
-            remove { hy -= value; }
+            add { saveDetailCompletedHandlers += value; }
+            remove { saveDetailCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event CheckDCompletedEventHandler CheckDCompleted {
-            add { hz += value; }
-            remove { hz -= value; }
+            add { checkDCompletedHandlers += value; }
+            remove { checkDCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event CreateSetupDownloadRequestCompletedEventHandler CreateSetupDownloadRequestCompleted {
-            add { ia += value; }
-            remove { ia -= value; }
+            add { createSetupDownloadRequestCompletedHandlers += value; }
+            remove { createSetupDownloadRequestCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event CheckRequestCompletedEventHandler CheckRequestCompleted {
-            add { ib += value; }
-            remove { ib -= value; }
+            add { checkRequestCompletedHandlers += value; }
+            remove { checkRequestCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event GetSrvDateCompletedEventHandler GetSrvDateCompleted {
-            // Handlers stored in ic run only for GetSrvDate completions, never for any other call
-            // on this client.
-            add { ic += value; }
-            remove { ic -= value; }
+            // Handlers stored in getSrvDateCompletedHandlers run only for GetSrvDate completions,
+            // never for any other call on this client.
+            add { getSrvDateCompletedHandlers += value; }
+            remove { getSrvDateCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event CheckLicPeriodCompletedEventHandler CheckLicPeriodCompleted {
-            add { id += value; }
-            remove { id -= value; }
+            add { checkLicPeriodCompletedHandlers += value; }
+            remove { checkLicPeriodCompletedHandlers -= value; }
         }
 
         /// <remarks/>
         public event CheckModuleCompletedEventHandler CheckModuleCompleted {
-            // The backing fields run in order from hg to ie, one per event; a new event needs a
-            // fresh field that no other accessor pair uses.
-            add { ie += value; }
-            remove { ie -= value; }
+            // The backing fields are one per event, each named after its event; a new event needs
+            // a fresh field that no other accessor pair uses.
+            add { checkModuleCompletedHandlers += value; }
+            remove { checkModuleCompletedHandlers -= value; }
         }
     }
 }
