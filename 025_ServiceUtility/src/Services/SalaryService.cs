@@ -155,42 +155,42 @@ namespace ServiceUtility.Services
                 }
 
                 // Salary (Taxable) over salary heads
-                salaryAmt = monthlyHeads.Where(e => salaryHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Taxable);
+                salaryAmt = monthlyHeads.Where(e => salaryHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => e.Taxable);
 
                 // Allowances: Taxable for the old regime, Tot for the new regime
-                allowanceOld = monthlyHeads.Where(e => allowanceHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Taxable);
+                allowanceOld = monthlyHeads.Where(e => allowanceHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => e.Taxable);
                 // Allowances use Tot for the new regime because exemptions are not allowed there.
                 // The old regime uses Taxable, which is after exemptions.
-                allowanceNew = monthlyHeads.Where(e => allowanceHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Tot);
+                allowanceNew = monthlyHeads.Where(e => allowanceHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => e.Tot);
 
                 // Perks (Taxable) over perks heads
-                perkOld = monthlyHeads.Where(e => perquisiteHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Taxable);
+                perkOld = monthlyHeads.Where(e => perquisiteHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => e.Taxable);
                 // Perks use Taxable in both regimes.
-                perkNew = monthlyHeads.Where(e => perquisiteHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Taxable);
+                perkNew = monthlyHeads.Where(e => perquisiteHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => e.Taxable);
 
                 grossSalaryOld = salaryAmt + allowanceOld + perkOld;
                 grossSalaryNew = salaryAmt + allowanceNew + perkNew;
 
                 // Entertainment amount: sum of Tot over entertainment heads
-                entAmount = monthlyHeads.Where(e => entertainmentAllHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Tot);
+                entAmount = monthlyHeads.Where(e => entertainmentAllHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => e.Tot);
 
                 // Other income: sum of Tot over other income heads
-                otherIncome = monthlyHeads.Where(e => otherIncomeHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Tot);
+                otherIncome = monthlyHeads.Where(e => otherIncomeHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => e.Tot);
 
                 // Deduction Chapter VIA - Old Regime sum (Taxable)
-                deductionUnderVIAOldRegime = monthlyHeads.Where(e => deductionUnderChVIAHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Taxable);
+                deductionUnderVIAOldRegime = monthlyHeads.Where(e => deductionUnderChVIAHeadList.Any(e2 => e2 == e.HeadId)).Sum(e => e.Taxable);
 
                 // Deduction Chapter VIA - New Regime sum (Taxable)
-                deductionUnderVIANewRegime = monthlyHeads.Where(e => deductionUnderChVIAHeadListNew.Any(e2 => e2 == e.HeadId)).Sum(e => (double)e.Taxable);
+                deductionUnderVIANewRegime = monthlyHeads.Where(e => deductionUnderChVIAHeadListNew.Any(e2 => e2 == e.HeadId)).Sum(e => e.Taxable);
 
                 // Relief u/s 89: sum of Taxable where HeadId==207
-                employeeRebateSetting859 = monthlyHeads.Where(e => e.HeadId == 207).Sum(e => (double)e.Taxable);
+                employeeRebateSetting859 = monthlyHeads.Where(e => e.HeadId == 207).Sum(e => e.Taxable);
 
                 // "P" marks positive other income. Zero or negative other income gives "N".
                 flagOtherIncome = otherIncome > 0 ? "P" : "N";
 
-                Amount80G = monthlyHeads.Where(e => e.HeadId == 177).Sum(e => (double)e.Taxable);
-                Amount80GG = monthlyHeads.Where(e => e.HeadId == 178).Sum(e => (double)e.Taxable);
+                Amount80G = monthlyHeads.Where(e => e.HeadId == 177).Sum(e => e.Taxable);
+                Amount80GG = monthlyHeads.Where(e => e.HeadId == 178).Sum(e => e.Taxable);
 
                 employeeComputation.Add(new EmployeeComputationModel
                 {
