@@ -181,9 +181,7 @@ namespace TDSStaging
             // This rounds to two decimals using the current culture. The string is parsed back
             // under the same culture, so the format and the parse stay consistent.
             string str = string.Format("{0:0.00}", value);
-            decimal retValue = Convert.ToDecimal(str);
-
-            return retValue;
+            return Convert.ToDecimal(str);
         }
 
         private void dgvData_DataError(object sender, DataGridViewDataErrorEventArgs e)

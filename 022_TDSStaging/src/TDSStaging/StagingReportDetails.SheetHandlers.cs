@@ -335,7 +335,7 @@ namespace TDSStaging
                 List<long> ids = new List<long>();
                 foreach (DataRow dr in dataSet.Tables[0].Rows)
                 {
-                    ids.Add(Convert.ToInt64(dr[0] ?? (object)0));
+                    ids.Add(Convert.ToInt64(dr[0] ?? 0));
                 }
                 string strQuery = "";
                 // Each form type maps to its own table. The IDs are joined into one
