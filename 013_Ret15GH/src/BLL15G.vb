@@ -433,11 +433,11 @@ redo:
 
             If Global_DBType = 0 Then
 
-                str = Convert.ToString(Convert.ToString(Convert.ToString("select top 1 ") + ColumnName & " from ") + tblName & " order by ") + ColumnName & " DESC"
+                str = "select top 1 " + ColumnName & " from " + tblName & " order by " + ColumnName & " DESC"
 
             Else
 
-                str = Convert.ToString(Convert.ToString(Convert.ToString("select ") + ColumnName & " from ") + tblName & " order by ") + ColumnName & "  DESC limit 1"
+                str = "select " + ColumnName & " from " + tblName & " order by " + ColumnName & "  DESC limit 1"
 
             End If
 

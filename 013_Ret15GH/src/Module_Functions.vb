@@ -87,8 +87,7 @@ Module Module_Functions
         Dim syyyy As Integer = Val(Microsoft.VisualBasic.Left(Number_To_Date, 4))
         Dim sMM As Integer = Val(Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Right(Number_To_Date, 4), 2))
         Dim sdd As Integer = Val(Microsoft.VisualBasic.Right(Number_To_Date, 2))
-        Dim st As Date = New Date(syyyy, sMM, sdd)
-        Return st
+        Return New Date(syyyy, sMM, sdd)
     End Function
     Public Function GetStateName(ByVal StateCode As Integer) As String
 
@@ -375,7 +374,7 @@ Module Module_Functions
             ' Appends to LogTDSRet15GH.log in the startup folder, one line per call in the form
             ' time--form--function--message--.
             SW = New StreamWriter(Application.StartupPath & "\LogTDSRet15GH.log", True)
-            SW.WriteLine(Convert.ToString(Convert.ToString(DateTime.Now.ToString() + "--") & formName + "--") & FunctionName + "--" + Ex1.Message.ToString() + "--")
+            SW.WriteLine(DateTime.Now.ToString() + "--" & formName + "--" & FunctionName + "--" + Ex1.Message.ToString() + "--")
             SW.Close()
         Catch Ex As Exception
             If SW IsNot Nothing Then SW.Dispose()
@@ -385,7 +384,7 @@ Module Module_Functions
         Try
             ' Same log file and format as the other overload, without the exception message.
             SW = New StreamWriter(Application.StartupPath & "\LogTDSRet15GH.log", True)
-            SW.WriteLine(Convert.ToString(Convert.ToString(DateTime.Now.ToString() + "--") & formName + "--") & FunctionName + "--")
+            SW.WriteLine(DateTime.Now.ToString() + "--" & formName + "--" & FunctionName + "--")
             SW.Close()
         Catch Ex As Exception
             If SW IsNot Nothing Then SW.Dispose()
