@@ -56,13 +56,11 @@ Namespace RemoteClass
             ''' caller by reference and gets its own lease.
             ''' </summary>
             Public Function DatabaseSetup_DALC_Object() As DALC_Combo.Database_Setup
-                Dim obj As New DALC_Combo.Database_Setup
-                Return obj
+                Return New DALC_Combo.Database_Setup
             End Function
 
             Public Function Organization_DALC_Object() As DALC_Combo.Organization_DALC
-                Dim obj As New DALC_Combo.Organization_DALC
-                Return obj
+                Return New DALC_Combo.Organization_DALC
             End Function
         End Class
 

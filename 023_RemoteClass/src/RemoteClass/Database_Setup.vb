@@ -455,8 +455,7 @@ Partial Public Class DALC_Combo
                     Return c + 1
                 End If
             Catch ex As Exception
-                Dim c As Double = 1
-                Return c
+                Return 1
             End Try
         End Function
 
