@@ -48,7 +48,7 @@ namespace PatchDownloader
             }
             catch (Exception ex)
             {
-                DialogResult dr = MessageBox.Show(ex.Message.ToString());
+                MessageBox.Show(ex.Message.ToString());
             }
             GeneralModule.WriteLog("Reading configuration");
             OnlyDownload = System.Configuration.ConfigurationManager.AppSettings["OnlyDownloadPatch"].ToString();
@@ -71,7 +71,7 @@ namespace PatchDownloader
             }
             if (ds.Tables.Count < 1)
             {
-                DialogResult dlg = MessageBox.Show("Unable to connect to server."+Environment.NewLine+"Please Check your internet connection or Internet Proxy Settings!", "Connection Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show("Unable to connect to server."+Environment.NewLine+"Please Check your internet connection or Internet Proxy Settings!", "Connection Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 Environment.Exit(0);
             }
             cmb_patch.DataSource = ds.Tables[0];
@@ -155,7 +155,7 @@ namespace PatchDownloader
                         }
                         /* code to delete backup folder earlier available */
                         /* code to create main folder */
-                        System.IO.DirectoryInfo di = System.IO.Directory.CreateDirectory(Application.StartupPath + "\\" + MainFolderName);
+                        System.IO.Directory.CreateDirectory(Application.StartupPath + "\\" + MainFolderName);
 
                         /* code to create main folder */
                         ZipFile zip = new ZipFile(Application.StartupPath + "\\Files\\" + fileName);
@@ -180,7 +180,7 @@ namespace PatchDownloader
                                 Process p = new Process();
                                 p.StartInfo.Arguments = "\"" + files + "\"";
                                 p.StartInfo.FileName = Path.Combine(Application.StartupPath, "PatchUpdater.exe");
-                                bool flag = p.Start();
+                                p.Start();
                                 Environment.Exit(0);
                                 break; 
                             }                     
@@ -196,7 +196,7 @@ namespace PatchDownloader
                 else
                 {
                     GeneralModule.CloseForm();
-                    DialogResult dlg = MessageBox.Show("Patch detail Contains Invalid File!", "Webtel ERP Updater!");
+                    MessageBox.Show("Patch detail Contains Invalid File!", "Webtel ERP Updater!");
                 }
             }
             catch (Exception ex)
@@ -294,18 +294,17 @@ namespace PatchDownloader
 
                     GeneralModule.CloseForm();
                     this.Enabled = true;
-                    DialogResult dlg = MessageBox.Show("Download process aborted!");
+                    MessageBox.Show("Download process aborted!");
                     return;
                 }
                 Application.DoEvents();
                 cnt += size;
                 mb = Microsoft.VisualBasic.Conversion.Val(cnt / (Math.Pow(1024, 2))); // setting progress message value
                 string downloadedText = mb.ToString("0.00");
-                string bb = " of ";
                 mb = Microsoft.VisualBasic.Conversion.Val(
                     ((fileLength) + (startPoint))
                     / (Math.Pow(1024, 2)));
-                GeneralModule.UpdateDownloadStatus(downloadedText + bb + mb.ToString("0.00") + " MB Downloaded...", Convert.ToInt32(
+                GeneralModule.UpdateDownloadStatus(downloadedText + " of " + mb.ToString("0.00") + " MB Downloaded...", Convert.ToInt32(
                     Microsoft.VisualBasic.Conversion.Val(cnt / (1024))
                         ));
                 fileStream.Write(buffer, 0, size);
@@ -330,7 +329,7 @@ namespace PatchDownloader
                 }
             }
             catch { }
-            DirectoryInfo di = System.IO.Directory.CreateDirectory(Application.StartupPath + "\\" + MainFolderName);
+            System.IO.Directory.CreateDirectory(Application.StartupPath + "\\" + MainFolderName);
             new ZipFile(FileName).ExtractAll(Application.StartupPath + "\\" + MainFolderName);
             #region "start setup"
             nameSetupfile = new System.IO.FileInfo(FileName).Name;
@@ -341,7 +340,7 @@ namespace PatchDownloader
                     Process p = new Process();
                     p.StartInfo.Arguments = "\"" + file + "\"";
                     p.StartInfo.FileName = Path.Combine(Application.StartupPath, "PatchUpdater.exe");
-                    bool flag = p.Start();
+                    p.Start();
 
                     break;
                 }
@@ -370,14 +369,14 @@ namespace PatchDownloader
 
         private void btn_proxy_settings_Click(object sender, EventArgs e)
         {
-            DialogResult dlg = new frm_ProxySettings() { StartPosition = FormStartPosition.CenterScreen }.ShowDialog();
+            new frm_ProxySettings() { StartPosition = FormStartPosition.CenterScreen }.ShowDialog();
             
         }
 
         private void tim_Auto_Download_Tick(object sender, EventArgs e)
         {
             tim_Auto_Download.Enabled = false;
-            StartDownload((object)null, (EventArgs)null);
+            StartDownload((object)null, null);
         }
     }
 }
