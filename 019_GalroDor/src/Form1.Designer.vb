@@ -22,12 +22,12 @@ Partial Class Form1
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form1))
         Me.Timer_Chnl_Register = New System.Windows.Forms.Timer(Me.components)
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.tmr_CheckDate = New System.Windows.Forms.Timer(Me.components)
         Me.tmr_Exit = New System.Windows.Forms.Timer(Me.components)
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.RegistrationToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.RegisterADPToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.CloseToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.LiveUpdateToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ProxySettingToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ClientListToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CloseToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
@@ -37,9 +37,9 @@ Partial Class Form1
         Me.ContextMenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
-        'Timer1
+        'tmr_CheckDate
         '
-        Me.Timer1.Interval = 1800000
+        Me.tmr_CheckDate.Interval = 1800000
         '
         'tmr_Exit
         '
@@ -47,7 +47,7 @@ Partial Class Form1
         '
         'ContextMenuStrip1
         '
-        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RegistrationToolStripMenuItem, Me.RegisterADPToolStripMenuItem, Me.CloseToolStripMenuItem, Me.ProxySettingToolStripMenuItem, Me.ClientListToolStripMenuItem, Me.CloseToolStripMenuItem1})
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RegistrationToolStripMenuItem, Me.RegisterADPToolStripMenuItem, Me.LiveUpdateToolStripMenuItem, Me.ProxySettingToolStripMenuItem, Me.ClientListToolStripMenuItem, Me.CloseToolStripMenuItem1})
         Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
         Me.ContextMenuStrip1.Size = New System.Drawing.Size(145, 136)
         '
@@ -64,11 +64,11 @@ Partial Class Form1
         Me.RegisterADPToolStripMenuItem.Text = "Register ADP"
         Me.RegisterADPToolStripMenuItem.Visible = False
         '
-        'CloseToolStripMenuItem
+        'LiveUpdateToolStripMenuItem
         '
-        Me.CloseToolStripMenuItem.Name = "CloseToolStripMenuItem"
-        Me.CloseToolStripMenuItem.Size = New System.Drawing.Size(144, 22)
-        Me.CloseToolStripMenuItem.Text = "Live Update"
+        Me.LiveUpdateToolStripMenuItem.Name = "LiveUpdateToolStripMenuItem"
+        Me.LiveUpdateToolStripMenuItem.Size = New System.Drawing.Size(144, 22)
+        Me.LiveUpdateToolStripMenuItem.Text = "Live Update"
         '
         'ProxySettingToolStripMenuItem
         '
@@ -117,12 +117,12 @@ Partial Class Form1
 
     End Sub
     Friend WithEvents Timer_Chnl_Register As System.Windows.Forms.Timer
-    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents tmr_CheckDate As System.Windows.Forms.Timer
     Friend WithEvents tmr_Exit As System.Windows.Forms.Timer
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents RegistrationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents RegisterADPToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CloseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LiveUpdateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ProxySettingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CloseToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NotifyIcon1 As System.Windows.Forms.NotifyIcon

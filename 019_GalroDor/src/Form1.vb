@@ -107,7 +107,7 @@ Public Class Form1
 
         InsertTdsFwVersionIntoUserData("Fw45")
         NotifyIcon1.Text = "Running - \\" & IPAddress & "- TDS E Server."
-        Timer1.Enabled = True
+        tmr_CheckDate.Enabled = True
 
         CreateLog("", "Befre Me.Hide()", "Me.Hide() ")
         Me.Hide()
@@ -900,7 +900,7 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+    Private Sub tmr_CheckDate_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmr_CheckDate.Tick
         CheckCurrentDate()
     End Sub
 
@@ -928,7 +928,7 @@ Public Class Form1
         frmproxy.Show()
     End Sub
 
-    Private Sub CloseToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseToolStripMenuItem.Click
+    Private Sub LiveUpdateToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LiveUpdateToolStripMenuItem.Click
         Me.ForTH_Live()
     End Sub
 

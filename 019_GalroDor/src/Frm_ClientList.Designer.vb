@@ -23,34 +23,34 @@ Partial Class Frm_ClientList
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Frm_ClientList))
-        Me.ListBox1 = New System.Windows.Forms.ListBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.lstClients = New System.Windows.Forms.ListBox()
+        Me.btnRefresh = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
-        'ListBox1
+        'lstClients
         '
-        Me.ListBox1.FormattingEnabled = True
-        Me.ListBox1.Location = New System.Drawing.Point(5, 23)
-        Me.ListBox1.Name = "ListBox1"
-        Me.ListBox1.Size = New System.Drawing.Size(248, 238)
-        Me.ListBox1.TabIndex = 0
+        Me.lstClients.FormattingEnabled = True
+        Me.lstClients.Location = New System.Drawing.Point(5, 23)
+        Me.lstClients.Name = "lstClients"
+        Me.lstClients.Size = New System.Drawing.Size(248, 238)
+        Me.lstClients.TabIndex = 0
         '
-        'Button1
+        'btnRefresh
         '
-        Me.Button1.Location = New System.Drawing.Point(154, 267)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(99, 23)
-        Me.Button1.TabIndex = 1
-        Me.Button1.Text = "Refresh List"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnRefresh.Location = New System.Drawing.Point(154, 267)
+        Me.btnRefresh.Name = "btnRefresh"
+        Me.btnRefresh.Size = New System.Drawing.Size(99, 23)
+        Me.btnRefresh.TabIndex = 1
+        Me.btnRefresh.Text = "Refresh List"
+        Me.btnRefresh.UseVisualStyleBackColor = True
         '
         'Frm_ClientList
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(265, 298)
-        Me.Controls.Add(Me.Button1)
-        Me.Controls.Add(Me.ListBox1)
+        Me.Controls.Add(Me.btnRefresh)
+        Me.Controls.Add(Me.lstClients)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
@@ -61,6 +61,6 @@ Partial Class Frm_ClientList
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents lstClients As System.Windows.Forms.ListBox
+    Friend WithEvents btnRefresh As System.Windows.Forms.Button
 End Class

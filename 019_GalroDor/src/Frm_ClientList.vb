@@ -12,12 +12,12 @@ Public Class Frm_ClientList
 
             ' Clearing first stops a refresh from duplicating entries; a Nothing user list leaves
             ' the box empty.
-            ListBox1.Items.Clear()
+            lstClients.Items.Clear()
             If Not DALC.DALC_Login.ar_UsersNew Is Nothing Then
 
                 Dim count As Integer = 0
                 For count = 0 To DALC.DALC_Login.ar_UsersNew.Count - 1
-                    ListBox1.Items.Add(DALC.DALC_Login.ar_UsersNew(count))
+                    lstClients.Items.Add(DALC.DALC_Login.ar_UsersNew(count))
                 Next
 
             End If
@@ -28,7 +28,7 @@ Public Class Frm_ClientList
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub btnRefresh_Click(sender As Object, e As EventArgs) Handles btnRefresh.Click
         LoadList()
     End Sub
 End Class

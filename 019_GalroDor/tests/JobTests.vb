@@ -72,7 +72,7 @@ Public Class JobTests
             Try
                 CallPrivate(f, "ClientListToolStripMenuItem_Click", f, EventArgs.Empty)
                 Dim list As Form = Application.OpenForms.OfType(Of Frm_ClientList).Single()
-                Assert.Contains("PC-019", CType(Ctl(list, "ListBox1"), ListBox).Items.Cast(Of Object).Select(Function(o) CStr(o)))
+                Assert.Contains("PC-019", CType(Ctl(list, "lstClients"), ListBox).Items.Cast(Of Object).Select(Function(o) CStr(o)))
                 list.Close()
             Finally
                 DALC.DALC_Login.ar_UsersNew.Remove("PC-019")
@@ -164,7 +164,7 @@ Public Class JobTests
         Next
         Try
             Using f As New Form1
-                Dim said As List(Of String) = Answer(Sub() CallPrivate(f, "CloseToolStripMenuItem_Click", f, EventArgs.Empty), DialogResult.Yes)
+                Dim said As List(Of String) = Answer(Sub() CallPrivate(f, "LiveUpdateToolStripMenuItem_Click", f, EventArgs.Empty), DialogResult.Yes)
                 Assert.Equal({"Live update is available. Do you want to download update ?"}, said)
             End Using
             ' The update ends the program (Application.Exit): its quit message is taken here, so
