@@ -438,7 +438,7 @@ Public Class DBTransactions
                 request.IsSpecial = False
             End Try
 
-            Return CInt(Result)
+            Return Result
 
         Catch ex As Exception
             connection.Close()
@@ -530,7 +530,7 @@ Public Class DBTransactions
         Else
 
 
-            Return CInt(Result)
+            Return Result
 
         End If
 
@@ -576,7 +576,7 @@ Public Class DBTransactions
         End Try
 
 
-        Return CInt(iResult)
+        Return iResult
     End Function
 
 #End Region
@@ -609,7 +609,7 @@ Public Class DBTransactions
 
             ' The whole builder text goes to the procedure as one Text input parameter.
             Dim pValueParam As New MySql.Data.MySqlClient.MySqlParameter(ConnectionBlobHolder.GetString(504), MySql.Data.MySqlClient.MySqlDbType.Text)
-            pValueParam.Value = CType(par1.ToString(), Object)
+            pValueParam.Value = par1.ToString()
             pValueParam.Direction = ParameterDirection.Input
             Dim pAddedParam As MySql.Data.MySqlClient.MySqlParameter = sqlCommand.Parameters.Add(pValueParam)
 
@@ -626,7 +626,7 @@ Public Class DBTransactions
         End Try
 
 
-        Return CInt(iResult)
+        Return iResult
     End Function
 
 #End Region
