@@ -347,42 +347,42 @@ Partial Module Module1
     ''' </summary>
     Private Sub CreateMYINIFile()
 
-        Dim sqlservername As String = ""
+        Dim myIniText As String = ""
 
-        sqlservername = "[client]" & vbNewLine
-        sqlservername = sqlservername & "port =" & Getportno() & vbNewLine
+        myIniText = "[client]" & vbNewLine
+        myIniText = myIniText & "port =" & Getportno() & vbNewLine
 
-        sqlservername = sqlservername & "[MySql]" & vbNewLine
-        sqlservername = sqlservername & "default-character-set=latin1" & vbNewLine
+        myIniText = myIniText & "[MySql]" & vbNewLine
+        myIniText = myIniText & "default-character-set=latin1" & vbNewLine
 
-        sqlservername = sqlservername & "[mysqld]" & vbNewLine
-        sqlservername = sqlservername & "port =" & Getportno() & vbNewLine
+        myIniText = myIniText & "[mysqld]" & vbNewLine
+        myIniText = myIniText & "port =" & Getportno() & vbNewLine
 
         ' Paths use forward slashes inside quotes. For example, "C:\Program Files\MySQL\TDSDATA\"
         ' gives "C:/Program Files/MySQL/TDSDATA/MySQL Server 5.0/".
-        sqlservername = sqlservername & "basedir =" & """" & temp_path_TDS.Replace("\", "/") & "MySQL Server 5.0/" & """" & vbNewLine
-        sqlservername = sqlservername & "datadir =" & """" & temp_path_TDS.Replace("\", "/") & "MySQL Server 5.0/Data/" & """" & vbNewLine
-        sqlservername = sqlservername & "default-character-set=latin1" & vbNewLine
-        sqlservername = sqlservername & "default-storage-engine=INNODB" & vbNewLine
-        sqlservername = sqlservername & "sql-mode = " & """" & "STRICT_TRANS_TABLES,NO_AUTO_CREATE_USER,NO_ENGINE_SUBSTITUTION" & """" & vbNewLine
-        sqlservername = sqlservername & "max_connections = 100" & vbNewLine
-        sqlservername = sqlservername & "query_cache_size = 0" & vbNewLine
-        sqlservername = sqlservername & "table_cache = 256" & vbNewLine
-        sqlservername = sqlservername & "tmp_table_size=17M" & vbNewLine
-        sqlservername = sqlservername & "thread_cache_size = 8" & vbNewLine
-        sqlservername = sqlservername & "myisam_max_sort_file_size=100G" & vbNewLine
-        sqlservername = sqlservername & "myisam_max_extra_sort_file_size=100G" & vbNewLine
-        sqlservername = sqlservername & "myisam_sort_buffer_size=33M" & vbNewLine
-        sqlservername = sqlservername & "key_buffer_size=24M" & vbNewLine
-        sqlservername = sqlservername & "read_buffer_size=64K" & vbNewLine
-        sqlservername = sqlservername & "read_rnd_buffer_size=256K" & vbNewLine
-        sqlservername = sqlservername & "sort_buffer_size=256K" & vbNewLine
-        sqlservername = sqlservername & "innodb_additional_mem_pool_size=2M" & vbNewLine
-        sqlservername = sqlservername & "innodb_flush_log_at_trx_commit = 1" & vbNewLine
-        sqlservername = sqlservername & "innodb_log_buffer_size=1M" & vbNewLine
-        sqlservername = sqlservername & "innodb_buffer_pool_size=44M" & vbNewLine
-        sqlservername = sqlservername & "innodb_log_file_size=22M" & vbNewLine
-        sqlservername = sqlservername & "innodb_thread_concurrency = 10" & vbNewLine
+        myIniText = myIniText & "basedir =" & """" & temp_path_TDS.Replace("\", "/") & "MySQL Server 5.0/" & """" & vbNewLine
+        myIniText = myIniText & "datadir =" & """" & temp_path_TDS.Replace("\", "/") & "MySQL Server 5.0/Data/" & """" & vbNewLine
+        myIniText = myIniText & "default-character-set=latin1" & vbNewLine
+        myIniText = myIniText & "default-storage-engine=INNODB" & vbNewLine
+        myIniText = myIniText & "sql-mode = " & """" & "STRICT_TRANS_TABLES,NO_AUTO_CREATE_USER,NO_ENGINE_SUBSTITUTION" & """" & vbNewLine
+        myIniText = myIniText & "max_connections = 100" & vbNewLine
+        myIniText = myIniText & "query_cache_size = 0" & vbNewLine
+        myIniText = myIniText & "table_cache = 256" & vbNewLine
+        myIniText = myIniText & "tmp_table_size=17M" & vbNewLine
+        myIniText = myIniText & "thread_cache_size = 8" & vbNewLine
+        myIniText = myIniText & "myisam_max_sort_file_size=100G" & vbNewLine
+        myIniText = myIniText & "myisam_max_extra_sort_file_size=100G" & vbNewLine
+        myIniText = myIniText & "myisam_sort_buffer_size=33M" & vbNewLine
+        myIniText = myIniText & "key_buffer_size=24M" & vbNewLine
+        myIniText = myIniText & "read_buffer_size=64K" & vbNewLine
+        myIniText = myIniText & "read_rnd_buffer_size=256K" & vbNewLine
+        myIniText = myIniText & "sort_buffer_size=256K" & vbNewLine
+        myIniText = myIniText & "innodb_additional_mem_pool_size=2M" & vbNewLine
+        myIniText = myIniText & "innodb_flush_log_at_trx_commit = 1" & vbNewLine
+        myIniText = myIniText & "innodb_log_buffer_size=1M" & vbNewLine
+        myIniText = myIniText & "innodb_buffer_pool_size=44M" & vbNewLine
+        myIniText = myIniText & "innodb_log_file_size=22M" & vbNewLine
+        myIniText = myIniText & "innodb_thread_concurrency = 10" & vbNewLine
 
         Dim wiriter As StreamWriter
         Try
@@ -396,7 +396,7 @@ Partial Module Module1
 
             wiriter = New StreamWriter(temp_path_TDS & "\MySQL Server 5.0\my.ini")
             ' WriteLine adds one more line break after the text, which already ends in one.
-            wiriter.WriteLine(sqlservername)
+            wiriter.WriteLine(myIniText)
             wiriter.Close()
             wiriter.Dispose()
 

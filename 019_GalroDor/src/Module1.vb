@@ -360,7 +360,7 @@ Step4:
             CreateLog("", "Startup", "Error in config creation")
         End If
 
-        Dim a3 As New Database_Setup
+        Dim dbSetup As New Database_Setup
 
         CreateLog("Before Registration Check", "Module1", "Startup")
         If SetLoginYearPrecedence() Then
@@ -489,9 +489,9 @@ Step4:
             Else
                 ' The tables are only created after CheckTDSMain succeeds. Any failure ends the
                 ' process.
-                If a3.CheckTDSMain(DatabaseNameTDS, "", "") Then
+                If dbSetup.CheckTDSMain(DatabaseNameTDS, "", "") Then
 
-                    a3.CreateTables(createTDSXML, DatabaseNameTDS)
+                    dbSetup.CreateTables(createTDSXML, DatabaseNameTDS)
 
                     If setActiveYear() Then
                         CreateLog("TDS Server started successfully.", "Startup", strserverinf)

@@ -76,11 +76,11 @@ Public Class InstallProcess
     Private Shared Function CreateMyINI()
         Dim MySQLRoot As String = ""
         Dim CProgramFile As String = ""
-        Dim XyXro As New Scripting.FileSystemObject
+        Dim fso As New Scripting.FileSystemObject
 
         CProgramFile = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
         If Trim(CProgramFile) = "" Or CProgramFile Is Nothing Then
-            CProgramFile = CType(XyXro.GetSpecialFolder(Scripting.SpecialFolderConst.SystemFolder), Scripting.IFolder).Path.ToString()
+            CProgramFile = CType(fso.GetSpecialFolder(Scripting.SpecialFolderConst.SystemFolder), Scripting.IFolder).Path.ToString()
             MySQLRoot = GlobalMySqlDrivepath & ":\Program Files"
         Else
             MySQLRoot = GlobalMySqlDrivepath & ":\Program Files"

@@ -14,10 +14,10 @@ Public Class JobTests
         Scalar("drop database if exists tdsmain")
         M("Glb_SQLPortNo", M("Getportno"))
         M("Glb_IsMyISAM", True)
-        Dim a3 As New clsDALC.Database_Setup
-        Assert.Empty(Answer(Sub() Assert.True(a3.CheckTDSMain("tdsmain", "", ""))))
+        Dim dbSetup As New clsDALC.Database_Setup
+        Assert.Empty(Answer(Sub() Assert.True(dbSetup.CheckTDSMain("tdsmain", "", ""))))
         Assert.True(CLng(Scalar("select count(*) from tdsmain.statecode")) > 0)
-        a3.CreateTables(CStr(M("createTDSXML")), "tdsmain")
+        dbSetup.CreateTables(CStr(M("createTDSXML")), "tdsmain")
         Assert.True(CBool(M("setActiveYear")))
         For Each table As String In {"bankdata", "activeuser", "userdata", "statecode"}
             Assert.Equal(1L, CLng(Scalar("select count(*) from information_schema.tables where table_schema='tdsmain' and table_name='" & table & "'")))
