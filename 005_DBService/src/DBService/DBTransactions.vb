@@ -242,8 +242,7 @@ Public Class DBTransactions
                 Try
                     Try
                         Dim da As New MySql.Data.MySqlClient.MySqlDataAdapter(sqlCommand)
-                        Dim i As Integer
-                        i = da.Fill(ds)
+                        da.Fill(ds)
                     Catch ex As Exception
                         CreateErrorLogFile(sqlCommand.CommandText & ConnectionBlobHolder.GetString(360) & ex.Message, ConnectionBlobHolder.GetString(415))
                     End Try
@@ -389,7 +388,6 @@ Public Class DBTransactions
         Try
             Dim sqlCommand As New MySql.Data.MySqlClient.MySqlCommand()
             Dim strReqParam As MySql.Data.MySqlClient.MySqlParameter = New MySql.Data.MySqlClient.MySqlParameter
-            Dim ds As New DataSet
             Dim ConString = GetConnectionString(DatabaseName)
             connection = New MySql.Data.MySqlClient.MySqlConnection(ConString)
             connection.Open()
@@ -459,7 +457,6 @@ Public Class DBTransactions
         Try
             Dim sqlCommand As New MySql.Data.MySqlClient.MySqlCommand()
             Dim strReqParam As MySql.Data.MySqlClient.MySqlParameter = New MySql.Data.MySqlClient.MySqlParameter
-            Dim ds As New DataSet
             Dim ConString = GetConnectionString(DatabaseName)
             connection = New MySql.Data.MySqlClient.MySqlConnection(ConString)
             connection.Open()
@@ -611,7 +608,7 @@ Public Class DBTransactions
             Dim pValueParam As New MySql.Data.MySqlClient.MySqlParameter(ConnectionBlobHolder.GetString(504), MySql.Data.MySqlClient.MySqlDbType.Text)
             pValueParam.Value = par1.ToString()
             pValueParam.Direction = ParameterDirection.Input
-            Dim pAddedParam As MySql.Data.MySqlClient.MySqlParameter = sqlCommand.Parameters.Add(pValueParam)
+            sqlCommand.Parameters.Add(pValueParam)
 
             sqlCommand.CommandType = CommandType.StoredProcedure
 
@@ -641,7 +638,6 @@ Public Class DBTransactions
         Try
             Dim sqlCommand As New MySql.Data.MySqlClient.MySqlCommand()
             Dim strReqParam As MySql.Data.MySqlClient.MySqlParameter = New MySql.Data.MySqlClient.MySqlParameter
-            Dim ds As New DataSet
             Dim ConString = GetConnectionString(DatabaseName)
             If ConString.Length < 1 Then
                 Select Case True
