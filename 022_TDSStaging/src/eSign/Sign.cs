@@ -79,8 +79,6 @@ namespace eSign
             {
                 Logs("Start SWTC");
                 Logs("Has Private" + cert.HasPrivateKey.ToString());
-                string fileSave = input;
-                string filePath = output; 
                 var Parser = new Org.BouncyCastle.X509.X509CertificateParser();
                 // The CMS signature embeds only the signer's own certificate and no issuer chain.
                 var chain = new[] { Parser.ReadCertificate(cert.RawData) };
@@ -92,15 +90,14 @@ namespace eSign
                 // the owner password, so the reader must be given its ASCII bytes to open it.
                 if (Password.Trim().Length>0)
                 {
-                    ASCIIEncoding aa = new ASCIIEncoding();
-                    reader = new PdfReader(fileSave, aa.GetBytes(Password));
+                    reader = new PdfReader(input, new ASCIIEncoding().GetBytes(Password));
                 }
                 else
-                    reader = new PdfReader(fileSave);
+                    reader = new PdfReader(input);
                 Logs("Start SWTC3");
                 // OpenOrCreate does not truncate an existing file, so callers delete the target
                 // first when it may already exist.
-                var sign = new FileStream(filePath, FileMode.OpenOrCreate);
+                var sign = new FileStream(output, FileMode.OpenOrCreate);
                 Logs("Start SWTC4");
                 // Append mode (last argument true) writes the signature as an incremental update,
                 // so signatures added by earlier passes in the page chain stay valid. '\0' keeps
@@ -188,8 +185,7 @@ namespace eSign
                 PdfReader reader;
                 if (Password.Trim().Length > 0)
                 {
-                    ASCIIEncoding aa = new ASCIIEncoding();
-                    reader = new PdfReader(input, aa.GetBytes(Password));
+                    reader = new PdfReader(input, new ASCIIEncoding().GetBytes(Password));
                 }
                 else
                     reader = new PdfReader(input);
@@ -241,7 +237,7 @@ namespace eSign
         {
             X509Store store = new X509Store(StoreName.My, StoreLocation.CurrentUser);
             store.Open(OpenFlags.OpenExistingOnly);
-            X509Certificate2Collection collection = (X509Certificate2Collection)store.Certificates;
+            X509Certificate2Collection collection = store.Certificates;
             DataTable dt = new DataTable();
             dt.Columns.Add("Srno", typeof(System.String));
             dt.Columns.Add("Fname", typeof(System.String));
@@ -320,7 +316,7 @@ namespace eSign
             Logs("2");
             // The lookup uses the serial number from the picker row. When several certificates
             // match, only the first is used.
-            X509Certificate2Collection collection = (X509Certificate2Collection)store.Certificates.Find(X509FindType.FindBySerialNumber, SrNo, false);
+            X509Certificate2Collection collection = store.Certificates.Find(X509FindType.FindBySerialNumber, SrNo, false);
             Logs("3Cnt :" + collection.Count.ToString());
             X509Certificate2 cert = null;
             if (collection.Count == 0)
@@ -378,8 +374,7 @@ namespace eSign
                 PdfReader reader;
                 if (Password.Trim().Length > 0)
                 {
-                    ASCIIEncoding aa = new ASCIIEncoding();
-                    reader = new PdfReader(filePath, aa.GetBytes(Password));
+                    reader = new PdfReader(filePath, new ASCIIEncoding().GetBytes(Password));
                 }
                 else
                     reader = new PdfReader(filePath);
@@ -407,12 +402,11 @@ namespace eSign
                 // Step i reads name(i) and writes name(i+1), either signed or as a plain copy. For
                 // example, a 3-page file ends as name3, which is copied to the output.
                 string tempFolder = appFileStore + "tempgen";
-                File.Copy(filePath, tempFolder + "\\" + Path.GetFileNameWithoutExtension(filePath) + "0".ToString() + Path.GetExtension(filePath), true);
+                File.Copy(filePath, tempFolder + "\\" + Path.GetFileNameWithoutExtension(filePath) + "0" + Path.GetExtension(filePath), true);
                 PdfReader documentReader;
                 if (Password.Trim().Length > 0)
                 {
-                    ASCIIEncoding aa = new ASCIIEncoding();
-                    documentReader = new PdfReader(filePath, aa.GetBytes(Password));
+                    documentReader = new PdfReader(filePath, new ASCIIEncoding().GetBytes(Password));
                 }
                 else
                     documentReader = new PdfReader(filePath);
@@ -465,14 +459,13 @@ namespace eSign
             else
             {
                 string tempFolder = appFileStore + "tempgen";
-                File.Copy(filePath, tempFolder + "\\" + Path.GetFileNameWithoutExtension(filePath) + "0".ToString() + Path.GetExtension(filePath), true);
+                File.Copy(filePath, tempFolder + "\\" + Path.GetFileNameWithoutExtension(filePath) + "0" + Path.GetExtension(filePath), true);
 
                 PdfReader documentReader;
 
                 if (Password.Trim().Length > 0)
                 {
-                    ASCIIEncoding aa = new ASCIIEncoding();
-                    documentReader = new PdfReader(filePath, aa.GetBytes(Password));
+                    documentReader = new PdfReader(filePath, new ASCIIEncoding().GetBytes(Password));
                 }
                 else
                     documentReader = new PdfReader(filePath);
@@ -524,14 +517,14 @@ namespace eSign
                             // The page number is pageSign+1. Under "4" odd page numbers are
                             // skipped, so pages 2, 4, 6 and so on are signed. Under "5" the
                             // reverse applies.
-                            if ((Convert.ToDecimal(Convert.ToDecimal(pageSign) + 1) % 2) != 0)
+                            if (((Convert.ToDecimal(pageSign) + 1) % 2) != 0)
                             {
                                 isSign = true;
                             }
                         }
                         else if (SignOn == "5")
                         {
-                            if ((Convert.ToDecimal(Convert.ToDecimal(pageSign) + 1) % 2) == 0)
+                            if (((Convert.ToDecimal(pageSign) + 1) % 2) == 0)
                             {
                                 isSign = true;
                             }
@@ -669,8 +662,7 @@ namespace eSign
                 PdfReader reader;
                 if (Password.Trim().Length > 0)
                 {
-                    ASCIIEncoding aa = new ASCIIEncoding();
-                    reader = new PdfReader(filePath, aa.GetBytes(Password));
+                    reader = new PdfReader(filePath, new ASCIIEncoding().GetBytes(Password));
                 }
                 else
                     reader = new PdfReader(filePath);
@@ -694,12 +686,11 @@ namespace eSign
             else
             {
                 string tempFolder = appFileStore + "tempgen";
-                File.Copy(filePath, tempFolder + "\\" + Path.GetFileNameWithoutExtension(filePath) + "0".ToString() + Path.GetExtension(filePath), true);
+                File.Copy(filePath, tempFolder + "\\" + Path.GetFileNameWithoutExtension(filePath) + "0" + Path.GetExtension(filePath), true);
                 PdfReader documentReader;
                 if (Password.Trim().Length > 0)
                 {
-                    ASCIIEncoding aa = new ASCIIEncoding();
-                    documentReader = new PdfReader(filePath, aa.GetBytes(Password));
+                    documentReader = new PdfReader(filePath, new ASCIIEncoding().GetBytes(Password));
                 }
                 else
                     documentReader = new PdfReader(filePath);
@@ -748,14 +739,14 @@ namespace eSign
                         {
                             // The same parity rule applies: "4" skips odd page numbers and "5"
                             // skips even ones.
-                            if ((Convert.ToDecimal(Convert.ToDecimal(pageSign) + 1) % 2) != 0)
+                            if (((Convert.ToDecimal(pageSign) + 1) % 2) != 0)
                             {
                                 isSign = true;
                             }
                         }
                         else if (SignOn == "5")
                         {
-                            if ((Convert.ToDecimal(Convert.ToDecimal(pageSign) + 1) % 2) == 0)
+                            if (((Convert.ToDecimal(pageSign) + 1) % 2) == 0)
                             {
                                 isSign = true;
                             }
