@@ -338,7 +338,7 @@ namespace TDS_WindowsService
             return excelSheetName;
         }
 
-        public bool InsertNew_Dhiru(StringBuilder sb, string preV)
+        public bool InsertNew_Dhiru(StringBuilder sb, string statementHead)
         {
 
             bool _retValue = false;
@@ -356,11 +356,11 @@ namespace TDS_WindowsService
                         mysqlcmd = new MySqlCommand();                      
                         mysqlcmd.CommandType = CommandType.Text;
                         // The last character of sb is dropped, so callers are expected to end
-                        // every value group with one trailing separator. preV is the statement
-                        // head placed before the groups. Example: "INSERT ... VALUES " plus
+                        // every value group with one trailing separator. statementHead is placed
+                        // before the groups. Example: "INSERT ... VALUES " plus
                         // "(1),(2)," becomes "INSERT ... VALUES (1),(2)". An empty builder gives
                         // Substring(0, -1), which throws and goes to the catch.
-                        mysqlcmd.CommandText = preV + sb.ToString().Substring(0, sb.ToString().Length - 1);
+                        mysqlcmd.CommandText = statementHead + sb.ToString().Substring(0, sb.ToString().Length - 1);
                         mysqlcon.ExecuteScalar(mysqlcmd);
                         mysqlcon.Commit();
                         _retValue = true;
@@ -883,7 +883,7 @@ namespace TDS_WindowsService
             // and returns false.
             ds = GetDataSet("SELECT EXISTS(SELECT * FROM information_schema.tables WHERE table_schema = 'tdsstaging' AND table_name = 'tds_partymaster'); ");
 
-            string applicationString = "CREATE TABLE  tds_partymaster(ID bigint(20) NOT NULL auto_increment, DeducteeCode varchar(250) default '', DeducteeName varchar(500) default '', VendorID varchar(250) default '', Section varchar(250) default '', PAN varchar(250) default '', DocumentNo varchar(250) default '', Reason varchar(250) default '', CertificateNo varchar(250) default '', Tan varchar(250) default '', Fyear int(11) default '0', PaymentAmount decimal(18, 2) default '0.00', PaymentDate int(11) default '0', Rate decimal(18, 3) default '0.000', TDS decimal(18, 2) default '0.00', Surcharge decimal(18, 2) default '0.00', Cess decimal(18, 2) default '0.00', TotalDeductedAmt decimal(18, 2) default '0.00', Sec194C varchar(250) default '', Sec194I varchar(250) default '', Sec194J varchar(250) default '', IsModified varchar(250) default '', IsSuccess int(10) default '0', IsCompleted int(10) default '0', ErrorMsg LONGTEXT, ModifyDate datetime default NULL, BSRCode varchar(255) NOT NULL default '', ChallanNo varchar(255) NOT NULL default '', ChallanDate double NOT NULL default '0', PRIMARY KEY(`ID`)) ENGINE = " + (Glb_IsMyISAM ? "MyISAM" : "INNODB") + " AUTO_INCREMENT = 1 DEFAULT CHARSET = latin1; ";
+            string query = "CREATE TABLE  tds_partymaster(ID bigint(20) NOT NULL auto_increment, DeducteeCode varchar(250) default '', DeducteeName varchar(500) default '', VendorID varchar(250) default '', Section varchar(250) default '', PAN varchar(250) default '', DocumentNo varchar(250) default '', Reason varchar(250) default '', CertificateNo varchar(250) default '', Tan varchar(250) default '', Fyear int(11) default '0', PaymentAmount decimal(18, 2) default '0.00', PaymentDate int(11) default '0', Rate decimal(18, 3) default '0.000', TDS decimal(18, 2) default '0.00', Surcharge decimal(18, 2) default '0.00', Cess decimal(18, 2) default '0.00', TotalDeductedAmt decimal(18, 2) default '0.00', Sec194C varchar(250) default '', Sec194I varchar(250) default '', Sec194J varchar(250) default '', IsModified varchar(250) default '', IsSuccess int(10) default '0', IsCompleted int(10) default '0', ErrorMsg LONGTEXT, ModifyDate datetime default NULL, BSRCode varchar(255) NOT NULL default '', ChallanNo varchar(255) NOT NULL default '', ChallanDate double NOT NULL default '0', PRIMARY KEY(`ID`)) ENGINE = " + (Glb_IsMyISAM ? "MyISAM" : "INNODB") + " AUTO_INCREMENT = 1 DEFAULT CHARSET = latin1; ";
             if (ds != null && ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0)
             {
                 object recordFound = ds.Tables[0].Rows[0][0];
@@ -901,13 +901,13 @@ namespace TDS_WindowsService
                     }
                     else
                     {
-                        applicationString =
+                        query =
                        "ALTER TABLE `tds_partymaster` ADD COLUMN BSRCode varchar(255) NOT NULL default '',ADD COLUMN ChallanNo varchar(255) NOT NULL default '',ADD COLUMN ChallanDate double NOT NULL default '0'";
                     }
                 }
             }
             MySqlConnection conn = new MySqlConnection(GetAppConnectionString());
-            MySqlCommand cmd = new MySqlCommand(applicationString, conn);
+            MySqlCommand cmd = new MySqlCommand(query, conn);
             try
             {
                 conn.Open();
@@ -1024,7 +1024,7 @@ namespace TDS_WindowsService
             DataSet ds = new DataSet();
             ds = GetDataSet("SELECT EXISTS(SELECT * FROM information_schema.tables WHERE table_schema = 'tdsstaging' AND table_name = 'tds_27partymaster'); ");
 
-            string applicationString = "CREATE TABLE  tds_27partymaster (ID bigint(20) NOT NULL auto_increment,DeducteeCode varchar(250) default '',DeducteeName varchar(500) default '',VendorID varchar(250) default '',Section varchar(250) default '',PAN varchar(250) default '',DocumentNo varchar(250) default '',Reason varchar(250) default '',CertificateNo varchar(250) default '',Tan varchar(250) default '',Fyear int(11) default '0',PaymentAmount decimal(18, 2) default '0.00',PaymentDate int(11) default '0',Rate decimal(18, 3) default '0.000',  TDS decimal(18, 2) default '0.00',Surcharge decimal(18, 2) default '0.00',Cess decimal(18, 2) default '0.00',TotalDeductedAmt decimal(18, 2) default '0.00',  GrossingUpIndicator varchar(250) default '',TDS_as_per_IT_Act_and_DTAA varchar(250) default '',Nature_Of_Remittance varchar(250) default '',Unique_ackno_of_the_form_15CA varchar(250) default '',Country_to_which_remittance_is_made varchar(250) default '',Flat_Door_Block_No varchar(250) default '',Name_of_Premises varchar(250) default '',Road_Street_Lane varchar(250) default '',Area_Locality varchar(250) default '',Town_District_City varchar(250) default '',State varchar(250) default '',PIN varchar(250) default '',EmailId varchar(250) default '',Contact_No varchar(250) default '',Tax_Identification_No_Unique_Identification_No varchar(250) default '',Is195PaymentToNonResidentRent varchar(250) default '',IsModified varchar(250) default '',IsSuccess int(10) default '0',IsCompleted int(10) default '0',ErrorMsg LONGTEXT ,ModifyDate datetime default NULL,BSRCode varchar(255) NOT NULL default '',ChallanNo varchar(255) NOT NULL default '',ChallanDate double NOT NULL default '0', PRIMARY KEY(`ID`)) ENGINE = " + (Glb_IsMyISAM ? "MyISAM" : "INNODB") + " AUTO_INCREMENT = 1 DEFAULT CHARSET = latin1; ";
+            string query = "CREATE TABLE  tds_27partymaster (ID bigint(20) NOT NULL auto_increment,DeducteeCode varchar(250) default '',DeducteeName varchar(500) default '',VendorID varchar(250) default '',Section varchar(250) default '',PAN varchar(250) default '',DocumentNo varchar(250) default '',Reason varchar(250) default '',CertificateNo varchar(250) default '',Tan varchar(250) default '',Fyear int(11) default '0',PaymentAmount decimal(18, 2) default '0.00',PaymentDate int(11) default '0',Rate decimal(18, 3) default '0.000',  TDS decimal(18, 2) default '0.00',Surcharge decimal(18, 2) default '0.00',Cess decimal(18, 2) default '0.00',TotalDeductedAmt decimal(18, 2) default '0.00',  GrossingUpIndicator varchar(250) default '',TDS_as_per_IT_Act_and_DTAA varchar(250) default '',Nature_Of_Remittance varchar(250) default '',Unique_ackno_of_the_form_15CA varchar(250) default '',Country_to_which_remittance_is_made varchar(250) default '',Flat_Door_Block_No varchar(250) default '',Name_of_Premises varchar(250) default '',Road_Street_Lane varchar(250) default '',Area_Locality varchar(250) default '',Town_District_City varchar(250) default '',State varchar(250) default '',PIN varchar(250) default '',EmailId varchar(250) default '',Contact_No varchar(250) default '',Tax_Identification_No_Unique_Identification_No varchar(250) default '',Is195PaymentToNonResidentRent varchar(250) default '',IsModified varchar(250) default '',IsSuccess int(10) default '0',IsCompleted int(10) default '0',ErrorMsg LONGTEXT ,ModifyDate datetime default NULL,BSRCode varchar(255) NOT NULL default '',ChallanNo varchar(255) NOT NULL default '',ChallanDate double NOT NULL default '0', PRIMARY KEY(`ID`)) ENGINE = " + (Glb_IsMyISAM ? "MyISAM" : "INNODB") + " AUTO_INCREMENT = 1 DEFAULT CHARSET = latin1; ";
             if (ds != null && ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0)
             {
                 object recordFound = ds.Tables[0].Rows[0][0];
@@ -1040,13 +1040,13 @@ namespace TDS_WindowsService
                     }
                     else
                     {
-                        applicationString =
+                        query =
                              "ALTER TABLE `tds_27partymaster` ADD COLUMN BSRCode varchar(255) NOT NULL default '',ADD COLUMN ChallanNo varchar(255) NOT NULL default '',ADD COLUMN ChallanDate double NOT NULL default '0'";
                     }
                 }
             }
             MySqlConnection conn = new MySqlConnection(GetAppConnectionString());
-            MySqlCommand cmd = new MySqlCommand(applicationString, conn);
+            MySqlCommand cmd = new MySqlCommand(query, conn);
             try
             {
                 conn.Open();
@@ -1076,7 +1076,7 @@ namespace TDS_WindowsService
 
             DataSet ds = new DataSet();
             ds = GetDataSet("SELECT EXISTS(SELECT * FROM information_schema.tables WHERE table_schema = 'tdsstaging' AND table_name = 'tds_28partymaster'); ");
-            string applicationString = "CREATE TABLE tds_28partymaster (`ID` bigint(20) NOT NULL auto_increment,  `CollecteeCode` varchar(250) default '',  `CollecteeName` varchar(500) default '',  `VendorID` varchar(250) default '',  `Section` varchar(250) default '',  `PAN` varchar(250) default '',  `DocumentNo` varchar(250) default '',  `Reason` varchar(250) default '',  `CertificateNo` varchar(250) default '',  `Tan` varchar(250) default '',  `Fyear` int(11) default '0',  `CollectAmount` decimal(18, 2) default '0.00',  `CollectDate` int(11) default '0',  `Rate` decimal(18, 3) default '0.000',  `TCS` decimal(18, 2) default '0.00',  `Surcharge` decimal(18, 2) default '0.00',  `Cess` decimal(18, 2) default '0.00',  `TotalCollectedAmt` decimal(18, 2) default '0.00',  `GrossingUpIndicator` varchar(250) default '',  `Is_Collectee_NonResident` varchar(250) default '',  `Is_Permanent_Establishment_in_India` varchar(250) default '',`Is_Sale_of_other_goods_for_which_cash_received_exceeds_2_lacs` varchar(250) default '',  `Is_Services_for_which_cash_received_exceeds_2_lacs` varchar(250) default '',  `Is_Sale_of_Motor_vehicle_of_more_than_10_lacs` varchar(250) default '',  `Is_Tendu_leaves` varchar(250) default '',  `Is_Mining_and_Quarrying` varchar(250) default '',  `Is_Scrap` varchar(250) default '',  `Is_Parking_Lot` varchar(250) default '',  `Is_Toll_Plaza` varchar(250) default '',  `Is_Any_other_forest_product_not_being_timber_or_tendu_leave` varchar(250) default '',  `Is_Timber_obtained_under_any_mode_other_than_forest_lease` varchar(250) default '',  `Is_Timber_obtained_under_a_forest_lease` varchar(250) default '',  `Is_Alcoholic_liquor_for_human_consumption` varchar(250) default '',  `Is_Purchase_of_Coal_Lignite_or_Iron_Ore` varchar(250) default '',  `Is_Purchase_of_Bullion_or_Jewellery` varchar(250) default '',  `IsModified` varchar(250) default '',  `IsSuccess` int(10) default '0',  `IsCompleted` int(10) default '0',  `ErrorMsg` LONGTEXT,  `ModifyDate` datetime default NULL, BSRCode varchar(255) NOT NULL default '', ChallanNo varchar(255) NOT NULL default '', ChallanDate double NOT NULL default '0', PRIMARY KEY(`ID`)) ENGINE = " + (Glb_IsMyISAM ? "MyISAM" : "INNODB") + " AUTO_INCREMENT = 1 DEFAULT CHARSET = latin1; ";
+            string query = "CREATE TABLE tds_28partymaster (`ID` bigint(20) NOT NULL auto_increment,  `CollecteeCode` varchar(250) default '',  `CollecteeName` varchar(500) default '',  `VendorID` varchar(250) default '',  `Section` varchar(250) default '',  `PAN` varchar(250) default '',  `DocumentNo` varchar(250) default '',  `Reason` varchar(250) default '',  `CertificateNo` varchar(250) default '',  `Tan` varchar(250) default '',  `Fyear` int(11) default '0',  `CollectAmount` decimal(18, 2) default '0.00',  `CollectDate` int(11) default '0',  `Rate` decimal(18, 3) default '0.000',  `TCS` decimal(18, 2) default '0.00',  `Surcharge` decimal(18, 2) default '0.00',  `Cess` decimal(18, 2) default '0.00',  `TotalCollectedAmt` decimal(18, 2) default '0.00',  `GrossingUpIndicator` varchar(250) default '',  `Is_Collectee_NonResident` varchar(250) default '',  `Is_Permanent_Establishment_in_India` varchar(250) default '',`Is_Sale_of_other_goods_for_which_cash_received_exceeds_2_lacs` varchar(250) default '',  `Is_Services_for_which_cash_received_exceeds_2_lacs` varchar(250) default '',  `Is_Sale_of_Motor_vehicle_of_more_than_10_lacs` varchar(250) default '',  `Is_Tendu_leaves` varchar(250) default '',  `Is_Mining_and_Quarrying` varchar(250) default '',  `Is_Scrap` varchar(250) default '',  `Is_Parking_Lot` varchar(250) default '',  `Is_Toll_Plaza` varchar(250) default '',  `Is_Any_other_forest_product_not_being_timber_or_tendu_leave` varchar(250) default '',  `Is_Timber_obtained_under_any_mode_other_than_forest_lease` varchar(250) default '',  `Is_Timber_obtained_under_a_forest_lease` varchar(250) default '',  `Is_Alcoholic_liquor_for_human_consumption` varchar(250) default '',  `Is_Purchase_of_Coal_Lignite_or_Iron_Ore` varchar(250) default '',  `Is_Purchase_of_Bullion_or_Jewellery` varchar(250) default '',  `IsModified` varchar(250) default '',  `IsSuccess` int(10) default '0',  `IsCompleted` int(10) default '0',  `ErrorMsg` LONGTEXT,  `ModifyDate` datetime default NULL, BSRCode varchar(255) NOT NULL default '', ChallanNo varchar(255) NOT NULL default '', ChallanDate double NOT NULL default '0', PRIMARY KEY(`ID`)) ENGINE = " + (Glb_IsMyISAM ? "MyISAM" : "INNODB") + " AUTO_INCREMENT = 1 DEFAULT CHARSET = latin1; ";
             if (ds != null && ds.Tables.Count > 0 && ds.Tables[0].Rows.Count > 0)
             {
                 object recordFound = ds.Tables[0].Rows[0][0];
@@ -1092,13 +1092,13 @@ namespace TDS_WindowsService
                     }
                     else
                     {
-                        applicationString =
+                        query =
                              "ALTER TABLE `tds_28partymaster` ADD COLUMN BSRCode varchar(255) NOT NULL default '',ADD COLUMN ChallanNo varchar(255) NOT NULL default '',ADD COLUMN ChallanDate double NOT NULL default '0'";
                     }
                 }
             }
             MySqlConnection conn = new MySqlConnection(GetAppConnectionString());
-            MySqlCommand cmd = new MySqlCommand(applicationString, conn);
+            MySqlCommand cmd = new MySqlCommand(query, conn);
             try
             {
                 conn.Open();
@@ -1237,8 +1237,8 @@ namespace TDS_WindowsService
             // The procedure body comes from Config/StagingProc.xml, under MySQL/Proc26. If that
             // file is missing, the text "Proc File not Found." is sent as SQL. The server rejects
             // it, the error is logged and false is returned.
-            string applicationString = getProcedureString("26");
-            MySqlCommand cmd = new MySqlCommand(applicationString, conn);
+            string query = getProcedureString("26");
+            MySqlCommand cmd = new MySqlCommand(query, conn);
             try
             {
                 conn.Open();
@@ -1278,8 +1278,8 @@ namespace TDS_WindowsService
                 }
             }
             MySqlConnection conn = new MySqlConnection(GetAppConnectionString());
-            string applicationString = getProcedureString("24");
-            MySqlCommand cmd = new MySqlCommand(applicationString, conn);
+            string query = getProcedureString("24");
+            MySqlCommand cmd = new MySqlCommand(query, conn);
             try
             {
                 conn.Open();
@@ -1359,8 +1359,8 @@ namespace TDS_WindowsService
                 }
             }
             MySqlConnection conn = new MySqlConnection(GetAppConnectionString());
-            string applicationString = getProcedureString("27");
-            MySqlCommand cmd = new MySqlCommand(applicationString, conn);
+            string query = getProcedureString("27");
+            MySqlCommand cmd = new MySqlCommand(query, conn);
             try
             {
                 conn.Open();
@@ -1400,8 +1400,8 @@ namespace TDS_WindowsService
                 }
             }
             MySqlConnection conn = new MySqlConnection(GetAppConnectionString());
-            string applicationString = getProcedureString("28");
-            MySqlCommand cmd = new MySqlCommand(applicationString, conn);
+            string query = getProcedureString("28");
+            MySqlCommand cmd = new MySqlCommand(query, conn);
             try
             {
                 conn.Open();

@@ -1078,7 +1078,7 @@ namespace TDS_WindowsService
                     {
                         foreach (DataRow dr in drowsNegativePayments)
                         {
-                            bool indtrue = false;
+                            bool adjusted = false;
 
                             for (int i = 0; i < dsGstPartyData.Tables[0].Rows.Count; i++)
                             {
@@ -1089,7 +1089,7 @@ namespace TDS_WindowsService
                                     && double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentDate"].ToString()) == double.Parse(dr["PaymentDate"].ToString())
                                     && double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"].ToString()) >= ConvertNegativeToPositiveAmt(double.Parse(dr["PaymentAmount"].ToString())))
                                 {
-                                    indtrue = true;
+                                    adjusted = true;
 
                                     dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["PaymentAmount"].ToString()));
                                     dsGstPartyData.Tables[0].Rows[i]["TDS"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["TDS"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["TDS"].ToString()));
@@ -1105,7 +1105,7 @@ namespace TDS_WindowsService
                             }
 
 
-                            if (!indtrue)
+                            if (!adjusted)
                             {
                                 // Adjust against an earlier payment
                                 for (int i = 0; i < dsGstPartyData.Tables[0].Rows.Count; i++)
@@ -1116,7 +1116,7 @@ namespace TDS_WindowsService
                                       && double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentDate"].ToString()) <= double.Parse(dr["PaymentDate"].ToString())
                                       && double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"].ToString()) >= ConvertNegativeToPositiveAmt(double.Parse(dr["PaymentAmount"].ToString())))
                                     {
-                                        indtrue = true;
+                                        adjusted = true;
 
                                         dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["PaymentAmount"].ToString()));
                                         dsGstPartyData.Tables[0].Rows[i]["TDS"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["TDS"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["TDS"].ToString()));
@@ -1133,7 +1133,7 @@ namespace TDS_WindowsService
                             }
 
 
-                            if (!indtrue)
+                            if (!adjusted)
                             {
                                 // Adjust against a later payment
                                 for (int i = 0; i < dsGstPartyData.Tables[0].Rows.Count; i++)
@@ -1144,7 +1144,7 @@ namespace TDS_WindowsService
                                      && double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentDate"].ToString()) > double.Parse(dr["PaymentDate"].ToString())
                                      && double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"].ToString()) >= ConvertNegativeToPositiveAmt(double.Parse(dr["PaymentAmount"].ToString())))
                                     {
-                                        indtrue = true;
+                                        adjusted = true;
 
                                         dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["PaymentAmount"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["PaymentAmount"].ToString()));
                                         dsGstPartyData.Tables[0].Rows[i]["TDS"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["TDS"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["TDS"].ToString()));
@@ -1162,7 +1162,7 @@ namespace TDS_WindowsService
 
 
 
-                            if (indtrue)
+                            if (adjusted)
                             {
                                 dsGstPartyData.Tables[0].Rows.Remove(dr);
                                 dsGstPartyData.Tables[0].AcceptChanges();
@@ -1269,7 +1269,7 @@ namespace TDS_WindowsService
                     {
                         foreach (DataRow dr in drowsNegativePayments)
                         {
-                            bool indtrue = false;
+                            bool adjusted = false;
 
                             // Adjust against a collection of the same date
                             for (int i = 0; i < dsGstPartyData.Tables[0].Rows.Count; i++)
@@ -1280,7 +1280,7 @@ namespace TDS_WindowsService
                                     && double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectDate"].ToString()) == double.Parse(dr["CollectDate"].ToString())
                                     && double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectAmount"].ToString()) >= ConvertNegativeToPositiveAmt(double.Parse(dr["CollectAmount"].ToString())))
                                 {
-                                    indtrue = true;
+                                    adjusted = true;
 
                                     dsGstPartyData.Tables[0].Rows[i]["CollectAmount"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectAmount"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["CollectAmount"].ToString()));
                                     dsGstPartyData.Tables[0].Rows[i]["TCS"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["TCS"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["TCS"].ToString()));
@@ -1296,7 +1296,7 @@ namespace TDS_WindowsService
                             }
 
 
-                            if (!indtrue)
+                            if (!adjusted)
                             {
                                 // Adjust against an earlier collection
                                 for (int i = 0; i < dsGstPartyData.Tables[0].Rows.Count; i++)
@@ -1307,7 +1307,7 @@ namespace TDS_WindowsService
                                       && double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectDate"].ToString()) <= double.Parse(dr["CollectDate"].ToString())
                                       && double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectAmount"].ToString()) >= ConvertNegativeToPositiveAmt(double.Parse(dr["CollectAmount"].ToString())))
                                     {
-                                        indtrue = true;
+                                        adjusted = true;
 
                                         dsGstPartyData.Tables[0].Rows[i]["CollectAmount"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectAmount"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["CollectAmount"].ToString()));
                                         dsGstPartyData.Tables[0].Rows[i]["TCS"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["TCS"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["TCS"].ToString()));
@@ -1324,7 +1324,7 @@ namespace TDS_WindowsService
                             }
 
 
-                            if (!indtrue)
+                            if (!adjusted)
                             {
                                 // Adjust against a later collection
                                 for (int i = 0; i < dsGstPartyData.Tables[0].Rows.Count; i++)
@@ -1335,7 +1335,7 @@ namespace TDS_WindowsService
                                      && double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectDate"].ToString()) > double.Parse(dr["CollectDate"].ToString())
                                      && double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectAmount"].ToString()) >= ConvertNegativeToPositiveAmt(double.Parse(dr["CollectAmount"].ToString())))
                                     {
-                                        indtrue = true;
+                                        adjusted = true;
 
                                         dsGstPartyData.Tables[0].Rows[i]["CollectAmount"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["CollectAmount"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["CollectAmount"].ToString()));
                                         dsGstPartyData.Tables[0].Rows[i]["TCS"] = double.Parse(dsGstPartyData.Tables[0].Rows[i]["TCS"].ToString()) - ConvertNegativeToPositiveAmt(double.Parse(dr["TCS"].ToString()));
@@ -1353,7 +1353,7 @@ namespace TDS_WindowsService
 
 
 
-                            if (indtrue)
+                            if (adjusted)
                             {
                                 dsGstPartyData.Tables[0].Rows.Remove(dr);
                                 dsGstPartyData.Tables[0].AcceptChanges();

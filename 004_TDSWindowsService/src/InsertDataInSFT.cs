@@ -206,15 +206,15 @@ namespace TDS_WindowsService
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
                 {
                     var myDetails = ds.Tables[0];
-                    var NewJ = JsonConvert.SerializeObject(myDetails, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
-                    List<GST_Push27PartyMaster> lookups = JsonConvert.DeserializeObject<List<GST_Push27PartyMaster>>(NewJ, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
-                    List<Push_ErrorList> objErrorList = Insert27Party(lookups);
+                    var json = JsonConvert.SerializeObject(myDetails, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
+                    List<GST_Push27PartyMaster> parties = JsonConvert.DeserializeObject<List<GST_Push27PartyMaster>>(json, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
+                    List<Push_ErrorList> objErrorList = Insert27Party(parties);
                     // objErrorList is never null here, because Insert27Party always returns a
                     // list, so Count is safe to read before the null check below.
                     UtilityFunction.WriteErrorLog("INVALID PARTIES COUNT : " + objErrorList.Count);
                     // Every fetched ID is marked as processed, valid or not. Rejected rows are
                     // then told apart only by the error results written next.
-                    Update27PartySet(string.Join(",", lookups.Select(s => s.ID).ToList()));
+                    Update27PartySet(string.Join(",", parties.Select(s => s.ID).ToList()));
                     if (objErrorList != null && objErrorList.Count > 0)
                     {
                         // Error results are written after the processed flag, so they are the last
@@ -246,10 +246,10 @@ namespace TDS_WindowsService
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
                 {
                     UtilityFunction.WriteErrorLog_New("Sove To Software : Start : ds.Tables[0].Rows.Count=" + ds.Tables[0].Rows.Count);
-                    DALC_mstParty objBLL = new DALC_mstParty();
+                    DALC_mstParty objDALC = new DALC_mstParty();
 
                     StringBuilder AllIds = new StringBuilder();
-                    DataTable objErrorList = objBLL.Insert28FromStagingByProc_New(ds, ref AllIds);
+                    DataTable objErrorList = objDALC.Insert28FromStagingByProc_New(ds, ref AllIds);
                     UtilityFunction.WriteErrorLog_New("Sove To Software  : END");
 
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : Start");
@@ -263,7 +263,7 @@ namespace TDS_WindowsService
                     upload28Failed = false;
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : END");
 
-                    objBLL = null;
+                    objDALC = null;
                     AllIds = null;
                     objErrorList = null;
                     ds = null;
@@ -290,9 +290,9 @@ namespace TDS_WindowsService
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
                 {
                     UtilityFunction.WriteErrorLog_New("Sove To Software : Start : ds.Tables[0].Rows.Count=" + ds.Tables[0].Rows.Count);
-                    DALC_mstParty objBLL = new DALC_mstParty();
+                    DALC_mstParty objDALC = new DALC_mstParty();
                     StringBuilder AllIds = new StringBuilder();
-                    DataTable objErrorList = objBLL.InsertFromStagingByProc_New(ds, ref AllIds);
+                    DataTable objErrorList = objDALC.InsertFromStagingByProc_New(ds, ref AllIds);
                     UtilityFunction.WriteErrorLog_New("Sove To Software  : END");
 
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : Start");
@@ -303,7 +303,7 @@ namespace TDS_WindowsService
 
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : END");
 
-                    objBLL = null;
+                    objDALC = null;
                     AllIds = null;
                     objErrorList = null;
                     ds = null;
@@ -330,9 +330,9 @@ namespace TDS_WindowsService
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
                 {
                     UtilityFunction.WriteErrorLog_New("Sove To Software : Start : ds.Tables[0].Rows.Count=" + ds.Tables[0].Rows.Count);
-                    DALC_mstParty objBLL = new DALC_mstParty();
+                    DALC_mstParty objDALC = new DALC_mstParty();
                     StringBuilder AllIds = new StringBuilder();
-                    DataTable objErrorList = objBLL.Insert24QDeducteeStagingByProc_New(ds, ref AllIds);
+                    DataTable objErrorList = objDALC.Insert24QDeducteeStagingByProc_New(ds, ref AllIds);
                     UtilityFunction.WriteErrorLog_New("Sove To Software  : END");
 
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : Start");
@@ -342,7 +342,7 @@ namespace TDS_WindowsService
                     UpdateInvalid24Deductee(objErrorList);
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : END");
 
-                    objBLL = null;
+                    objDALC = null;
                     AllIds = null;
                     objErrorList = null;
                     ds = null;
@@ -368,9 +368,9 @@ namespace TDS_WindowsService
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
                 {
                     UtilityFunction.WriteErrorLog_New("Sove To Software : Start : ds.Tables[0].Rows.Count=" + ds.Tables[0].Rows.Count);
-                    DALC_mstParty objBLL = new DALC_mstParty();
+                    DALC_mstParty objDALC = new DALC_mstParty();
                     StringBuilder AllIds = new StringBuilder();
-                    DataTable objErrorList = objBLL.Insert24FromStagingByProc_New(ds, ref AllIds);
+                    DataTable objErrorList = objDALC.Insert24FromStagingByProc_New(ds, ref AllIds);
                     UtilityFunction.WriteErrorLog_New("Sove To Software  : END");
 
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : Start");
@@ -379,7 +379,7 @@ namespace TDS_WindowsService
                     UpdateInvalid24Parties(objErrorList);
                     UtilityFunction.WriteErrorLog_New("Update To Staging  : END");
 
-                    objBLL = null;
+                    objDALC = null;
                     AllIds = null;
                     objErrorList = null;
                     ds = null;
@@ -411,13 +411,13 @@ namespace TDS_WindowsService
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
                 {
                     var myDetails = ds.Tables[0];
-                    var NewJ = JsonConvert.SerializeObject(myDetails, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
-                    List<Entity_PushChallanMaster> lookups = JsonConvert.DeserializeObject<List<Entity_PushChallanMaster>>(NewJ, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
-                    List<Push_ErrorList> objErrorList = InsertChallanParty(lookups);
+                    var json = JsonConvert.SerializeObject(myDetails, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
+                    List<Entity_PushChallanMaster> challans = JsonConvert.DeserializeObject<List<Entity_PushChallanMaster>>(json, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
+                    List<Push_ErrorList> objErrorList = InsertChallanParty(challans);
                     UtilityFunction.WriteErrorLog("INVALID PARTIES COUNT : " + objErrorList.Count);
                     // The whole ID list goes to staging in one call, without the 10000-ID chunking
                     // that the party methods use.
-                    UpdateChallanSet(string.Join(",", lookups.Select(s => s.ID).ToList()));
+                    UpdateChallanSet(string.Join(",", challans.Select(s => s.ID).ToList()));
                     if (objErrorList != null && objErrorList.Count > 0)
                     {
                         UpdateInvalidChallan(objErrorList);

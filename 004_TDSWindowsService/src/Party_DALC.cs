@@ -913,14 +913,14 @@ namespace TDS_WindowsService
 
         }
         /// <summary>
-        /// The prepared statement text in sb and the preV value are handed on as they are to
+        /// The prepared statement text in sb and statementHead are handed on as they are to
         /// InsertNew_Dhiru on a new instance.
         /// </summary>
-        public bool InsertPartyMaster_DALC_Briradex(StringBuilder sb, string preV)
+        public bool InsertPartyMaster_DALC_Briradex(StringBuilder sb, string statementHead)
         {
             bool isInserted = false;
             Party_DALC p = new Party_DALC();
-            isInserted = p.InsertNew_Dhiru(sb, preV);
+            isInserted = p.InsertNew_Dhiru(sb, statementHead);
             return isInserted;
         }
 

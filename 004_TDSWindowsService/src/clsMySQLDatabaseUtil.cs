@@ -137,9 +137,9 @@ namespace TDS_WindowsService
                     retVal = false;
                 }
             }
-            catch (Exception errerr)
+            catch (Exception err)
             {
-                clsMySQLDatabaseUtil.setDataBaseErrorMessage(errerr.Message);
+                clsMySQLDatabaseUtil.setDataBaseErrorMessage(err.Message);
             }
             // This flag decides whether the query methods attach TR to their commands. If the
             // start fails, later commands run outside any transaction.
@@ -165,9 +165,9 @@ namespace TDS_WindowsService
                             this.Transaction = false;
                             retVal = true;
                         }
-                        catch (Exception errerr)
+                        catch (Exception err)
                         {
-                            clsMySQLDatabaseUtil.setDataBaseErrorMessage(errerr.Message);
+                            clsMySQLDatabaseUtil.setDataBaseErrorMessage(err.Message);
                         }
                     }
                 }
@@ -176,9 +176,9 @@ namespace TDS_WindowsService
                     retVal = false;
                 }
             }
-            catch (Exception errerr)
+            catch (Exception err)
             {
-                clsMySQLDatabaseUtil.setDataBaseErrorMessage(errerr.Message);
+                clsMySQLDatabaseUtil.setDataBaseErrorMessage(err.Message);
             }
             return retVal;
         }
@@ -199,9 +199,9 @@ namespace TDS_WindowsService
                             this.Transaction = false;
                             retVal = true;
                         }
-                        catch (Exception errerr)
+                        catch (Exception err)
                         {
-                            clsMySQLDatabaseUtil.setDataBaseErrorMessage(errerr.Message);
+                            clsMySQLDatabaseUtil.setDataBaseErrorMessage(err.Message);
                         }
                     }
                 }
@@ -210,9 +210,9 @@ namespace TDS_WindowsService
                     retVal = false;
                 }
             }
-            catch (Exception errerr)
+            catch (Exception err)
             {
-                clsMySQLDatabaseUtil.setDataBaseErrorMessage(errerr.Message);
+                clsMySQLDatabaseUtil.setDataBaseErrorMessage(err.Message);
             }
             return retVal;
         }
@@ -231,9 +231,9 @@ namespace TDS_WindowsService
                     retVal = true;
                     IsOpen = false;
                 }
-                catch (Exception errerr)
+                catch (Exception err)
                 {
-                    clsMySQLDatabaseUtil.setDataBaseErrorMessage(errerr.Message);
+                    clsMySQLDatabaseUtil.setDataBaseErrorMessage(err.Message);
                 }
             }
             return retVal;
