@@ -672,8 +672,7 @@ Public Class ThreeColumns
             Case 30
                 Return OleDb.OleDbType.Decimal
             Case Else
-                Dim MyDefaultValue As Integer = ""
-                Return MyDefaultValue
+                Return ""
 
         End Select
  
