@@ -8,12 +8,12 @@ namespace IdentifyFramework
     {
         static void Main(string[] args)
         {
-            bool exit = false;
+            bool is45 = false;
             // Takes the drive root from the system directory, e.g. "C:\Windows\system32" gives
             // "C:\", then appends the fixed framework folder path. Mono on Linux has no system
             // directory: there the root of the program's own path ("/") stands for the drive.
-            string sysdir = (Environment.SystemDirectory != "" ? Environment.SystemDirectory.Substring(0, 3) : Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory)) + @"Windows\Microsoft.NET\Framework";
-            string[] directories = Directory.GetDirectories(sysdir);
+            string frameworkDir = (Environment.SystemDirectory != "" ? Environment.SystemDirectory.Substring(0, 3) : Path.GetPathRoot(AppDomain.CurrentDomain.BaseDirectory)) + @"Windows\Microsoft.NET\Framework";
+            string[] directories = Directory.GetDirectories(frameworkDir);
             foreach (string d in directories)
             {
                 if (d.Contains("v4"))
@@ -30,7 +30,7 @@ namespace IdentifyFramework
                         // absence means plain 4.0.
                         if(t.Name.Contains("ModelBinderDictionary"))
                         {
-                            exit = true;
+                            is45 = true;
                             break;
                         }
                     }
@@ -41,7 +41,7 @@ namespace IdentifyFramework
             }
 
             //No ModelBinderDictionary means this is v4.0.30319 framework
-            if(exit)
+            if(is45)
             {
                 Console.Write("4.5");
                 WriteOutput("4.5");
