@@ -1104,14 +1104,14 @@ namespace WindowsApplication1
             if (Convert.ToInt16(_MainDs.Tables[1].Rows[0]["Period"].ToString().Replace("Q", "")) == 1)
             {
                 DateTime d1 = System.DateTime.Now.Date;
-                DateTime d2 = _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "a" && _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "s" ? new System.DateTime((int)Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 4)), 7, 15) : new System.DateTime((int)Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 4)), 7, 30);
+                DateTime d2 = _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "a" && _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "s" ? new System.DateTime(Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 4)), 7, 15) : new System.DateTime(Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 4)), 7, 30);
                 ts = d1 - d2;
 
             }
             if (Convert.ToInt16(_MainDs.Tables[1].Rows[0]["Period"].ToString().Replace("Q", "")) == 2)
             {
                 DateTime d1 = System.DateTime.Now.Date;
-                DateTime d2 =  _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "a" && _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "s" ? new System.DateTime((int)Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 4)), 10, 15) : new System.DateTime((int)Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 4)), 10, 30);
+                DateTime d2 =  _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "a" && _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "s" ? new System.DateTime(Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 4)), 10, 15) : new System.DateTime(Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 4)), 10, 30);
                 ts = d1 - d2;
 
             }
@@ -1121,14 +1121,14 @@ namespace WindowsApplication1
                 // The later year is built from the first two characters plus everything from index
                 // 4 on. For FinancialYear "201415" this gives "20" + "15" = 2015, so Q3 falls due
                 // on 15 January 2015. This relies on FinancialYear being six digits.
-                DateTime d2 =  _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "a" && _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "s" ? new System.DateTime((int)Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 2) + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(4)), 1, 15) : new System.DateTime((int)Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 2) + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(4)), 1, 30);
+                DateTime d2 =  _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "a" && _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "s" ? new System.DateTime(Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 2) + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(4)), 1, 15) : new System.DateTime(Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 2) + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(4)), 1, 30);
                 ts = d1 - d2;
 
             }
             if (Convert.ToInt16(_MainDs.Tables[1].Rows[0]["Period"].ToString().Replace("Q", "")) == 4)
             {
                 DateTime d1 = System.DateTime.Now.Date;
-                DateTime d2 = _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "a" && _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "s" ? new System.DateTime((int)Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 2) + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(4)), 5, 15) : new System.DateTime((int)Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 2) + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(4)), 5, 30);
+                DateTime d2 = _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "a" && _MainDs.Tables[1].Rows[0]["UploaderType"].ToString().ToLower() != "s" ? new System.DateTime(Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 2) + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(4)), 5, 15) : new System.DateTime(Convert.ToInt16(_MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(0, 2) + _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Substring(4)), 5, 30);
                 ts = d1 - d2;
 
             }
@@ -1461,8 +1461,7 @@ namespace WindowsApplication1
                         }
 
 
-                        int cpy = _MainDs.Tables[3].DefaultView.ToTable(true, "PANNo").Rows.Count;
-                        progressBar1.Maximum = cpy;
+                        progressBar1.Maximum = _MainDs.Tables[3].DefaultView.ToTable(true, "PANNo").Rows.Count;
                         progressBar1.Value = 0;
                         foreach (DataRow dr in _MainDs.Tables[3].DefaultView.ToTable(true, "PANNo").Rows)
                         {
