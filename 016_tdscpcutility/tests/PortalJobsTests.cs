@@ -153,8 +153,8 @@ namespace tdscpcutility.Tests
             Call(form, "BindYear");
             SetField(form, "_cookie", new System.Net.CookieContainer());
             SetField(form, "_tannumber", Tan);
-            SetField(form, "_tanname", "Trc#2024");
-            SetField(form, "_tanpassword", "AABCA1234F");
+            SetField(form, "_tracespassword", "Trc#2024");
+            SetField(form, "_pan", "AABCA1234F");
             Call(form, "RefreshGrdStatus", null, EventArgs.Empty);
             Field<ComboBox>(form, "cmb_qtr").Text = "2024 - 2025";
             Field<TextBox>(form, "txt_tanno").Text = portal.LastCaptcha;

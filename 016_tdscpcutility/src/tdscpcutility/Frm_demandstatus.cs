@@ -25,17 +25,17 @@ namespace tdscpcutility {
     private CookieContainer _cookie;
     private HttpWebRequest _httpWReq;
     private HttpWebResponse _httpWResp;
-    private string _htmlFrmpan;
+    private string _url;
     private string _htmlFrmall;
     private byte[] _data;
     private string _tannumber;
-    private string _tanname;
-    private string _tanpassword;
+    private string _tracespassword;
+    private string _pan;
     private DataSet _ds_tanmaster;
     private bool _IsactiveDB;
     private string _XMLtanno;
-    private string _XMLtanname;
-    private string _XMLpans;
+    private string _responseuri;
+    private string _postdata;
     private string _XMldata;
     private bool _isformsubmitted;
     private DataSet _ds;
@@ -74,15 +74,15 @@ namespace tdscpcutility {
       this._Connectionstringws = @"Driver={Microsoft Visual FoxPro Driver}; SourceType=DBF;SourceDB=" + AppSettings.databaseServer + "\\" +
                                  AppSettings.databasePath + @"\Databases\Itd_data;";
       this._useragent = "Mozilla/5.0 (Windows NT 6.1; WOW64; rv:18.0) Gecko/20100101 Firefox/18.0";
-      this._htmlFrmpan = "";
+      this._url = "";
       this._htmlFrmall = "";
       this._tannumber = "";
-      this._tanname = "";
-      this._tanpassword = "";
+      this._tracespassword = "";
+      this._pan = "";
       this._ds_tanmaster = new DataSet();
       this._XMLtanno = "";
-      this._XMLtanname = "";
-      this._XMLpans = "";
+      this._responseuri = "";
+      this._postdata = "";
       this._XMldata = "";
       this._ds = new DataSet();
 
@@ -133,8 +133,8 @@ namespace tdscpcutility {
       // process-wide, so it also applies to every later request in the application.
       ServicePointManager.ServerCertificateValidationCallback = (ss, cert, chain, sslPolicyErrors) => sslPolicyErrors == SslPolicyErrors.None;
       this._cookie = new CookieContainer();
-      this._htmlFrmpan = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/login.xhtml");
-      this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
+      this._url = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/login.xhtml");
+      this._httpWReq = (HttpWebRequest)WebRequest.Create(this._url);
       if (proxyip.Trim().Length > 0)
       this._httpWReq.Proxy = myproxy;
       this._httpWReq.Method = "GET";
@@ -147,8 +147,8 @@ namespace tdscpcutility {
       this._httpWResp = (HttpWebResponse)this._httpWReq.GetResponse();
       StreamReader streamReader = new StreamReader(this._httpWResp.GetResponseStream());
       this._htmlFrmall = streamReader.ReadToEnd();
-      this._htmlFrmpan = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/getcaptcha.pngx");
-      this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
+      this._url = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/getcaptcha.pngx");
+      this._httpWReq = (HttpWebRequest)WebRequest.Create(this._url);
       if (proxyip.Trim().Length > 0)
       this._httpWReq.Proxy = myproxy;
       this._httpWReq.Method = "GET";
@@ -186,9 +186,9 @@ namespace tdscpcutility {
         this._ds_tanmaster.Tables[0].Rows.Count > 0) {
           this._tannumber =
           this._ds_tanmaster.Tables[0].Rows[0]["TANNO"].ToString();
-          this._tanname =
+          this._tracespassword =
           this._ds_tanmaster.Tables[0].Rows[0]["TANNAME"].ToString();
-          this._tanpassword =
+          this._pan =
           this._ds_tanmaster.Tables[0].Rows[0]["PAN"].ToString();
         }
       }
@@ -199,12 +199,12 @@ namespace tdscpcutility {
         oleDbDataAdapter1.Fill(this._ds_tanmaster);
         if (this._ds_tanmaster.Tables.Count > 0 && this._ds_tanmaster.Tables[0].Rows.Count > 0) {
           this._tannumber = this._ds_tanmaster.Tables[0].Rows[0]["TANNO"].ToString().Trim();
-          this._tanname = this._ds_tanmaster.Tables[0].Rows[0]["TANNAME"].ToString().Trim();
-          this._tanpassword = this._ds_tanmaster.Tables[0].Rows[0]["PAN"].ToString().Trim();
+          this._tracespassword = this._ds_tanmaster.Tables[0].Rows[0]["TANNAME"].ToString().Trim();
+          this._pan = this._ds_tanmaster.Tables[0].Rows[0]["PAN"].ToString().Trim();
         }
       }
       // The label shows "(" followed by the upper-cased value read from the PAN column.
-      this.lbl_tanname.Text = "(" + this._tanpassword.ToUpper();
+      this.lbl_tanname.Text = "(" + this._pan.ToUpper();
     }
 
     private void btn_submit_Click(object sender, EventArgs e) {
@@ -251,28 +251,28 @@ namespace tdscpcutility {
             Application.DoEvents();
             // The userId form field is built as TAN, a hyphen, then the value read from the PAN
             // column.
-            string value = this._tannumber + "-" + this._tanpassword;
-            this._htmlFrmpan = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml");
-            this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
+            string value = this._tannumber + "-" + this._pan;
+            this._url = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml");
+            this._httpWReq = (HttpWebRequest)WebRequest.Create(this._url);
             if (proxyip.Trim().Length > 0)
             this._httpWReq.Proxy = myproxy;
             this._httpWReq.Method = "POST";
-            this._httpWReq.Referer = this._XMLtanname;
+            this._httpWReq.Referer = this._responseuri;
             this._httpWReq.CookieContainer = this._cookie;
             this._httpWReq.Accept = "text/html, application/xhtml+xml, */*";
             this._httpWReq.UserAgent = this._useragent;
             this._httpWReq.ContentType = "application/x-www-form-urlencoded";
-            this._XMLpans = "AJAXREQUEST=_viewRoot&loginFrm=loginFrm&loginFrm%3AglobalUserId=" + this._tannumber + "&loginFrm%3AuserId=" + value + "&loginFrm%3Apassword=" + System.Web.HttpUtility.UrlEncode(this._tanname) + "&loginFrm%3Apan=" + this._tanpassword + "&loginFrm%3Acaptcha=" + this.txt_tanno.Text;
+            this._postdata = "AJAXREQUEST=_viewRoot&loginFrm=loginFrm&loginFrm%3AglobalUserId=" + this._tannumber + "&loginFrm%3AuserId=" + value + "&loginFrm%3Apassword=" + System.Web.HttpUtility.UrlEncode(this._tracespassword) + "&loginFrm%3Apan=" + this._pan + "&loginFrm%3Acaptcha=" + this.txt_tanno.Text;
             using (Stream requestStream = this._httpWReq.GetRequestStream()) {
-              this._data = Encoding.ASCII.GetBytes(this._XMLpans);
+              this._data = Encoding.ASCII.GetBytes(this._postdata);
               requestStream.Write(this._data, 0, this._data.Length);
               requestStream.Close();
             }
             this._httpWResp = (HttpWebResponse)this._httpWReq.GetResponse();
-            this._XMLtanname = this._httpWResp.ResponseUri.ToString();
+            this._responseuri = this._httpWResp.ResponseUri.ToString();
             // Success is detected only by the final response URI after redirects landing on the
             // home page. Any other landing page aborts the run and shows the Submit button again.
-            if (this._XMLtanname != AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/home.xhtml")) {
+            if (this._responseuri != AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/home.xhtml")) {
               MessageBox.Show("Sorry You entered Wrong captcha or may be wrong userid or password. \nPlease try another time!");
               this.progressBar1.Hide();
               this.btn_submit.Visible = true;
@@ -296,8 +296,8 @@ namespace tdscpcutility {
             this.progressBar1.Value = index;
             this.lbl_process.Text = "Processing... Form No.24Q (" + (index - 4) + ") " + this.cmb_qtr.Text;
             Application.DoEvents();
-            this._htmlFrmpan = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/tdscpc/TDS_Statement_Listing_24Q");
-            this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
+            this._url = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/tdscpc/TDS_Statement_Listing_24Q");
+            this._httpWReq = (HttpWebRequest)WebRequest.Create(this._url);
             if (proxyip.Trim().Length > 0)
             this._httpWReq.Proxy = myproxy;
             this._httpWReq.Method = "POST";
@@ -307,18 +307,18 @@ namespace tdscpcutility {
             this._httpWReq.Accept = "text/html, application/xhtml+xml, */*";
             this._httpWReq.UserAgent = this._useragent;
             this._httpWReq.ContentType = "application/x-www-form-urlencoded";
-            this._XMLpans = "tan=" + period_.Trim() + "&page=" + (object)index + "&period=" + tempperiod.Trim();
+            this._postdata = "tan=" + period_.Trim() + "&page=" + (object)index + "&period=" + tempperiod.Trim();
             using (Stream requestStream = this._httpWReq.GetRequestStream()) {
-              this._data = Encoding.ASCII.GetBytes(this._XMLpans);
+              this._data = Encoding.ASCII.GetBytes(this._postdata);
               requestStream.Write(this._data, 0, this._data.Length);
               requestStream.Close();
             }
             this._httpWResp = (HttpWebResponse)this._httpWReq.GetResponse();
-            this._XMLtanname = this._httpWResp.ResponseUri.ToString();
+            this._responseuri = this._httpWResp.ResponseUri.ToString();
             // An expired session shows up as a redirect back to the login page. Reloading the form
             // replaces the cookie container and fetches a new captcha, so the user must log in
             // again.
-            if (this._XMLtanname == AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml")) {
+            if (this._responseuri == AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml")) {
               MessageBox.Show("Your Session has been expired \nPlease Re-login and try again...!");
               this.Frm_demandstatus_Load(new object(), (EventArgs)null);
               return;
@@ -395,7 +395,7 @@ namespace tdscpcutility {
         // the same text the save step stores.
         odbcCmd.CommandText = "select * from Itd_Qt where  Qt_period = ? and qt_tanno=? and qt_del=0";
         odbcCmd.Parameters.AddWithValue("@period", cmb_qtr.Text);
-        odbcCmd.Parameters.AddWithValue("@tanno", _tanpassword);
+        odbcCmd.Parameters.AddWithValue("@tanno", _pan);
         odbcCon.Open();
         DataTable dt = new DataTable();
         dt.Load(odbcCmd.ExecuteReader());
@@ -423,7 +423,7 @@ namespace tdscpcutility {
         OleCmd.Connection = OleCon;
         OleCmd.CommandText = "select * from Itd_Qt where  Qt_period = ? and qt_tanno=? and qt_del=0";
         OleCmd.Parameters.AddWithValue("@period", cmb_qtr.Text);
-        OleCmd.Parameters.AddWithValue("@tanno", _tanpassword);
+        OleCmd.Parameters.AddWithValue("@tanno", _pan);
         OleCon.Open();
         DataTable dt = new DataTable();
         dt.Load(OleCmd.ExecuteReader());
@@ -478,7 +478,7 @@ namespace tdscpcutility {
               // link through the identity value, not through this number.
               OleCmd.Parameters.AddWithValue("@tranno", trannochal.ToString());
               OleCmd.Parameters.AddWithValue("@udate", str2);
-              OleCmd.Parameters.AddWithValue("@tanno", _tanpassword);
+              OleCmd.Parameters.AddWithValue("@tanno", _pan);
               OleCmd.ExecuteNonQuery();
               trannochal = trannochal + 1;
               OleCmd.Parameters.Clear();
@@ -547,7 +547,7 @@ namespace tdscpcutility {
             OleCmd.Parameters.AddWithValue("@period", cmb_qtr.Text);
             OleCmd.Parameters.AddWithValue("@tranno", trannochal.ToString());
             OleCmd.Parameters.AddWithValue("@udate", str2);
-            OleCmd.Parameters.AddWithValue("@tanno", _tanpassword);
+            OleCmd.Parameters.AddWithValue("@tanno", _pan);
             OleCmd.ExecuteNonQuery();
             trannochal = trannochal + 1;
             OleCmd.Parameters.Clear();
@@ -619,8 +619,8 @@ namespace tdscpcutility {
           // throws here and is caught, so that row is skipped too.
           int quarter = this.getquarter(viewrow.Cells[0].Value.ToString());
           if (quarter > 0) {
-            this._htmlFrmpan = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/tdscpc/TDS_Statement_Upload_Status_Tab_24Q.xhtml?tab=view&tan=" + period_.Trim() + "&page=" + viewrow.Cells[2].Value.ToString().Trim() + "&pageid=" + quarter.ToString().Trim() + "&date=" + viewrow.Cells[1].Value.ToString().Trim() + "&period=" + period.Trim());
-            this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
+            this._url = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/tdscpc/TDS_Statement_Upload_Status_Tab_24Q.xhtml?tab=view&tan=" + period_.Trim() + "&page=" + viewrow.Cells[2].Value.ToString().Trim() + "&pageid=" + quarter.ToString().Trim() + "&date=" + viewrow.Cells[1].Value.ToString().Trim() + "&period=" + period.Trim());
+            this._httpWReq = (HttpWebRequest)WebRequest.Create(this._url);
               if (proxyip.Trim().Length > 0)
               this._httpWReq.Proxy = myproxy;
             this._httpWReq.Method = "GET";
@@ -724,8 +724,8 @@ namespace tdscpcutility {
         }
       }
       ServicePointManager.Expect100Continue = false;
-      this._htmlFrmpan = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/getcaptcha.pngx");
-      this._httpWReq = (HttpWebRequest)WebRequest.Create(this._htmlFrmpan);
+      this._url = AppSettings.PortalUrl(@"https://www.tdscpc.gov.in/app/getcaptcha.pngx");
+      this._httpWReq = (HttpWebRequest)WebRequest.Create(this._url);
       if (proxyip.Trim().Length > 0)
       this._httpWReq.Proxy = myproxy;
       this._httpWReq.Method = "GET";
@@ -747,7 +747,7 @@ namespace tdscpcutility {
       // The clicked row index is used directly as a table index into _ds, so the preview opens
       // only while the grid rows and the tables stay in the same order.
       if (this._ds.Tables.Count > 0 && e.RowIndex >= 0 && e.RowIndex < this._ds.Tables.Count) {
-        frm_preview frmpreview = new frm_preview(this._ds.Tables[e.RowIndex], this._tanpassword, this.cmb_qtr.Text, this.grd_tan.Rows[e.RowIndex].Cells[0].Value.ToString());
+        frm_preview frmpreview = new frm_preview(this._ds.Tables[e.RowIndex], this._pan, this.cmb_qtr.Text, this.grd_tan.Rows[e.RowIndex].Cells[0].Value.ToString());
         DialogResult dialogResult = frmpreview.ShowDialog();
       }
     }
@@ -758,7 +758,7 @@ namespace tdscpcutility {
     /// </summary>
     private void grd_tan_CellContentClick(object sender, DataGridViewCellEventArgs e) {
       if (this._ds.Tables.Count > 0 && e.RowIndex >= 0 && e.RowIndex < this._ds.Tables.Count) {
-        frm_preview frmpreview = new frm_preview(this._ds.Tables[e.RowIndex], this._tanpassword, this.cmb_qtr.Text, this.grd_tan.Rows[e.RowIndex].Cells[0].Value.ToString());
+        frm_preview frmpreview = new frm_preview(this._ds.Tables[e.RowIndex], this._pan, this.cmb_qtr.Text, this.grd_tan.Rows[e.RowIndex].Cells[0].Value.ToString());
         DialogResult dialogResult = frmpreview.ShowDialog();
       }
     }
@@ -780,7 +780,7 @@ namespace tdscpcutility {
         _dt.Load(OleCmd.ExecuteReader());
         OleCon.Close();
         if (_dt.Rows.Count > 0) {
-          frm_preview frmpreview = new frm_preview(_dt, this._tanpassword, this.cmb_qtr.Text, this.grd_tan.Rows[index].Cells[0].Value.ToString());
+          frm_preview frmpreview = new frm_preview(_dt, this._pan, this.cmb_qtr.Text, this.grd_tan.Rows[index].Cells[0].Value.ToString());
           DialogResult dialogResult = frmpreview.ShowDialog();
         }
       } else {
@@ -794,7 +794,7 @@ namespace tdscpcutility {
         _dt.Load(OleCmd.ExecuteReader());
         OleCon.Close();
         if (_dt.Rows.Count > 0) {
-          frm_preview frmpreview = new frm_preview(_dt, _tanpassword, cmb_qtr.Text, grd_tan.Rows[index].Cells[0].Value.ToString());
+          frm_preview frmpreview = new frm_preview(_dt, _pan, cmb_qtr.Text, grd_tan.Rows[index].Cells[0].Value.ToString());
           DialogResult dialogResult = frmpreview.ShowDialog();
         }
       }
