@@ -41,7 +41,7 @@ Public Class Form1
             Thread.CurrentThread.CurrentCulture = culture
             CreateLog("4", "Form1", "Form1_Load start1")
         Catch ex As Exception
-            CreateLog(ex.Message.ToString, "Form1", "Form1_Load start1")
+            CreateLog(ex.Message, "Form1", "Form1_Load start1")
         End Try
 
         CreateLog("6", "Form1", "Form1_Load start1")
@@ -654,7 +654,7 @@ Public Class Form1
                 Try
                     p.Kill()
                 Catch ex As Exception
-                    CreateLog("Kill process Exception = " & ex.Message.ToString, "Form1", "StopOldServer")
+                    CreateLog("Kill process Exception = " & ex.Message, "Form1", "StopOldServer")
                 End Try
             Next
             If File.Exists(Application.StartupPath & "\TDSServer.NET.exe") Then
@@ -662,7 +662,7 @@ Public Class Form1
                 File.Delete(Application.StartupPath & "\TDSServer.NET.exe")
             End If
         Catch ex As Exception
-            CreateLog("StopOldServerAndRename Exception = " & ex.Message.ToString, "Form1", "StopOldServerAndRename")
+            CreateLog("StopOldServerAndRename Exception = " & ex.Message, "Form1", "StopOldServerAndRename")
         End Try
     End Sub
 
@@ -966,8 +966,7 @@ Public Class Form1
         End If
         File.WriteAllText(Path.Combine(Application.StartupPath, "Config\tdspath.txt"), tdsPath)
         Dim ADPPath As String = Path.Combine(tdsPath, "Web-TDSADP.exe")
-        Dim cmdkey As String = ADPPath
-        CreateLog(cmdkey, "ADP Register", "ADP Register function")
+        CreateLog(ADPPath, "ADP Register", "ADP Register function")
         System.Diagnostics.Process.Start(ADPPath, Glb_cdKey)
     End Sub
 
@@ -1081,9 +1080,7 @@ Public Class Form1
             Return IfCurrentVersionIsOld
         Catch ex As Exception
 
-            Dim showmsg As String = ex.Message
-
-            CreateLog(showmsg, "", "IfCurrentVersionIsOld")
+            CreateLog(ex.Message, "", "IfCurrentVersionIsOld")
         End Try
 
     End Function
@@ -1209,7 +1206,7 @@ Public Class Form1
             Dim frm As New Frm_ClientList
             frm.Show()
         Catch ex As Exception
-            MessageBox.Show("Error : " & ex.Message.ToString, "Frm_ClientList")
+            MessageBox.Show("Error : " & ex.Message, "Frm_ClientList")
         End Try
 
     End Sub

@@ -39,7 +39,7 @@ Partial Module Module1
             ' With no configured drive, the first letter of the system folder is used. For
             ' example, "C:\Windows\system32" gives "C".
             If DriveAdd.Trim = "" Then
-                DriveAdd = Microsoft.VisualBasic.Left(New Scripting.FileSystemObject().GetSpecialFolder(Scripting.SpecialFolderConst.SystemFolder).Path.ToString, 1)
+                DriveAdd = Microsoft.VisualBasic.Left(New Scripting.FileSystemObject().GetSpecialFolder(Scripting.SpecialFolderConst.SystemFolder).Path, 1)
             End If
 
             ' temp_path always points under "Program Files", even when DriveAdd switches to the
@@ -114,7 +114,7 @@ Partial Module Module1
                             Catch ex As Exception
                                 isp = False
                                 CreateLog("", "InstallMySql", "Problem Install MySQL msi File Completed")
-                                MsgBox("Error in run msiexec  Error:" & ex.Message.ToString)
+                                MsgBox("Error in run msiexec  Error:" & ex.Message)
                             End Try
 
                             Try
@@ -165,7 +165,7 @@ Partial Module Module1
                             Catch ex As Exception
                                 isp = False
                                 CreateLog("", "InstallMySql", "Problem Install MySQL 5.4 msi File Completed")
-                                MsgBox("Error in run msiexec  Error:" & ex.Message.ToString)
+                                MsgBox("Error in run msiexec  Error:" & ex.Message)
                             End Try
 
                             Try

@@ -669,11 +669,9 @@ Step4:
             If System.IO.File.Exists(My.Application.Info.DirectoryPath + "\Config\portset.xml") Then
                 Dim doc As New Xml.XmlDocument()
                 Dim nl As Xml.XmlNodeList
-                Dim node As Xml.XmlElement
                 doc.Load(My.Application.Info.DirectoryPath + "\Config\portset.xml")
                 nl = doc.GetElementsByTagName("serverport")
-                node = nl(0)
-                portserver = nl.Item(0).InnerText.ToString
+                portserver = nl.Item(0).InnerText
 
             End If
         Catch ex As Exception

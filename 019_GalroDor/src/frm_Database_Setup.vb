@@ -14,7 +14,7 @@ Public Class frm_Database_Setup
             If nodelist.Count > 0 Then
                 Dim node As XmlNode = nodelist(0)
 
-                CBoComputerName.Text = node.Item("ServerName").InnerText.ToString
+                CBoComputerName.Text = node.Item("ServerName").InnerText
 
             End If
         End If

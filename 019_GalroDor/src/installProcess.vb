@@ -50,7 +50,7 @@ Public Class InstallProcess
     Public Shared Function InstallMySQLService1()
         Dim myfso As New Scripting.FileSystemObject
         ' ShortPath gives the 8.3 form, so the space in "MySQL Server 5.0" needs no quoting.
-        Shell(CType(myfso.GetFile(WinInstallPath & "MySQL Server 5.0\a.bat"), Scripting.IFile).ShortPath, AppWinStyle.NormalFocus, False)
+        Shell(myfso.GetFile(WinInstallPath & "MySQL Server 5.0\a.bat").ShortPath, AppWinStyle.NormalFocus, False)
     End Function
 
     Public Shared Function StartMySQLService2()
@@ -80,7 +80,7 @@ Public Class InstallProcess
 
         CProgramFile = System.Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
         If Trim(CProgramFile) = "" Or CProgramFile Is Nothing Then
-            CProgramFile = CType(fso.GetSpecialFolder(Scripting.SpecialFolderConst.SystemFolder), Scripting.IFolder).Path.ToString()
+            CProgramFile = fso.GetSpecialFolder(Scripting.SpecialFolderConst.SystemFolder).Path
             MySQLRoot = GlobalMySqlDrivepath & ":\Program Files"
         Else
             MySQLRoot = GlobalMySqlDrivepath & ":\Program Files"
@@ -183,7 +183,7 @@ Public Class InstallProcess
 
     Private Shared Function CreateA_BAT()
         Dim fsoB As New Scripting.FileSystemObject
-        Dim ini_file As Scripting.IFile = CType(fsoB.GetFile(WinInstallPath & "MySQL Server 5.0\My.ini"), Scripting.IFile)
+        Dim ini_file As Scripting.IFile = fsoB.GetFile(WinInstallPath & "MySQL Server 5.0\My.ini")
         Dim MINI_Text As String = ""
         MINI_Text &= "cd\" & vbNewLine
         ' "cd" alone does not change drive, so the drive letter is issued. For example, "D:\Apps\"
@@ -224,11 +224,9 @@ Public Class InstallProcess
 
     Public Shared Function InstallPercent() As Long
 
-        Dim Ret As Long
         ' Int truncates, and the result is not clamped. For example, 72876032 bytes installed
         ' gives 50, and a folder larger than FullInstallSize reports over 100.
-        Ret = Int((GetInstalledSize() * 100) / FullInstallSize)
-        InstallPercent = Ret
+        InstallPercent = Int((GetInstalledSize() * 100) / FullInstallSize)
 
     End Function
 
