@@ -442,9 +442,7 @@ namespace TDS_WindowsService
 
                     UtilityFunction.WriteErrorLog("PARTY MASTER Data GSON Convert Start : " + DateTime.Now);
 
-                    DataTable pdt = dsGstPartyData.Tables[0];
-
-                    partyData_Excel = JsonConvert.SerializeObject(pdt, new JsonSerializerSettings
+                    partyData_Excel = JsonConvert.SerializeObject(dsGstPartyData.Tables[0], new JsonSerializerSettings
                     {
                         NullValueHandling = NullValueHandling.Ignore
                     });
@@ -1178,9 +1176,7 @@ namespace TDS_WindowsService
 
                     UtilityFunction.WriteErrorLog("27PARTY MASTER Data GSON Convert Start : " + DateTime.Now);
 
-                    DataTable pdt = dsGstPartyData.Tables[0];
-
-                    partyData_Excel = JsonConvert.SerializeObject(pdt, new JsonSerializerSettings
+                    partyData_Excel = JsonConvert.SerializeObject(dsGstPartyData.Tables[0], new JsonSerializerSettings
                     {
                         NullValueHandling = NullValueHandling.Ignore
                     });
@@ -1619,9 +1615,7 @@ namespace TDS_WindowsService
 
                     UtilityFunction.WriteErrorLog("Challan MASTER Data GSON Convert Start : " + DateTime.Now);
 
-                    DataTable pdt = dsGstPartyData.Tables[0];
-
-                    partyData_Excel = JsonConvert.SerializeObject(pdt, new JsonSerializerSettings
+                    partyData_Excel = JsonConvert.SerializeObject(dsGstPartyData.Tables[0], new JsonSerializerSettings
                     {
                         NullValueHandling = NullValueHandling.Ignore
                     });

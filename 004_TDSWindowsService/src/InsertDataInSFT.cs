@@ -205,8 +205,7 @@ namespace TDS_WindowsService
             {
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
                 {
-                    var myDetails = ds.Tables[0];
-                    var json = JsonConvert.SerializeObject(myDetails, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
+                    var json = JsonConvert.SerializeObject(ds.Tables[0], new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
                     List<GST_Push27PartyMaster> parties = JsonConvert.DeserializeObject<List<GST_Push27PartyMaster>>(json, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
                     List<Push_ErrorList> objErrorList = Insert27Party(parties);
                     // objErrorList is never null here, because Insert27Party always returns a
@@ -410,8 +409,7 @@ namespace TDS_WindowsService
             {
                 if (ds != null && ds.Tables[0].Rows.Count > 0)
                 {
-                    var myDetails = ds.Tables[0];
-                    var json = JsonConvert.SerializeObject(myDetails, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
+                    var json = JsonConvert.SerializeObject(ds.Tables[0], new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
                     List<Entity_PushChallanMaster> challans = JsonConvert.DeserializeObject<List<Entity_PushChallanMaster>>(json, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore });
                     List<Push_ErrorList> objErrorList = InsertChallanParty(challans);
                     UtilityFunction.WriteErrorLog("INVALID PARTIES COUNT : " + objErrorList.Count);
@@ -439,43 +437,43 @@ namespace TDS_WindowsService
         private void UpdateInvalidParties(List<Push_ErrorList> objErrorList)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.UpdatePartyResult(objErrorList);
+            objBLL.UpdatePartyResult(objErrorList);
         }
 
         private void UpdateInvalidParties(DataTable dt)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.UpdatePartyResult(dt);
+            objBLL.UpdatePartyResult(dt);
         }
         private void UpdateInvalid24Parties(DataTable dt)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.Update24PartyResult(dt);
+            objBLL.Update24PartyResult(dt);
         }
         private void UpdateInvalid24Deductee(DataTable dt)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.Update24DeducteeResult(dt);
+            objBLL.Update24DeducteeResult(dt);
         }
         private void UpdateInvalid27Parties(List<Push_ErrorList> objErrorList)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.Update27PartyResult(objErrorList);
+            objBLL.Update27PartyResult(objErrorList);
         }
         private void UpdateInvalid28Parties(List<Push_ErrorList> objErrorList)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.Update28PartyResult(objErrorList);
+            objBLL.Update28PartyResult(objErrorList);
         }
         private void UpdateInvalid28Parties(DataTable dt)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.Update28PartyResult(dt);
+            objBLL.Update28PartyResult(dt);
         }
         private void UpdateInvalidChallan(List<Push_ErrorList> objErrorList)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.UpdateChallanResult(objErrorList);
+            objBLL.UpdateChallanResult(objErrorList);
         }
 
 
@@ -506,14 +504,14 @@ namespace TDS_WindowsService
                     {
                         // Removes the comma added after the last ID in the chunk.
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.Update24PartySet(PassIds);
+                        objBLL.Update24PartySet(PassIds);
                         PassIds = "";
                         counter = 0;
                     }
                     else if (i == (PartyIds.Length - 1))
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.Update24PartySet(PassIds);
+                        objBLL.Update24PartySet(PassIds);
                         PassIds = "";
                         counter = 0;
                     }
@@ -521,7 +519,7 @@ namespace TDS_WindowsService
             }
             else
             {
-                int ret = objBLL.Update24PartySet(AllIds);
+                objBLL.Update24PartySet(AllIds);
             }
         }
         /// <summary>
@@ -545,14 +543,14 @@ namespace TDS_WindowsService
                     if (counter == 10000)
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.Update24DeducteeSet(PassIds);
+                        objBLL.Update24DeducteeSet(PassIds);
                         PassIds = "";
                         counter = 0;
                     }
                     else if (i == (PartyIds.Length - 1))
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.Update24DeducteeSet(PassIds);
+                        objBLL.Update24DeducteeSet(PassIds);
                         PassIds = "";
                         counter = 0;
                     }
@@ -560,7 +558,7 @@ namespace TDS_WindowsService
             }
             else
             {
-                int ret = objBLL.Update24DeducteeSet(AllIds);
+                objBLL.Update24DeducteeSet(AllIds);
             }
         }
         /// <summary>
@@ -584,14 +582,14 @@ namespace TDS_WindowsService
                     if (counter == 10000)
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.UpdatePartySet(PassIds);
+                        objBLL.UpdatePartySet(PassIds);
                         PassIds = "";
                         counter = 0;
                     }
                     else if (i == (PartyIds.Length - 1))
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.UpdatePartySet(PassIds);
+                        objBLL.UpdatePartySet(PassIds);
                         PassIds = "";
                         counter = 0;
                     }
@@ -599,7 +597,7 @@ namespace TDS_WindowsService
             }
             else
             {
-                int ret = objBLL.UpdatePartySet(AllIds);
+                objBLL.UpdatePartySet(AllIds);
             }
         }
 
@@ -624,14 +622,14 @@ namespace TDS_WindowsService
                     if (counter == 10000)
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.Update27PartySet(PassIds);
+                        objBLL.Update27PartySet(PassIds);
                         PassIds = "";
                         counter = 0;
                     }
                     else if (i == (PartyIds.Length - 1))
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.Update27PartySet(PassIds);
+                        objBLL.Update27PartySet(PassIds);
                         PassIds = "";
                         counter = 0;
                     }
@@ -639,7 +637,7 @@ namespace TDS_WindowsService
             }
             else
             {
-                int ret = objBLL.Update27PartySet(AllIds);
+                objBLL.Update27PartySet(AllIds);
             }
         }
         /// <summary>
@@ -664,14 +662,14 @@ namespace TDS_WindowsService
                     if (counter == 10000)
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.Update28PartySet(PassIds);
+                        objBLL.Update28PartySet(PassIds);
                         counter = 0;
                         PassIds = "";
                     }
                     else if (i == (PartyIds.Length - 1))
                     {
                         PassIds = PassIds.Substring(0, PassIds.Length - 1);
-                        int ret = objBLL.Update28PartySet(PassIds);
+                        objBLL.Update28PartySet(PassIds);
                         counter = 0;
                         PassIds = "";
                     }
@@ -679,13 +677,13 @@ namespace TDS_WindowsService
             }
             else
             {
-                int ret = objBLL.Update28PartySet(AllIds);
+                objBLL.Update28PartySet(AllIds);
             }
         }
         private void UpdateChallanSet(string AllIds)
         {
             Party_BLL objBLL = new Party_BLL();
-            int ret = objBLL.UpdateChallanSet(AllIds);
+            objBLL.UpdateChallanSet(AllIds);
         }
         #endregion
 

@@ -905,11 +905,9 @@ namespace TDS_WindowsService
         public bool InsertPartyMaster_DALC(List<EntityPChild> Data, ref BrasatiaException.BrasatiaException webexception)
         {           
 
-            bool isInserted = false;
             // The insert runs on a new Party_DALC, not on this instance.
             Party_DALC p = new Party_DALC();
-            isInserted = p.InsertNew(Data, ref webexception);
-            return isInserted;
+            return p.InsertNew(Data, ref webexception);
 
         }
         /// <summary>
@@ -918,20 +916,16 @@ namespace TDS_WindowsService
         /// </summary>
         public bool InsertPartyMaster_DALC_Briradex(StringBuilder sb, string statementHead)
         {
-            bool isInserted = false;
             Party_DALC p = new Party_DALC();
-            isInserted = p.InsertNew_Dhiru(sb, statementHead);
-            return isInserted;
+            return p.InsertNew_Dhiru(sb, statementHead);
         }
 
         public bool UpdatePartyMaster_DALC(List<EntityPChild> Data, ref BrasatiaException.BrasatiaException webexception)
         {
-            bool isUpdated = false;
             // The update also runs on a fresh instance, and errors come back through webexception
             // as well as the return value.
             Party_DALC p = new Party_DALC();
-            isUpdated = p.UpdateNew(Data, ref webexception);
-            return isUpdated;
+            return p.UpdateNew(Data, ref webexception);
         }
     }
 }
