@@ -98,7 +98,7 @@ namespace tdscpcutility
             {
                 OK.Enabled = Convert.ToBoolean(1);
                 AppSettings.isDebug = Convert.ToBoolean(0);
-                DialogResult msg = MessageBox.Show(error, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(error, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
             OK.Visible = Convert.ToBoolean(1);
         }
@@ -168,9 +168,7 @@ namespace tdscpcutility
         {
             try
             {
-                string strURL = string.Empty;
-                strURL = "javascript: info.generate.generatecaptcha()";
-                webBrowser1.Navigate(strURL);
+                webBrowser1.Navigate("javascript: info.generate.generatecaptcha()");
                 Application.DoEvents();
                 Thread.Sleep(1000);
             }
@@ -188,11 +186,11 @@ namespace tdscpcutility
             if (Flag.ToUpper().Trim().Length < 5)
             {
                 MessageBox.Show("The Captcha must be 5 letter/no!!");
-                bool b1 = txtCaptcha.Focus();
+                txtCaptcha.Focus();
                 return;
             }
             ValidateTDS.TurnOFFCapsLockKey();
-            bool flagCheck = IsdownloadCSI(Flag);
+            IsdownloadCSI(Flag);
             DialogResult = DialogResult.OK;
 
             // If the download was not confirmed, the entry is cleared and a new captcha is loaded
@@ -204,7 +202,7 @@ namespace tdscpcutility
             else
             {
                 txtCaptcha.Text = "";
-                bool b1 = txtCaptcha.Focus();
+                txtCaptcha.Focus();
                 pictureBox2_Click(null, null);
             }
         }
@@ -239,7 +237,7 @@ namespace tdscpcutility
             DateTime toD1 = ToDateP1.Value;
             if (toD1 > System.DateTime.Now)
             {
-                DialogResult msg1 = MessageBox.Show("To Date Must Be Less Equal To Cuttrent Date", "Warning", MessageBoxButtons.OK);
+                MessageBox.Show("To Date Must Be Less Equal To Cuttrent Date", "Warning", MessageBoxButtons.OK);
                 ToDateP1.Value = System.DateTime.Now;
                 FromDateP1.Value = toD1.AddMonths(-3);
             }
@@ -267,7 +265,7 @@ namespace tdscpcutility
             {
                 OK.Enabled = Convert.ToBoolean(1);
                 AppSettings.isDebug = Convert.ToBoolean(0);
-                DialogResult msg = MessageBox.Show(error, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(error, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return;
             }
             OK.Enabled = Convert.ToBoolean(1);

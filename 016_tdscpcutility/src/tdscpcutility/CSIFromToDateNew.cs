@@ -327,7 +327,7 @@ namespace tdscpcutility
                         }
                         else
                         {
-                            DialogResult result1 = MessageBox.Show("The TAN No. or password or entered captcha is wrong or request has been failed.\nPlease check the details and retry.");
+                            MessageBox.Show("The TAN No. or password or entered captcha is wrong or request has been failed.\nPlease check the details and retry.");
                             btnRefresh_Click(null, null);
                             return false;
                         }
@@ -383,7 +383,7 @@ namespace tdscpcutility
                     }
                     if (IsLocalCSIExist(strtan) == false)
                     {
-                        DialogResult drforCSIValid = MessageBox.Show("TAN Details are Empty for the selected TAN. Please generate CSI for selected TAN and try again.\nIf TAN details are not empty, then check captcha warning and sytem date.", "CSI verification", MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        MessageBox.Show("TAN Details are Empty for the selected TAN. Please generate CSI for selected TAN and try again.\nIf TAN details are not empty, then check captcha warning and sytem date.", "CSI verification", MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     }
                     else
                     {
@@ -421,7 +421,7 @@ namespace tdscpcutility
         {
             if (!Directory.Exists(Application.StartupPath + "\\01. CSI"))
             {
-                DirectoryInfo di = Directory.CreateDirectory(Application.StartupPath + "\\01. CSI");
+                Directory.CreateDirectory(Application.StartupPath + "\\01. CSI");
             }
             if (Directory.Exists(Application.StartupPath + "\\01. CSI"))
             {

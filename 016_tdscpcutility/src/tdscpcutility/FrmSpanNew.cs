@@ -182,7 +182,7 @@ namespace tdscpcutility
                                 writer.Close();
                             }
                             File.AppendAllText(Application.StartupPath + "\\Report.txt", "执行最终化：输出所需编码长度\r\n");
-                            DialogResult result = MessageBox.Show(ds.InnerText.Trim());
+                            MessageBox.Show(ds.InnerText.Trim());
                             writer.Dispose();
                             // Closing the form is the success path; on a save error the form stays
                             // open with the search button still disabled.
@@ -190,7 +190,7 @@ namespace tdscpcutility
                         }
                         catch (Exception saveError)
                         {
-                            DialogResult errorResult = MessageBox.Show("相关关键词长度,将要保存到summaryreport.txt时出错：" + saveError.Message.ToString(), "抱歉：Error1");
+                            MessageBox.Show("相关关键词长度,将要保存到summaryreport.txt时出错：" + saveError.Message.ToString(), "抱歉：Error1");
                         }
                     }
                 }

@@ -408,9 +408,9 @@ namespace tdscpcutility {
               odbcCmd.Parameters.Clear();
               odbcCmd.CommandText = "delete from Itd_Qt where qt_tranno=?";
               odbcCmd.Parameters.AddWithValue("@tranno", tranno.ToString());
-              int iresult = odbcCmd.ExecuteNonQuery();
+              odbcCmd.ExecuteNonQuery();
               odbcCmd.CommandText = "delete from qtddetail where qd_tranno=?";
-              int iresult2 = odbcCmd.ExecuteNonQuery();
+              odbcCmd.ExecuteNonQuery();
             }
 
           }
@@ -434,9 +434,9 @@ namespace tdscpcutility {
               OleCmd.Parameters.Clear();
               OleCmd.CommandText = "delete from Itd_Qt where qt_tranno=?";
               OleCmd.Parameters.AddWithValue("@tranno", tranno.ToString());
-              int iresult = OleCmd.ExecuteNonQuery();
+              OleCmd.ExecuteNonQuery();
               OleCmd.CommandText = "delete from qtddetail where qd_tranno=?";
-              int iresult2 = OleCmd.ExecuteNonQuery();
+              OleCmd.ExecuteNonQuery();
             }
           }
         }
@@ -509,7 +509,7 @@ namespace tdscpcutility {
                 // A failed detail insert shows a message and the loop continues with the next
                 // detail row. The parent Itd_Qt row stays stored.
                 try {
-                  int result = OleCmd.ExecuteNonQuery();
+                  OleCmd.ExecuteNonQuery();
                 } catch (Exception ex1) {
                   MessageBox.Show(ex1.Message);
                 }
@@ -568,7 +568,7 @@ namespace tdscpcutility {
               OleCmd.Parameters.AddWithValue("@rcvname", dr[3].ToString());
               OleCmd.Parameters.AddWithValue("@rcvtan", dr[4].ToString());
               OleCmd.Parameters.AddWithValue("@tranno", tranno.ToString());
-              int result = OleCmd.ExecuteNonQuery();
+              OleCmd.ExecuteNonQuery();
             }
 
             tableIndex = tableIndex + 1;

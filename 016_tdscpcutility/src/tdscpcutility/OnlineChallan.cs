@@ -396,7 +396,7 @@ namespace tdscpcutility
                 }
                 request = null;
                 // Every failure here, network or file, is shown to the user and reported as false.
-                DialogResult result= MessageBox.Show(ex.Message.ToString());
+                MessageBox.Show(ex.Message.ToString());
                 return false;
                 }
 
@@ -423,7 +423,6 @@ namespace tdscpcutility
         /// </summary>
         public void CheckValidCSIFile1(string str_filepath, string Path, string strtan)
         {
-            string strFileText = string.Empty;
             if (System.IO.File.Exists(str_filepath))
             {
                 string content = System.IO.File.ReadAllText(str_filepath);
@@ -472,7 +471,7 @@ namespace tdscpcutility
                         // have been counted; otherwise the user just gets an error.
                         if (IsLocalCSIExist(strtan) == false || AppSettings.retryCount < 5)
                         {
-                            DialogResult result = MessageBox.Show("Application failed to download CSI file , \r\n Please try again. If problem persist please check \r\n below to identify the problem", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                            MessageBox.Show("Application failed to download CSI file , \r\n Please try again. If problem persist please check \r\n below to identify the problem", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
                             return;
                         }
                         
@@ -524,7 +523,7 @@ namespace tdscpcutility
             // Create Directory
             if (!System.IO.Directory.Exists(Application.StartupPath + "\\csv"))
             {
-                DirectoryInfo diMainDir = System.IO.Directory.CreateDirectory(Application.StartupPath + "\\csv");
+                System.IO.Directory.CreateDirectory(Application.StartupPath + "\\csv");
             }
 
 
@@ -533,7 +532,7 @@ namespace tdscpcutility
             {
                 if (!System.IO.Directory.Exists(Application.StartupPath + "\\csv\\" + strTAN))
                 {
-                    DirectoryInfo diMainDir = System.IO.Directory.CreateDirectory(Application.StartupPath + "\\csv\\" + strTAN);
+                    System.IO.Directory.CreateDirectory(Application.StartupPath + "\\csv\\" + strTAN);
                 }
 
                 // Check whether TAN folder exist in csv

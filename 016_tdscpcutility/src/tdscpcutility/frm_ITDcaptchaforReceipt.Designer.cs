@@ -122,7 +122,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                DialogResult dr = MessageBox.Show("Unable to Load Captcha Image Correctly. Please Click Button Retry TAN Captcha \n" + ex.Message.ToString(), "Communication Error");
+                MessageBox.Show("Unable to Load Captcha Image Correctly. Please Click Button Retry TAN Captcha \n" + ex.Message.ToString(), "Communication Error");
             }
             return img;
         }
@@ -689,7 +689,7 @@ namespace tdscpcutility
             }
             else
             {
-                DialogResult dresult = MessageBox.Show("No Data found for Login Details. Kindly Check Logon_Master and Setting Tab ");
+                MessageBox.Show("No Data found for Login Details. Kindly Check Logon_Master and Setting Tab ");
             }
         }
 
@@ -707,7 +707,7 @@ namespace tdscpcutility
             }
             else
             {
-                DialogResult dresult = MessageBox.Show(statussss);
+                MessageBox.Show(statussss);
                 System.Windows.Forms.Application.Exit();
             }
         }

@@ -288,7 +288,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                DialogResult dg = MessageBox.Show("kindly check your if USE PROXY SERVER is selected then kindly check your Proxy settings / Status " + ex.Message.ToString(),
+                MessageBox.Show("kindly check your if USE PROXY SERVER is selected then kindly check your Proxy settings / Status " + ex.Message.ToString(),
                     "TDSCpCExpress Pan Validation Update", MessageBoxButtons.OK, MessageBoxIcon.Error);
 
             }
@@ -384,7 +384,7 @@ namespace tdscpcutility
                     }
                     else
                     {
-                        DialogResult dg1 = MessageBox.Show("Id Password not Found /Not Saved  ", "TDSCpCExpress Pan Validation",
+                        MessageBox.Show("Id Password not Found /Not Saved  ", "TDSCpCExpress Pan Validation",
                                                 MessageBoxButtons.OK, MessageBoxIcon.Information);
                     }
                 }
@@ -436,7 +436,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                DialogResult danresult = MessageBox.Show(ex.Message);
+                MessageBox.Show(ex.Message);
             }
             finally
             {
@@ -572,7 +572,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                DialogResult danresult = MessageBox.Show(ex.Message + Environment.NewLine + ex.InnerException);
+                MessageBox.Show(ex.Message + Environment.NewLine + ex.InnerException);
             }
         }
 
@@ -1060,7 +1060,7 @@ namespace tdscpcutility
             // Only the length is checked here; the portal decides whether the captcha is right.
             if (txtcaptcha.Text.Length < 8)
             {
-                DialogResult danresult = MessageBox.Show("Kindly give the captcha as displayed (8 digit)");
+                MessageBox.Show("Kindly give the captcha as displayed (8 digit)");
                 return;
             }
 
@@ -1128,7 +1128,7 @@ namespace tdscpcutility
                     if (responseFromServerurl != AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-FilingGS/Services/TANPANStatusSearchHistoryAction.do?actionParam=tanPanStatusSearch"))
                     {
                         response.Close();
-                        DialogResult dg = MessageBox.Show("Captcha Image is Invalid !!! Kindly try again. Process is being stopped");
+                        MessageBox.Show("Captcha Image is Invalid !!! Kindly try again. Process is being stopped");
                         loadData();
                         getproxy();
                         btnsavetodb.Visible = true;
@@ -1216,7 +1216,7 @@ namespace tdscpcutility
                         // redirect is the only session check made here.
                         if (responseFromServerurl == AppSettings.PortalUrl("https://incometaxindiaefiling.gov.in/e-Filing/UserLogin/LoginHome.html"))
                         {
-                            DialogResult dg = MessageBox.Show("Session expired !!! Kindly try again. Process is being stopped");
+                            MessageBox.Show("Session expired !!! Kindly try again. Process is being stopped");
                             loadData();
                             getproxy();
                             btnsavetodb.Visible = true;
@@ -1269,7 +1269,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                DialogResult danresult = MessageBox.Show(ex.Message.ToString());
+                MessageBox.Show(ex.Message.ToString());
                 loadData();
                 getproxy();
                 btnsavetodb.Visible = true;
@@ -1322,7 +1322,7 @@ namespace tdscpcutility
                 updatepaninfo1(dgvpanvendor, sv.FileName);
                 if (blexportstatus)
                 {
-                    DialogResult danresult2 = MessageBox.Show("File exported");
+                    MessageBox.Show("File exported");
                 }
             }
         }
