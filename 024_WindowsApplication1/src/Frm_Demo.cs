@@ -439,7 +439,7 @@ namespace WindowsApplication1
                                                             request.AssessmentYear = _MainDs.Tables[1].Rows[0]["AssessmentYear"].ToString().Insert(4, "-");
                                                             request.PAN = dr["PANNo"].ToString();
                                                             WindowsApplication1.incometaxindiaefiling.itrvstatusService sr = new WindowsApplication1.incometaxindiaefiling.itrvstatusService();
-                                                            WindowsApplication1.incometaxindiaefiling.getITRVStatusResponse response = sr.getITRVStatus(request);
+                                                            sr.getITRVStatus(request);
                                                             // Any normal reply counts the PAN as valid, whatever
                                                             // the ITR-V status returned.
                                                             flagPan = true;
@@ -563,7 +563,7 @@ namespace WindowsApplication1
                                                         request.AssessmentYear = _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Insert(4, "-");
                                                         request.PAN = dr["PANNo"].ToString();
                                                         WindowsApplication1.incometaxindiaefiling.itrvstatusService sr = new WindowsApplication1.incometaxindiaefiling.itrvstatusService();
-                                                        WindowsApplication1.incometaxindiaefiling.getITRVStatusResponse response = sr.getITRVStatus(request);
+                                                        sr.getITRVStatus(request);
                                                         flagPan = true;
                                                         DataRow dr2 = dtPan.NewRow();
                                                         dr2["PANNo"] = dr["PANNo"].ToString();
@@ -658,7 +658,7 @@ namespace WindowsApplication1
                                                 request.AssessmentYear = _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Insert(4, "-");
                                                 request.PAN = dr["PANNo"].ToString();
                                                 WindowsApplication1.incometaxindiaefiling.itrvstatusService sr = new WindowsApplication1.incometaxindiaefiling.itrvstatusService();
-                                                WindowsApplication1.incometaxindiaefiling.getITRVStatusResponse response = sr.getITRVStatus(request);
+                                                sr.getITRVStatus(request);
                                                 flagPan = true;
                                                 
 
@@ -1039,7 +1039,7 @@ namespace WindowsApplication1
                 {
                 // The first line of the CSI file is a header. It is read and discarded so that it
                 // is never compared with a hash.
-                string headLine = rf.ReadLine();
+                rf.ReadLine();
 
                 string HashedString = GetMd5Hash(MD5.Create(), stringToBeHashed);
 
@@ -1502,7 +1502,7 @@ namespace WindowsApplication1
                                                     request.AssessmentYear = _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Insert(4, "-");
                                                     request.PAN = dr["PANNo"].ToString();
                                                     WindowsApplication1.incometaxindiaefiling.itrvstatusService sr = new WindowsApplication1.incometaxindiaefiling.itrvstatusService();
-                                                    WindowsApplication1.incometaxindiaefiling.getITRVStatusResponse response = sr.getITRVStatus(request);
+                                                    sr.getITRVStatus(request);
                                                     flagPan = true;
                                                     DataRow dr2 = dtPan.NewRow();
                                                     dr2["PANNo"] = dr["PANNo"].ToString();
@@ -1538,7 +1538,7 @@ namespace WindowsApplication1
                                         request.AssessmentYear = _MainDs.Tables[1].Rows[0]["FinancialYear"].ToString().Insert(4, "-");
                                         request.PAN = dr["PANNo"].ToString();
                                         WindowsApplication1.incometaxindiaefiling.itrvstatusService sr = new WindowsApplication1.incometaxindiaefiling.itrvstatusService();
-                                        WindowsApplication1.incometaxindiaefiling.getITRVStatusResponse response = sr.getITRVStatus(request);
+                                        sr.getITRVStatus(request);
                                         flagPan = true;
                                     }
                                 }
