@@ -881,7 +881,7 @@ namespace TDS_WindowsService
                 // below, so an empty result throws here and the method returns null.
                 for (int i = 0; i < ds.Tables[0].Columns.Count; i++)
                 {
-                    ds.Tables[0].Columns[i].ColumnName = ds.Tables[0].Columns[i].ColumnName.ToString().Replace("*", "");
+                    ds.Tables[0].Columns[i].ColumnName = ds.Tables[0].Columns[i].ColumnName.Replace("*", "");
                 }
 
                 if (ds.Tables.Count != 0)
@@ -1169,7 +1169,7 @@ namespace TDS_WindowsService
                 ds = GetDataSet_OLEDB(query);
                 for (int i = 0; i < ds.Tables[0].Columns.Count; i++)
                 {
-                    ds.Tables[0].Columns[i].ColumnName = ds.Tables[0].Columns[i].ColumnName.ToString().Replace("*", "");
+                    ds.Tables[0].Columns[i].ColumnName = ds.Tables[0].Columns[i].ColumnName.Replace("*", "");
                 }
 
                 if (ds.Tables.Count != 0)
@@ -1411,7 +1411,7 @@ namespace TDS_WindowsService
                 ds = GetDataSet_OLEDB(query);
                 for (int i = 0; i < ds.Tables[0].Columns.Count; i++)
                 {
-                    ds.Tables[0].Columns[i].ColumnName = ds.Tables[0].Columns[i].ColumnName.ToString().Replace("*", "");
+                    ds.Tables[0].Columns[i].ColumnName = ds.Tables[0].Columns[i].ColumnName.Replace("*", "");
                 }
 
                 if (ds.Tables.Count != 0)

@@ -525,7 +525,7 @@ namespace TDS_WindowsService
                     string sqlString = "Insert into tds_partymaster (";
 
                     foreach (DataColumn dc in dsGstPartyData.Tables[0].Columns)
-                        sqlString = sqlString + dc.ColumnName.ToString() + ",";
+                        sqlString = sqlString + dc.ColumnName + ",";
                     string str1 = sqlString + "ErrorMsg,";
                     sqlString = str1.Substring(0, str1.Length - 1) + ") values ";
                     int num = 0;
@@ -871,7 +871,7 @@ namespace TDS_WindowsService
 
                     foreach (System.Data.DataColumn dc in dsGstPartyFields.Tables[0].Columns)
                     {
-                        sqlString = sqlString + dc.ColumnName.ToString() + ",";
+                        sqlString = sqlString + dc.ColumnName + ",";
                     }
                     sqlString = sqlString + "ErrorMsg,";
                     sqlString = sqlString.Substring(0, sqlString.Length - 1) + ") values ";
@@ -950,7 +950,7 @@ namespace TDS_WindowsService
 
                     foreach (System.Data.DataColumn dc in dsGstPartyFields.Tables[0].Columns)
                     {
-                        sqlString = sqlString + dc.ColumnName.ToString() + ",";
+                        sqlString = sqlString + dc.ColumnName + ",";
                     }
                     sqlString = sqlString + "ErrorMsg,";
                     sqlString = sqlString.Substring(0, sqlString.Length - 1) + ") values ";
@@ -1521,7 +1521,7 @@ namespace TDS_WindowsService
 
                     foreach (System.Data.DataColumn dc in dtOutput.Columns)
                     {
-                        sqlString = sqlString + dc.ColumnName.ToString() + ",";
+                        sqlString = sqlString + dc.ColumnName + ",";
                     }
                     sqlString = sqlString + "ErrorMsg,";
                     sqlString = sqlString.Substring(0, sqlString.Length - 1) + ") values ";

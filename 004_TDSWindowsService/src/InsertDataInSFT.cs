@@ -497,7 +497,7 @@ namespace TDS_WindowsService
                     // chunk but still count toward the 10000 limit.
                     if (!string.IsNullOrEmpty(PartyIds[i]))
                     {
-                        PassIds = PassIds + PartyIds[i].ToString() + ",";
+                        PassIds = PassIds + PartyIds[i] + ",";
                     }
                     counter++;
                     if (counter == 10000)
@@ -537,7 +537,7 @@ namespace TDS_WindowsService
                 {
                     if (!string.IsNullOrEmpty(PartyIds[i]))
                     {
-                        PassIds = PassIds + PartyIds[i].ToString() + ",";
+                        PassIds = PassIds + PartyIds[i] + ",";
                     }
                     counter++;
                     if (counter == 10000)
@@ -576,7 +576,7 @@ namespace TDS_WindowsService
                 {
                     if (!string.IsNullOrEmpty(PartyIds[i]))
                     {
-                        PassIds = PassIds + PartyIds[i].ToString() + ",";
+                        PassIds = PassIds + PartyIds[i] + ",";
                     }
                     counter++;
                     if (counter == 10000)
@@ -616,7 +616,7 @@ namespace TDS_WindowsService
                 {
                     if (!string.IsNullOrEmpty(PartyIds[i]))
                     {
-                        PassIds = PassIds + PartyIds[i].ToString() + ",";
+                        PassIds = PassIds + PartyIds[i] + ",";
                     }
                     counter++;
                     if (counter == 10000)
@@ -656,7 +656,7 @@ namespace TDS_WindowsService
                 {
                     if (!string.IsNullOrEmpty(PartyIds[i]))
                     {
-                        PassIds = PassIds + PartyIds[i].ToString() + ",";
+                        PassIds = PassIds + PartyIds[i] + ",";
                     }
                     counter++;
                     if (counter == 10000)

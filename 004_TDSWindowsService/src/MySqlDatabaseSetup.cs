@@ -109,7 +109,7 @@ namespace TDS_WindowsService
                 catch (Exception ex)
                 {
                     _success = false;
-                    wexception.DatabaseError = ex.Message.ToString();
+                    wexception.DatabaseError = ex.Message;
                     wexception.Message = "Failed";
                 }
             }
@@ -151,7 +151,7 @@ namespace TDS_WindowsService
                     catch (Exception ex)
                     {
                         _success = false;
-                        wexception.DatabaseError = ex.Message.ToString();
+                        wexception.DatabaseError = ex.Message;
                         wexception.Message = "Failed";
                     }
                 }
@@ -213,7 +213,7 @@ namespace TDS_WindowsService
                     catch (Exception ex)
                     {
                         _success = false;
-                        wexception.DatabaseError = ex.Message.ToString();
+                        wexception.DatabaseError = ex.Message;
                         wexception.Message = "Failed";
                     }
                 }
@@ -306,7 +306,7 @@ namespace TDS_WindowsService
                 catch (Exception ex)
                 {
                     _success = false;
-                    wexception.DatabaseError = ex.Message.ToString();
+                    wexception.DatabaseError = ex.Message;
                     wexception.Message = "Failed";
                 }
             }
@@ -334,7 +334,7 @@ namespace TDS_WindowsService
                     catch (Exception ex)
                     {
                         _success = false;
-                        wexception.DatabaseError = ex.Message.ToString();
+                        wexception.DatabaseError = ex.Message;
                         wexception.Message = "Failed";
                     }
                 }
@@ -354,7 +354,7 @@ namespace TDS_WindowsService
                     catch (Exception ex)
                     {
                         _success = false;
-                        wexception.DatabaseError = ex.Message.ToString();
+                        wexception.DatabaseError = ex.Message;
                         wexception.Message = "Failed";
                     }
                 }
@@ -412,7 +412,7 @@ namespace TDS_WindowsService
                     catch (Exception ex)
                     {
                         _success = false;
-                        wexception.DatabaseError = ex.Message.ToString();
+                        wexception.DatabaseError = ex.Message;
                         wexception.Message = "Failed";
                     }
                 }
@@ -457,7 +457,7 @@ namespace TDS_WindowsService
                     catch (Exception ex)
                     {
                         _success = false;
-                        wexception.DatabaseError = ex.Message.ToString();
+                        wexception.DatabaseError = ex.Message;
                         wexception.Message = "Failed";
                     }
                 }
@@ -490,7 +490,7 @@ namespace TDS_WindowsService
             catch (Exception ex)
             {
                 _success = false;
-                wexception.DatabaseError = ex.Message.ToString();
+                wexception.DatabaseError = ex.Message;
                 wexception.Message = "Failed";
             }
 
@@ -579,7 +579,7 @@ namespace TDS_WindowsService
             catch (Exception ex)
             {
                 _success = false;
-                wexception.DatabaseError = ex.Message.ToString();
+                wexception.DatabaseError = ex.Message;
                 wexception.Message = "Failed";
             }
 

@@ -760,7 +760,7 @@ namespace TDS_WindowsService
                 st = st + "," + s;
             }
 
-            return st.Split(',').ToArray().Distinct().ToArray();
+            return st.Split(',').Distinct().ToArray();
         }
         /// <summary>
         /// Returns the absolute value. The catch wraps any error with the input amount included in

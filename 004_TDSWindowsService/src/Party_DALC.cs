@@ -274,7 +274,7 @@ namespace TDS_WindowsService
                 // the GST_PushPartyMaster property names that set the result column types.
                 for (int iIndex = 0; iIndex < ds.Tables[0].Columns.Count; iIndex++)
                 {
-                    ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.ToString().Replace("*", "");
+                    ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.Replace("*", "");
                 }
                 if (ds.Tables.Count != 0)
                 {
@@ -431,7 +431,7 @@ namespace TDS_WindowsService
                 }
                 for (int iIndex = 0; iIndex < ds.Tables[0].Columns.Count; iIndex++)
                 {
-                    ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.ToString().Replace("*", "");
+                    ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.Replace("*", "");
                 }
                 if (ds.Tables.Count != 0)
                 {
@@ -548,7 +548,7 @@ namespace TDS_WindowsService
                 {
                     for (int iIndex = 0; iIndex < ds.Tables[0].Columns.Count; iIndex++)
                     {
-                        ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.ToString().Replace("*", "");
+                        ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.Replace("*", "");
                     }
                     dsResult = ds.Clone();
                     // No property-based typing is done for 24Q, so the clone keeps OLE DB's types.
@@ -618,7 +618,7 @@ namespace TDS_WindowsService
                 {
                     for (int iIndex = 0; iIndex < ds.Tables[0].Columns.Count; iIndex++)
                     {
-                        ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.ToString().Replace("*", "");
+                        ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.Replace("*", "");
                     }
                     dsResult = ds.Clone();
                     if (ds.Tables[0].Columns["Date of Payment"].DataType == typeof(DateTime))
@@ -680,7 +680,7 @@ namespace TDS_WindowsService
                 }
                 for (int iIndex = 0; iIndex < ds.Tables[0].Columns.Count; iIndex++)
                 {
-                    ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.ToString().Replace("*", "");
+                    ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.Replace("*", "");
                 }
                 if (ds.Tables.Count != 0)
                 {
@@ -786,7 +786,7 @@ namespace TDS_WindowsService
 
                 for (int iIndex = 0; iIndex < ds.Tables[0].Columns.Count; iIndex++)
                 {
-                    ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.ToString().Replace("*", "");
+                    ds.Tables[0].Columns[iIndex].ColumnName = ds.Tables[0].Columns[iIndex].ColumnName.Replace("*", "");
                 }
                 if (ds.Tables.Count != 0)
                 {

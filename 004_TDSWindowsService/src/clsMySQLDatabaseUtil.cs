@@ -315,7 +315,7 @@ namespace TDS_WindowsService
             }
             catch (Exception err)
             {
-                clsMySQLDatabaseUtil.setDataBaseErrorMessage(err.Message.ToString());
+                clsMySQLDatabaseUtil.setDataBaseErrorMessage(err.Message);
                 retVal = false;
             }
             return retVal;
