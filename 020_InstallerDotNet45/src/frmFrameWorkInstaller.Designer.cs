@@ -52,8 +52,8 @@ namespace Installer_DotNet4_5
             this.ShowIcon = false;
             this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
             this.Text = "Install .NET Framework";
-            this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.Form1_FormClosing);
-            this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.Form1_KeyDown);
+            this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.frmFrameWorkInstaller_FormClosing);
+            this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.frmFrameWorkInstaller_KeyDown);
             this.Load += new System.EventHandler(this.frmFrameWorkInstaller_Load);
             this.ResumeLayout(false);
             this.PerformLayout();

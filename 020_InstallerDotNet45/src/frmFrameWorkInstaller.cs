@@ -26,7 +26,7 @@ namespace Installer_DotNet4_5
             InitializeComponent();
             DestinationPath = Application.StartupPath + @"\" + FolderName + @"\dotNetFx45_Full_setup.zip";
         }
-        private void Form1_KeyDown(object sender, KeyEventArgs e)
+        private void frmFrameWorkInstaller_KeyDown(object sender, KeyEventArgs e)
         {
             if (e.KeyValue == 27)
             {
@@ -34,7 +34,7 @@ namespace Installer_DotNet4_5
             }
         }
 
-        private void Form1_FormClosing(object sender, FormClosingEventArgs e)
+        private void frmFrameWorkInstaller_FormClosing(object sender, FormClosingEventArgs e)
         {
             if (MessageBox.Show("Are you sure you want to STOP .NET Framework Installation Process?", ".NET Framework Installation Stop", MessageBoxButtons.YesNo) == DialogResult.No)
             {
@@ -220,36 +220,36 @@ namespace Installer_DotNet4_5
             while (true)
             {
                 System.Net.ServicePointManager.Expect100Continue = false;
-                ResourceLocation b = new ResourceLocation();
-                b.URL = UrlDownloadFile;
+                ResourceLocation location = new ResourceLocation();
+                location.URL = UrlDownloadFile;
                 pgBar.Value = 0;
-                Downloader donC = DownloadManager.Instance.Add_BackGround(b, null, DestinationPath, GetSegement(), true);
-                while (donC.State != WebtelDownload.Core.DownloaderState.Ended && donC.State != WebtelDownload.Core.DownloaderState.EndedWithError && donC.RemoteFileInfo == null) ;
-                if (donC.RemoteFileInfo == null)
+                Downloader downloader = DownloadManager.Instance.Add_BackGround(location, null, DestinationPath, GetSegement(), true);
+                while (downloader.State != WebtelDownload.Core.DownloaderState.Ended && downloader.State != WebtelDownload.Core.DownloaderState.EndedWithError && downloader.RemoteFileInfo == null) ;
+                if (downloader.RemoteFileInfo == null)
                 {
                     return;
                 }
 
 
-                pgBar.Maximum = (int)(donC.RemoteFileInfo.FileSize / 1024);
+                pgBar.Maximum = (int)(downloader.RemoteFileInfo.FileSize / 1024);
                 while (true)
                 {
                     try
                     {
-                        pgBar.Value = (int)(donC.Transfered / 1024);
+                        pgBar.Value = (int)(downloader.Transfered / 1024);
                         pgBar.Refresh();
                         Percentage = (pgBar.Value * 100) / (pgBar.Maximum);
                         lblProgressBar.Text = string.Format(DownloadText, Percentage);
                         lblProgressBar.Refresh();
                         Application.DoEvents();
-                        if (donC.State == WebtelDownload.Core.DownloaderState.Ended || donC.State == WebtelDownload.Core.DownloaderState.EndedWithError)
+                        if (downloader.State == WebtelDownload.Core.DownloaderState.Ended || downloader.State == WebtelDownload.Core.DownloaderState.EndedWithError)
                         {
                             break;
                         }
                     }
                     catch
                     {
-                        if (donC.State == WebtelDownload.Core.DownloaderState.Ended || donC.State == WebtelDownload.Core.DownloaderState.EndedWithError)
+                        if (downloader.State == WebtelDownload.Core.DownloaderState.Ended || downloader.State == WebtelDownload.Core.DownloaderState.EndedWithError)
                         {
                             break;
                         }
