@@ -69,19 +69,19 @@ namespace TDS_WindowsService
                     try
                     {
                         // The file name is taken by splitting on a backslash only. A path with
-                        // forward slashes near its end leaves the directory part in One's last
+                        // forward slashes near its end leaves the directory part in the last
                         // element.
-                        var One = file.Split('\\');
-                        var fileDate1 = One[One.Length - 1].Split('_');
+                        var pathParts = file.Split('\\');
+                        var nameParts = pathParts[pathParts.Length - 1].Split('_');
                         // Names with at least one underscore, such as "log_<id>_<date>.txt",
                         // trigger the folder sweep below. A name with no underscore is deleted
                         // outright in the else branch.
-                        if (fileDate1.Length > 1)
+                        if (nameParts.Length > 1)
                         {
                             // The config file is re-read once for every matching file, so a
                             // changed DelFlag takes effect within the same sweep.
                             double DelFlag = GetDeleteLogFlag();
-                            var fileRDate = fileDate1[1];
+                            var fileRDate = nameParts[1];
                             var todate = DateTime.Now.Date;
                             var previous = todate.AddDays(-(DelFlag));
                             // If the cutoff date falls on the 1st of a month, the folder scanned
@@ -93,7 +93,7 @@ namespace TDS_WindowsService
                             // The cutoff is formatted and then parsed back, which yields the
                             // cutoff date at midnight. Day folders dated strictly before it are
                             // deleted, so the cutoff day itself is kept.
-                            var Datelist = DateTime.ParseExact(fileDate, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);
+                            var cutoffDate = DateTime.ParseExact(fileDate, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);
                             // LogFilePath is overwritten here with the month folder. The else
                             // branch's File.Delete uses the enumerated file path instead.
                             LogFilePath = AppDomain.CurrentDomain.BaseDirectory + delpath + PrevDate.ToString("MMMM") + "/";
@@ -103,8 +103,8 @@ namespace TDS_WindowsService
                                 // Every subfolder of the month folder must be named in yyyyMMdd
                                 // form. Any other name throws, and the catch below logs it and
                                 // skips the rest of the sweep for this file.
-                                var date1 = DateTime.ParseExact(dir.Name, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);
-                                if (date1 < Datelist)
+                                var folderDate = DateTime.ParseExact(dir.Name, "yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture);
+                                if (folderDate < cutoffDate)
                                     Directory.Delete(LogFilePath + dir.Name, true);
                                 // Once the last day folder is gone, the whole month folder is
                                 // removed. Because this check sits inside the loop, the next
