@@ -580,7 +580,7 @@ Public Class DBTransactions
 
 #Region "ExecuteProcedureXml"
 
-    Public Function ExecuteProcedureXml(ByVal strSQL As String, ByVal par1 As System.Text.StringBuilder, ByVal DatabaseName As String, Optional ByVal ShowErrMsg As Boolean = False) As Int16
+    Public Function ExecuteProcedureXml(ByVal strSQL As String, ByVal xmlText As System.Text.StringBuilder, ByVal DatabaseName As String, Optional ByVal ShowErrMsg As Boolean = False) As Int16
         ' Connection is created up front so that Finally can call Close even when no connection
         ' string was found.
         Dim connection As New MySql.Data.MySqlClient.MySqlConnection()
@@ -606,7 +606,7 @@ Public Class DBTransactions
 
             ' The whole builder text goes to the procedure as one Text input parameter.
             Dim pValueParam As New MySql.Data.MySqlClient.MySqlParameter(ConnectionBlobHolder.GetString(504), MySql.Data.MySqlClient.MySqlDbType.Text)
-            pValueParam.Value = par1.ToString()
+            pValueParam.Value = xmlText.ToString()
             pValueParam.Direction = ParameterDirection.Input
             sqlCommand.Parameters.Add(pValueParam)
 
