@@ -45,7 +45,7 @@ namespace tdscpcutility
         {
             appPath = "";
             file_installpath = "";
-            IsConfirmed = Convert.ToBoolean(0);
+            IsConfirmed = false;
             Flag = "";
             InitializeComponent();
         }
@@ -79,8 +79,8 @@ namespace tdscpcutility
             // These ServicePointManager settings apply to the whole process. Request bodies are
             // sent without waiting for a 100-Continue reply.
             System.Net.ServicePointManager.DefaultConnectionLimit = 200;
-            System.Net.ServicePointManager.Expect100Continue = Convert.ToBoolean(0);
-            OK.Enabled = Convert.ToBoolean(1);
+            System.Net.ServicePointManager.Expect100Continue = false;
+            OK.Enabled = true;
             cOnlineChallan = new OnlineChallan();
 
             // The From date is taken as three months before To. AddMonths clamps the day, so the
@@ -96,11 +96,11 @@ namespace tdscpcutility
             pictureBox1.Image = captchaImage1;
             if (error != "")
             {
-                OK.Enabled = Convert.ToBoolean(1);
-                AppSettings.isDebug = Convert.ToBoolean(0);
+                OK.Enabled = true;
+                AppSettings.isDebug = false;
                 MessageBox.Show(error, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
-            OK.Visible = Convert.ToBoolean(1);
+            OK.Visible = true;
         }
 
         /// <summary>
@@ -180,7 +180,7 @@ namespace tdscpcutility
         private void btnOK_Click(object sender, EventArgs e)
         {
             Flag = txtCaptcha.Text;
-            AppSettings.isDebug = Convert.ToBoolean(0);
+            AppSettings.isDebug = false;
             // Only a minimum is enforced. Trimmed input shorter than 5 characters is rejected, and
             // longer input is passed on.
             if (Flag.ToUpper().Trim().Length < 5)
@@ -209,14 +209,14 @@ namespace tdscpcutility
 
         private void btnCancle_Click(object sender, EventArgs e)
         {
-            AppSettings.isDebug = Convert.ToBoolean(0);
+            AppSettings.isDebug = false;
             this.Close();
         }
 
         private Boolean IsdownloadCSI(string captcha)
         {
             // Reset first so that a success from an earlier attempt is not reported again.
-            IsConfirmed = Convert.ToBoolean(0);
+            IsConfirmed = false;
 
             // This replaces the install path given to Start.
             file_installpath = Application.StartupPath;
@@ -225,7 +225,7 @@ namespace tdscpcutility
             // carries the path given to Start as pfilepath.
             if (cOnlineChallan.Downloadcsi(AppSettings.selectedSector, AppSettings.lastError, FromDateP1.Value.ToString("dd.MM.yyyy"), ToDateP1.Value.ToString("dd.MM.yyyy"), captcha))
             {
-                IsConfirmed = Convert.ToBoolean(1);
+                IsConfirmed = true;
                 this.Close();
             }
 
@@ -263,13 +263,13 @@ namespace tdscpcutility
             pictureBox1.Image = captchaImage1;
             if (error != "")
             {
-                OK.Enabled = Convert.ToBoolean(1);
-                AppSettings.isDebug = Convert.ToBoolean(0);
+                OK.Enabled = true;
+                AppSettings.isDebug = false;
                 MessageBox.Show(error, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return;
             }
-            OK.Enabled = Convert.ToBoolean(1);
-            AppSettings.isDebug = Convert.ToBoolean(0);
+            OK.Enabled = true;
+            AppSettings.isDebug = false;
         }
 
         protected override void Dispose(bool disposing)

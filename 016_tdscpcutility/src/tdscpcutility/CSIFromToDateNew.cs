@@ -335,7 +335,7 @@ namespace tdscpcutility
                 }
                 catch (Exception ex)
                 {
-                    File.AppendAllText(Application.StartupPath + "\\Logs.txt", "Exception : " + ex.Message.ToString());
+                    File.AppendAllText(Application.StartupPath + "\\Logs.txt", "Exception : " + ex.Message);
                 }
             } while (!File.Exists(Application.StartupPath + "\\temp_csi\\DeducteeCSIResult.html"));
             return true;

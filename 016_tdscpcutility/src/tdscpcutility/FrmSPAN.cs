@@ -137,7 +137,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", ">>  Error in frmspan_load  << " + ex.Message.ToString());
+                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", ">>  Error in frmspan_load  << " + ex.Message);
             }
         }
     
@@ -598,7 +598,7 @@ namespace tdscpcutility
                     }
                     catch (Exception ex)
                     {
-                        MessageBox.Show("Error : " + ex.Message.ToString(), "Error");
+                        MessageBox.Show("Error : " + ex.Message, "Error");
                     }
                 }
             }

@@ -49,9 +49,9 @@ namespace tdscpcutility
         private void SearchButton_Click(object sender, EventArgs e)
         {
             this.Text = "Button1";
-            this.BrowserPanel.Visible = Convert.ToBoolean(0);
-            this.SearchButton.Enabled = Convert.ToBoolean(0);
-            this.KeywordTextBox.Visible = Convert.ToBoolean(0);
+            this.BrowserPanel.Visible = false;
+            this.SearchButton.Enabled = false;
+            this.KeywordTextBox.Visible = false;
             File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印7：跳转『输入搜索关键词』页\r\n");
             try
             {
@@ -70,12 +70,12 @@ namespace tdscpcutility
                 // with the current page source for later inspection. WriteAllText would overwrite
                 // it anyway, so a failed delete does not stop the step.
                 File.WriteAllText(Application.StartupPath + "\\NowContentRTurl.txt", ReloadWBPageVisit.DocumentSource.ToString());
-                ReloadWBPageVisit.GetElementByID(Convert.ToBoolean(0), "Q0").innerText = KeywordTextBox.Text;
-                ReloadWBPageVisit.GetElementByID(Convert.ToBoolean(0), "Refresh").click();
+                ReloadWBPageVisit.GetElementByID(false, "Q0").innerText = KeywordTextBox.Text;
+                ReloadWBPageVisit.GetElementByID(false, "Refresh").click();
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印6：点击输入的搜索关键字\r\n");
                 // Gives the click on "Refresh" time to start loading before the page source is
                 // captured again.
-                Thread.Sleep(Convert.ToInt32(1000));
+                Thread.Sleep(1000);
                 ReloadWBPageVisit = this.browser;
                 if (File.Exists(Application.StartupPath + "\\NowContentRTurl2.txt"))
                 {
@@ -96,7 +96,7 @@ namespace tdscpcutility
                     // matches exactly; DoEvents keeps the message pump running so navigation can
                     // progress. There is no timeout, so if the browser lands on any other URL the
                     // loop never ends and the form stops responding.
-                    if ((int)this.browser.ReadyState == Convert.ToInt32(4) && targetUrl == this.browser.LocationUrl)
+                    if ((int)this.browser.ReadyState == 4 && targetUrl == this.browser.LocationUrl)
                     {
                         break;
                     }
@@ -104,33 +104,33 @@ namespace tdscpcutility
                 // Sets the search preferences before the search form is filled in; the loop after
                 // it waits until the browser reports this exact URL.
                 this.browser.Navigate2("http://www.google.co.jp/setprefs?sig=0_A7l1H1aN7iC8FYGRJdM0XWnUcCIY=&hl=ja&prev=http://www.google.co.jp/&submit2=%E4%BF%9D%E5%AD%98&suggon=0");
-                Thread.Sleep(Convert.ToInt32(500));
+                Thread.Sleep(500);
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印5：跳转『favinit』页\r\n");
                 targetUrl = "http://www.google.co.jp/setprefs?sig=0_A7l1H1aN7iC8FYGRJdM0XWnUcCIY=&hl=ja&prev=http://www.google.co.jp/&submit2=%E4%BF%9D%E5%AD%98&suggon=0";
                 while (true)
                 {
                     Application.DoEvents();
-                    if ((int)this.browser.ReadyState == Convert.ToInt32(4) && targetUrl == this.browser.LocationUrl)
+                    if ((int)this.browser.ReadyState == 4 && targetUrl == this.browser.LocationUrl)
                     {
                         break;
                     }
                 }
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印4：填写搜索关键字，搜索\r\n");
                 ReloadWBPageVisit = this.browser;
-                ReloadWBPageVisit.GetElementByID(Convert.ToBoolean(0), "q").innerText = AppSettings.outputFolder;
-                (ReloadWBPageVisit.GetElementByID(Convert.ToBoolean(0), "num") as IfacesEnumsStructsClasses.IHTMLSelectElement).value = "100";
-                IfacesEnumsStructsClasses.IHTMLElement getLinkResultbtn = ReloadWBPageVisit.GetElementByID(Convert.ToBoolean(0), "_fZl");
+                ReloadWBPageVisit.GetElementByID(false, "q").innerText = AppSettings.outputFolder;
+                (ReloadWBPageVisit.GetElementByID(false, "num") as IfacesEnumsStructsClasses.IHTMLSelectElement).value = "100";
+                IfacesEnumsStructsClasses.IHTMLElement getLinkResultbtn = ReloadWBPageVisit.GetElementByID(false, "_fZl");
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "getLinkResultbtn.innerText -> " + getLinkResultbtn.innerText);
                 getLinkResultbtn.click();
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印3：跳转『搜索结果』页\r\n");
-                Thread.Sleep(Convert.ToInt32(500));
+                Thread.Sleep(500);
                 // This waits until the browser has left the preferences URL and the next page has
                 // finished loading; the HTML parsed below is that page.
                 targetUrl = "http://www.google.co.jp/setprefs?sig=0_A7l1H1aN7iC8FYGRJdM0XWnUcCIY=&hl=ja&prev=http://www.google.co.jp/&submit2=%E4%BF%9D%E5%AD%98&suggon=0";
                 while (true)
                 {
                     Application.DoEvents();
-                    if ((int)this.browser.ReadyState == Convert.ToInt32(4) && targetUrl != this.browser.LocationUrl)
+                    if ((int)this.browser.ReadyState == 4 && targetUrl != this.browser.LocationUrl)
                     {
                         break;
                     }
@@ -190,7 +190,7 @@ namespace tdscpcutility
                         }
                         catch (Exception saveError)
                         {
-                            MessageBox.Show("相关关键词长度,将要保存到summaryreport.txt时出错：" + saveError.Message.ToString(), "抱歉：Error1");
+                            MessageBox.Show("相关关键词长度,将要保存到summaryreport.txt时出错：" + saveError.Message, "抱歉：Error1");
                         }
                     }
                 }
@@ -199,10 +199,10 @@ namespace tdscpcutility
             {
                 // Every failure in the search sequence ends here, is logged and shown, and the
                 // search button and text box are made usable again.
-                File.AppendAllText(Application.StartupPath + "\\Report.txt", "异常操作：" + error.Message.ToString());
-                this.SearchButton.Enabled = Convert.ToBoolean(1);
-                this.KeywordTextBox.Visible = Convert.ToBoolean(1);
-                MessageBox.Show("异常操作：" + error.Message.ToString());
+                File.AppendAllText(Application.StartupPath + "\\Report.txt", "异常操作：" + error.Message);
+                this.SearchButton.Enabled = true;
+                this.KeywordTextBox.Visible = true;
+                MessageBox.Show("异常操作：" + error.Message);
             }
         }
 
@@ -220,10 +220,10 @@ namespace tdscpcutility
             try
             {
                 this.Text = "启动，跳转正题关键词页";
-                this.BrowserPanel.Visible = Convert.ToBoolean(0);
-                this.SearchButton.Enabled = Convert.ToBoolean(0);
+                this.BrowserPanel.Visible = false;
+                this.SearchButton.Enabled = false;
                 this.KeywordTextBox.Text = "";
-                this.KeywordTextBox.Visible = Convert.ToBoolean(0);
+                this.KeywordTextBox.Visible = false;
                 Application.DoEvents();
                 File.AppendAllText(Application.StartupPath + "\\Report.txt", "打印10：跳转『favini』页\r\n");
                 this.browser.Navigate2("http://www.google.co.jp/.favini");
@@ -231,7 +231,7 @@ namespace tdscpcutility
                 while (true)
                 {
                     Application.DoEvents();
-                    if ((int)this.browser.ReadyState == Convert.ToInt32(4) && pageUrl == this.browser.LocationUrl)
+                    if ((int)this.browser.ReadyState == 4 && pageUrl == this.browser.LocationUrl)
                     {
                         break;
                     }
@@ -242,8 +242,8 @@ namespace tdscpcutility
             }
             catch (Exception error)
             {
-                File.AppendAllText(Application.StartupPath + "\\Report.txt", "异常操作2: " + error.Message.ToString());
-                this.BrowserPanel.Visible = Convert.ToBoolean(0);
+                File.AppendAllText(Application.StartupPath + "\\Report.txt", "异常操作2: " + error.Message);
+                this.BrowserPanel.Visible = false;
             }
         }
 
@@ -253,9 +253,9 @@ namespace tdscpcutility
             Application.DoEvents();
             cEXWB dc = this.browser;
             this.ReadKeywords();
-            dc.GetElementByID(Convert.ToBoolean(0), "Input_KW").innerText = keyword1;
-            dc.GetElementByID(Convert.ToBoolean(0), "Input_KW2").innerText = keyword2;
-            dc.GetElementByID(Convert.ToBoolean(0), "Input_KW3").innerText = keyword3;
+            dc.GetElementByID(false, "Input_KW").innerText = keyword1;
+            dc.GetElementByID(false, "Input_KW2").innerText = keyword2;
+            dc.GetElementByID(false, "Input_KW3").innerText = keyword3;
             object[] scriptArgs = new object[1];
             // The page script runs only after all three inputs have been set, so it sees the new
             // keyword values.
@@ -314,7 +314,7 @@ namespace tdscpcutility
         {
             // Key code 115 is F4. The form only receives this if KeyPreview is on or the form
             // itself has focus.
-            if ((int)e.KeyCode == Convert.ToInt32(115))
+            if ((int)e.KeyCode == 115)
             {
                 Application.Exit();
             }

@@ -163,12 +163,12 @@ namespace tdscpcutility {
 
     private void BindYear() {
       this.cmb_qtr.Items.Clear();
-      int index = this.cmb_qtr.Items.Add((object) "--Select--");
+      int index = this.cmb_qtr.Items.Add("--Select--");
       int x1 = 2007;
       // Items run from 2007 up to and including the current year. In 2024 the last item is "2024 -
       // 2025", and index 0 stays the "--Select--" placeholder.
       while (x1 <= DateTime.Now.Year) {
-        this.cmb_qtr.Items.Add((object) (x1.ToString() + " - " + (x1 + 1).ToString()));
+        this.cmb_qtr.Items.Add(x1.ToString() + " - " + (x1 + 1).ToString());
         x1 += 1;
       }
     }
@@ -242,7 +242,7 @@ namespace tdscpcutility {
           this.btn_submit.Visible = false;
           this.grd_tan.AutoGenerateColumns = false;
           this._XMldata = "";
-          this.grd_tan.DataSource = (object)null;
+          this.grd_tan.DataSource = null;
           if (!this._isformsubmitted) {
             this.progressBar1.Increment(10);
             this.progressBar1.Value = 15;
@@ -307,7 +307,7 @@ namespace tdscpcutility {
             this._httpWReq.Accept = "text/html, application/xhtml+xml, */*";
             this._httpWReq.UserAgent = this._useragent;
             this._httpWReq.ContentType = "application/x-www-form-urlencoded";
-            this._postdata = "tan=" + period_.Trim() + "&page=" + (object)index + "&period=" + tempperiod.Trim();
+            this._postdata = "tan=" + period_.Trim() + "&page=" + index + "&period=" + tempperiod.Trim();
             using (Stream requestStream = this._httpWReq.GetRequestStream()) {
               this._data = Encoding.ASCII.GetBytes(this._postdata);
               requestStream.Write(this._data, 0, this._data.Length);
@@ -320,13 +320,13 @@ namespace tdscpcutility {
             // again.
             if (this._responseuri == AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml")) {
               MessageBox.Show("Your Session has been expired \nPlease Re-login and try again...!");
-              this.Frm_demandstatus_Load(new object(), (EventArgs)null);
+              this.Frm_demandstatus_Load(new object(), null);
               return;
             }
             this._htmlFrmall = new StreamReader(this._httpWResp.GetResponseStream()).ReadToEnd();
             HtmlAgilityPack.HtmlDocument htmlAgilityPack1 = new HtmlAgilityPack.HtmlDocument();
             htmlAgilityPack1.LoadHtml(this._htmlFrmall);
-            string xpath = string.Format("{0}", (object)"//span");
+            string xpath = "//span";
             HtmlAgilityPack.HtmlNode htmlNode = htmlAgilityPack1.DocumentNode.SelectSingleNode(xpath);
             // Only the first span in the page is checked. A page whose first span reads exactly
             // "No record found" is skipped and adds no rows.
@@ -337,7 +337,7 @@ namespace tdscpcutility {
             // GetElementbyId returns null when the page has no such element, and the loop then
             // throws into the outer catch. The "//tr" query is absolute, so it collects every row
             // in the document, not just the rows under that element.
-            foreach (HtmlAgilityPack.HtmlNode current in htmlAgilityPack1.GetElementbyId("Form24Q:value29").SelectNodes(string.Format("{0}", (object)"//tr"))) {
+            foreach (HtmlAgilityPack.HtmlNode current in htmlAgilityPack1.GetElementbyId("Form24Q:value29").SelectNodes("//tr")) {
               // Every row is preceded by a "<ROOT>" marker and only one closing tag is added after
               // the loop. BindGrd reads only tr and td nodes, so these markers do not affect what
               // ends up in the grid.
@@ -354,7 +354,7 @@ namespace tdscpcutility {
           // run therefore binds and saves only when at least one row was found, while later runs
           // always bind and save.
           if (this.cmb_qtr.Enabled) {
-            this.grd_tan.DataSource = (object)this.BindGrd(this._XMldata);
+            this.grd_tan.DataSource = this.BindGrd(this._XMldata);
             this.grd_tan.Columns[0].DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft;
             this.viewsummary();
             this.saveQuraterdetail();
@@ -362,7 +362,7 @@ namespace tdscpcutility {
             this.lbl_process.Text = "";
           } else {
             if (flag) {
-              this.grd_tan.DataSource = (object)this.BindGrd(this._XMldata);
+              this.grd_tan.DataSource = this.BindGrd(this._XMldata);
               this.viewsummary();
               this.saveQuraterdetail();
               this.progressBar1.Hide();
@@ -643,7 +643,7 @@ namespace tdscpcutility {
         htmlAgilityPack1.LoadHtml(html);
         // The character replacements are applied to the raw table markup before it is parsed into
         // rows.
-        string innerHtml = htmlAgilityPack1.DocumentNode.SelectSingleNode(string.Format("{0}", (object)"//table[@class='ui-datatable-data ui-widget-content resizableColumns_header2']")).InnerHtml.Replace("‹", "td");
+        string innerHtml = htmlAgilityPack1.DocumentNode.SelectSingleNode("//table[@class='ui-datatable-data ui-widget-content resizableColumns_header2']").InnerHtml.Replace("‹", "td");
         string table = innerHtml.Replace("Á", "");
         DataTable bindGrdandsave = this.BindGrd(table);
         this._ds.Tables.Add(bindGrdandsave);
@@ -669,7 +669,7 @@ namespace tdscpcutility {
           if (rowCounter == 0) {
             this._dt.Columns.Add(selectNode.InnerText.Trim(), typeof (string));
           } else if (cellIndex < 10) {
-            row[cellIndex] = (object)selectNode.InnerText.Trim();
+            row[cellIndex] = selectNode.InnerText.Trim();
             ++cellIndex;
           }
         }

@@ -142,7 +142,7 @@ namespace tdscpcutility
                 {
                     // Only the last failure's message survives; when the loop ends, the caller
                     // gets null with this status.
-                    status = ex.Message.ToString();
+                    status = ex.Message;
                     continue;
                 }
 
@@ -396,7 +396,7 @@ namespace tdscpcutility
                 }
                 request = null;
                 // Every failure here, network or file, is shown to the user and reported as false.
-                MessageBox.Show(ex.Message.ToString());
+                MessageBox.Show(ex.Message);
                 return false;
                 }
 

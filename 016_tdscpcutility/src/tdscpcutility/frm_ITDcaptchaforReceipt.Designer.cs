@@ -122,7 +122,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                MessageBox.Show("Unable to Load Captcha Image Correctly. Please Click Button Retry TAN Captcha \n" + ex.Message.ToString(), "Communication Error");
+                MessageBox.Show("Unable to Load Captcha Image Correctly. Please Click Button Retry TAN Captcha \n" + ex.Message, "Communication Error");
             }
             return img;
         }

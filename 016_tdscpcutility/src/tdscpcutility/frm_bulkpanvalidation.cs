@@ -288,7 +288,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                MessageBox.Show("kindly check your if USE PROXY SERVER is selected then kindly check your Proxy settings / Status " + ex.Message.ToString(),
+                MessageBox.Show("kindly check your if USE PROXY SERVER is selected then kindly check your Proxy settings / Status " + ex.Message,
                     "TDSCpCExpress Pan Validation Update", MessageBoxButtons.OK, MessageBoxIcon.Error);
 
             }
@@ -1269,7 +1269,7 @@ namespace tdscpcutility
             }
             catch (Exception ex)
             {
-                MessageBox.Show(ex.Message.ToString());
+                MessageBox.Show(ex.Message);
                 loadData();
                 getproxy();
                 btnsavetodb.Visible = true;
