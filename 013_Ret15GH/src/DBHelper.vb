@@ -33,14 +33,14 @@ Public Class DBHelper
 
             ' The database file is looked up beside the executable, for example StartupPath\
             ' followed by DBName.
-            datapath = Convert.ToString(Application.StartupPath & "\") & DBName
+            datapath = Application.StartupPath & "\" & DBName
             connStr = "Provider=Microsoft.Jet.OLEDB.4.0;Jet OLEDB:Database Password=YOUR_DB_PASSWORD;Data Source=" & datapath & ""
         Else
 
             connStr = ""
             ' DBName becomes the MySQL database, and the server and port come from ServerName and
             ' Port.
-            connStr = Convert.ToString("Server=" & ServerName & ";Port=" & Port & ";Database=") & DBName & "; UID=root;Password=YOUR_DB_PASSWORD;"
+            connStr = "Server=" & ServerName & ";Port=" & Port & ";Database=" & DBName & "; UID=root;Password=YOUR_DB_PASSWORD;"
 
         End If
         Return connStr
