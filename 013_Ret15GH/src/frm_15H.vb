@@ -60,7 +60,7 @@ Public Class frm_15H
         Dim dlg As New SaveFileDialog
         dlg.Filter = "Excel Files|*.xls"
         dlg.FileName = "Form15H.xls"
-        If dlg.ShowDialog() = DialogResult.OK Then ExcelExport1(dgv15H, dlg.FileName)
+        If dlg.ShowDialog() = DialogResult.OK Then ExcelExportFromTemplate(dgv15H, dlg.FileName)
     End Sub
 
     Private Sub btnValidate_Click(sender As Object, e As EventArgs) Handles btnValidate.Click

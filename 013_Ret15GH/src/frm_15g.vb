@@ -62,7 +62,7 @@ Public Class frm_15g
         Dim dlg As New SaveFileDialog
         dlg.Filter = "Excel Files|*.xls"
         dlg.FileName = "Form15G.xls"
-        If dlg.ShowDialog() = DialogResult.OK Then ExcelExport1(dgv15G, dlg.FileName)
+        If dlg.ShowDialog() = DialogResult.OK Then ExcelExportFromTemplate(dgv15G, dlg.FileName)
     End Sub
 
     Private Sub btnValidate_Click(sender As Object, e As EventArgs) Handles btnValidate.Click

@@ -1438,7 +1438,7 @@ Module mdl_ExcelExports
     ''' Fills a copy of the 15G or 15H template from the Import folder, saves it as ExcelName and
     ''' deletes the working copy, leaving the template itself untouched.
     ''' </summary>
-    Public Sub ExcelExport1(ByVal ImportObject As WebDataGridView, ByVal ExcelName As String)
+    Public Sub ExcelExportFromTemplate(ByVal ImportObject As WebDataGridView, ByVal ExcelName As String)
 
         Dim Exp15G As New Excel.ApplicationClass
         Dim Bk15G As Excel.Workbook

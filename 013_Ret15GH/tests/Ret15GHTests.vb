@@ -159,11 +159,11 @@ Public Class Ret15GHTests
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Import", "15G.xls"), Path.Combine(Application.StartupPath, "Import", "15G.xls"), True)
         Dim dgv = Grid15G("Ravi Kumar", "Sita Devi")
         ' An export into a folder that doesn't exist fails and leaves its wait window; the next export closes it.
-        Answering(Sub() ExcelExport1(dgv, Path.Combine(Path.GetTempPath(), "ret15gh_no_dir", "out.xls")))
+        Answering(Sub() ExcelExportFromTemplate(dgv, Path.Combine(Path.GetTempPath(), "ret15gh_no_dir", "out.xls")))
         dgv.Rows(1).Cells(1).Style.BackColor = System.Drawing.Color.Red
         dgv.Rows(1).Cells("AadhaarId").Value = "234567890123"
         dgv.Rows(1).Cells("RdStLane_8").Value = "MG Road"
-        Answering(Sub() ExcelExport1(dgv, target))
+        Answering(Sub() ExcelExportFromTemplate(dgv, target))
         Dim wb = NPOI.SS.UserModel.WorkbookFactory.Create(target)
         Dim sh = wb.GetSheet("Sheet1")
         Assert.Equal("Form 15G declarations", sh.GetRow(0).GetCell(0).StringCellValue)
