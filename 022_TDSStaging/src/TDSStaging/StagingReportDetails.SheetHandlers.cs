@@ -49,7 +49,7 @@ namespace TDSStaging
             string CurrentColumn = spreadsheetControl1.Document.Worksheets[0].Cells[0, e.ColumnIndex].Value.ToString().ToUpper();
             decimal Sum = 0;
             decimal Rate = 0;
-            decimal Total = 0;
+            decimal Amount = 0;
             decimal Value = 0;
 
             if (FormType == "24Q Deductee")
@@ -153,7 +153,7 @@ namespace TDSStaging
                                 {
                                     if (spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString() != "")
                                     {
-                                        Total = Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString());
+                                        Amount = Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString());
                                     }
                                 }
                             }
@@ -161,7 +161,7 @@ namespace TDSStaging
                             {
                                 if (spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString() != "")
                                 {
-                                    Total = Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString());
+                                    Amount = Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString());
                                 }
                             }
                         }
@@ -191,7 +191,7 @@ namespace TDSStaging
                             // The tax is the amount times the rate percent, rounded to a whole
                             // number with halves going up. For example, 10000 at 2 gives 200, and
                             // 333 at 1.5 gives 4.995, which rounds to 5.
-                            Sum = Math.Round(Total * Rate / 100, MidpointRounding.AwayFromZero);
+                            Sum = Math.Round(Amount * Rate / 100, MidpointRounding.AwayFromZero);
                         }
 
                         for (int i = 0; i < dataSet.Tables[0].Columns.Count; i++)
