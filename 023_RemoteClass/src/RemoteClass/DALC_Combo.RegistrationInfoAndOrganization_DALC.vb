@@ -144,7 +144,7 @@ Partial Public Class DALC_Combo
                     objRowlst = FillOrgTransactMasterList(objDS.Tables(0))
                 Catch ex As Exception
                 End Try
-                Dim indexkk As Integer = objArrayList.Add(objRowlst)
+                objArrayList.Add(objRowlst)
                 Return objArrayList
             Catch ex As Exception
                 MsgBox(ex.Message)
@@ -190,7 +190,7 @@ from  Organization OuterOrg"
                 TDSStr = CDbl(ConvertObjectToString(DBService.DataService.TransactionMng.ExecuteScalaNewTag(trans, objDR, DatabaseName)))
 
             Catch ex As Exception
-                Dim Result As MsgBoxResult = MsgBox(ex.Message)
+                MsgBox(ex.Message)
             End Try
             Return TDSStr
         End Function
