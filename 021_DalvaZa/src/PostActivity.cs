@@ -20,7 +20,7 @@ namespace DalvaZa
 
         public object OBJ = null;
 
-        private Type t = null;
+        private Type classType = null;
 
         private List<IExtension> extensions;
 
@@ -31,14 +31,14 @@ namespace DalvaZa
             {
                 pAssembly = Assembly.LoadFile(AppDomain.CurrentDomain.BaseDirectory + ProductName + "//" + DllName + ".dll");
                 OBJ = pAssembly.CreateInstance(ClassName);
-                t = pAssembly.GetType(ClassName);
+                classType = pAssembly.GetType(ClassName);
             }
         }
         public object CallMethod(string MethodName, object[] Parameters)
         {
             try
             {
-                return t.GetMethod(MethodName).Invoke(OBJ, Parameters);
+                return classType.GetMethod(MethodName).Invoke(OBJ, Parameters);
             }
             catch (Exception ex)
             {
