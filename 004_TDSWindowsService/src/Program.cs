@@ -12,7 +12,7 @@ namespace TDS_WindowsService
         /// </summary>
         static void Main(string[] args)
         {
-            Service1 objService = new Service1();
+            StagingService objService = new StagingService();
             // When run from a console, only the -install and -uninstall switches are acted on, and
             // any other arguments do nothing. The Service Control Manager launches the service
             // non-interactively.
@@ -39,7 +39,7 @@ namespace TDS_WindowsService
             {
                 ServiceBase[] servicesToRun = new ServiceBase[]
                     { 
-                        new Service1()
+                        new StagingService()
                     };
                 ServiceBase.Run(servicesToRun);
             }

@@ -201,12 +201,12 @@ namespace TDS_WindowsServiceTests
         public void StartArmsTheTimerAndATickDuringARunOnlyLogs()
         {
             if (Directory.Exists(Path.Combine(Base, "LogFolder"))) Directory.Delete(Path.Combine(Base, "LogFolder"), true);
-            var service = new Service1();
+            var service = new StagingService();
             service.OnDebug();
-            var timer = (System.Timers.Timer)typeof(Service1).GetField("timer1", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(service);
+            var timer = (System.Timers.Timer)typeof(StagingService).GetField("timer1", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(service);
             Assert.True(timer.Enabled);
             Assert.Equal(60000, timer.Interval); // TimePeriod 1 in Config\ConfigFile.xml
-            typeof(Service1).GetField("_isRunning", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(service, 1);
+            typeof(StagingService).GetField("_isRunning", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(service, 1);
             service.timer1_Tick(null, null);
             Assert.True(timer.Enabled);
             Assert.EndsWith("timer tick running", File.ReadAllLines(Directory.GetFiles(Path.Combine(Base, "LogFolder"), "LogFile_????????.txt", SearchOption.AllDirectories).Single()).Last());
@@ -216,12 +216,12 @@ namespace TDS_WindowsServiceTests
         [Fact]
         public async Task StopDuringARunKeepsTheTimerOffUntilTheNextStart()
         {
-            var service = new Service1();
+            var service = new StagingService();
             const BindingFlags member = BindingFlags.Instance | BindingFlags.NonPublic;
-            var timer = (System.Timers.Timer)typeof(Service1).GetField("timer1", member).GetValue(service);
+            var timer = (System.Timers.Timer)typeof(StagingService).GetField("timer1", member).GetValue(service);
             Task run = Task.Run(() => service.timer1_Tick(null, null));
-            while ((int)typeof(Service1).GetField("_isRunning", member).GetValue(service) == 0 && !run.IsCompleted) Thread.Sleep(1);
-            typeof(Service1).GetMethod("OnStop", member).Invoke(service, null);
+            while ((int)typeof(StagingService).GetField("_isRunning", member).GetValue(service) == 0 && !run.IsCompleted) Thread.Sleep(1);
+            typeof(StagingService).GetMethod("OnStop", member).Invoke(service, null);
             await run;
             Assert.False(timer.Enabled);
             service.OnDebug();
@@ -233,17 +233,17 @@ namespace TDS_WindowsServiceTests
         public void TheInstallerRegistersTheServiceThatRuns()
         {
             // As InstallUtil does: the [RunInstaller(true)] classes of the program.
-            ServiceInstaller installer = typeof(Service1).Assembly.GetTypes()
+            ServiceInstaller installer = typeof(StagingService).Assembly.GetTypes()
                 .Where(t => t.GetCustomAttributes(typeof(System.ComponentModel.RunInstallerAttribute), false).Cast<System.ComponentModel.RunInstallerAttribute>().Any(a => a.RunInstaller))
                 .SelectMany(t => ((Installer)Activator.CreateInstance(t)).Installers.OfType<ServiceInstaller>()).Single();
-            Assert.Equal(new Service1().ServiceName, installer.ServiceName);
+            Assert.Equal(new StagingService().ServiceName, installer.ServiceName);
             Assert.Equal(ServiceStartMode.Automatic, installer.StartType);
         }
 
-        /// <summary>Runs a job of the service's internal classes, as Service1's timer does.</summary>
+        /// <summary>Runs a job of the service's internal classes, as StagingService's timer does.</summary>
         static void Call(string type, string method)
         {
-            object job = Activator.CreateInstance(typeof(Service1).Assembly.GetType("TDS_WindowsService." + type), true);
+            object job = Activator.CreateInstance(typeof(StagingService).Assembly.GetType("TDS_WindowsService." + type), true);
             job.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic).Invoke(job, null);
         }
 

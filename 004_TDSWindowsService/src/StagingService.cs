@@ -7,7 +7,7 @@ using System.Timers;
 
 namespace TDS_WindowsService
 {
-    public partial class Service1 : ServiceBase
+    public partial class StagingService : ServiceBase
     {
         /// <summary>
         /// System.Timers.Timer raises Elapsed on a thread-pool thread, so a tick can overlap the
@@ -18,7 +18,7 @@ namespace TDS_WindowsService
         private readonly object _timerLock = new object();
         private bool _stopped = false;
         string ServiceOption = string.Empty;
-        public Service1()
+        public StagingService()
         {
             InitializeComponent();
             timer1 = new System.Timers.Timer();

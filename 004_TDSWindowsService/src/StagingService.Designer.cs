@@ -2,7 +2,7 @@ using System.ServiceProcess;
 
 namespace TDS_WindowsService
 {
-    partial class Service1
+    partial class StagingService
     {
         /// <summary>
         /// Required designer variable.
