@@ -245,8 +245,8 @@ namespace tdscpcutility
 
         private void panel1_KeyUp(object sender, KeyEventArgs e)
         {
-            // 116 is Keys.F5. Setting DialogResult on a dialog shown modally closes it.
-            if (e.KeyValue == 116)
+            // Setting DialogResult on a dialog shown modally closes it.
+            if (e.KeyCode == Keys.F5)
             {
                 DialogResult = DialogResult.Cancel;
             }

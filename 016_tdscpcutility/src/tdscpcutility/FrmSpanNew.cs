@@ -312,9 +312,8 @@ namespace tdscpcutility
 
         private void FrmSpanNew_KeyDown(object sender, KeyEventArgs e)
         {
-            // Key code 115 is F4. The form only receives this if KeyPreview is on or the form
-            // itself has focus.
-            if ((int)e.KeyCode == 115)
+            // The form only receives this if KeyPreview is on or the form itself has focus.
+            if (e.KeyCode == Keys.F4)
             {
                 Application.Exit();
             }
