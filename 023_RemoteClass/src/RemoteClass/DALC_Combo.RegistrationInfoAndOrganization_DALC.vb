@@ -178,7 +178,7 @@ from  Organization OuterOrg"
         End Function
 
         Public Function GetdataTDSForCompany(ByVal DisplayName As String, FinancialYear As Double, DatabaseName As String) As Double
-            Dim TDSStr As Double = 0
+            Dim FoundYear As Double = 0
             Try
                 ' Quotes in the name are doubled, so A'B becomes A''B. On failure a message is
                 ' shown and 0 is returned.
@@ -187,15 +187,15 @@ from  Organization OuterOrg"
                 objDR = DALC_Combo.Database_Setup.CreateDataRequest
                 objDR = DBMngr.Instance.GetCommDR(strSQL, CommandType.Text)
 
-                TDSStr = CDbl(ConvertObjectToString(DBService.DataService.TransactionMng.ExecuteScalaNewTag(trans, objDR, DatabaseName)))
+                FoundYear = CDbl(ConvertObjectToString(DBService.DataService.TransactionMng.ExecuteScalaNewTag(trans, objDR, DatabaseName)))
 
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try
-            Return TDSStr
+            Return FoundYear
         End Function
         Public Function GetIDForTDSCompany(ByVal DisplayName As String, DatabaseName As String) As Double
-            Dim TDSStr As Double = 0
+            Dim CompanyID As Double = 0
             Try
                 ' The year used is the highest one among rows marked latest=1. Val turns
                 ' non-numeric text into 0.
@@ -204,12 +204,12 @@ from  Organization OuterOrg"
                 objDR = DALC_Combo.Database_Setup.CreateDataRequest
                 objDR = DBMngr.Instance.GetCommDR(strSQL, CommandType.Text)
 
-                TDSStr = Val(ConvertObjectToString(DBService.DataService.TransactionMng.ExecuteScalaNewTag(trans, objDR, DatabaseName)))
+                CompanyID = Val(ConvertObjectToString(DBService.DataService.TransactionMng.ExecuteScalaNewTag(trans, objDR, DatabaseName)))
 
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try
-            Return TDSStr
+            Return CompanyID
         End Function
         Private Function FillOrgTransactMasterList(dataTable As DataTable) As ArrayList
             Dim objMasterList As New ArrayList
