@@ -28,7 +28,7 @@ namespace Installer_DotNet4_5
         }
         private void frmFrameWorkInstaller_KeyDown(object sender, KeyEventArgs e)
         {
-            if (e.KeyValue == 27)
+            if (e.KeyValue == (int)Keys.Escape)
             {
                 this.Close();
             }
