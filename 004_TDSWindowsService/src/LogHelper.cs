@@ -81,7 +81,6 @@ namespace TDS_WindowsService
                             // The config file is re-read once for every matching file, so a
                             // changed DelFlag takes effect within the same sweep.
                             double DelFlag = GetDeleteLogFlag();
-                            var fileRDate = nameParts[1];
                             var todate = DateTime.Now.Date;
                             var previous = todate.AddDays(-(DelFlag));
                             // If the cutoff date falls on the 1st of a month, the folder scanned
