@@ -330,7 +330,7 @@ Public Class Frm_MainNew
                 tn.SelectedImageIndex = 2
             Catch ex As Exception
                 ' A bad row is logged and skipped, and its siblings are still added.
-                WriteLog("Error in String in filling tree : id  = " & tn.Name.ToString & Chr(13) & Chr(10) & ex.Message)
+                WriteLog("Error in String in filling tree : id  = " & tn.Name.ToString & vbCrLf & ex.Message)
             End Try
         Next
     End Sub
