@@ -19,7 +19,7 @@ namespace tdscpcutility
         string appPath, file_installpath;
         bool IsConfirmed;
 
-        string Flag;
+        string captchaText;
 
         Image captchaImage1;
 
@@ -46,7 +46,7 @@ namespace tdscpcutility
             appPath = "";
             file_installpath = "";
             IsConfirmed = false;
-            Flag = "";
+            captchaText = "";
             InitializeComponent();
         }
         public void Start(string pfilepath, string pfileFullname, string pAppInstallPath)
@@ -179,18 +179,18 @@ namespace tdscpcutility
 
         private void btnOK_Click(object sender, EventArgs e)
         {
-            Flag = txtCaptcha.Text;
+            captchaText = txtCaptcha.Text;
             AppSettings.isDebug = false;
             // Only a minimum is enforced. Trimmed input shorter than 5 characters is rejected, and
             // longer input is passed on.
-            if (Flag.ToUpper().Trim().Length < 5)
+            if (captchaText.ToUpper().Trim().Length < 5)
             {
                 MessageBox.Show("The Captcha must be 5 letter/no!!");
                 txtCaptcha.Focus();
                 return;
             }
             ValidateTDS.TurnOFFCapsLockKey();
-            IsdownloadCSI(Flag);
+            IsdownloadCSI(captchaText);
             DialogResult = DialogResult.OK;
 
             // If the download was not confirmed, the entry is cleared and a new captcha is loaded

@@ -29,7 +29,7 @@ namespace tdscpcutility
         private CookieContainer myCookieContainer;
         private int iLoop;
         
-        bool flag;
+        bool csiDownloaded;
 
         #region Constructor
 
@@ -378,9 +378,9 @@ namespace tdscpcutility
                     CopyStream(responseStream, fileStream);
                 }
 
-                // Sets the flag field only on success; it is cleared first, so a failed check
+                // Sets csiDownloaded only on success; it is cleared first, so a failed check
                 // leaves it false.
-                flag = false;
+                csiDownloaded = false;
                 CheckValidCSIFile1(strFilePath, Path, sTAN);
                 
                     request.Abort();
@@ -400,7 +400,7 @@ namespace tdscpcutility
                 return false;
                 }
 
-            return flag;
+            return csiDownloaded;
         }
 
         /// <summary>
@@ -487,7 +487,7 @@ namespace tdscpcutility
                             }
                             
                        
-                        flag = true;
+                        csiDownloaded = true;
                          return;
 
                         }
@@ -506,7 +506,7 @@ namespace tdscpcutility
                     // good file.
                     SaveCSI(strtan, str_filepath);
                     
-                    flag = true;
+                    csiDownloaded = true;
                 }
 
 
