@@ -95,8 +95,8 @@ Partial Public Class DBTransaction
                 Return ds
             ElseIf ConnectionType = 1 Then
                 ds = New DataSet
-                Dim daSqlCommand As New MySqlDataAdapter(QueryString, strConnection)
-                daSqlCommand.Fill(ds)
+                Dim mysqlda As New MySqlDataAdapter(QueryString, strConnection)
+                mysqlda.Fill(ds)
                 Return ds
             End If
         Catch ex As Exception
@@ -111,7 +111,7 @@ Partial Public Class DBTransaction
     ''' failed check asks for an update.
     ''' </summary>
     Public Function IsUpdateRequiredForNewYear(ByVal fyear As Integer) As Boolean
-        Dim strConnection As String = ""
+        Dim strQuery As String = ""
         Dim status As Boolean = True
 
         Dim ds As New DataSet
@@ -119,17 +119,17 @@ Partial Public Class DBTransaction
 
         Try
             CreateLog("fyear = " & fyear, "DBTransaction", "IsUpdateRequiredForNewYear")
-            strConnection = "Select * from form10e_incometax where fyear=" & fyear
+            strQuery = "Select * from form10e_incometax where fyear=" & fyear
             ' The rows are read from the Global_FYear database, and fyear only filters them.
-            ds = SelectQueryTDS(strConnection, Global_FYear)
+            ds = SelectQueryTDS(strQuery, Global_FYear)
             If ds IsNot Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 status = False
                 CreateLog("Status = " & status & ", fyear = " & fyear, "DBTransaction", "IsUpdateRequiredForNewYear - form10e_incometax")
 
             End If
 
-            strConnection = "Select * from form10e_surcharge where fyear=" & fyear
-            ds = SelectQueryTDS(strConnection, Global_FYear)
+            strQuery = "Select * from form10e_surcharge where fyear=" & fyear
+            ds = SelectQueryTDS(strQuery, Global_FYear)
             ' For example, with 5 income-tax rows and 3 surcharge rows for fyear the result is
             ' False. With only 2 surcharge rows it is True.
             If status = False AndAlso ds IsNot Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 2 Then

@@ -7,7 +7,7 @@ Public Class Form1
         Try
             Dim Encargs As String = ""
 
-            Dim AssID As String = ""
+            Dim CompanyID As String = ""
 
             EncArgs = Command()
 
@@ -40,7 +40,7 @@ Public Class Form1
 
                 ' Val("012") gives 12, so the database becomes "Comp12" or "tdscomp12";
                 ' non-numeric text gives 0.
-                AssID = Val(CommandD(0))
+                CompanyID = Val(CommandD(0))
 
                 'ConnectionType 0 means MSAccess, 1 means MySql
                 ConnectionType = Val(CommandD(1))
@@ -53,11 +53,11 @@ Public Class Form1
 
                 If ConnectionType = 0 Then
 
-                    DatbaseName = "Comp" & AssID
+                    DatbaseName = "Comp" & CompanyID
 
                 Else
 
-                    DatbaseName = "tdscomp" & AssID
+                    DatbaseName = "tdscomp" & CompanyID
                 End If
 
                 Glb_TaxableIncome = Val(CommandD(5))

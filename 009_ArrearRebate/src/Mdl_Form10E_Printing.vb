@@ -90,9 +90,9 @@ Module Mdl_Form10E_Printing
                     Exit While
                 End If
             End While
-            Dim intndx As Net.Sgoliver.NRtfTree.Core.RtfTreeNode = _cnd.NextNode
-            intndx.ParentNode.InsertChild(intndx.Index, New Net.Sgoliver.NRtfTree.Core.RtfTreeNode(Net.Sgoliver.NRtfTree.Core.RtfNodeType.Text, " ", False, 0))
-            intndx.ParentNode.RemoveChild(intndx)
+            Dim textNode As Net.Sgoliver.NRtfTree.Core.RtfTreeNode = _cnd.NextNode
+            textNode.ParentNode.InsertChild(textNode.Index, New Net.Sgoliver.NRtfTree.Core.RtfTreeNode(Net.Sgoliver.NRtfTree.Core.RtfNodeType.Text, " ", False, 0))
+            textNode.ParentNode.RemoveChild(textNode)
         Catch ex As Exception
         End Try
     End Sub
@@ -213,7 +213,7 @@ Module Mdl_Form10E_Printing
     ''' and negatives get a leading "-".
     ''' </summary>
     Private Function FormatRoman(ByVal n As Integer) As String
-        Dim in1 As String = "0"
+        Dim result As String = "0"
         If n <> 0 Then
             Dim absn As Integer = Math.Abs(n)
             Dim rn As String = ""
@@ -235,9 +235,9 @@ Module Mdl_Form10E_Printing
             Loop Until d > 5
             rn = rn.PadLeft(absn + Len(rn), "M"c)
             If n < 0 Then rn = "-" + rn
-            in1 = rn
+            result = rn
         End If
-        Return in1
+        Return result
     End Function
     Private Function ValWithSpace(ByVal str As String) As String
         Dim strlen As Integer = str.Length
@@ -288,12 +288,12 @@ Module Mdl_Form10E_Printing
                                    "TaxTotInc,DiffTax from form10e_annexureipart2 " & _
                                    "where CompanyId=" & Global_Class.Global_Assessee_ID & " and FYear=" & _
                                     Global_Class.Global_FYear & " order by id;"
-            Dim dsForm16data1 As New DataSet
-            dsForm16data1 = objTrans.SelectQueryTDS(strSql, Global_Class.Global_FYear)
-            If dsForm16data1.Tables(0).Rows.Count <> 0 Then
-                dsForm16data1.Tables(0).TableName = "GridData"
-                dsPrint.Tables.Add(dsForm16data1.Tables(0).Copy)
-                dsForm16data1 = Nothing
+            Dim dsGridData1 As New DataSet
+            dsGridData1 = objTrans.SelectQueryTDS(strSql, Global_Class.Global_FYear)
+            If dsGridData1.Tables(0).Rows.Count <> 0 Then
+                dsGridData1.Tables(0).TableName = "GridData"
+                dsPrint.Tables.Add(dsGridData1.Tables(0).Copy)
+                dsGridData1 = Nothing
             End If
 
 

@@ -49,7 +49,7 @@ Partial Public Class frm_10eannexure1
     Private Sub frm_10eannexure1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Dim argString As String = ""
-            Dim parameters As String = ""
+            Dim CompanyID As String = ""
             ' Get the command line arguments.
             argString = Command()
             argString = Trim(argString)
@@ -58,16 +58,16 @@ Partial Public Class frm_10eannexure1
 
             If argString.Length > 0 Then
                 ' Arguments must be separated by single spaces. Repeated spaces yield empty
-                ' tokens, which shift every later position. Fewer than six tokens makes aar(5)
+                ' tokens, which shift every later position. Fewer than six tokens makes argParts(5)
                 ' throw, and the Catch below reports it.
-                Dim aar() As String = argString.Split(" ".ToCharArray)
+                Dim argParts() As String = argString.Split(" ".ToCharArray)
                 ' Val turns the company number into a number and then back to text, so "007"
                 ' becomes "7" and the database name is "Comp7". Val stops at the first non-digit.
-                parameters = Val(aar(0))
-                Global_Class.ConnectionType = Val(aar(1))
-                Global_Class.Global_Assessee_ID = Val(aar(2))
-                Global_Class.Global_FYear = Val(aar(3))
-                Global_Class.Global_OpenAs = aar(4)
+                CompanyID = Val(argParts(0))
+                Global_Class.ConnectionType = Val(argParts(1))
+                Global_Class.Global_Assessee_ID = Val(argParts(2))
+                Global_Class.Global_FYear = Val(argParts(3))
+                Global_Class.Global_OpenAs = argParts(4)
 
                 If Val(Global_Class.Global_FYear) > 0 Then
                     ' Relies on the designer text still containing "2016". For FYear 2023 it
@@ -77,14 +77,14 @@ Partial Public Class frm_10eannexure1
                 End If
                 ' Connection type 0 selects the "Comp" prefix. Any other value selects "tdscomp".
                 If Global_Class.ConnectionType = 0 Then
-                    Global_Class.DatbaseName = "Comp" & parameters
+                    Global_Class.DatbaseName = "Comp" & CompanyID
                 Else
-                    Global_Class.DatbaseName = "tdscomp" & parameters
+                    Global_Class.DatbaseName = "tdscomp" & CompanyID
                 End If
-                Global_Class.Glb_TaxableIncome = Val(aar(5))
-                If aar.Length > 6 Then
-                    Global_Class.Global_ServerName = aar(6)
-                    If aar.Length > 7 Then Global_Class.Global_PortNo = Val(aar(7))
+                Global_Class.Glb_TaxableIncome = Val(argParts(5))
+                If argParts.Length > 6 Then
+                    Global_Class.Global_ServerName = argParts(6)
+                    If argParts.Length > 7 Then Global_Class.Global_PortNo = Val(argParts(7))
                 End If
                 File.AppendAllText(Application.StartupPath & "\\LogTDSGold.log", "Loaded Global variable")
                 Dim objDBTransaction As New DBTransaction

@@ -123,7 +123,7 @@ Partial Public Class Import_Single_user
                     Dim directoryDeleted As Boolean = False
                     Dim strstrContains As String
                     Dim strValus As String
-                    Dim myVarString As New System.Text.StringBuilder()
+                    Dim csvText As New System.Text.StringBuilder()
                     ' With no companies in TDSMain.mdb, nothing is imported and no message is
                     ' shown.
                     If ds_Company.Tables(0).Rows.Count > 0 Then
@@ -270,7 +270,7 @@ Partial Public Class Import_Single_user
                                                                     End If
 
                                                                 Next
-                                                                myVarString.AppendLine(sStr)
+                                                                csvText.AppendLine(sStr)
                                                                 If strSQl.Length > 0 Then
                                                                     ' Removes the comma left after the last row, so the
                                                                     ' statement ends in ")".
@@ -307,7 +307,7 @@ Partial Public Class Import_Single_user
                                                                             sStr = sStr + ColumnDataType + NullCheckString(dr_Singleuser.Item(i)).ToString() + ColumnDataType + delimiter
                                                                             strsqlRow = strsqlRow & ColumnDataType & MySqlHelper.EscapeString(NullCheckString(dr_Singleuser.Item(i)).ToString()) & ColumnDataType & " , "
                                                                         End If
-                                                                        myVarString.AppendLine(sStr)
+                                                                        csvText.AppendLine(sStr)
                                                                     Next
 
                                                                     If Strsql3.Length > 0 Then
@@ -334,9 +334,9 @@ Partial Public Class Import_Single_user
 
 
                                                                 ' The CSV file is overwritten after each table. It
-                                                                ' holds everything appended to myVarString so far in
+                                                                ' holds everything appended to csvText so far in
                                                                 ' this run, not just the current table.
-                                                                SW.Write(myVarString)
+                                                                SW.Write(csvText)
                                                                 SW.Close()
                                                                 SW.Dispose()
 

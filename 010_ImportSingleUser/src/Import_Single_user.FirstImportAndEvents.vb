@@ -247,9 +247,9 @@ Partial Public Class Import_Single_user
 
     Private Function ImportDatabase(ByRef id As Double, ByRef ImportOfYear As String, ByVal CompId As String) As Boolean
         pvt_conn = Nothing
-        Dim DyeicmdirectoryFile As String
+        Dim DatabaseFile As String
 
-        If Connect(DyeicmdirectoryFile) Then
+        If Connect(DatabaseFile) Then
             ImportData(CompId)
         End If
     End Function

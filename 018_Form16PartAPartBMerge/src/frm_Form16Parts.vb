@@ -247,13 +247,13 @@ Public Class frm_Form16Parts
                                     ElseIf Me.RadioButton1.Checked = True Then
 
                                         Try
-                                            ' CertFile is the temp folder, so pass outputs land
-                                            ' there and are wiped along with it.
-                                            Dim CertFile As String = Application.StartupPath + "\PdfMergeTemp\"
+                                            ' Pass outputs land in the temp folder and are wiped
+                                            ' along with it.
+                                            Dim TempFolder As String = Application.StartupPath + "\PdfMergeTemp\"
 
                                             Dim pdfsign As New WebControlCS.SignPDF.SignDoc.StampLocation
-                                            Dim prasel As New WebControlCS.PDFMerge
-                                            Dim totalPageNo As Integer = prasel.CountPDFDocPageNo(PdfMergeFilePath)
+                                            Dim pageCounter As New WebControlCS.PDFMerge
+                                            Dim totalPageNo As Integer = pageCounter.CountPDFDocPageNo(PdfMergeFilePath)
                                             Dim ramnum As Random
                                             ramnum = New Random(999999)
                                             Dim DestRam As String = ""
@@ -286,7 +286,7 @@ Public Class frm_Form16Parts
                                                 DestRam = DateTime.Now.Ticks.ToString()
                                                 DestRam += ramnum.Next(111111, 999999).ToString()
                                                 DestRam += ".pdf"
-                                                ip = CertFile + DestRam
+                                                ip = TempFolder + DestRam
                                                 pdfsign = New WebControlCS.SignPDF.SignDoc.StampLocation
 
                                                 pdfsign.Webllx = Convert.ToSingle(Me.websigPosX.Value) '450
@@ -491,7 +491,7 @@ Public Class frm_Form16Parts
         pdfsign.Multi = True
 
 
-        Dim prasel As New WebControlCS.PDFMerge
+        Dim pageCounter As New WebControlCS.PDFMerge
 
         If Me.CheckBox1.Checked = False Then
             ' Val reads up to the first non-digit, so "2,4,6" gives page 2 when multi-page is off.
