@@ -13,9 +13,9 @@ Public Class BLL_Accomodation
     Function InsertAccomodation(ByVal FYear As Integer, ByVal alist_Accomodation As ArrayList, ByVal DatabaseName As String) As Boolean
         Do
             Try
-                Dim XMLObj As New DALC.GetRemoteClassObject
+                Dim obj As New DALC.GetRemoteClassObject
                 Try
-                    InsertAccomodation = XMLObj.DALC_InsertAccomodation(FYear, alist_Accomodation, DatabaseName)
+                    InsertAccomodation = obj.DALC_InsertAccomodation(FYear, alist_Accomodation, DatabaseName)
                 Catch ex As Exception
                     Throw
                 End Try

@@ -14,11 +14,11 @@ Public Class BLL_ArrearRebate
     Function InsertArrearRebate(ByVal FYear As Integer, ByVal alist_ArrearRebate As ArrayList, ByVal DatabaseName As String) As Boolean
         Do
             Try
-                Dim XMLObj As New DALC.GetRemoteClassObject
+                Dim obj As New DALC.GetRemoteClassObject
                 ' Errors from the insert are passed on to the handlers below, so the loop exits
                 ' here only after a successful attempt.
                 Try
-                    InsertArrearRebate = XMLObj.DALC_InsertArrearRebate(FYear, alist_ArrearRebate, DatabaseName)
+                    InsertArrearRebate = obj.DALC_InsertArrearRebate(FYear, alist_ArrearRebate, DatabaseName)
                 Catch ex As Exception
                     Throw
                 End Try

@@ -16,10 +16,10 @@ Public Class BLL_ChilderenEducation
         Result = Windows.Forms.DialogResult.None
         Do
             Try
-                Dim XMLObj As New DALC.GetRemoteClassObject
+                Dim obj As New DALC.GetRemoteClassObject
                 ' Any error from the insert call is passed on to the handlers below.
                 Try
-                    InsertChilderenEducation = XMLObj.DALC_InsertChilderenEducation(FYear, alist_ChilderenEducation, DatabaseName)
+                    InsertChilderenEducation = obj.DALC_InsertChilderenEducation(FYear, alist_ChilderenEducation, DatabaseName)
                 Catch ex As Exception
                     Throw
                 End Try

@@ -86,14 +86,14 @@ Public Class BLL_Commuted_pension
     End Function
 
     ''' <summary>
-    ''' Replaces alist_MonthlyHeads with the first element of the list the service returns. On any
+    ''' Replaces alist_Commuted_pension with the first element of the list the service returns. On any
     ''' failure the caller's list is left as it was passed in.
     ''' </summary>
     Sub GetdataCommuted_pension(ByVal EmployeeID As Integer, _
                                 ByVal HeadID As Integer, _
                                 ByVal FYear As Integer, _
                                 ByVal AYearFrom As Date, _
-                                ByRef alist_MonthlyHeads As ArrayList, _
+                                ByRef alist_Commuted_pension As ArrayList, _
                                 ByVal DatabaseName As String _
                                 )
 
@@ -108,9 +108,9 @@ Public Class BLL_Commuted_pension
 
                 End Try
                 ' This throws if the result is empty or Nothing, or if its first element is not an
-                ' ArrayList. The error is dropped and alist_MonthlyHeads keeps its old value.
+                ' ArrayList. The error is dropped and alist_Commuted_pension keeps its old value.
                 Try
-                    alist_MonthlyHeads = alist_Temp(0)
+                    alist_Commuted_pension = alist_Temp(0)
                 Catch ex As Exception
 
                 End Try

@@ -81,12 +81,12 @@ Public Class BLL_Ded80GG
         Loop While Result = DialogResult.Retry
     End Function
     ''' <summary>
-    ''' Replaces alist_MonthlyHeads with the first element of the returned list. On failure the
+    ''' Replaces alist_Ded80GG with the first element of the returned list. On failure the
     ''' caller's list is left as passed.
     ''' </summary>
     Sub GetdataDed80GG(ByVal EmployeeID As Integer, _
                             ByVal FYear As Integer, _
-                            ByRef alist_MonthlyHeads As ArrayList, _
+                            ByRef alist_Ded80GG As ArrayList, _
                             ByVal DatabaseName As String _
                             )
 
@@ -104,7 +104,7 @@ Public Class BLL_Ded80GG
                 ' This throws if the result is empty or Nothing, or if its first element is not an
                 ' ArrayList. The error is dropped and the old value is kept.
                 Try
-                    alist_MonthlyHeads = alist_Temp(0)
+                    alist_Ded80GG = alist_Temp(0)
                 Catch ex As Exception
 
                 End Try

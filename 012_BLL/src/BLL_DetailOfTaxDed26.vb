@@ -104,7 +104,7 @@ Public Class BLL_DetailOfTaxDed26
 
 #Region "GetdataDetailOfTaxDed26"
 
-    Public Sub GetdataDetailOfTaxDed26(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, ByVal DatabaseName As String)
+    Public Sub GetdataDetailOfTaxDed26(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_DetailOfTaxDed26 As ArrayList, ByVal DatabaseName As String)
         Do
             Try
                 Dim DALCobj As New DALC.GetRemoteClassObject
@@ -117,7 +117,7 @@ Public Class BLL_DetailOfTaxDed26
                     ' After a failed call AllLists is still empty, or Nothing if the data layer
                     ' returned that. Index 0 then throws and is ignored, leaving the caller's list
                     ' unchanged.
-                    alist_MonthlyHeads = AllLists(0)
+                    alist_DetailOfTaxDed26 = AllLists(0)
                 Catch ex As Exception
 
                 End Try

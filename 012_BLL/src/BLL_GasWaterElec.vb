@@ -70,7 +70,7 @@ Public Class BLL_GasWaterElec
 #Region "GetdataDetailOfTaxDed26"
 
 
-    Public Sub GetdataGasWaterElec(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, ByVal DatabaseName As String)
+    Public Sub GetdataGasWaterElec(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_GasWaterElec As ArrayList, ByVal DatabaseName As String)
         Do
             Try
                 Dim DALCobj As New DALC.GetRemoteClassObject
@@ -82,7 +82,7 @@ Public Class BLL_GasWaterElec
                 Try
                     ' On a failed call AllLists is empty or Nothing, so index 0 throws and is
                     ' ignored; the caller's list then keeps its old value.
-                    alist_MonthlyHeads = AllLists(0)
+                    alist_GasWaterElec = AllLists(0)
                 Catch ex As Exception
 
                 End Try

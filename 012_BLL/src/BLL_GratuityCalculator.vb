@@ -74,20 +74,20 @@ Public Class BLL_GratuityCalculator
     ''' The result comes back through the ByRef list, taken from the first element of the list the
     ''' service returns.
     ''' </summary>
-    Public Sub GetdataGratuityCalculator(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByRef alist_MonthlyHeads As ArrayList, ByVal DatabaseName As String)
+    Public Sub GetdataGratuityCalculator(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByRef alist_GratuityCalculator As ArrayList, ByVal DatabaseName As String)
         Do
             Try
                 Dim obj As New GetRemoteClassObject
-                Dim x As New ArrayList
+                Dim AllLists As New ArrayList
                 Try
 
-                    x = obj.DALC_GetDataGratuityCalculator(EmployeeID, HeadID, FYear, DatabaseName)
+                    AllLists = obj.DALC_GetDataGratuityCalculator(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch ex As Exception
                 End Try
-                ' If the call failed or returned an empty list, x(0) throws and is caught, and the
+                ' If the call failed or returned an empty list, AllLists(0) throws and is caught, and the
                 ' caller's list stays as it was passed in.
                 Try
-                    alist_MonthlyHeads = x(0)
+                    alist_GratuityCalculator = AllLists(0)
 
 
                 Catch ex As Exception

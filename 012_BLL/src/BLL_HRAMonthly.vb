@@ -8,7 +8,7 @@ Imports Entity
 Public Class BLL_HRAMonthly
     Inherits bll_UtilFunction
     Private Result As System.Windows.Forms.DialogResult
-    Public Sub GetdataHRAMonthly(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, ByVal DatabaseName As String)
+    Public Sub GetdataHRAMonthly(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_HRAMonthly As ArrayList, ByVal DatabaseName As String)
         Do
             Try
                 Dim remObject As New GetRemoteClassObject
@@ -21,8 +21,8 @@ Public Class BLL_HRAMonthly
                 End Try
                 Try
                     ' The service returns the rows wrapped as element 0. If the list is empty,
-                    ' Item(0) throws and alist_MonthlyHeads keeps the caller's value.
-                    alist_MonthlyHeads = CType(alist.Item(0), ArrayList)
+                    ' Item(0) throws and alist_HRAMonthly keeps the caller's value.
+                    alist_HRAMonthly = CType(alist.Item(0), ArrayList)
                 Catch ex As Exception
                 End Try
                 ' A single pass ends here regardless of the outcome of the calls above.

@@ -76,16 +76,16 @@ Public Class BLL_HeadOptions
         Do
             Try
                 Dim obj As New GetRemoteClassObject
-                Dim x As New ArrayList
+                Dim AllLists As New ArrayList
                 Try
 
-                    x = obj.DALC_GetDataHeadOptions(EmployeeID, HeadID, FYear, DatabaseName)
+                    AllLists = obj.DALC_GetDataHeadOptions(EmployeeID, HeadID, FYear, DatabaseName)
                 Catch ex As Exception
                 End Try
-                ' When the call failed or returned an empty list, x(0) throws and is caught. The
+                ' When the call failed or returned an empty list, AllLists(0) throws and is caught. The
                 ' caller's list is then left unchanged.
                 Try
-                    alist_HeadOptions = x(0)
+                    alist_HeadOptions = AllLists(0)
 
 
                 Catch ex As Exception

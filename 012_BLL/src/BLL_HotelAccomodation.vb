@@ -75,20 +75,20 @@ Public Class BLL_HotelAccomodation
     ''' AYearFrom narrows the read the same way it narrows the delete. The result comes back through
     ''' the ByRef list.
     ''' </summary>
-    Public Sub GetdataHotelAccomodation(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, ByVal DatabaseName As String)
+    Public Sub GetdataHotelAccomodation(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_HotelAccomodation As ArrayList, ByVal DatabaseName As String)
         Do
             Try
                 Dim obj As New GetRemoteClassObject
-                Dim x As New ArrayList
+                Dim AllLists As New ArrayList
                 Try
 
-                    x = obj.DALC_GetDataHotelAccomodation(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+                    AllLists = obj.DALC_GetDataHotelAccomodation(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
                 End Try
-                ' When the call failed or returned an empty list, x(0) throws and is caught, and
+                ' When the call failed or returned an empty list, AllLists(0) throws and is caught, and
                 ' the caller's list stays as passed in.
                 Try
-                    alist_MonthlyHeads = x(0)
+                    alist_HotelAccomodation = AllLists(0)
 
 
                 Catch ex As Exception

@@ -9,7 +9,7 @@ Public Class BLL_MedicalInAbroad
     Inherits bll_UtilFunction
     Private Result As System.Windows.Forms.DialogResult
     Public Sub GetdataMedicalInAbroad(ByVal EmployeeID As Integer, ByVal HeadID As Integer,  _
-                                     ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, _
+                                     ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MedicalInAbroad As ArrayList, _
                                      ByVal DatabaseName As String)
         Do
             Try
@@ -25,8 +25,8 @@ Public Class BLL_MedicalInAbroad
                 End Try
                 Try
                     ' The service nests the rows inside element 0 of its list. An empty list makes
-                    ' Item(0) throw, and alist_MonthlyHeads then keeps its incoming value.
-                    alist_MonthlyHeads = CType(alist.Item(0), ArrayList)
+                    ' Item(0) throw, and alist_MedicalInAbroad then keeps its incoming value.
+                    alist_MedicalInAbroad = CType(alist.Item(0), ArrayList)
                 Catch ex As Exception
 
                 End Try

@@ -10,7 +10,7 @@ Public Class BLL_MedicalInIndia
 
     Private Result As System.Windows.Forms.DialogResult
 
-    Public Sub GetdataMedicalInIndia(ByVal EmployeeID As Integer, ByVal HeadID As Integer,  ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, ByVal DatabaseName As String)
+    Public Sub GetdataMedicalInIndia(ByVal EmployeeID As Integer, ByVal HeadID As Integer,  ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MedicalInIndia As ArrayList, ByVal DatabaseName As String)
         Do
             Try
                 Dim remObject As New GetRemoteClassObject
@@ -23,8 +23,8 @@ Public Class BLL_MedicalInIndia
                 End Try
                 Try
                     ' Rows arrive as the first element of the result. On an empty result Item(0)
-                    ' throws, and alist_MonthlyHeads keeps the caller's value.
-                    alist_MonthlyHeads = CType(alist.Item(0), ArrayList)
+                    ' throws, and alist_MedicalInIndia keeps the caller's value.
+                    alist_MedicalInIndia = CType(alist.Item(0), ArrayList)
                 Catch ex As Exception
                 End Try
                 ' Ends the loop after a single attempt, whatever happened in the inner Try blocks.

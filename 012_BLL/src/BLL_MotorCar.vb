@@ -74,7 +74,7 @@ retry:
     End Function
 
 
-    Public Sub GetdataMotorCar(ByVal EmployeeID As Integer, HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, DatabaseName As String)
+    Public Sub GetdataMotorCar(ByVal EmployeeID As Integer, HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MotorCar As ArrayList, DatabaseName As String)
 retry:
         Try
             Dim DALCObj As New GetRemoteClassObject
@@ -87,7 +87,7 @@ retry:
             Try
                 ' Element 0 is taken as the record list. If the result is empty or Nothing, the
                 ' throw is swallowed and the ByRef argument keeps its value.
-                alist_MonthlyHeads = array_list(0)
+                alist_MotorCar = array_list(0)
             Catch ex5 As Exception
             End Try
             Exit Sub

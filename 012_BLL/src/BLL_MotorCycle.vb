@@ -76,7 +76,7 @@ retry:
     End Function
 
 
-    Public Sub GetdataMotorCycle(ByVal EmployeeID As Integer, HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, DatabaseName As String)
+    Public Sub GetdataMotorCycle(ByVal EmployeeID As Integer, HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MotorCycle As ArrayList, DatabaseName As String)
 retry:
         Try
 
@@ -88,9 +88,9 @@ retry:
             Catch ex3 As Exception
             End Try
             Try
-                ' When there is no element 0, the error is swallowed and alist_MonthlyHeads stays
+                ' When there is no element 0, the error is swallowed and alist_MotorCycle stays
                 ' as the caller passed it.
-                alist_MonthlyHeads = array_list(0)
+                alist_MotorCycle = array_list(0)
             Catch ex5 As Exception
             End Try
             Exit Sub

@@ -76,7 +76,7 @@ retry:
     End Function
 
 
-    Public Sub GetdataMovableAsset(ByVal EmployeeID As Integer, HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, DatabaseName As String)
+    Public Sub GetdataMovableAsset(ByVal EmployeeID As Integer, HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByRef alist_MovableAsset As ArrayList, DatabaseName As String)
 retry:
         Try
 
@@ -90,7 +90,7 @@ retry:
             Try
                 ' On an empty or Nothing result, the exception is swallowed and the ByRef list is
                 ' left unchanged.
-                alist_MonthlyHeads = array_list(0)
+                alist_MovableAsset = array_list(0)
             Catch ex5 As Exception
             End Try
             Exit Sub

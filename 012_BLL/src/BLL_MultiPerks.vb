@@ -69,10 +69,10 @@ Public Class BLL_MultiPerks
     End Function
 
     ''' <summary>
-    ''' Replaces alist_MonthlyHeads with the first element of the remote result. If the fetch fails,
+    ''' Replaces alist_MultiPerks with the first element of the remote result. If the fetch fails,
     ''' Array stays the empty list, Array(0) throws, and the caller's list is left unchanged.
     ''' </summary>
-    Sub GetdataMultiPerks(ByVal EmployeeID As Int32, ByVal HeadID As Int32, ByVal FYear As Int32, ByVal AYearFrom As Date, ByRef alist_MonthlyHeads As ArrayList, ByVal DatabaseName As String)
+    Sub GetdataMultiPerks(ByVal EmployeeID As Int32, ByVal HeadID As Int32, ByVal FYear As Int32, ByVal AYearFrom As Date, ByRef alist_MultiPerks As ArrayList, ByVal DatabaseName As String)
         Do
             Try
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
@@ -83,7 +83,7 @@ Public Class BLL_MultiPerks
 
                 End Try
                 Try
-                    alist_MonthlyHeads = Array(0)
+                    alist_MultiPerks = Array(0)
                 Catch ex As Exception
 
                 End Try

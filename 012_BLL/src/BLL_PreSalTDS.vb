@@ -67,10 +67,10 @@ Public Class BLL_PreSalTDS
     End Function
 
     ''' <summary>
-    ''' Replaces alist_MonthlyHeads with the first element of the remote result. If nothing comes
+    ''' Replaces alist_PreSalTDS with the first element of the remote result. If nothing comes
     ''' back, Array(0) throws and the caller's list is left as passed.
     ''' </summary>
-    Sub GetdataPreSalTDS(ByVal EmployeeID As Int32, ByVal HeadID As Int32, ByVal FYear As Int32, ByRef alist_MonthlyHeads As ArrayList, ByVal DatabaseName As String)
+    Sub GetdataPreSalTDS(ByVal EmployeeID As Int32, ByVal HeadID As Int32, ByVal FYear As Int32, ByRef alist_PreSalTDS As ArrayList, ByVal DatabaseName As String)
         Do
             Try
                 Dim obj As DALC.GetRemoteClassObject = New DALC.GetRemoteClassObject
@@ -82,7 +82,7 @@ Public Class BLL_PreSalTDS
 
                 End Try
                 Try
-                    alist_MonthlyHeads = Array(0)
+                    alist_PreSalTDS = Array(0)
                 Catch ex As Exception
 
                 End Try

@@ -122,12 +122,12 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
     ''' </summary>
     Public Function InsertFromStagingByProc_New(ByVal ds As DataSet, ByRef sbIds As Text.StringBuilder, Optional ByVal IsDirectUpload As Boolean = False) As DataTable
         Dim RemoteObject As DALC.GetRemoteClassObject
-        Dim Isstored As DataTable
+        Dim ResultTable As DataTable
         Do
             Try
                 RemoteObject = New DALC.GetRemoteClassObject
                 Try
-                    Isstored = RemoteObject.DALC_InsertFromStagingByProc_New(ds, sbIds, IsDirectUpload)
+                    ResultTable = RemoteObject.DALC_InsertFromStagingByProc_New(ds, sbIds, IsDirectUpload)
 
 
                 Catch ex As Exception
@@ -152,19 +152,19 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
             Exit Do
         Loop Until Result <> Windows.Forms.DialogResult.Retry
         ' Nothing when the call failed, so callers must check before reading rows.
-        Return Isstored
+        Return ResultTable
     End Function
     ''' <summary>
     ''' Returns the error list from the service, or Nothing if the call failed.
     ''' </summary>
     Public Function InsertChallanFromStaging(ByVal obj_PushPartyMaster As List(Of Entity_PushChallanMaster)) As List(Of Push_ErrorList)
         Dim RemoteObject As DALC.GetRemoteClassObject
-        Dim Isstored As List(Of Push_ErrorList)
+        Dim ErrorList As List(Of Push_ErrorList)
         Do
             Try
                 RemoteObject = New DALC.GetRemoteClassObject
                 Try
-                    Isstored = RemoteObject.DALC_InsertChallanFromStaging(obj_PushPartyMaster)
+                    ErrorList = RemoteObject.DALC_InsertChallanFromStaging(obj_PushPartyMaster)
                 Catch ex As Exception
                     Throw
                 End Try
@@ -186,19 +186,19 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
             End Try
             Exit Do
         Loop Until Result <> Windows.Forms.DialogResult.Retry
-        Return Isstored
+        Return ErrorList
     End Function
     ''' <summary>
     ''' Same retry flow as InsertFromStagingByProc_New, but calls the 27 variant on the service.
     ''' </summary>
     Public Function Insert27FromStagingByProc_New(ByVal ds As DataSet, ByRef sbIds As Text.StringBuilder, Optional ByVal IsDirectUpload As Boolean = False) As DataTable
         Dim RemoteObject As DALC.GetRemoteClassObject
-        Dim Isstored As DataTable
+        Dim ResultTable As DataTable
         Do
             Try
                 RemoteObject = New DALC.GetRemoteClassObject
                 Try
-                    Isstored = RemoteObject.DALC_Insert27FromStagingByProc_New(ds, sbIds, IsDirectUpload)
+                    ResultTable = RemoteObject.DALC_Insert27FromStagingByProc_New(ds, sbIds, IsDirectUpload)
 
 
                 Catch ex As Exception
@@ -223,7 +223,7 @@ Public Class BLL_mstParty : Inherits bll_UtilFunction
             Exit Do
         Loop Until Result <> Windows.Forms.DialogResult.Retry
         ' Nothing when the call failed.
-        Return Isstored
+        Return ResultTable
     End Function
 
     Public Function Update(ByVal alist_mstParty As ArrayList, ByVal DatabaseName As String) As Boolean
