@@ -48,7 +48,7 @@ Public Class CTRL_Ded80GG
     '------------------------------------------------------------------------------------
     Public Sub Update(ByVal DatabaseName As String)
 
-        Dim bll_Ded80GG As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
 
     End Sub
     '------------------------------------------------------------------------------------

@@ -62,7 +62,7 @@ Public Class CTRL_DetailOfTaxDed26
     '------------------------------------------------------------------------------------
     Public Sub Update(ByVal DatabaseName As String)
 
-        Dim bll_DetailOfTaxDed26 As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
 
     End Sub
     '------------------------------------------------------------------------------------

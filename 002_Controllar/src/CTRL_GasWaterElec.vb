@@ -47,7 +47,7 @@ Public Class CTRL_GasWaterElec
     '------------------------------------------------------------------------------------
     Public Sub Update(ByVal DatabaseName As String)
 
-        Dim bll_GasWaterElec As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
 
     End Sub
     '------------------------------------------------------------------------------------

@@ -49,7 +49,7 @@ Public Class CTRL_GratuityCalculator
     '------------------------------------------------------------------------------------
     Public Sub Update(ByVal DatabaseName As String)
 
-        Dim bll_GratuityCalculator As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
 
     End Sub
     '------------------------------------------------------------------------------------

@@ -23,19 +23,19 @@ Public Class CTRL_HRAMonthly
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_HRAMonthly
+        Dim bll As New BLL_HRAMonthly
         ' Sends every row in the list, loaded and newly added alike.
-        ctrl_Salary.InsertHRAMonthly(FYear, alist_HRAMonthly, DatabaseName)
+        bll.InsertHRAMonthly(FYear, alist_HRAMonthly, DatabaseName)
     End Sub
     Public Sub Update(ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
     End Sub
     ''' <summary>
     ''' Deletes by employee, head and year only; no AYearFrom is passed here.
     ''' </summary>
     Public Sub Delete(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_HRAMonthly
-        ctrl_Salary.DeleteHRAMonthly(EmployeeID, HeadID, FYear, DatabaseName)
+        Dim bll As New BLL_HRAMonthly
+        bll.DeleteHRAMonthly(EmployeeID, HeadID, FYear, DatabaseName)
     End Sub
     Public Function CountHRAMonthly() As Double
         Try

@@ -27,17 +27,17 @@ Public Class CTRL_HotelAccomodation
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_HotelAccomodation
+        Dim bll As New BLL_HotelAccomodation
         ' Sends every row in the list, both those loaded by getData and those queued by
         ' addHotelAccomodation.
-        ctrl_Salary.InsertHotelAccomodation(FYear, alist_HotelAccomodation, DatabaseName)
+        bll.InsertHotelAccomodation(FYear, alist_HotelAccomodation, DatabaseName)
     End Sub
     Public Sub Update(ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
     End Sub
     Public Sub Delete(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_HotelAccomodation
-        ctrl_Salary.DeleteHotelAccomodation(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+        Dim bll As New BLL_HotelAccomodation
+        bll.DeleteHotelAccomodation(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
     End Sub
     Public Function CountHotelAccomodation() As Double
         Try

@@ -26,16 +26,16 @@ Public Class CTRL_LocationAllowance
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_LocationAllowance
+        Dim bll As New BLL_LocationAllowance
         ' Sends every row in the list, loaded and newly added alike.
-        ctrl_Salary.InsertLocationAllowance(FYear, alist_LocationAllowance, DatabaseName)
+        bll.InsertLocationAllowance(FYear, alist_LocationAllowance, DatabaseName)
     End Sub
     Public Sub Update(ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_LocationAllowance
+        Dim bll As New BLL_LocationAllowance
     End Sub
     Public Sub Delete(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_LocationAllowance
-        ctrl_Salary.DeleteLocationAllowance(EmployeeID, HeadID, FYear, DatabaseName)
+        Dim bll As New BLL_LocationAllowance
+        bll.DeleteLocationAllowance(EmployeeID, HeadID, FYear, DatabaseName)
     End Sub
     Public Function CountLocationAllowance() As Double
         Try

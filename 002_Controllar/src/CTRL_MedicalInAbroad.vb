@@ -26,16 +26,16 @@ Public Class CTRL_MedicalInAbroad
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_MedicalInAbroad
+        Dim bll As New BLL_MedicalInAbroad
         ' Sends every row in the list, loaded and newly added alike.
-        ctrl_Salary.InsertMedicalInAbroad(FYear, alist_MedicalInAbroad, DatabaseName)
+        bll.InsertMedicalInAbroad(FYear, alist_MedicalInAbroad, DatabaseName)
     End Sub
     Public Sub Update(ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
     End Sub
     Public Sub Delete(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_MedicalInAbroad
-        ctrl_Salary.DeleteMedicalInAbroad(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+        Dim bll As New BLL_MedicalInAbroad
+        bll.DeleteMedicalInAbroad(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
     End Sub
     Public Function CountMedicalInAbroad() As Double
         Try

@@ -26,16 +26,16 @@ Public Class CTRL_MedicalInIndia
         End Try
     End Sub
     Public Sub Insert(ByVal FYear As Integer, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_MedicalInIndia
+        Dim bll As New BLL_MedicalInIndia
         ' Sends every row in the list, loaded and newly added alike.
-        ctrl_Salary.InsertMedicalInIndia(FYear, alist_MedicalInIndia, DatabaseName)
+        bll.InsertMedicalInIndia(FYear, alist_MedicalInIndia, DatabaseName)
     End Sub
     Public Sub Update(ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
     End Sub
     Public Sub Delete(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String)
-        Dim ctrl_Salary As New BLL_MedicalInIndia
-        ctrl_Salary.DeleteMedicalInIndia(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
+        Dim bll As New BLL_MedicalInIndia
+        bll.DeleteMedicalInIndia(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
     End Sub
     Public Function CountMedicalInIndia() As Double
         Try

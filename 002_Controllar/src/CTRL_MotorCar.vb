@@ -34,7 +34,7 @@ Public Class CTRL_MotorCar
         objbll_MotorCar.InsertMotorCar(FYear, Me.alist_MotorCar, DatabaseName)
     End Sub
     Public Sub Update(ByVal DatabaseName As String)
-        Dim objbll_MotorCar As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
     End Sub
     Public Sub Delete(ByVal EmployeeID As Int32, _
                      ByVal HeadID As Int32, _

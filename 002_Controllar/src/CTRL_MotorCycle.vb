@@ -34,7 +34,7 @@ Public Class CTRL_MotorCycle
         objbll_MotorCycle.InsertMotorCycle(FYear, Me.alist_MotorCycle, DatabaseName)
     End Sub
     Public Sub Update(ByVal DatabaseName As String)
-        Dim objbll_MotorCycle As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
     End Sub
     Public Sub Delete(ByVal EmployeeID As Int32, _
                      ByVal HeadID As Int32, _

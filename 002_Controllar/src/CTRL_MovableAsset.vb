@@ -35,7 +35,7 @@ Public Class CTRL_MovableAsset
         objbll_MovableAsset.InsertMovableAsset(FYear, Me.alist_MovableAsset, DatabaseName)
     End Sub
     Public Sub Update(ByVal DatabaseName As String)
-        Dim objbll_MovableAsset As New BLL_MonthlyHeads
+        Dim bll As New BLL_MonthlyHeads
     End Sub
     Public Sub Delete(ByVal EmployeeID As Int32, _
                      ByVal HeadID As Int32, _

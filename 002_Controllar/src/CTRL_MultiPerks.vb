@@ -48,7 +48,7 @@ Public Class CTRL_MultiPerks
     End Sub
 
     Public Sub Update(ByVal DatabaseName As String)
-        Dim objbll_MultiPerks As New BLL.BLL_MonthlyHeads
+        Dim bll As New BLL.BLL_MonthlyHeads
     End Sub
     ''' <summary>
     ''' Deletes by key in the business layer; the list held here is not changed.

@@ -30,8 +30,8 @@ Public Class CTRL_PartySpecialRate
     End Sub
     Public Function Insert(ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Dim bln_RetVal As Boolean
-        Dim objbll_Salary As New BLL.BLL_PartySpecialRate
-        bln_RetVal = objbll_Salary.Insert(FYear, alist_PartySpecialRate, DatabaseName)
+        Dim objbll_PartySpecialRate As New BLL.BLL_PartySpecialRate
+        bln_RetVal = objbll_PartySpecialRate.Insert(FYear, alist_PartySpecialRate, DatabaseName)
         Return bln_RetVal
     End Function
     ''' <summary>
@@ -39,8 +39,8 @@ Public Class CTRL_PartySpecialRate
     ''' </summary>
     Public Function Update(ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Dim bln_RetVal As Boolean
-        Dim objbll_Salary As New BLL.BLL_PartySpecialRate
-        bln_RetVal = objbll_Salary.Update(FYear, alist_PartySpecialRate, DatabaseName)
+        Dim objbll_PartySpecialRate As New BLL.BLL_PartySpecialRate
+        bln_RetVal = objbll_PartySpecialRate.Update(FYear, alist_PartySpecialRate, DatabaseName)
         Return bln_RetVal
     End Function
     Public Sub Delete(ByVal compID As Double, ByVal DatabaseName As String)

@@ -72,7 +72,7 @@ Public Class CTRL_mstEmployee
         Return New BLL.BLL_mstEmployee().UpdatemstEmployee(FYear, alist_mstEmployee, alist_mstEmployeeExt, DatabaseName)
     End Function
     Public Sub Delete(ByVal compID As Double, ByVal DatabaseName As String)
-        Dim objbll_Assembly As New BLL.BLL_mstEmployee
+        Dim objbll_mstEmployee As New BLL.BLL_mstEmployee
     End Sub
     Public Function CountmstEmployee() As Double
         Try

@@ -74,12 +74,12 @@ Public Class CTRL_mstParty
     ''' Only the party list is sent here; extension rows are not part of an update.
     ''' </summary>
     Public Sub Update(ByVal DatabaseName As String)
-        Dim objbll_ProductMaster As New BLL.BLL_mstParty
-        objbll_ProductMaster.Update(alist_mstParty, DatabaseName)
+        Dim objbll_mstParty As New BLL.BLL_mstParty
+        objbll_mstParty.Update(alist_mstParty, DatabaseName)
     End Sub
     Public Sub Delete(ByVal compID As Double, ByVal DatabaseName As String)
-        Dim objbll_ProductMaster As New BLL.BLL_mstParty
-        objbll_ProductMaster.Delete(compID, DatabaseName)
+        Dim objbll_mstParty As New BLL.BLL_mstParty
+        objbll_mstParty.Delete(compID, DatabaseName)
     End Sub
     Public Function CountmstParty() As Double
         Try

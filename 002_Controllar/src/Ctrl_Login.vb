@@ -22,8 +22,8 @@ Public Class Ctrl_Login
 
     Public Sub GetdataCompList()
         row_CompanyList = 0
-        Dim ctrl_GroupList As New BLL_Login
-        ctrl_GroupList.GetdataCompList(alist_CompanyList)
+        Dim bll As New BLL_Login
+        bll.GetdataCompList(alist_CompanyList)
         ' Here an empty list is checked rather than caught; Data_CompanyList is then left
         ' unchanged.
         If alist_CompanyList.Count > 0 Then
