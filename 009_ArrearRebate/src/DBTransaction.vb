@@ -115,7 +115,6 @@ Partial Public Class DBTransaction
         Dim status As Boolean = True
 
         Dim ds As New DataSet
-        Dim dbcls As New DBTransaction
 
         Try
             CreateLog("fyear = " & fyear, "DBTransaction", "IsUpdateRequiredForNewYear")
@@ -146,7 +145,6 @@ Partial Public Class DBTransaction
 
     Public Function CreateDefaultTables(ByVal strCondition As String) As Boolean
         Dim ds As New DataSet
-        Dim strConnection As String = ""
         Dim SQlString As String = ""
 
         Dim dbcls As New DBTransaction
@@ -429,7 +427,6 @@ Partial Public Class DBTransaction
     End Function
 
     Public Function InsertInto_form10e_education() As Boolean
-        Dim strConnection As String = ""
         Dim QueryString As String = ""
         Dim dbcls As New DBTransaction
         Try

@@ -36,7 +36,6 @@ Partial Public Class frm_10eannexure1
             ds = Getdataform10e_incometax(Global_Class.DatbaseName, Global_Class.Global_FYear)
             LoadYearToCombo()
             formcontrolsetting()
-            Dim intYearEnded As Integer = Global_Class.Global_FYear
             LoadData()
 
         End If

@@ -339,7 +339,6 @@ Partial Public Class frm_10eannexure1
         Dim rflg As Boolean = False
         Dim rflg2 As Boolean = False
         If validate_Form() = True Then
-            Dim qut As String = String.Empty
             rflg = addform10e_annexurei()
             rflg2 = addform10e_annexureipart2()
             ' The message and reload need both inserts to succeed. The return value reflects only

@@ -93,14 +93,11 @@ Partial Public Class Import_Single_user
 
                     Dim tblschemaTDSMain As DataTable = pvt_conn.GetOleDbSchemaTable(OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, Nothing})
 
-                    Dim ColumnName As String
                     Dim ColumnDataType As String
                     Dim k As Integer
                     Dim i As Integer
-                    Dim ColumnCount As Integer
                     Dim Strsql2 As String
                     Dim Strsql3 As String
-                    Dim outstr As String = ""
                     Dim compExists As Boolean = False
                     Dim allSucceeded As Boolean = True
                     ds_Company = GetDataset("Select  * From mstCompany order by ID")
@@ -121,8 +118,6 @@ Partial Public Class Import_Single_user
                     PBYear.Value = 0
 
                     Dim directoryDeleted As Boolean = False
-                    Dim strstrContains As String
-                    Dim strValus As String
                     Dim csvText As New System.Text.StringBuilder()
                     ' With no companies in TDSMain.mdb, nothing is imported and no message is
                     ' shown.
