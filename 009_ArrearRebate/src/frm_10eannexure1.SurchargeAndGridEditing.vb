@@ -212,8 +212,7 @@ Partial Public Class frm_10eannexure1
     End Sub
 
     Private Sub frm_10eannexure1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        ' Key code 27 is Esc.
-        If e.KeyValue = 27 Then
+        If e.KeyValue = Keys.Escape Then
             Me.Close()
         End If
         ' Ctrl+R rebuilds the tables and closes the form, because the data already loaded is no
