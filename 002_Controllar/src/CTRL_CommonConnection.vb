@@ -12,19 +12,13 @@ Public Class CTRL_CommonConnection
     ''' BLL as is.
     ''' </summary>
     Function GetDataFromOthersForCompanyList(ByVal DatabaseType As String, ByVal ConnectionString As String, ByVal parameter As String(), ByVal FYear As Integer, ByVal DatabaseComp_Main As String) As DataSet
-        Dim ds As DataSet
-        ds = obj_BLL_CommonConnection.GetDataFromOthersForCompanyList(DatabaseType, ConnectionString, parameter, FYear, DatabaseComp_Main)
-        Return ds
+        Return obj_BLL_CommonConnection.GetDataFromOthersForCompanyList(DatabaseType, ConnectionString, parameter, FYear, DatabaseComp_Main)
     End Function
     Function GetDataFromOthers(ByVal DatabaseType As String, ByVal ConnectionString As String, ByVal parameter As String(), ByVal FYear As Integer, ByVal DatabaseComp_Main As String) As DataSet
-        Dim ds As DataSet
-        ds = obj_BLL_CommonConnection.GetDataFromOthers(DatabaseType, ConnectionString, parameter, FYear, DatabaseComp_Main)
-        Return ds
+        Return obj_BLL_CommonConnection.GetDataFromOthers(DatabaseType, ConnectionString, parameter, FYear, DatabaseComp_Main)
     End Function
     Function TestConnection(ByVal DatabaseType As String, ByVal ConnectionString As String) As String
-        Dim res As String
         ' The result text is whatever the BLL reports for this connection attempt.
-        res = obj_BLL_CommonConnection.TestConnection(DatabaseType, ConnectionString)
-        Return res
+        Return obj_BLL_CommonConnection.TestConnection(DatabaseType, ConnectionString)
     End Function
 End Class

@@ -11,16 +11,14 @@ Public Class CTRL_Detail26Q
         Dim obj As New BLL_Detail26Q
         ' SqlStr and TableName are handed on unchanged, so the caller supplies the complete query
         ' text.
-        Dim DS As DataSet = obj.GetDataMain(SqlStr, TableName, FYear, DatabaseName)
-        Return (DS)
+        Return obj.GetDataMain(SqlStr, TableName, FYear, DatabaseName)
 
     End Function
 
     Public Function GetData(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
 
         Dim obj As New BLL_Detail26Q
-        Dim DS As DataSet = obj.GetData(SqlStr, TableName, FYear, DatabaseName)
-        Return (DS)
+        Return obj.GetData(SqlStr, TableName, FYear, DatabaseName)
 
     End Function
 
@@ -34,16 +32,14 @@ Public Class CTRL_Detail27Q
     Public Function GetDataMain(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
 
         Dim obj As New BLL_Detail27Q
-        Dim DS As DataSet = obj.GetDataMain(SqlStr, TableName, FYear, DatabaseName)
-        Return (DS)
+        Return obj.GetDataMain(SqlStr, TableName, FYear, DatabaseName)
 
     End Function
 
     Public Function GetData(ByVal SqlStr As String, ByVal TableName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
 
         Dim obj As New BLL_Detail27Q
-        Dim DS As DataSet = obj.GetData(SqlStr, TableName, FYear, DatabaseName)
-        Return (DS)
+        Return obj.GetData(SqlStr, TableName, FYear, DatabaseName)
 
     End Function
 

@@ -11,39 +11,33 @@ Public Class CTRL_General
     ''' </summary>
     Public Function GetAllTableNameInDS(Fyear As Integer, Database As String) As DataSet
         Dim ObjBLL As New BLL_General
-        Dim DS As DataSet = ObjBLL.GetAllTableNameInDS(Fyear, Database)
-        Return (DS)
+        Return ObjBLL.GetAllTableNameInDS(Fyear, Database)
     End Function
 
     Public Function ExecuteNonQuery(ByVal SqlQry As String, ByVal Fyear As Integer, ByVal Database As String) As Boolean
         Dim ObjBLL As New BLL_General
         ' SqlQry is executed as given, and the Boolean result comes from BLL_General.
-        Dim Result As Boolean = ObjBLL.ExecuteNonQuery(SqlQry, Fyear, Database)
-        Return (Result)
+        Return ObjBLL.ExecuteNonQuery(SqlQry, Fyear, Database)
     End Function
 
     Public Function ExecuteNonQuery_Multiple(ByVal AL As ArrayList, ByVal Fyear As Integer, ByVal Database As String) As Boolean
         Dim ObjBLL As New BLL_General
-        Dim Result As Boolean = ObjBLL.ExecuteNonQuery_Multiple(AL, Fyear, Database)
-        Return (Result)
+        Return ObjBLL.ExecuteNonQuery_Multiple(AL, Fyear, Database)
     End Function
 
     Public Function GetMaxID(ByVal SqlQry As String, ByVal TName As String, ByVal FYear As Integer, ByVal DatabaseName As String) As Integer
         Dim OBJ As New BLL_General
-        Dim ID As Integer = OBJ.GetMaxID(SqlQry, TName, FYear, DatabaseName)
-        Return (ID)
+        Return OBJ.GetMaxID(SqlQry, TName, FYear, DatabaseName)
     End Function
 
     Public Function ExecuteScalar(ByVal SqlQry As String, Fyear As Integer, Database As String) As Object
         Dim ObjBLL As New BLL_General
-        Dim Result As Object = ObjBLL.ExecuteScalar(SqlQry, Fyear, Database)
-        Return (Result)
+        Return ObjBLL.ExecuteScalar(SqlQry, Fyear, Database)
     End Function
 
     Public Function Get_ColumnSize(ByVal strSql As String, ByVal strFYear As Integer, ByVal DataBase As String) As Integer
         Dim OBJ As New BLL_General
-        Dim result As Integer = OBJ.Get_ColumnSize(strSql, strFYear, DataBase)
-        Return (result)
+        Return OBJ.Get_ColumnSize(strSql, strFYear, DataBase)
     End Function
 
     ''' <summary>
@@ -51,8 +45,7 @@ Public Class CTRL_General
     ''' </summary>
     Public Function ExecuteNonQueryAll(ByVal AL As ArrayList, ByVal Fyear As Integer, Database As String) As Boolean
         Dim ObjBLL As New BLL_General
-        Dim Result As Boolean = ObjBLL.ExecuteNonQuery_All(AL, Fyear, Database)
-        Return (Result)
+        Return ObjBLL.ExecuteNonQuery_All(AL, Fyear, Database)
     End Function
 
     ''' <summary>
@@ -60,15 +53,13 @@ Public Class CTRL_General
     ''' </summary>
     Public Function ExecuteNonQueryMultipleNew(ByVal AL As ArrayList, ByVal Fyear As Integer, Database As String) As Boolean
         Dim ObjBLL As New BLL_General
-        Dim Result As Boolean = ObjBLL.ExecuteNonQuery_MultipleNew(AL, Fyear, Database)
-        Return (Result)
+        Return ObjBLL.ExecuteNonQuery_MultipleNew(AL, Fyear, Database)
     End Function
     ''' <summary>
     ''' Unlike the other methods, it takes no financial year or database name.
     ''' </summary>
     Public Function KillConnections(ByVal AL As ArrayList) As Boolean
         Dim ObjBLL As New BLL_General
-        Dim Result As Boolean = ObjBLL.KillConnections(AL)
-        Return (Result)
+        Return ObjBLL.KillConnections(AL)
     End Function
 End Class

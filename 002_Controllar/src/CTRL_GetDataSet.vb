@@ -13,8 +13,7 @@ Public Class CTRL_GetDataSet
     ''' staging and record calls use their own instances.
     ''' </summary>
     Public Function GetDataSet(ByVal QueStr As String, ByVal FYear As Integer, ByVal TName As String, ByVal DatabaseName As String) As DataSet
-        Dim DS As DataSet = bll_BLL_GetDataSet.GetDataSet(QueStr, FYear, TName, DatabaseName)
-        Return (DS)
+        Return bll_BLL_GetDataSet.GetDataSet(QueStr, FYear, TName, DatabaseName)
     End Function
 
     ''' <summary>
@@ -22,34 +21,29 @@ Public Class CTRL_GetDataSet
     ''' BLL_GetDataSet.
     ''' </summary>
     Public Function GetDataPaging(ByVal QueStr As String, ByVal FYear As Integer, ByVal StartRecord As Integer, ByVal MaxRecord As Integer, ByVal TName As String, ByVal DatabaseName As String) As DataSet
-        Dim DS As DataSet = bll_BLL_GetDataSet.GetDataPaging(QueStr, FYear, StartRecord, MaxRecord, TName, DatabaseName)
-        Return (DS)
+        Return bll_BLL_GetDataSet.GetDataPaging(QueStr, FYear, StartRecord, MaxRecord, TName, DatabaseName)
     End Function
 
     Public Function GetStaggingDataSet(ByVal QueStr As String, ByVal FYear As Integer, ByVal TName As String, ByVal DatabaseName As String) As DataSet
-        Dim DS As DataSet = bll_BLL_GetStaggingDataSet.GetStaggingDataSet(QueStr, FYear, TName, DatabaseName)
-        Return (DS)
+        Return bll_BLL_GetStaggingDataSet.GetStaggingDataSet(QueStr, FYear, TName, DatabaseName)
     End Function
 
     Public Function GetRecordInDS(ByVal QueStr As String, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
-        Dim DS As DataSet = bll_BLL_GetRecordInDS.GetRecordInDS(QueStr, FYear, DatabaseName)
-        Return (DS)
+        Return bll_BLL_GetRecordInDS.GetRecordInDS(QueStr, FYear, DatabaseName)
     End Function
 
     ''' <summary>
     ''' Takes several queries keyed by string, passed on as one Dictionary.
     ''' </summary>
     Public Function GetDataSetAll(ByVal QueStr As Dictionary(Of String, String), ByVal FYear As Integer, ByVal TName As String, ByVal DatabaseName As String) As DataSet
-        Dim DS As DataSet = bll_BLL_GetDataSet.GetDataSetAll(QueStr, FYear, TName, DatabaseName)
-        Return (DS)
+        Return bll_BLL_GetDataSet.GetDataSetAll(QueStr, FYear, TName, DatabaseName)
     End Function
 
     ''' <summary>
     ''' Same argument shape as GetDataSetAll, but routed to BLL_GetDataSet.GetDataSetAB.
     ''' </summary>
     Public Function GetDataSetAB(ByVal QueStr As Dictionary(Of String, String), ByVal FYear As Integer, ByVal TName As String, ByVal DatabaseName As String) As DataSet
-        Dim DS As DataSet = bll_BLL_GetDataSet.GetDataSetAB(QueStr, FYear, TName, DatabaseName)
-        Return (DS)
+        Return bll_BLL_GetDataSet.GetDataSetAB(QueStr, FYear, TName, DatabaseName)
     End Function
 
 End Class

@@ -29,19 +29,15 @@ Public Class CTRL_PartySpecialRate
         End Try
     End Sub
     Public Function Insert(ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
-        Dim bln_RetVal As Boolean
         Dim objbll_PartySpecialRate As New BLL.BLL_PartySpecialRate
-        bln_RetVal = objbll_PartySpecialRate.Insert(FYear, alist_PartySpecialRate, DatabaseName)
-        Return bln_RetVal
+        Return objbll_PartySpecialRate.Insert(FYear, alist_PartySpecialRate, DatabaseName)
     End Function
     ''' <summary>
     ''' Sends the whole list, so every row in it, not only the current one, goes to the update.
     ''' </summary>
     Public Function Update(ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
-        Dim bln_RetVal As Boolean
         Dim objbll_PartySpecialRate As New BLL.BLL_PartySpecialRate
-        bln_RetVal = objbll_PartySpecialRate.Update(FYear, alist_PartySpecialRate, DatabaseName)
-        Return bln_RetVal
+        Return objbll_PartySpecialRate.Update(FYear, alist_PartySpecialRate, DatabaseName)
     End Function
     Public Sub Delete(ByVal compID As Double, ByVal DatabaseName As String)
         Dim objbll_PartySpecialRate As New BLL.BLL_PartySpecialRate

@@ -50,9 +50,7 @@ Public Class CTRL_mstEmployee
 
     End Sub
     Public Function GetEmployeeMaxID(ByVal FYear As Integer, ByVal DatabaseName As String) As Integer
-        Dim EmpMaxID As Integer = 0
-        EmpMaxID = New BLL.BLL_mstEmployee().GetEmployeeMaxID(FYear, DatabaseName)
-        Return EmpMaxID
+        Return New BLL.BLL_mstEmployee().GetEmployeeMaxID(FYear, DatabaseName)
     End Function
     Public Function getDataEmployeeList(ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
         Try

@@ -201,9 +201,7 @@ Public Class BLL_GetDataSet
         Dim _BinaryFormatter As BinaryFormatter = New BinaryFormatter()
         Dim _MemoryStream As MemoryStream = New MemoryStream()
         Dim _BZip2OutputStream As New ICSharpCode.SharpZipLib.BZip2.BZip2OutputStream(_MemoryStream)
-        Dim obj As Object
-        obj = LST
-        Call _BinaryFormatter.Serialize(_BZip2OutputStream, obj)
+        Call _BinaryFormatter.Serialize(_BZip2OutputStream, LST)
         Call _BZip2OutputStream.Flush()
         ' Close comes before ToArray so the compressed stream has written its final block.
         ' MemoryStream.ToArray still returns the bytes after the stream is closed.

@@ -8,8 +8,6 @@ Public Class BLL_TaxDeposited
     ''' </summary>
     Function InsertData(ByVal AL As ArrayList, ByVal FYear As Int32, ByVal Database As String) As Boolean
         Dim obj As New DALC.GetRemoteClassObject
-        Dim b As Boolean
-        b = obj.InsertData(AL, FYear, Database)
-        Return b
+        Return obj.InsertData(AL, FYear, Database)
     End Function
 End Class
