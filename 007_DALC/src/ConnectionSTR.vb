@@ -25,9 +25,9 @@ Public Class ConnectionSTR
         ' + binds tighter than &, so FYear + 1 is added before joining: 2023 gives "2023-2024",
         ' not "2023-20231".
         Dim CompanyYear As String = FYear & "-" & FYear + 1
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             connString = "Provider=Microsoft.Jet.OLEDB.4.0;user id=admin;Jet OLEDB:Database Password=<access-db-password>;Data Source=" + Application.StartupPath + "\" + CompanyYear + "\" + databaseName
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim dbName As String = "" + databaseName : Dim uid As String = "root" : Dim pwd As String = "YOUR_DB_PASSWORD"
             ' Server name and port are read again from the config files on every call. The
             ' connection timeout is 300 seconds.
@@ -41,9 +41,9 @@ Public Class ConnectionSTR
     Public Function GetStaggingConnectionstr(ByVal FYear As Integer, ByVal databaseName As String) As String
         Dim connString As String = ""
         Dim CompanyYear As String = FYear & "-" & FYear + 1
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             connString = "Provider=Microsoft.Jet.OLEDB.4.0;user id=admin;Jet OLEDB:Database Password=<access-db-password>;Data Source=" + Application.StartupPath + "\" + CompanyYear + "\" + databaseName
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim dbName As String = "" + databaseName : Dim uid As String = "root" : Dim pwd As String = "YOUR_DB_PASSWORD"
             connString = "Server= " & getServerName() & ";Port=" & Getportno() & ";Database=" + dbName + ";UID=" + uid + ";Password=" + pwd + ";max pool size = 1000;Connection Timeout=990"
         End If
@@ -57,9 +57,9 @@ Public Class ConnectionSTR
     Public Function GetLoginConnectionstr(ByVal databaseName As String) As String
         Try
             Dim connString As String = ""
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 connString = "Provider=Microsoft.Jet.OLEDB.4.0;user id=admin;Jet OLEDB:Database Password=<access-db-password>;Data Source=" + Application.StartupPath + "\" + databaseName
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim dbName As String = "TdsMain" : Dim uid As String = "root" : Dim pwd As String = "YOUR_DB_PASSWORD"
                 If databaseName.ToUpper() = "defaultdb".ToUpper Then
                     dbName = databaseName

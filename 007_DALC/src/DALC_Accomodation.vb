@@ -17,7 +17,7 @@ Public Class DALC_Accomodation
         obj_DBTransactionMySQL = New DBTransactionMySQL
         obj_DBTransactionAccess = New DBTransactionAccess
         Dim obj_Accomodation As Entity.Accomodation
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each obj_Accomodation In alist_Accomodation
                     Dim ArrList As New ArrayList
@@ -27,7 +27,7 @@ Public Class DALC_Accomodation
             Catch ex As Exception
                 Throw
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_Accomodation In alist_Accomodation
                     Dim ArrList As New ArrayList
@@ -48,12 +48,12 @@ Public Class DALC_Accomodation
     ''' </summary>
     Public Function DeleteAccomodation(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 strSQL = "delete from Accomodation where AssesseeId=" & EmployeeID & " and Year(FStartDate)=" & FYear & " and (HeadId=0 or  HeadId=" & HeadID & ")"
                 Dim obj_DBTransactionAccess As DBTransactionAccess
                 obj_DBTransactionAccess = New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As DBTransactionMySQL
                 obj_DBTransactionMySQL = New DBTransactionMySQL
                 ' left(FStartDate,4) takes the first four characters of the date as text, e.g.
@@ -79,12 +79,12 @@ Public Class DALC_Accomodation
         Try
 
             Dim DS_Accomodation As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 strSQL = "Select * from Accomodation where AssesseeId=" & EmployeeID & " and Year(FStartDate)=" & FYear & " and HeadId=" & HeadID
                 ht_Accomodation.Add("Accomodation", strSQL)
                 DS_Accomodation = obj_DBTransactionAccess.GetDataTDS(ht_Accomodation, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 strSQL = "Select * from  Accomodation where Assesseeid=" & EmployeeID & " and left(FStartDate,4)=" & FYear & " and HeadId=" & HeadID & ""
                 ht_Accomodation.Add("Accomodation", strSQL)

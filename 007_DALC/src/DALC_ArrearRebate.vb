@@ -16,7 +16,7 @@ Public Class DALC_ArrearRebate
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
         Dim obj_ArrearRebate As Entity.ArrearRebate
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each obj_ArrearRebate In alist_ArrearRebate
                     Dim ArrList As New ArrayList
@@ -25,7 +25,7 @@ Public Class DALC_ArrearRebate
                 Return True
             Catch ex As Exception
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_ArrearRebate In alist_ArrearRebate
                     Dim ArrList As New ArrayList
@@ -44,12 +44,12 @@ Public Class DALC_ArrearRebate
     ''' </summary>
     Public Function DeleteArrearRebate(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 strSQL = "delete from ArrearRebate where EmpId=" & EmployeeID & " "
                 Dim obj_DBTransactionAccess As DBTransactionAccess
                 obj_DBTransactionAccess = New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As DBTransactionMySQL
                 obj_DBTransactionMySQL = New DBTransactionMySQL
                 strSQL = "delete from ArrearRebate where EmpId=" & EmployeeID & " "
@@ -75,12 +75,12 @@ Public Class DALC_ArrearRebate
         Try
 
             Dim DS_ArrearRebate As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 strSQL = "Select * from ArrearRebate where EmpId=" & EmployeeID & " "
                 ht_ArrearRebate.Add("ArrearRebate", strSQL)
                 DS_ArrearRebate = obj_DBTransactionAccess.GetDataTDS(ht_ArrearRebate, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 strSQL = "Select * from ArrearRebate where EmpId=" & EmployeeID & " "
                 ht_ArrearRebate.Add("ArrearRebate", strSQL)

@@ -20,7 +20,7 @@ Imports System.Data.OleDb
         ' Starts True and is cleared only by an exception. An empty list or an unknown
         ' ConnectionType therefore reports True without writing anything.
         Dim blnisInserted As Boolean = True
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 ' One failing entity stops the loop. Earlier entities stay inserted and False is
                 ' returned.
@@ -34,7 +34,7 @@ Imports System.Data.OleDb
             Catch ex As Exception
                 blnisInserted = False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_CITAddress In alist_CITAddress
                     Dim ArrList As New ArrayList
@@ -62,10 +62,10 @@ Imports System.Data.OleDb
             strSQL = SqlQry
             HT_CITAddress.Add("CITAddress", strSQL)
             Dim DS_CITAddress As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 DS_CITAddress = obj_DBTransactionAccess.GetDataTDS(HT_CITAddress, Fyear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 DS_CITAddress = obj_DBTransactionMySQL.GetDataTDS(HT_CITAddress, Fyear, DatabaseName)
             End If

@@ -21,10 +21,10 @@ Public Class DALC_ChilderenEducation
             strSQL = "Select * from ChilderenEducation where AssesseeId=" & EmployeeID & "" & " and HeadId=" & HeadID & ""
             ht_CHILDERENEDUCATION.Add("ChilderenEducation", strSQL)
             Dim DS_CHILDERENEDUCATION As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 DS_CHILDERENEDUCATION = obj_DBTransactionAccess.GetDataTDS(ht_CHILDERENEDUCATION, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 DS_CHILDERENEDUCATION = obj_DBTransactionMySQL.GetDataTDS(ht_CHILDERENEDUCATION, FYear, DatabaseName)
             End If
@@ -50,7 +50,7 @@ Public Class DALC_ChilderenEducation
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL()
         Dim obj_ChilderenEducation As Entity.ChilderenEducation
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each obj_ChilderenEducation In alist_ChilderenEducation
                     Dim ArrList As New ArrayList
@@ -60,7 +60,7 @@ Public Class DALC_ChilderenEducation
             Catch ex As Exception
                 Return False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_ChilderenEducation In alist_ChilderenEducation
                     Dim ArrList As New ArrayList
@@ -79,10 +79,10 @@ Public Class DALC_ChilderenEducation
     Public Function DeleteChilderenEducation(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
             strSQL = "delete from ChilderenEducation where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID & ""
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 Return obj_DBTransactionMySQL.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If

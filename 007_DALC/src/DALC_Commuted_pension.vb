@@ -16,7 +16,7 @@ Public Class DALC_Commuted_pension
     Public Function InsertCommuted_pension(ByVal FYear As Integer, ByVal alist_Commuted_pension As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
-        If ConnectionType = 0 Then
+        If ConnectionType = ConType.MSAccess Then
             Try
                 ' Every element must be an Entity.Commuted_pension. A failed cast is swallowed and
                 ' stops the loop, but rows inserted before it remain.
@@ -33,7 +33,7 @@ Public Class DALC_Commuted_pension
 
             Catch ex As Exception
             End Try
-        ElseIf ConnectionType = 1 Then
+        ElseIf ConnectionType = ConType.MySQL Then
             Try
                 Dim ienum As IEnumerator = alist_Commuted_pension.GetEnumerator
                 While (ienum.MoveNext)
@@ -51,14 +51,14 @@ Public Class DALC_Commuted_pension
     End Function
     Public Function DeleteCommuted_pension(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
 
                 ' Under Access, every row for the assessee is deleted whatever the year.
                 strSQL = "delete from Commuted_pension where AssesseeId=" & EmployeeID & ""
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ' If an exception occurs, the function falls through and returns False.
                 DeleteCommuted_pension = obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
 
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ' Under MySQL, only rows whose StartDate begins with FYear + 1 are deleted. For
@@ -81,7 +81,7 @@ Public Class DALC_Commuted_pension
         Dim objHash As New Hashtable
         Try
             Dim ds As New DataSet()
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
 
 
@@ -91,7 +91,7 @@ Public Class DALC_Commuted_pension
 
                 objHash.Add("Commuted_pension", strSQL)
                 ds = obj_DBTransactionAccess.GetDataTDS(objHash, FYear, DatabaseName)
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
 
                 ' StartDate may be stored in either of two forms from GetDateNumber, so both forms

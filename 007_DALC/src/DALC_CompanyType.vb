@@ -18,10 +18,10 @@ Public Class DALC_CompanyType
             strSQL = "select * from CompanyType"
             objHash.Add("CompanyType", strSQL)
             Dim ds As New DataSet
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds = obj_DBTransactionAccess.GetDataTDSMain(objHash, DatabaseComp)
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ds = obj_DBTransactionMySQL.GetDataTDSMain(objHash, DatabaseComp)
             End If

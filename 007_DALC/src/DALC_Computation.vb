@@ -12,7 +12,7 @@ Public Class DALC_Computation
         Dim ds_Computation As New DataSet
         Try
 
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
 
                 strSQL = "select * from mstemployee where serialno=" & EmployeeId
                 objHash.Add("mstemployee", strSQL)
@@ -44,7 +44,7 @@ Public Class DALC_Computation
 
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds_Computation = obj_DBTransactionAccess.GetDataTDS(objHash, FYear, DatabaseName)
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
 
                 strSQL = "select * from mstemployee where serialno=" & EmployeeId
                 objHash.Add("mstemployee", strSQL)

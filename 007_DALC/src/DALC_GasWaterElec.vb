@@ -22,7 +22,7 @@ Public Class DALC_GasWaterElec
         Dim obj_GasWaterElec As Entity.GasWaterElec
         Dim isInserted As Boolean = False
 
-        If ConnectionType = 0 Then
+        If ConnectionType = ConType.MSAccess Then
             Try
                 ' Items are inserted one at a time. The first exception ends the loop, including a
                 ' failed cast of an item that is not a GasWaterElec, and the items after it are
@@ -41,7 +41,7 @@ Public Class DALC_GasWaterElec
                 CreateLog(ex.Message, "DALC_GasWaterElec", "InsertGasWaterElec")
             End Try
 
-        ElseIf ConnectionType = 1 Then
+        ElseIf ConnectionType = ConType.MySQL Then
 
             Try
                 For Each obj_Item As Object In alist_GasWaterElec
@@ -73,12 +73,12 @@ Public Class DALC_GasWaterElec
 
         Try
 
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
                 strSQL = "delete from GasWaterElec where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "#"
                 Dim objDBTrans As New DBTransactionAccess
                 isDeleted = objDBTrans.DeleteQueryTDS(strSQL, FYear, DatabaseName)
 
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim objDBTrans As New DBTransactionMySQL
                 ' For example, FYear 2023 removes rows whose StartDate begins with "2024".
                 strSQL = "DELETE from GasWaterElec where Assesseeid=" & EmployeeID & " and left(StartDate,4)= " & FYear + 1 & " "
@@ -103,13 +103,13 @@ Public Class DALC_GasWaterElec
         Dim QueryHas As New Hashtable
         Try
             Dim ds_Data As New DataSet
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 strSQL = "Select * from GasWaterElec where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "# "
                 QueryHas.Add("GasWaterElec", strSQL)
                 ds_Data = obj_DBTransactionAccess.GetDataTDS(QueryHas, FYear, DatabaseName)
 
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
 
                 obj_DALC_mstCompany = New DALC_mstCompany()

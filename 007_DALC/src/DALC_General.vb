@@ -41,7 +41,7 @@ Public Class DALC_General
 		Dim IsInserted As Boolean = True
 
 		Dim ds As New DataSet
-		If ConnectionType = 0 Then
+		If ConnectionType = ConType.MSAccess Then
 			Dim objDBTrans As New DBTransactionAccess
 			' FYear is not passed on for the main and default databases.
 			If DatabaseName.Trim().ToUpper() = "TDSMain.mdb".ToUpper Or DatabaseName.Trim().ToUpper() = "DefaultDB.mdb".ToUpper Then
@@ -49,7 +49,7 @@ Public Class DALC_General
 			Else
 				IsInserted = objDBTrans.ExecuteNonQuery(SqlStr, FYear, DatabaseName)
 			End If
-		ElseIf ConnectionType = 1 Then
+		ElseIf ConnectionType = ConType.MySQL Then
 			Dim objDBTrans As New DBTransactionMySQL
 			If DatabaseName.Trim().ToUpper() = "TDSMain".ToUpper Or DatabaseName.Trim().ToUpper() = "DefaultDB".ToUpper Then
 				IsInserted = objDBTrans.ExecuteNonQueryMain(SqlStr, DatabaseName)
@@ -69,14 +69,14 @@ Public Class DALC_General
 		Dim IsInserted As Boolean = True
 
 		Dim ds As New DataSet
-		If ConnectionType = 0 Then
+		If ConnectionType = ConType.MSAccess Then
 			Dim objDBTrans As New DBTransactionAccess
 			If DatabaseName.Trim().ToUpper() = "TDSMain.mdb".ToUpper Then
 				IsInserted = objDBTrans.ExecuteNonQueryTDSMain_Transaction(AL, DatabaseName)
 			Else
 				IsInserted = objDBTrans.ExecuteNonQueryTDS_Transaction(AL, FYear, DatabaseName)
 			End If
-		ElseIf ConnectionType = 1 Then
+		ElseIf ConnectionType = ConType.MySQL Then
 			Dim objDBTrans As New DBTransactionMySQL
 			If DatabaseName.Trim().ToUpper() = "TDSMain".ToUpper Then
 				IsInserted = objDBTrans.ExecuteNonQueryTDSMain_Transaction(AL, DatabaseName)
@@ -94,14 +94,14 @@ Public Class DALC_General
 	Public Function ExecuteScalar(ByVal SqlStr As String, ByVal FYear As Integer, ByVal DatabaseName As String) As Object
 		Dim obj As Object = Nothing
 
-		If ConnectionType = 0 Then
+		If ConnectionType = ConType.MSAccess Then
 			Dim objDBTrans As New DBTransactionAccess
 			If DatabaseName.Trim().ToUpper() = "TDSMain.mdb".ToUpper Or DatabaseName.Trim().ToUpper() = "DefaultDB.mdb".ToUpper Then
 				obj = objDBTrans.ExecuteScalarMain(SqlStr, DatabaseName)
 			Else
 				obj = objDBTrans.ExecuteScalar(SqlStr, FYear, DatabaseName)
 			End If
-		ElseIf ConnectionType = 1 Then
+		ElseIf ConnectionType = ConType.MySQL Then
 			Dim objDBTrans As New DBTransactionMySQL
 			If DatabaseName.Trim().ToUpper() = "TDSMain".ToUpper Or DatabaseName.Trim().ToUpper() = "DefaultDB".ToUpper Then
 				obj = objDBTrans.ExecuteScalarMain(SqlStr, DatabaseName)
@@ -118,10 +118,10 @@ Public Class DALC_General
 	''' </summary>
 	Public Function GetData(ByVal QueryHas As Hashtable, ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
 		Dim ds As New DataSet
-		If ConnectionType = 0 Then
+		If ConnectionType = ConType.MSAccess Then
 			Dim objDBTrans As New DBTransactionAccess
 			ds = objDBTrans.GetDataTDSMain(QueryHas, DatabaseName)
-		ElseIf ConnectionType = 1 Then
+		ElseIf ConnectionType = ConType.MySQL Then
 			Dim objDBTrans As New DBTransactionMySQL
 			ds = objDBTrans.GetDataTDSMain(QueryHas, DatabaseName)
 		End If
@@ -141,10 +141,10 @@ Public Class DALC_General
 			strSQL = SqlQry
 			QueryHas.Add(TName, strSQL)
 			Dim ds_Data As New DataSet
-			If ConnectionType = 0 Then
+			If ConnectionType = ConType.MSAccess Then
 				Dim obj_DBTransactionAccess As New DBTransactionAccess
 				ds_Data = obj_DBTransactionAccess.GetDataTDS(QueryHas, FYear, DatabaseName)
-			ElseIf ConnectionType = 1 Then
+			ElseIf ConnectionType = ConType.MySQL Then
 				Dim obj_DBTransactionMySQL As New DBTransactionMySQL
 				ds_Data = obj_DBTransactionMySQL.GetDataTDS(QueryHas, FYear, DatabaseName)
 			End If
@@ -171,10 +171,10 @@ Public Class DALC_General
 			Dim SqlQry As String
 			SqlQry = strSql
 			Dim ds_Data As New DataSet
-			If ConnectionType = 0 Then
+			If ConnectionType = ConType.MSAccess Then
 				Dim obj_DBTransactionAccess As New DBTransactionAccess
 				ColumnSizeId = obj_DBTransactionAccess.Get_ColumnSize_ExecuteScalar(strSql, strFYear, DataBase)
-			ElseIf ConnectionType = 1 Then
+			ElseIf ConnectionType = ConType.MySQL Then
 				Dim obj_DBTransactionMySQL As New DBTransactionMySQL
 				ColumnSizeId = obj_DBTransactionMySQL.Get_ColumnSize_ExecuteScalar(strSql, strFYear, DataBase)
 			End If
@@ -193,14 +193,14 @@ Public Class DALC_General
 		Dim IsInserted As Boolean = True
 
 		Dim ds As New DataSet
-		If ConnectionType = 0 Then
+		If ConnectionType = ConType.MSAccess Then
 			Dim objDBTrans As New DBTransactionAccess
 			If DatabaseName.Trim().ToUpper() = "TDSMain.mdb".ToUpper Then
 				IsInserted = objDBTrans.ExecuteNonQueryTDSMain_Transaction(AL, DatabaseName)
 			Else
 				IsInserted = objDBTrans.ExecuteNonQueryTDS_All(AL, FYear, DatabaseName)
 			End If
-		ElseIf ConnectionType = 1 Then
+		ElseIf ConnectionType = ConType.MySQL Then
 			Dim objDBTrans As New DBTransactionMySQL
 			If DatabaseName.Trim().ToUpper() = "TDSMain".ToUpper Then
 				IsInserted = objDBTrans.ExecuteNonQueryTDSMain_Transaction(AL, DatabaseName)
@@ -220,14 +220,14 @@ Public Class DALC_General
 		Dim IsInserted As Boolean = True
 
 		Dim ds As New DataSet
-		If ConnectionType = 0 Then
+		If ConnectionType = ConType.MSAccess Then
 			Dim objDBTrans As New DBTransactionAccess
 			If DatabaseName.Trim().ToUpper() = "TDSMain.mdb".ToUpper Then
 				IsInserted = objDBTrans.ExecuteNonQueryTDSMain_Transaction(AL, DatabaseName)
 			Else
 				IsInserted = objDBTrans.ExecuteNonQueryTDS_MultipleNew(AL, FYear, DatabaseName)
 			End If
-		ElseIf ConnectionType = 1 Then
+		ElseIf ConnectionType = ConType.MySQL Then
 			Dim objDBTrans As New DBTransactionMySQL
 			If DatabaseName.Trim().ToUpper() = "TDSMain".ToUpper Then
 				IsInserted = objDBTrans.ExecuteNonQueryTDSMain_Transaction(AL, DatabaseName)

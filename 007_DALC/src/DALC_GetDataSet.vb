@@ -9,14 +9,14 @@ Public Class DALC_GetDataSet
         Try
             strSQL = QueStr
             hstData.Add(TName, strSQL)
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim objDb As New DBTransactionAccess
                 If DatabaseName.Trim.ToUpper = "TDSMain.mdb".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB.mdb".ToUpper Then
                     dsData = objDb.GetDataTDSMain(hstData, DatabaseName)
                 Else
                     dsData = objDb.GetDataTDS(hstData, FYear, DatabaseName)
                 End If
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim objDB As New DBTransactionMySQL
                 If DatabaseName.Trim.ToUpper = "TDSMain".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB".ToUpper Then
                     dsData = objDB.GetDataTDSMain(hstData, DatabaseName)
@@ -39,14 +39,14 @@ Public Class DALC_GetDataSet
         Try
             strSQL = QueStr
             hstData.Add(TName, strSQL)
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim objDb As New DBTransactionAccess
                 If DatabaseName.Trim.ToUpper = "TDSMain.mdb".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB.mdb".ToUpper Then
                     dsData = objDb.GetDataTDSMain(hstData, DatabaseName)
                 Else
                     dsData = objDb.GetDataTDSPaging(hstData, FYear, StartRecord, MaxRecord, DatabaseName)
                 End If
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim objDB As New DBTransactionMySQL
                 If DatabaseName.Trim.ToUpper = "TDSMain".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB".ToUpper Then
                     dsData = objDB.GetDataTDSMain(hstData, DatabaseName)
@@ -69,14 +69,14 @@ Public Class DALC_GetDataSet
         Try
             strSQL = QueStr
             hstData.Add(TName, strSQL)
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim objDb As New DBTransactionAccess
                 If DatabaseName.Trim.ToUpper = "TDSMain.mdb".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB.mdb".ToUpper Then
                     dsData = objDb.GetDataTDSMain(hstData, DatabaseName)
                 Else
                     dsData = objDb.GetDataTDS(hstData, FYear, DatabaseName)
                 End If
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim objDB As New DBTransactionMySQL
                 If DatabaseName.Trim.ToUpper = "TDSMain".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB".ToUpper Then
                     dsData = objDB.GetDataTDSMain(hstData, DatabaseName)
@@ -97,14 +97,14 @@ Public Class DALC_GetDataSet
         Dim dsData As New DataSet
         Try
             strSQL = QueStr
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim objDb As New DBTransactionAccess
                 If DatabaseName.Trim.ToUpper = "TDSMain.mdb".ToUpper Then
                     dsData = objDb.GetRecordTDSMain(strSQL, DatabaseName)
                 Else
                     dsData = objDb.GetRecordTDS(strSQL, FYear, DatabaseName)
                 End If
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim objDB As New DBTransactionMySQL
                 If DatabaseName.Trim.ToUpper = "TDSMain".ToUpper Then
                     dsData = objDB.GetRecordTDSMain(strSQL, DatabaseName)
@@ -125,14 +125,14 @@ Public Class DALC_GetDataSet
         Dim hstData As New Hashtable
         Dim dsData As New DataSet
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim objDb As New DBTransactionAccess
                 If DatabaseName.Trim.ToUpper = "TDSMain.mdb".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB.mdb".ToUpper Then
                     dsData = objDb.GetDataTDSMain(New Hashtable(QueStr), DatabaseName)
                 Else
                     dsData = objDb.GetDataTDSAll(QueStr, FYear, DatabaseName)
                 End If
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim objDB As New DBTransactionMySQL
                 If DatabaseName.Trim.ToUpper = "TDSMain".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB".ToUpper Then
                     dsData = objDB.GetDataTDSMain(New Hashtable(QueStr), DatabaseName)
@@ -153,14 +153,14 @@ Public Class DALC_GetDataSet
         Dim hstData As New Hashtable
         Dim dsData As New DataSet
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim objDb As New DBTransactionAccess
                 If DatabaseName.Trim.ToUpper = "TDSMain.mdb".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB.mdb".ToUpper Then
                     dsData = objDb.GetDataTDSMain(New Hashtable(QueStr), DatabaseName)
                 Else
                     dsData = objDb.GetDataTDSAB(QueStr, FYear, DatabaseName)
                 End If
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim objDB As New DBTransactionMySQL
                 If DatabaseName.Trim.ToUpper = "TDSMain".ToUpper Or DatabaseName.Trim.ToUpper = "DefaultDB".ToUpper Then
                     dsData = objDB.GetDataTDSMain(New Hashtable(QueStr), DatabaseName)

@@ -23,11 +23,11 @@ Public Class DALC_GlobalVar
         Dim Klass = Me.GetType
         If Type.Trim.ToUpper = "MULTIUSER".Trim Then
             PVT_connectionType = 1
-            ConnectionType = 1
+            ConnectionType = ConType.MySQL
             Return True
         ElseIf Type.Trim.ToUpper = "SINGLEUSER".Trim Then
             PVT_connectionType = 0
-            ConnectionType = 0
+            ConnectionType = ConType.MSAccess
             Return True
         End If
         Return False
@@ -53,7 +53,7 @@ Public Class DALC_GlobalVar
         Dim result As Boolean = True
         Dim objacc As New DBTransactionAccess
         Dim mysql As New DBTransactionMySQL
-        If ConnectionType = 1 Then
+        If ConnectionType = ConType.MySQL Then
             result = mysql.CheckConnectionComp(TDSID, FYear)
         Else
             result = objacc.CheckConnectionComp(TDSID, FYear)

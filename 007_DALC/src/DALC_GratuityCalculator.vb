@@ -10,7 +10,7 @@ Public Class DALC_GratuityCalculator
     Function InsertGratuityCalculator(ByVal FYear As Integer, ByVal alist_GratuityCalculator As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim obj_HeadOptionsEntity As GratuityCalculator
             Try
                 For Each obj_HeadOptionsEntity In alist_GratuityCalculator
@@ -21,7 +21,7 @@ Public Class DALC_GratuityCalculator
             Catch ex As Exception
             End Try
 
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
 
             Dim obj_HeadOptionsEntity As GratuityCalculator
             Try
@@ -38,13 +38,13 @@ Public Class DALC_GratuityCalculator
 
     Function DeleteGratuityCalculator(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim TDS_DB As New DBTransactionAccess
 
                 strSQL = "delete from GratuityCalculator where AccesseeId=" & EmployeeID & " "
 
                 DeleteGratuityCalculator = TDS_DB.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim TDS_DB As New DBTransactionMySQL
 
                 strSQL = "delete from GratuityCalculator where AccesseeId=" & EmployeeID & " "
@@ -63,12 +63,12 @@ Public Class DALC_GratuityCalculator
         Try
 
             Dim dsGetData As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 strSQL = "Select * from GratuityCalculator where Accesseeid=" & EmployeeID & " "
                 hstData.Add("GratuityCalculator", strSQL)
                 Dim PRServer_DB As New DBTransactionAccess
                 dsGetData = PRServer_DB.GetDataTDS(hstData, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
 
                 strSQL = "Select * from GratuityCalculator where Accesseeid=" & EmployeeID & " "
                 hstData.Add("GratuityCalculator", strSQL)

@@ -24,7 +24,7 @@ Public Class DALC_HRAMonthly
         Dim EmpLstTable As DataTable
 
         Dim obj_HRAMonthlyentity As HRAMonthly
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim iterator As IEnumerator = alist_HRAMonthly.GetEnumerator()
                 While iterator.MoveNext()
@@ -41,7 +41,7 @@ Public Class DALC_HRAMonthly
                 Throw
             End Try
 
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim iterator As IEnumerator = alist_HRAMonthly.GetEnumerator()
                 While iterator.MoveNext()
@@ -65,11 +65,11 @@ Public Class DALC_HRAMonthly
     Public Function DeleteHRAMonthly(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
 
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 strSQL = "delete from HRAMonthly where AssesseeId=" & EmployeeID & " and Year(StartDate)=" & FYear + 1 & " and HeadId=" & HeadID
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ' MySQL takes the year from the first four characters of StartDate rather than
                 ' from Year().
@@ -99,12 +99,12 @@ Public Class DALC_HRAMonthly
         Try
 
             ds = New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 strSQL = "Select * from HRAMonthly where AssesseeId=" & EmployeeID & " and Year(StartDate)=" & AYearFrom.Year & " and HeadId=" & HeadID
                 htParameter.Add("HRAMonthly", strSQL)
                 ds = obj_DBTransactionAccess.GetDataTDS(htParameter, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ' StartDate is compared with GetDateNumber of both the Date value and its
                 ' MM/dd/yyyy string, and a row equal to either value is returned.

@@ -18,10 +18,10 @@ Public Class DALC_HeadOptions
             strSQL = "Select * from HeadOptions where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID
             hstData.Add("HeadOptions", strSQL)
             Dim dsGetData As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim TDS_DB As New DBTransactionAccess
                 dsGetData = TDS_DB.GetDataTDS(hstData, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim TDS_DB As New DBTransactionMySQL
                 dsGetData = TDS_DB.GetDataTDS(hstData, FYear, DatabaseName)
             End If
@@ -43,7 +43,7 @@ Public Class DALC_HeadOptions
         obj_Update = New DALC_General
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim obj_HeadOptionsEntity As HeadOptions
             Try
                 For Each obj_HeadOptionsEntity In alist_HeadOptions
@@ -57,7 +57,7 @@ Public Class DALC_HeadOptions
                 Throw
             End Try
 
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
 
             Dim obj_HeadOptionsEntity As HeadOptions
             Try
@@ -77,9 +77,9 @@ Public Class DALC_HeadOptions
 
     Function UpdateHeadOptions(ByVal strSQL1 As String, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 obj_Update.ExecuteNonQuery(strSQL1, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 obj_Update.ExecuteNonQuery(strSQL1, FYear, DatabaseName)
             End If
         Catch ex As Exception
@@ -90,10 +90,10 @@ Public Class DALC_HeadOptions
     Function DeleteHeadOptions(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
             strSQL = "delete from HeadOptions where AssesseeId = " & EmployeeID & " and HeadId=" & HeadID
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim objTDS As New DBTransactionAccess
                 DeleteHeadOptions = objTDS.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim objTDS As New DBTransactionMySQL
                 DeleteHeadOptions = objTDS.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If

@@ -31,11 +31,11 @@ Public Class DALC_HeadsTotal
             ds = New DataSet
             ' If ConnectionType is neither 0 nor 1, ds has no tables. Tables(0) then throws below
             ' and the empty outer list is returned.
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds = obj_DBTransactionAccess.GetDataTDS(htParameter, FYear, DatabaseName)
 
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ds = obj_DBTransactionMySQL.GetDataTDS(htParameter, FYear, DatabaseName)
             End If
@@ -60,7 +60,7 @@ Public Class DALC_HeadsTotal
         Dim EmpLstTable As DataTable
 
         Dim obj_HeadsTotalentity As HeadsTotal
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim iterator As IEnumerator = alist_HeadsTotal.GetEnumerator()
                 While iterator.MoveNext()
@@ -77,7 +77,7 @@ Public Class DALC_HeadsTotal
 
             End Try
 
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim iterator As IEnumerator = alist_HeadsTotal.GetEnumerator()
                 While iterator.MoveNext()
@@ -100,10 +100,10 @@ Public Class DALC_HeadsTotal
             ' The SQL has no year condition, and FYear is only passed on to DeleteQueryTDS.
             strSQL = "delete from HeadsTotal where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID
 
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 Return obj_DBTransactionMySQL.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If

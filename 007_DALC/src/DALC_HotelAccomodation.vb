@@ -23,7 +23,7 @@ Public Class DALC_HotelAccomodation
         Dim EmpLstTable As DataTable
 
         Dim obj_HotelAccomodationentity As HotelAccomodation
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim iterator As IEnumerator = alist_HotelAccomodation.GetEnumerator()
                 While iterator.MoveNext()
@@ -40,7 +40,7 @@ Public Class DALC_HotelAccomodation
                 Return False
             End Try
 
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim iterator As IEnumerator = alist_HotelAccomodation.GetEnumerator()
                 While iterator.MoveNext()
@@ -64,14 +64,14 @@ Public Class DALC_HotelAccomodation
     Public Function DeleteHotelAccomodation(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
 
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 ' Access date literals sit between # signs with the month first, so 1 April 2024
                 ' becomes #04/01/2024#.
                 strSQL = "delete from HotelAccomodation where AssesseeId=" & EmployeeID & " and AStartdate=#" & AYearFrom.ToString("MM/dd/yyyy") & "#"
 
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ' This compares the first four characters of AStartDate as stored. With FYear 2023
                 ' it matches rows starting with 2024.
@@ -98,12 +98,12 @@ Public Class DALC_HotelAccomodation
         Try
 
             ds = New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 strSQL = "Select * from HotelAccomodation where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "# "
                 htParameter.Add("HotelAccomodation", strSQL)
                 ds = obj_DBTransactionAccess.GetDataTDS(htParameter, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ' AStartDate is compared with GetDateNumber of both the Date value and its
                 ' MM/dd/yyyy string, and a row equal to either value is returned.

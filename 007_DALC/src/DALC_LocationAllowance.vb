@@ -28,11 +28,11 @@ Public Class DALC_LocationAllowance
             ds = New DataSet
             ' If ConnectionType is neither 0 nor 1, ds has no tables. Tables(0) then throws and
             ' the empty outer list is returned.
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds = obj_DBTransactionAccess.GetDataTDS(htParameter, FYear, DatabaseName)
 
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ds = obj_DBTransactionMySQL.GetDataTDS(htParameter, FYear, DatabaseName)
             End If
@@ -58,7 +58,7 @@ Public Class DALC_LocationAllowance
         Dim EmpLstTable As DataTable
 
         Dim obj_LocationAllowanceentity As LocationAllowance
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim iterator As IEnumerator = alist_LocationAllowance.GetEnumerator()
                 While iterator.MoveNext()
@@ -75,7 +75,7 @@ Public Class DALC_LocationAllowance
                 Return False
             End Try
 
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim iterator As IEnumerator = alist_LocationAllowance.GetEnumerator()
                 While iterator.MoveNext()
@@ -97,10 +97,10 @@ Public Class DALC_LocationAllowance
             ' Without a year condition this removes every row for the employee and head that
             ' DeleteQueryTDS reaches for FYear.
             strSQL = "delete from LocationAllowance where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 Return obj_DBTransactionMySQL.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If

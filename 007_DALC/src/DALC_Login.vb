@@ -14,12 +14,12 @@ Public Class DALC_Login
         Try
             Dim DS As New DataSet
 
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 strSQL = "select * from mstCompany where  iif(isnull(IsCompDel),0,IsCompDel) <> 1 " & "order by DisplayName"
                 hstInput.Add("mstCompany", strSQL)
                 Dim objTrans As New DBTransactionAccess
                 DS = objTrans.GetDataTDSMain(hstInput, "TDSMain.mdb")
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 strSQL = "select DISTINCT displayName  from mstCompany where IsCompDel<>1 order by DisplayName"
                 hstInput.Add("mstCompany", strSQL)
                 Dim objTrans As New DBTransactionMySQL

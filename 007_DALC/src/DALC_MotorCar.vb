@@ -23,7 +23,7 @@ Public Class DALC_MotorCar
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySql = New DBTransactionMySQL
         Dim obj_Entity_MotorCar As Entity.MotorCar
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each obj_MotorCar As Entity.MotorCar In alist_MotorCar
                     Dim alParamsCoulumnB As New ArrayList
@@ -35,7 +35,7 @@ Public Class DALC_MotorCar
             Catch ex As Exception
                 Return False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_MotorCar As Entity.MotorCar In alist_MotorCar
                     Dim alParamsCoulumnB As New ArrayList
@@ -55,13 +55,13 @@ Public Class DALC_MotorCar
 #Region "Delete MotorCar"
     Public Function DeleteMotorCar(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 ' Jet reads a #...# date literal as month/day/year, so the order here is fixed at
                 ' MM/dd/yyyy.
                 strSQL = "delete from MotorCar where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "#"
                 Dim DBSQLAccessProvider As New DBTransactionAccess()
                 Return DBSQLAccessProvider.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
                 ' Matches rows whose date text begins with FYear + 1, so FYear 2023 deletes rows
                 ' starting "2024". An exception or an unknown ConnectionType returns False.
@@ -82,12 +82,12 @@ Public Class DALC_MotorCar
         Dim ObjHashTable As New Hashtable
         Try
             Dim DS_mstCompany As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim DBSQLAccessProvider As New DBTransactionAccess()
                 strSQL = "Select * from MotorCar where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "# "
                 ObjHashTable.Add("MotorCar", strSQL)
                 DS_mstCompany = DBSQLAccessProvider.GetDataTDS(ObjHashTable, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
                 ' Filters on AYearFrom.Year, but the delete uses FYear + 1. The two reach the same
                 ' rows only when AYearFrom falls in year FYear + 1.

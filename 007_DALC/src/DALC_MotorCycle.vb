@@ -22,7 +22,7 @@ Public Class DALC_MotorCycle
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySql = New DBTransactionMySQL
         Dim obj_Entity_MotorCycle As Entity.MotorCycle
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each obj_MotorCycle As Entity.MotorCycle In alist_MotorCycle
                     Dim alParamsCoulumnB As New ArrayList
@@ -34,7 +34,7 @@ Public Class DALC_MotorCycle
             Catch ex As Exception
 
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_MotorCycle As Entity.MotorCycle In alist_MotorCycle
                     Dim alParamsCoulumnB As New ArrayList
@@ -54,12 +54,12 @@ Public Class DALC_MotorCycle
 #Region "Delete MotorCycle"
     Public Function DeleteMotorCycle(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 ' Jet parses a #...# literal as month/day/year, which is why MM/dd/yyyy is used.
                 strSQL = "delete from MotorCycle where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "#"
                 Dim DBSQLAccessProvider As New DBTransactionAccess()
                 Return DBSQLAccessProvider.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
                 ' This branch filters on AStartDate, where the Access branch uses AStartDate. FYear
                 ' 2023 removes rows whose AStartDate text begins "2024". An exception or an unknown
@@ -81,12 +81,12 @@ Public Class DALC_MotorCycle
         Dim ObjHashTable As New Hashtable
         Try
             Dim DS_mstCompany As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim DBSQLAccessProvider As New DBTransactionAccess()
                 strSQL = "Select * from MotorCycle where AssesseeId=" & EmployeeID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "# "
                 ObjHashTable.Add("MotorCycle", strSQL)
                 DS_mstCompany = DBSQLAccessProvider.GetDataTDS(ObjHashTable, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
                 ' AStartDate may equal either of two GetDateNumber values, one built from the Date
                 ' and one from its MM/dd/yyyy text.

@@ -23,7 +23,7 @@ Public Class DALC_MovableAsset
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySql = New DBTransactionMySQL
         Dim obj_Entity_MovableAsset As Entity.MovableAsset
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each obj_MovableAsset As Entity.MovableAsset In alist_MovableAsset
                     Dim alParamsCoulumnB As New ArrayList
@@ -35,7 +35,7 @@ Public Class DALC_MovableAsset
             Catch ex As Exception
                 Throw
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each obj_MovableAsset As Entity.MovableAsset In alist_MovableAsset
                     Dim alParamsCoulumnB As New ArrayList
@@ -55,13 +55,13 @@ Public Class DALC_MovableAsset
 #Region "Delete MovableAsset"
     Public Function DeleteMovableAsset(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal AYearFrom As Date, ByVal DatabaseName As String) As Boolean
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 ' No date filter here: this removes the assessee's rows for this head in every
                 ' year, and neither FYear nor AYearFrom narrows it.
                 strSQL = "delete from MovableAsset where AssesseeId=" & EmployeeID & " AND Headid=" & HeadID
                 Dim DBSQLAccessProvider As New DBTransactionAccess()
                 Return DBSQLAccessProvider.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
                 ' This removes the rows of this head whose AStartDate text begins with FYear + 1
                 ' (2024 for FYear 2023), whereas the Access branch removes by head in every year.
@@ -82,14 +82,14 @@ Public Class DALC_MovableAsset
         Dim ObjHashTable As New Hashtable
         Try
             Dim DS_mstCompany As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim DBSQLAccessProvider As New DBTransactionAccess()
                 ' Filters on both head and exact start date; Jet reads the #...# literal as
                 ' month/day/year.
                 strSQL = "select * from MovableAsset where Assesseeid=" & EmployeeID & " and headId=" & HeadID & " and AStartDate=#" & AYearFrom.ToString("MM/dd/yyyy") & "#"
                 ObjHashTable.Add("MovableAsset", strSQL)
                 DS_mstCompany = DBSQLAccessProvider.GetDataTDS(ObjHashTable, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim DBSQLSrvrProvider As New DBTransactionMySQL()
                 ' Accepts either GetDateNumber form of AYearFrom, from the Date or from its
                 ' MM/dd/yyyy text, together with HeadId.

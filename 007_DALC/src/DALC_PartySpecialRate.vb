@@ -33,7 +33,7 @@ Public Class DALC_PartySpecialRate
         ' Starts True, so an empty list, or a ConnectionType other than 0 or 1, returns True with
         ' nothing written.
         Dim mbol_Result As Boolean = True
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim ienum_PartySpecialRate As IEnumerator = alist_PartySpecialRate.GetEnumerator
                 ' Entities are sent one call each, in list order. The first exception ends the
@@ -50,7 +50,7 @@ Public Class DALC_PartySpecialRate
             Catch exp As Exception
                 mbol_Result = False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim ienum_PartySpecialRate As IEnumerator = alist_PartySpecialRate.GetEnumerator
                 While ienum_PartySpecialRate.MoveNext
@@ -73,7 +73,7 @@ Public Class DALC_PartySpecialRate
         obj_DBTransactionMySql = New DBTransactionMySQL
         Dim aListForNULL As ArrayList
         Dim obj_Entity_PartySpecialRate As Entity_PartySpecialRate
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim ienum_PartySpecialRate As IEnumerator = alist_PartySpecialRate.GetEnumerator
                 While ienum_PartySpecialRate.MoveNext
@@ -92,7 +92,7 @@ Public Class DALC_PartySpecialRate
             Catch exp As Exception
                 mbol_Result = False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim ienum_PartySpecialRate As IEnumerator = alist_PartySpecialRate.GetEnumerator
                 While ienum_PartySpecialRate.MoveNext
@@ -131,10 +131,10 @@ Public Class DALC_PartySpecialRate
             strSQL = "Select * from PartySpecialRate"
             HT.Add("PartySpecialRate", strSQL)
             DS = New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 DS = obj_DBTransactionAccess.GetDataTDS(HT, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL
                 DS = obj_DBTransactionMySql.GetDataTDS(HT, FYear, DatabaseName)
             End If

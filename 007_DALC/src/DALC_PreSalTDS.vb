@@ -33,7 +33,7 @@ Public Class DALC_PreSalTDS
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySql = New DBTransactionMySQL
         
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim obj_PreSalTDS As Entity.PreSalTDS
                 Dim ienum_PreSalTDS As IEnumerator = alist_PreSalTDS.GetEnumerator
@@ -49,7 +49,7 @@ Public Class DALC_PreSalTDS
             Catch exp As Exception
                 Return False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim obj_PreSalTDS As Entity.PreSalTDS
                 Dim ienum_PreSalTDS As IEnumerator = alist_PreSalTDS.GetEnumerator
@@ -76,11 +76,11 @@ Public Class DALC_PreSalTDS
     ''' </summary>
     Public Function DeletePreSalTDS(ByVal EmployeeID As Integer, ByVal HeadID As Integer, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
         Try
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 strSQL = "delete from PreSalTDS where Accesseeid=" & EmployeeID & " "
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL
                 strSQL = "DELETE from PreSalTDS where Accesseeid=" & EmployeeID
                 Return obj_DBTransactionMySql.DeleteQueryTDS(strSQL, FYear, DatabaseName)
@@ -96,12 +96,12 @@ Public Class DALC_PreSalTDS
         Dim DS As DataSet
         Try
             DS = New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 strSQL = "Select * from PreSalTDS where Accesseeid=" & EmployeeID & " "
                 HT.Add("PreSalTDS", strSQL)
                 DS = obj_DBTransactionAccess.GetDataTDS(HT, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySql As New DBTransactionMySQL
                 strSQL = "Select * from  PreSalTDS where Accesseeid=" & EmployeeID & ""
                 HT.Add("PreSalTDS", strSQL)

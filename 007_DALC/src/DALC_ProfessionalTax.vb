@@ -29,10 +29,10 @@ Public Class DALC_ProfessionalTax
             strSQL = "Select * from ProfessionalTax where AssesseeId=" & EmployeeID & " and HeadId=" & HeadID
             HT.Add("ProfessionalTax", strSQL)
             DS = New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 DS = obj_DBTransactionAccess.GetDataTDS(HT, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 DS = obj_DBTransactionMySQL.GetDataTDS(HT, FYear, DatabaseName)
             End If
@@ -57,7 +57,7 @@ Public Class DALC_ProfessionalTax
     Public Function InsertProfessionalTax(ByVal FYear As Integer, ByVal alist_ProfessionalTax As ArrayList, ByVal DatabaseName As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim obj_ProfessionalTax As Entity.ProfessionalTax
                 Dim ienum_ProfessionalTax As IEnumerator = alist_ProfessionalTax.GetEnumerator
@@ -72,7 +72,7 @@ Public Class DALC_ProfessionalTax
             Catch exp As Exception
                 Return False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim obj_ProfessionalTax As Entity.ProfessionalTax
                 Dim ienum_ProfessionalTax As IEnumerator = alist_ProfessionalTax.GetEnumerator
@@ -95,10 +95,10 @@ Public Class DALC_ProfessionalTax
             ' Uses the same assessee-and-head condition as GetDataProfessionalTax, so it removes
             ' the rows that reader returns for the same arguments.
             strSQL = "delete from ProfessionalTax where AssesseeID=" & EmployeeID & " and HeadId=" & HeadID
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 Return obj_DBTransactionAccess.DeleteQueryTDS(strSQL, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 Return obj_DBTransactionMySQL.DeleteQueryTDS(strSQL, FYear, DatabaseName)
             End If

@@ -35,7 +35,7 @@ Public Class DALC_SectionDetail
         ' writing anything.
         Dim mbol_Result As Boolean = True
         Dim obj_Entity_SectionDetail As Entity_SectionDetail
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim ienum_SectionDetail As IEnumerator = alist_SectionDetail.GetEnumerator
                 ' One insert per entity, in list order. The first exception stops the loop and
@@ -49,7 +49,7 @@ Public Class DALC_SectionDetail
             Catch exp As Exception
                 mbol_Result = False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim ienum_SectionDetail As IEnumerator = alist_SectionDetail.GetEnumerator
                 While ienum_SectionDetail.MoveNext
@@ -75,7 +75,7 @@ Public Class DALC_SectionDetail
         Dim acoll_ForNull As ArrayList
         Dim mbol_Result As Boolean = True
         Dim obj_Entity_SectionDetail As Entity_SectionDetail
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Dim ienum_SectionDetail As IEnumerator = alist_SectionDetail.GetEnumerator
                 ' Every entity in the list is applied with the same StrWhere, so all of them
@@ -92,7 +92,7 @@ Public Class DALC_SectionDetail
             Catch exp As Exception
                 mbol_Result = False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Dim ienum_SectionDetail As IEnumerator = alist_SectionDetail.GetEnumerator
                 While ienum_SectionDetail.MoveNext
@@ -127,10 +127,10 @@ Public Class DALC_SectionDetail
             strSQL = "Select * from SectionDetail"
             HT.Add("SectionDetail", strSQL)
             DS = New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 DS = obj_DBTransactionAccess.GetDataTDS(HT, Fyear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 DS = obj_DBTransactionMySQL.GetDataTDS(HT, Fyear, DatabaseName)
             End If

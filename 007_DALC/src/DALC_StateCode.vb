@@ -28,10 +28,10 @@ Public Class DALC_StateCode
             strSQL = "select * from StateCode"
             HT.Add("StateCode", strSQL)
             DS = New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 DS = obj_DBTransactionAccess.GetDataTDSMain(HT, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 DS = obj_DBTransactionMySQL.GetDataTDSMain(HT, DatabaseName)
             End If

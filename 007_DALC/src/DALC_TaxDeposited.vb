@@ -19,13 +19,13 @@ Public Class DALC_TaxDeposited
     Public Function InsertData(ByVal AL As ArrayList, ByVal FYear As Integer, ByVal Database As String) As Boolean
         obj_DBTransactionAccess = New DBTransactionAccess
         obj_DBTransactionMySQL = New DBTransactionMySQL
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 Return obj_DBTransactionAccess.ExecuteNonQueryTDS_Transaction(AL, FYear, Database)
             Catch exp As Exception
 
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 Return obj_DBTransactionMySQL.ExecuteNonQueryTDS_Transaction(AL, FYear, Database)
             Catch exp As Exception

@@ -17,14 +17,14 @@ Public Class DALC_frmMultiple
         Dim ds_Data As New DataSet
 
         Try
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
                 ' HeadID is compared as a quoted text literal.
                 strSQL = "select monthAuto,carryforward from individual where id='" & HeadID & "'"
                 QueryHas.Add("individual", strSQL)
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds_Data = obj_DBTransactionAccess.GetDataTDS(QueryHas, FYear, DatabaseName)
 
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 strSQL = "select monthAuto,carryforward from individual where id='" & HeadID & "'"
                 QueryHas.Add("individual", strSQL)
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
@@ -50,12 +50,12 @@ Public Class DALC_frmMultiple
         Dim ds_Data As New DataSet
         Try
 
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
                 strSQL = "Select * from Monthlyheads where assesseeid =" & Assesseeid & " and headid = " & Headid & " and YEAR(StartDate)=" & FYear & ""
                 QueryHas.Add("Monthlyheads", strSQL)
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds_Data = obj_DBTransactionAccess.GetDataTDS(QueryHas, FYear - 1, DatabaseName)
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 strSQL = "Select * from Monthlyheads where assesseeid =" & Assesseeid & " and headid = " & Headid & " and YEAR(StartDate)=" & FYear & ""
                 QueryHas.Add("Monthlyheads", strSQL)
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
@@ -80,12 +80,12 @@ Public Class DALC_frmMultiple
         Dim ds_Data As New DataSet
         Try
 
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
                 strSQL = "SELECT sum(Apr), sum(May), sum(Jun), sum(Jul), sum(Aug), sum(Sep), sum(Oct), sum(Nov), sum(Dec), sum(Jan), sum(Feb), sum(mar) From monthlyHeads Where Assesseeid =" & Assesseeid & " and (HeadId=37 or HeadId=38 or HeadId=40 )" & " and YEAR(StartDate)=" & FYear & ""
                 QueryHas.Add("Monthlyheads", strSQL)
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds_Data = obj_DBTransactionAccess.GetDataTDS(QueryHas, FYear - 1, DatabaseName)
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 ' The December column is Dec in Access and Decc in MySQL. The other eleven column
                 ' names are the same in both.
                 strSQL = "SELECT sum(Apr), sum(May), sum(Jun), sum(Jul), sum(Aug), sum(Sep), sum(Oct), sum(Nov), sum(Decc), sum(Jan), sum(Feb), sum(mar) From monthlyHeads Where Assesseeid =" & Assesseeid & " and (HeadId=37 or HeadId=38 or HeadId=40 )" & " and YEAR(StartDate)=" & FYear & ""
@@ -111,12 +111,12 @@ Public Class DALC_frmMultiple
         Dim QueryHas As New Hashtable
         Dim ds_Data As New DataSet
         Try
-            If ConnectionType = 0 Then
+            If ConnectionType = ConType.MSAccess Then
                 strSQL = "Select * from ProfessionalTax where assesseeid =" & Assesseeid & " and headid = " & Headid & " and YEAR(StartDate)=" & FYear & ""
                 QueryHas.Add("ProfessionalTax", strSQL)
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 ds_Data = obj_DBTransactionAccess.GetDataTDS(QueryHas, FYear - 1, DatabaseName)
-            ElseIf ConnectionType = 1 Then
+            ElseIf ConnectionType = ConType.MySQL Then
                 strSQL = "Select * from ProfessionalTax where assesseeid =" & Assesseeid & " and headid = " & Headid & " and YEAR(StartDate)=" & FYear & ""
                 QueryHas.Add("ProfessionalTax", strSQL)
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL

@@ -30,10 +30,10 @@ Public Class DALC_mstEmployee
             Dim dsEmployee As New DataSet
             ' ConnectionType 0 uses DBTransactionAccess and 1 uses DBTransactionMySQL. Any other
             ' value leaves dsEmployee as an empty DataSet.
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj As New DBTransactionAccess
                 dsEmployee = obj.GetDataTDS(htGetData, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 'mysql
                 Dim obj As New DBTransactionMySQL
                 dsEmployee = obj.GetDataTDS(htGetData, FYear, DatabaseName)
@@ -67,10 +67,10 @@ Public Class DALC_mstEmployee
             ' Only Tables(0) is read below, so the result does not depend on this key.
             htGetData.Add("mstCompany", strSQL)
             Dim dsEmployee As New DataSet
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj As New DBTransactionAccess
                 dsEmployee = obj.GetDataTDS(htGetData, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 'mysql
                 Dim obj As New DBTransactionMySQL
                 dsEmployee = obj.GetDataTDS(htGetData, FYear, DatabaseName)
@@ -101,10 +101,10 @@ Public Class DALC_mstEmployee
             ' The same query is stored under a second key because Hashtable.Add throws on a
             ' duplicate key.
             htDataEmployeeList.Add("mstemployeeExt", strSQL)
-            If DALC_GlobalVar.ConnectionType = 0 Then
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
                 Dim obj As New DBTransactionAccess
                 dsDataEmployeeList = obj.GetDataTDS(htDataEmployeeList, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 'mysql
                 Dim obj As New DBTransactionMySQL
                 dsDataEmployeeList = obj.GetDataTDS(htDataEmployeeList, FYear, DatabaseName)
@@ -136,7 +136,7 @@ Public Class DALC_mstEmployee
         Dim objmstEmployee As Entity.mstEmployee
         Dim objmstEmployeeExt As Entity.mstEmployeeExt
         'MS-ACCESS and SQL
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each objItem As Object In alist_mstEmployee
                     objmstEmployee = New Entity.mstEmployee
@@ -166,7 +166,7 @@ Public Class DALC_mstEmployee
             Catch ex As Exception
                 bStatus = False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each objItem As Object In alist_mstEmployee
                     objmstEmployee = New Entity.mstEmployee
@@ -208,7 +208,7 @@ Public Class DALC_mstEmployee
         Dim objmstEmployee As Entity.mstEmployee
         Dim objmstEmployeeExt As Entity.mstEmployeeExt
         Dim arrWhere As ArrayList
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each objItem As Object In alist_mstEmployee
                     objmstEmployee = New Entity.mstEmployee
@@ -233,7 +233,7 @@ Public Class DALC_mstEmployee
             Catch ex As Exception
                 bStatus = False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each objItem As Object In alist_mstEmployee
                     objmstEmployee = New Entity.mstEmployee
@@ -279,7 +279,7 @@ Public Class DALC_mstEmployee
 
         Dim objmstEmployee As Entity.mstEmployee
         Dim objmstEmployeeExt As Entity.mstEmployeeExt
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 For Each objItem As Object In alist_mstEmployee
                     objmstEmployee = New Entity.mstEmployee
@@ -300,7 +300,7 @@ Public Class DALC_mstEmployee
             Catch ex As Exception
                 bStatus = False
             End Try
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each objItem As Object In alist_mstEmployee
                     objmstEmployee = New Entity.mstEmployee

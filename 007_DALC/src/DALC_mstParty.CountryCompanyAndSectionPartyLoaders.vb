@@ -308,7 +308,7 @@ Partial Public Class DALC_mstParty
         Try
             ' This shared connection setting stays at 1 for every later caller after this method
             ' returns.
-            DALC_GlobalVar.ConnectionType = 1
+            DALC_GlobalVar.ConnectionType = ConType.MySQL
             Dim objDALC_GetDataSet As New DALC_GetDataSet
             ' GetCompName looks up the table by the name "mstcompany", so the name passed here
             ' must stay the same. Companies with IsCompDel other than 0 are left out. On any

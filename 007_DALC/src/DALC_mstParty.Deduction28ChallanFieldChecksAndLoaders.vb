@@ -318,7 +318,7 @@ Partial Public Class DALC_mstParty
     ''' </summary>
     Function LoadEmployee(ByVal DatabaseName As String, ByVal Fyear As String) As Boolean
         Try
-            ConnectionType = 1
+            ConnectionType = ConType.MySQL
             Dim BALC_Gen As New DALC_General
             Dim BALC_GetDT As New DALC_GetDataSet
             Dim SqlQueryDict As New Dictionary(Of String, String)
@@ -340,7 +340,7 @@ Partial Public Class DALC_mstParty
     ''' </summary>
     Function LoadSection(ByVal DatabaseName As String, ByVal Fyear As String, ByVal FormType As String, ByVal CompID As String) As Boolean
         Try
-            ConnectionType = 1
+            ConnectionType = ConType.MySQL
             Dim BALC_Gen As New DALC_General
             Dim BALC_GetDT As New DALC_GetDataSet
             Dim SqlQueryDict As New Dictionary(Of String, String)

@@ -3,7 +3,7 @@ Imports System.Data.OleDb
 Partial Public Class DALC_mstParty
 
     Public Function LoadExisting24Deduction(ByVal DatabaseName As String, ByVal Fyear As String) As DataSet
-        DALC_GlobalVar.ConnectionType = 1
+        DALC_GlobalVar.ConnectionType = ConType.MySQL
 
         Dim objDALC_General As New DALC_General
         Dim objDataSet As DALC_GetDataSet
@@ -36,7 +36,7 @@ Partial Public Class DALC_mstParty
     End Function
 
     Public Function LoadExistingDeduction(ByVal DatabaseName As String, ByVal Fyear As String, ByVal FormType As String, ByVal CompID As String) As DataSet
-        DALC_GlobalVar.ConnectionType = 1
+        DALC_GlobalVar.ConnectionType = ConType.MySQL
 
         Dim objDALC_General As New DALC_General
         Dim objDataSet As DALC_GetDataSet
@@ -84,7 +84,7 @@ Partial Public Class DALC_mstParty
     End Function
 
     Public Function LoadStagingDistinctParty(ByVal Tan As String, ByVal Fyear As String, ByVal FormType As String) As DataSet
-        DALC_GlobalVar.ConnectionType = 1
+        DALC_GlobalVar.ConnectionType = ConType.MySQL
 
         Dim objDALC_General As New DALC_General
         Dim objDataSet As DALC_GetDataSet
@@ -121,7 +121,7 @@ Partial Public Class DALC_mstParty
     Public Function LoadChallan(ByVal DatabaseName As String, ByVal Fyear As String)
         Try
             dsChallan = New DataSet
-            DALC_GlobalVar.ConnectionType = 1
+            DALC_GlobalVar.ConnectionType = ConType.MySQL
 
             Dim objDataSet As New DALC_GetDataSet
             ' The inner join drops deposits that have no TaxDeductedExt row. A deposit with

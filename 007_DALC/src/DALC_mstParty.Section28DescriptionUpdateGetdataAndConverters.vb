@@ -135,7 +135,7 @@ Partial Public Class DALC_mstParty
         Dim blnUpdated As Boolean = True
 
         ' 0 selects the Access store and 1 selects MySQL. Any other value writes nothing.
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Try
                 ' Items of other types are left to the mstPartyExt pass. A failure ends this
                 ' pass and makes Update return False.
@@ -168,7 +168,7 @@ Partial Public Class DALC_mstParty
                 blnUpdated = False
             End Try
 
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Try
                 For Each T As Object In alist_mstParty
                     If Not TypeOf T Is Entity_mstParty Then Continue For
@@ -229,11 +229,11 @@ Partial Public Class DALC_mstParty
 
             Dim ds As New System.Data.DataSet
 
-            If DALC_GlobalVar.ConnectionType = 0 Then 'Access
+            If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then 'Access
                 Dim obj_DBTransactionAccess As New DBTransactionAccess
                 'ds contains all the tables inside of it with the same name ass that given in the HT
                 ds = obj_DBTransactionAccess.GetDataTDS(ht, FYear, DatabaseName)
-            ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+            ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
                 ds = obj_DBTransactionMySQL.GetDataTDS(ht, FYear, DatabaseName)
             End If

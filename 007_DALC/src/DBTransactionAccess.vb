@@ -219,7 +219,7 @@ Imports System.Text
         Dim strConnection As String = ConSTR.GetConnectionstr(FYear, DatabaseName)
         ' ConnectionType 0 fills through OLE DB and 1 fills through MySQL. Any other value leaves
         ' the result Nothing.
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim ds As New DataSet
             ' Each key names the DataTable that its query fills. Hashtable order is not defined,
             ' so tables should be found by name, not by index.
@@ -235,7 +235,7 @@ Imports System.Text
                 da.Fill(ds, StartRecord, MaxRecord, item)
             Next
             GetDataTDSPaging = ds
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim ds As New DataSet
             For Each item As String In sqlText.Keys
                 Query = sqlText.Item(item)
@@ -253,7 +253,7 @@ Imports System.Text
         Dim Query As String = ""
         Dim ConSTR As New ConnectionSTR
         Dim strConnection As String = ConSTR.GetConnectionstr(FYear, DatabaseName)
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim ds As New DataSet
             For Each item As String In sqlText.Keys
                 Query = sqlText.Item(item)
@@ -261,7 +261,7 @@ Imports System.Text
                 da.Fill(ds, item)
             Next
             GetDataTDS = ds
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim ds As New DataSet
             For Each item As String In sqlText.Keys
                 Query = sqlText.Item(item)
@@ -507,7 +507,7 @@ Imports System.Text
         Dim Query As String = ""
         Dim ConSTR As New ConnectionSTR
         Dim strConnection As String = ConSTR.GetLoginConnectionstr(DatabaseName)
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim ds As New DataSet
             For Each item As String In sqlText.Keys
                 Query = sqlText.Item(item)
@@ -515,7 +515,7 @@ Imports System.Text
                 da.Fill(ds, item)
             Next
             GetDataTDSMain = ds
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim ds As New DataSet
             For Each item As String In sqlText.Keys
                 Query = sqlText.Item(item)
@@ -888,7 +888,7 @@ Imports System.Text
     Public Function GetAllTableNameInDSComp(ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
         Dim ConSTR As New ConnectionSTR
         Dim strConnection As String = ConSTR.GetConnectionstr(FYear, DatabaseName)
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim cmd As New OleDbCommand
             Dim Cmdconn As New OleDbConnection(strConnection)
             Dim ds As DataSet
@@ -914,7 +914,7 @@ Imports System.Text
             End Try
             ' If anything fails before ds is assigned, Nothing is returned instead of a DataSet.
             Return ds
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand
             Dim Cmdconn As New MySql.Data.MySqlClient.MySqlConnection(strConnection)
             Dim ds As DataSet
@@ -948,7 +948,7 @@ Imports System.Text
     Public Function GetAllTableNameInDSMain(ByVal FYear As Integer, ByVal DatabaseName As String) As DataSet
         Dim ConSTR As New ConnectionSTR
         Dim strConnection As String = ConSTR.GetLoginConnectionstr(DatabaseName)
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim cmd As New OleDbCommand
             Dim Cmdconn As New OleDbConnection(strConnection)
             Dim ds As DataSet
@@ -972,7 +972,7 @@ Imports System.Text
 
             End Try
             Return ds
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand
             Dim Cmdconn As New MySql.Data.MySqlClient.MySqlConnection(strConnection)
             Dim ds As DataSet
@@ -1045,7 +1045,7 @@ Imports System.Text
         Dim Query As String = ""
         Dim ConSTR As New ConnectionSTR
         Dim strConnection As String = ConSTR.GetConnectionstr(FYear, DatabaseName)
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim ds As DataSet = New DataSet
             Dim da As OleDb.OleDbDataAdapter
             Dim cmd As OleDbCommand = New OleDbCommand
@@ -1073,7 +1073,7 @@ Imports System.Text
             End If
             GetDataTDSAB = ds
 
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim ds As New DataSet
             For Each item As String In sqlText.Keys
                 Query = sqlText.Item(item)
@@ -1094,7 +1094,7 @@ Imports System.Text
         Dim Query As String = ""
         Dim ConSTR As New ConnectionSTR
         Dim strConnection As String = ConSTR.GetConnectionstr(FYear, DatabaseName)
-        If DALC_GlobalVar.ConnectionType = 0 Then
+        If DALC_GlobalVar.ConnectionType = ConType.MSAccess Then
             Dim ds As DataSet = New DataSet
             Dim da As OleDb.OleDbDataAdapter
             Dim cmd As OleDbCommand = New OleDbCommand
@@ -1119,7 +1119,7 @@ Imports System.Text
                 cmd.Connection.Close()
             End If
             GetDataTDSAll = ds
-        ElseIf DALC_GlobalVar.ConnectionType = 1 Then
+        ElseIf DALC_GlobalVar.ConnectionType = ConType.MySQL Then
             Dim ds As New DataSet
             For Each item As String In sqlText.Keys
                 Query = sqlText.Item(item)

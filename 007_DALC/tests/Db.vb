@@ -9,7 +9,7 @@ Public Module Db
 
     Public Sub Prepare()
         SyncLock Gate
-            DALC_GlobalVar.ConnectionType = 1
+            DALC_GlobalVar.ConnectionType = DALC_GlobalVar.ConType.MySQL
             If Ready Then Return
             ' With MONO_IOMAP=all the code's "\Config\Config.xml" is this file.
             Dim config As String = Path.Combine(System.Windows.Forms.Application.StartupPath, "Config", "Config.xml")
