@@ -15,7 +15,7 @@ namespace IncomeTax
         public bool GetTDSFilingList(string UserID, string formTypeCd, out DataSet ds, out string msg)
         {
             ds = new DataSet(); msg = "";
-            bool boo = true;
+            bool success = true;
             try
             {
                 // Asks for page 0 with a page size of 10, so one call returns at most ten filed
@@ -35,15 +35,15 @@ namespace IncomeTax
                         tb.Rows.Add(new object[] { item.ackNum, item.ackDt, item.refYear, item.entityNum, item.formTypeCd, item.filingTypeCd, item.formStatus, item.verStatus, item.financialQrtr, item.tempAckNo });
                     }
                     ds.Tables.Add(tb);
-                    boo = true;
+                    success = true;
                 }
             }
             catch (Exception exc)
             {
                 // Request and parse failures both end here, and ds stays empty.
-                boo = false;msg = exc.Message;
+                success = false;msg = exc.Message;
             }
-            return boo;
+            return success;
         }
 
     }

@@ -26,7 +26,7 @@ namespace IncomeTax
         {
             ds = new DataSet();
              msg = "";
-             bool t = true;
+             bool success = true;
              // A revised filing overrides whatever filingTypeCd the caller passed with "C"; the
              // same test later decides whether the RRR numbers are sent.
              if (FilingType.ToLower()=="revised")
@@ -195,19 +195,19 @@ namespace IncomeTax
                                 }
                                 );
                                     ds.Tables.Add(dt);
-                                    t = true;
+                                    success = true;
                                 }
                             }
                         }
                     }
                 }
             }
-            catch (Exception Ty)
+            catch (Exception ex)
             {
-                t = false;
-                msg = Ty.Message;
+                success = false;
+                msg = ex.Message;
             }
-            return t;
+            return success;
         }
 
 
@@ -221,7 +221,7 @@ namespace IncomeTax
         {
             ds = new DataSet();
             msg = "";
-            bool t = false;
+            bool success = false;
             try
             {
                 // Asks the portal to send the code; the transaction id in this reply must be
@@ -283,7 +283,7 @@ namespace IncomeTax
                             if (content.allOk == true)
                             {
                                 msg = "Data Uploaded Sucessfully";
-                                t = true;
+                                success = true;
                             }
                             // Portal messages are added after the success text, one per line,
                             // whether the submit worked or not.
@@ -299,13 +299,13 @@ namespace IncomeTax
                 }
                 
             }
-            catch (Exception tw)
+            catch (Exception ex)
             {
-                // Any failure leaves t false and msg holding only the exception text, dropping any
+                // Any failure leaves success false and msg holding only the exception text, dropping any
                 // portal messages gathered before it.
-                msg = tw.Message;
+                msg = ex.Message;
             }
-            return t;          
+            return success;          
         }
 
         /// <summary>
