@@ -39,8 +39,7 @@ namespace IncomeTax
 				// index outside the list throws inside the try block and ends up as msg.
 				this.postdata = "{\"header\":{\"formName\":\"FO-052-RDSCT\"},\"tokenName\":\"" + HttpUtility.JavaScriptStringEncode(tokenName) + "\",\"tokenPass\":\"" + HttpUtility.JavaScriptStringEncode(tokenpwd) + "\",\"certificateId\":\"" + HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].certificateId)) + "\",\"userInfo\":\"" + HttpUtility.JavaScriptStringEncode(UserPAN) + "\",\"loggedInUserInfo\":\"\",\"commonName\":\"" + HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].commonName)) + "\",\"certClass\":\"" + HttpUtility.JavaScriptStringEncode(Convert.ToString(certificatetag.certificateList[certificateindex].certClass)) + "\",\"serviceName\":\"pkcsSignService\"}";
 				this.str_pageoutput = this.webresponse("https://eportal.incometax.gov.in/iec/dscservices/auth/saveEntity", "POST", true, "https://eportal.incometax.gov.in/iec/foservices/", this.ck, this.accept, this.useragent, this.contenttype, this.postdata, new string[0]);
-				bool flag = this.response.StatusCode == HttpStatusCode.OK;
-				if (flag)
+				if (this.response.StatusCode == HttpStatusCode.OK)
 				{
 					// The portal's reply is forwarded unchanged as the body for the signer
 					// service.
@@ -48,8 +47,7 @@ namespace IncomeTax
 					// Only the local signer service holds the token, so the signing request goes
 					// to localhost instead of the portal.
 					this.str_pageoutput = this.webresponse("https://localhost.emudhra.com:26769/DSC/PKCSSign", "POST", true, "https://eportal.incometax.gov.in/", this.ck, this.accept, this.useragent, this.contenttype, this.postdata, new string[0]);
-					bool flag2 = this.response.StatusCode == HttpStatusCode.OK;
-					if (flag2)
+					if (this.response.StatusCode == HttpStatusCode.OK)
 					{
 						this.content = global::Newtonsoft.Json.JsonConvert.DeserializeObject(this.str_pageoutput);
 						bool flag3;
@@ -100,8 +98,7 @@ namespace IncomeTax
 							{
 								flag4 = content.errorMessage != "";
 							}
-							bool flag5 = flag4;
-							if (flag5)
+							if (flag4)
 							{
 								msg = (string)content.errorMessage;
 							}
@@ -123,8 +120,7 @@ namespace IncomeTax
 								// dscId is reused here to hold the acknowledgement number, and the
 								// form submission below depends on it.
 								dscId = (string)content.ackNum.ToString();
-								bool flag6 = dscId.Length > 0;
-								if (flag6)
+								if (dscId.Length > 0)
 								{
 									// refYear is AYear as given, not reduced by one. FVUJsonData
 									// is placed raw as the data object, so it must already be
