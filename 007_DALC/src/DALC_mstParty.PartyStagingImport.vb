@@ -34,9 +34,7 @@ Partial Public Class DALC_mstParty
                 DeducteeName = "CollecteeName"
             End If
 
-            '#-#-# BLK-001 START
             dsError = LoadStagingDistinctParty(Tan, FYear, FormType)
-            '#-#-# BLK-001 END
 
             Dim lstCompID_MultipleParty As ArrayList
             Dim lstCompID_NotRegister As ArrayList
@@ -46,9 +44,7 @@ Partial Public Class DALC_mstParty
             ' pass, when that party exists and can be matched. The loop ends when a pass defers
             ' nothing.
             Do
-                '#-#-# BLK-002 START 
                 LoadSection(DatabaseName, FYear, FormType, CompID)
-                '#-#-# BLK-002 END
 
                 Dim ResidencyDesc As String = "Resident"
                 ' Residency stored on new parties depends only on the form: 27 non-resident, 28
@@ -59,7 +55,6 @@ Partial Public Class DALC_mstParty
                     ResidencyDesc = "Resident For TCS"
                 End If
 
-                '#-#-# BLK-003 START
                 Dim dtError As DataTable = dsError.Tables(0).Clone
                 ' Both tables are reset every pass and only track parties queued in this pass.
                 ' HS_glbParty is keyed "PAN-Name" and holds "Description-Section", which later
@@ -81,16 +76,13 @@ Partial Public Class DALC_mstParty
                 lstAlterTable.Add("ALTER TABLE `detailoftaxded26` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
                 lstAlterTable.Add("ALTER TABLE `detailoftaxded27` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
                 lstAlterTable.Add("ALTER TABLE `detailoftaxded27eq` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
-                '#-#-# BLK-003 END
 
-                '#-#-# BLK-005 START
                 If dsError Is Nothing Then Exit Do
                 For Each drStagingParty As DataRow In dsError.Tables(0).Rows
                     Dim blnFlagNewParty As Boolean = False
                     Dim newPID As Double = 0
                     TotalCount += 1
 
-                    '#-#-# BLK-006 START
                     Dim VResult As String = ValidateDataParty_New(drStagingParty, DatabaseName, FormType)
                     ' A row that fails validation is only recorded; nothing is inserted for it.
                     If Not String.IsNullOrEmpty(VResult) Then
@@ -104,8 +96,6 @@ Partial Public Class DALC_mstParty
                             End If
                         End If
                     Else
-                        '#-#-# BLK-006 END
-                        '#-#-# BLK-007 START
                         'CHECK WHETHER PARTY ALREADY EXIST OR NOT
                         If Not dsSection Is Nothing Then
                             If Not dsSection.Tables("SectionDetailWithParty") Is Nothing Then
@@ -129,7 +119,6 @@ Partial Public Class DALC_mstParty
                                     ' match, the last one wins.
                                     Dim drPAN() As DataRow = dsSection.Tables("mstParty").Select("PANNo='" & drStagingParty("PAN").ToString.Trim & "'")
                                     If drPAN.Length > 0 Then
-                                        '#-#-# BLK-008 START
                                         For Each drPAN_C As DataRow In drPAN
 
                                             If drStagingParty("PAN").ToString.Trim = drPAN_C("PANNo").ToString.Trim And drStagingParty(DeducteeName).ToString.Trim.ToUpper = drPAN_C("PartyDisplayName").ToString.Trim.ToUpper Then
@@ -137,20 +126,16 @@ Partial Public Class DALC_mstParty
                                                 newPID = Val(drPAN_C("Id"))
                                             End If
                                         Next
-                                        '#-#-# BLK-008 END
                                     End If
                                 End If
                             End If
                         End If
-                        '#-#-# BLK-007 END
                         If drStagingParty("Section") = "194I" Then
                             If drStagingParty("Rate") = "2" Then
                                 TotalCount = TotalCount
                             End If
                         End If
-                        '#-#-# BLK-009 START
                         If Not blnFlagNewParty Then
-                            '#-#-# BLK-010 START
                             Dim PartyType As String = "1"
                             Try
                                 ' The party type comes from the fourth PAN character. "C" gives
@@ -166,8 +151,6 @@ Partial Public Class DALC_mstParty
                                 End If
                             Catch ex As Exception
                             End Try
-                            '#-#-# BLK-010 END
-                            '#-#-# BLK-011 START
                             Dim SectionDescription As String = ""
                             ' The description depends on form and year. It must equal the master
                             ' row's description, or the section lookup finds nothing.
@@ -238,7 +221,6 @@ Partial Public Class DALC_mstParty
                                 ' Before 2026, matching uses TaxSection only.
                                 drSec = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=" & FormType & " and TaxSection='" & drStagingParty("Section") & "' and description='" & SectionDescription & "'")
                             End If
-                            '#-#-# BLK-011 END
                             Dim strMaster As String = ""
                             Dim strExtMaster As String = ""
 
@@ -289,9 +271,7 @@ Partial Public Class DALC_mstParty
                                     HS_glbPartyName.Add(drStagingParty(DeducteeName), SectionDescription & "-" & drStagingParty("Section"))
                                 End If
                             End If
-                            '#-#-# BLK-009 END
                         Else
-                            '#-#-# BLK-012 START
                             Dim SectionDescription As String = ""
                             ' An existing party is checked against its own sections, looked up by
                             ' newPID, using the same normalisation as for new parties.
@@ -314,8 +294,6 @@ Partial Public Class DALC_mstParty
                             Else
                                 drSec = dsSection.Tables("SectionDetailWithParty").Select("PartyID=" & newPID & " and Form=" & FormType & " and TaxSection='" & drStagingParty("Section") & "' and description='" & SectionDescription & "'")
                             End If
-                            '#-#-# BLK-012 END
-                            '#-#-# BLK-013 START
                             If drSec.Length = 0 Then
                                 Dim strMaster As String = ""
                                 If Convert.ToInt32(FYear) > 2025 Then
@@ -353,19 +331,15 @@ Partial Public Class DALC_mstParty
                                 End If
                                 lstCompID_NotRegister.Add(strMaster)
                             End If
-                            '#-#-# BLK-013 END
                         End If
                     End If
                 Next
-                '#-#-# BLK-005 END
-                '#-#-# BLK-004 START
                 If obj_DBTransactionMySQL Is Nothing Then obj_DBTransactionMySQL = New DBTransactionMySQL
                 ' The schema runs first, then new parties with their first section, then sections
                 ' added to parties that already existed before this pass.
                 obj_DBTransactionMySQL.ExecuteNonQueryTDS_All(lstAlterTable, FYear, DatabaseName)
                 obj_DBTransactionMySQL.ExecuteNonQueryTDS_MultipleParty(lstCompID_MultipleParty, FYear, DatabaseName) ' INSERT PARTY
                 obj_DBTransactionMySQL.ExecuteNonQueryTDS_All(lstCompID_NotRegister, FYear, DatabaseName) ' INSERT SECTIONDETAIL
-                '#-#-# BLK-004 END
                 If dtError Is Nothing OrElse dtError.Rows.Count <= 0 Then Exit Do
                 ' The deferred rows replace the staging table as input for the next pass. A copy
                 ' is added because dtError is recreated at the start of each pass.

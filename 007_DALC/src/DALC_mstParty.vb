@@ -262,13 +262,11 @@ Partial Public Class DALC_mstParty
                     alldbname.Add(comp)
                 End If
 
-                ' 202301 Deductee Issue
                 EmployeeNameDict = InsertEmployee_Briradex(comp, pan, fy, "24 Deductee")
 
                 'load required datatables
                 LoadEmployee(comp, fy)
                 LoadExisting24Deduction(comp, fy)
-                'End 202301 Deductee Issue
 
                 mdl_Functions.CreateLogStaging("Insert24QDeducteeStagingByProc_New :: Load All Required DT" & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
 
