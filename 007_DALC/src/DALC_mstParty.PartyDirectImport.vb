@@ -29,8 +29,8 @@ Partial Public Class DALC_mstParty
                 distview = dsmain.Tables(0).DefaultView.ToTable(True, PartyNamCol, "FYear", "TAN", "PAN")
             End If
 
-            Dim AL1 As ArrayList
-            Dim AL2 As ArrayList
+            Dim lstNewPartyQueries As ArrayList
+            Dim lstNewSectionQueries As ArrayList
 
             Do
                 Call LoadSection(DatabaseName, FYear, FormType, CompId)
@@ -52,17 +52,17 @@ Partial Public Class DALC_mstParty
                 Dim noRec As DataTable = distview.Clone
                 HS_glbPartyName = New Collections.Hashtable
 
-                AL1 = New ArrayList
-                AL2 = New ArrayList
-                Dim Other_AL As ArrayList = New ArrayList
-                Other_AL.Add("ALTER TABLE `detailoftaxded26` MODIFY COLUMN `ID` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`ID`)")
-                Other_AL.Add("ALTER TABLE `detailoftaxded27` MODIFY COLUMN `ID` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`ID`)")
-                Other_AL.Add("ALTER TABLE `detailoftaxded27eq` MODIFY COLUMN `ID` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`ID`)")
-                Other_AL.Add("ALTER TABLE `mstparty` MODIFY COLUMN `ID` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`ID`)")
-                Other_AL.Add("ALTER TABLE `mstemployee` MODIFY COLUMN `SerialNo` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`SerialNo`)")
-                Other_AL.Add("ALTER TABLE `detailoftaxded26` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
-                Other_AL.Add("ALTER TABLE `detailoftaxded27` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
-                Other_AL.Add("ALTER TABLE `detailoftaxded27eq` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
+                lstNewPartyQueries = New ArrayList
+                lstNewSectionQueries = New ArrayList
+                Dim lstAlterTable As ArrayList = New ArrayList
+                lstAlterTable.Add("ALTER TABLE `detailoftaxded26` MODIFY COLUMN `ID` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`ID`)")
+                lstAlterTable.Add("ALTER TABLE `detailoftaxded27` MODIFY COLUMN `ID` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`ID`)")
+                lstAlterTable.Add("ALTER TABLE `detailoftaxded27eq` MODIFY COLUMN `ID` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`ID`)")
+                lstAlterTable.Add("ALTER TABLE `mstparty` MODIFY COLUMN `ID` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`ID`)")
+                lstAlterTable.Add("ALTER TABLE `mstemployee` MODIFY COLUMN `SerialNo` DOUBLE  AUTO_INCREMENT, ADD PRIMARY KEY(`SerialNo`)")
+                lstAlterTable.Add("ALTER TABLE `detailoftaxded26` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
+                lstAlterTable.Add("ALTER TABLE `detailoftaxded27` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
+                lstAlterTable.Add("ALTER TABLE `detailoftaxded27eq` ADD COLUMN `ChallanDetails` VARCHAR(255) DEFAULT '' ")
 
                 HS_glbParty = New Hashtable
                 If ds Is Nothing Then Exit Do
@@ -70,18 +70,18 @@ Partial Public Class DALC_mstParty
                 For Each dr As DataRow In ds.Tables(0).Rows
                     Dim PartyExist As Boolean = False
                     Dim PartyExistPartyID As Double = 0.0
-                    Dim pan As String = ValidateDataParty_New(dr, DatabaseName, FormType)
+                    Dim errors As String = ValidateDataParty_New(dr, DatabaseName, FormType)
 
-                    CreateLogStaging("InsertParty_DirectImport PAN=" & dr("PAN").ToString.ToUpper.Trim & " ::: errors=" & pan & "  ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
+                    CreateLogStaging("InsertParty_DirectImport PAN=" & dr("PAN").ToString.ToUpper.Trim & " ::: errors=" & errors & "  ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
 
-                    If pan <> "" Then
+                    If errors <> "" Then
                         If dr("PAN").ToString.ToUpper.Trim = "PANNOTAVBL" Then
                             If Not hs_Errors.ContainsKey(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section")) Then
-                                hs_Errors.Add(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section"), pan)
+                                hs_Errors.Add(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section"), errors)
                             End If
                         Else
                             If Not hs_Errors.ContainsKey(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section")) Then
-                                hs_Errors.Add(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section"), pan)
+                                hs_Errors.Add(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section"), errors)
                             End If
                         End If
                     Else
@@ -226,8 +226,8 @@ Partial Public Class DALC_mstParty
 
                             End If
 
-                            AL1.Add(strMSPQ)
-                            AL1.Add(strMSPQ1)
+                            lstNewPartyQueries.Add(strMSPQ)
+                            lstNewPartyQueries.Add(strMSPQ1)
 
                             CreateLogStaging("InsertParty_DirectImport  ::: strquery=" & strMSPQ & "  ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
                             CreateLogStaging("InsertParty_DirectImport  ::: strquery1=" & strMSPQ1 & "  ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
@@ -293,7 +293,7 @@ Partial Public Class DALC_mstParty
                                         str = "insert into SectionDetail (PartyId, TaxSection, Description, form, TaxRate, Surcharge) values(" & PartyExistPartyID & ",'" & SqlText(dr("Section")) & "','" & drr1(0)("Description") & "'," & drr1(0)("form") & "," & drr1(0)("TaxRate") & "," & drr1(0)("Surcharge") & ");"
                                     End If
                                 End If
-                                AL2.Add(str)
+                                lstNewSectionQueries.Add(str)
                             End If
                         End If
                     End If
@@ -301,11 +301,11 @@ Partial Public Class DALC_mstParty
 
                 If obj_DBTransactionMySQL Is Nothing Then obj_DBTransactionMySQL = New DBTransactionMySQL
 
-                CreateLogStaging("InsertParty_DirectImport  ::: AL1.Count=" & AL1.Count & "  ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
+                CreateLogStaging("InsertParty_DirectImport  ::: AL1.Count=" & lstNewPartyQueries.Count & "  ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
 
-                obj_DBTransactionMySQL.ExecuteNonQueryTDS_All(Other_AL, FYear, DatabaseName)
-                obj_DBTransactionMySQL.ExecuteNonQueryTDS_MultipleParty(AL1, FYear, DatabaseName)
-                obj_DBTransactionMySQL.ExecuteNonQueryTDS_All(AL2, FYear, DatabaseName)
+                obj_DBTransactionMySQL.ExecuteNonQueryTDS_All(lstAlterTable, FYear, DatabaseName)
+                obj_DBTransactionMySQL.ExecuteNonQueryTDS_MultipleParty(lstNewPartyQueries, FYear, DatabaseName)
+                obj_DBTransactionMySQL.ExecuteNonQueryTDS_All(lstNewSectionQueries, FYear, DatabaseName)
 
                 If noRec IsNot Nothing AndAlso noRec.Rows.Count > 0 Then
                     If ds.Tables.Count > 0 Then
@@ -320,8 +320,8 @@ Partial Public Class DALC_mstParty
             Loop
 
             ds = Nothing
-            AL1 = Nothing
-            AL2 = Nothing
+            lstNewPartyQueries = Nothing
+            lstNewSectionQueries = Nothing
 
         Catch ex As Exception
             CreateLogStaging("InsertParty_Briradex ::: Exception =" & ex.Message & " ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))

@@ -137,7 +137,7 @@ Partial Public Class DALC_mstParty
 
         Dim lst_PushError As New List(Of Entity.Push_ErrorList)
         Dim objError As Entity.Push_ErrorList
-        Dim pan As String = ""
+        Dim tan As String = ""
         Dim fy As Integer = 0
         Dim Comp As String = ""
         Dim dbname As String = ""
@@ -152,10 +152,10 @@ Partial Public Class DALC_mstParty
         Dim objlist = obj_PushPartyMaster.GroupBy(Function(p) New With {Key p.Tan, Key p.Fyear}).[Select](Function(p) p.FirstOrDefault()).ToList()
 
         For Each a As GST_Push27PartyMaster In objlist
-            pan = a.Tan
+            tan = a.Tan
             fy = a.Fyear
             LoadCompany()
-            Comp = GetCompName(pan, fy)
+            Comp = GetCompName(tan, fy)
             If Not Comp = "" Then
                 If IsCoreDb Then
                     dbName2 = Comp.Split("-")(1)
@@ -237,7 +237,7 @@ Partial Public Class DALC_mstParty
     Public Function Insert24QDeducteeStagingByProc_New(ByVal ds As DataSet, ByRef sbIds As StringBuilder, Optional IsDirectUpload As Boolean = False) As DataTable
 
         Dim fy As Integer = Nothing
-        Dim pan, comp As String
+        Dim tan, comp As String
         Dim alldbname As ArrayList = New ArrayList
         Dim sqlQry As Text.StringBuilder = New Text.StringBuilder()
         Dim sqlQry_Update As Text.StringBuilder
@@ -254,15 +254,15 @@ Partial Public Class DALC_mstParty
             ' ToTable(True, ...) yields one row per distinct Tan/Fyear pair, and each pair is
             ' processed against its own company database.
             For Each objrows As DataRow In ds.Tables(0).DefaultView.ToTable(True, "Tan", "Fyear").Rows
-                pan = objrows("Tan").ToString()
+                tan = objrows("Tan").ToString()
                 fy = objrows("Fyear").ToString()
                 LoadCompany()
-                comp = GetCompName(pan, fy)
+                comp = GetCompName(tan, fy)
                 If Not comp = "" Then
                     alldbname.Add(comp)
                 End If
 
-                EmployeeNameDict = InsertEmployee_Briradex(comp, pan, fy, "24 Deductee")
+                EmployeeNameDict = InsertEmployee_Briradex(comp, tan, fy, "24 Deductee")
 
                 'load required datatables
                 LoadEmployee(comp, fy)
@@ -290,7 +290,7 @@ Partial Public Class DALC_mstParty
 
                 ' The TAN is quoted and escaped for the filter. Fyear is placed unquoted, so it
                 ' must be numeric.
-                For Each dr__ In ds.Tables(0).Select("TAN='" & EscapeFilterValue(pan) & "' and Fyear=" & fy)
+                For Each dr__ In ds.Tables(0).Select("TAN='" & EscapeFilterValue(tan) & "' and Fyear=" & fy)
 
                     Count = Count + 1
 
