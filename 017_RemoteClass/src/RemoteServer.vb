@@ -19,9 +19,7 @@ Public Class RemoteServer
     End Function
 
     Public Function getServerName() As String
-        Dim servername As String = ""
-        servername = ReadServerName()
-        Return servername
+        Return ReadServerName()
     End Function
     Public Function ReadServerName() As String
         Dim sname As String
@@ -30,9 +28,9 @@ Public Class RemoteServer
             ' Keeps the loader from fetching external resources the file references.
             doc.XmlResolver = Nothing
             ' Load the Xml file..
-            doc.Load(CStr(AppDomain.CurrentDomain.BaseDirectory & "\config\ConfigServer.xml"))
+            doc.Load(AppDomain.CurrentDomain.BaseDirectory & "\config\ConfigServer.xml")
             ' Get the attribute of an element...
-            sname = CStr(doc.GetElementsByTagName("ServerName").Item(0).InnerText)
+            sname = doc.GetElementsByTagName("ServerName").Item(0).InnerText
         Catch
             ' A missing file, bad XML or no ServerName element all return an empty string.
             sname = ""
