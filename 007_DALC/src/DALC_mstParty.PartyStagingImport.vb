@@ -359,9 +359,7 @@ Partial Public Class DALC_mstParty
             ' If this is reached before the execute step, nothing queued in the current pass is
             ' written.
             Dim errorMSG As String = "InsertParty_Briradex ::: Exception =" & ex.Message & " ::: " & Now.ToString("yyyyMMdd HH:mm:ss.FFF")
-            Dim blankstr As String = ""
-            Dim blankstr2 As String = ""
-            CreateLogStaging(errorMSG, blankstr, blankstr2)
+            CreateLogStaging(errorMSG, "", "")
         End Try
 
         Return hst_ErrRecord
