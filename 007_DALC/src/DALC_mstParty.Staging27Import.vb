@@ -15,7 +15,7 @@ Partial Public Class DALC_mstParty
             Dim strCompName As String = ""
             Dim arrCompNames As New ArrayList()
             Dim arrInsertquery As New ArrayList()
-            Dim strDBSectionNewAct As String = ""
+            Dim strCompID As String = ""
             Dim strSectionNewAct As String = ""
             Dim strDBSectionNewActCode As String = ""
             Dim Fyear As Integer = 0
@@ -44,7 +44,7 @@ Partial Public Class DALC_mstParty
 
                 If strCompName <> "" Then
                     If IsCoreDb Then
-                        strDBSectionNewAct = strCompName.Split("-"c)(1)
+                        strCompID = strCompName.Split("-"c)(1)
                         strCompName = strCompName.Split("-"c)(0)
                     End If
 
@@ -54,13 +54,13 @@ Partial Public Class DALC_mstParty
                 '' insert Party  
                 Dim htPartyID As Hashtable
                 If IsDirectUpload Then
-                    htPartyID = InsertParty_DirectImport(ds, strCompName, strTan, Fyear, "27", strDBSectionNewAct)
+                    htPartyID = InsertParty_DirectImport(ds, strCompName, strTan, Fyear, "27", strCompID)
                 Else
-                    htPartyID = InsertParty_Briradex(strCompName, strTan, Fyear, "27", strDBSectionNewAct)
+                    htPartyID = InsertParty_Briradex(strCompName, strTan, Fyear, "27", strCompID)
                 End If
                 LoadCountry()
-                LoadSection(strCompName, Fyear, "27", strDBSectionNewAct)
-                LoadExistingDeduction(strCompName, Fyear, "27", strDBSectionNewAct)
+                LoadSection(strCompName, Fyear, "27", strCompID)
+                LoadExistingDeduction(strCompName, Fyear, "27", strCompID)
 
                 Dim partyId As Double = 1
                 Dim str27Delete_PreImportCheck As String = ""
