@@ -101,5 +101,16 @@ namespace ServiceUtility.Tests
             }, errors);
             Assert.Equal("Ravi Kumar", result.Tables["mstemployee"].Rows.Cast<DataRow>().Single()["strEmpName"]);
         }
+
+        [Fact]
+        public void ParseSalary_ReportsAnAmountThatIsNotANumber()
+        {
+            var sheet = Sheet(SalaryAnd80C,
+                new[] { "Asha Rao", "E01", "ABCPR1234K", "W", "", "", "", "ALL MONTHS", "150000", "5O000", "20000", "" });
+
+            var result = service.ParseSalary(sheet, null, 2024);
+
+            Assert.NotEmpty(result.Tables["errors"].Rows);
+        }
     }
 }

@@ -2119,8 +2119,8 @@ namespace ServiceUtility.Services
             var employeeExistingList = new List<string>();
             var errors = BuildErrorsTable();
             // Any exception inside the row loop, such as a non-numeric cell or a missing reflected
-            // property, is swallowed by the empty catch. Rows processed before the failure are
-            // kept, and the DataSet is still built from whatever was collected.
+            // property, ends parsing and adds its message as an error row. Rows processed before
+            // the failure are kept, and the DataSet is still built from whatever was collected.
             try
             {
                 // Rows 0, 1 and 2 of the sheet are header rows that carry, per column, the parent
@@ -2200,7 +2200,7 @@ namespace ServiceUtility.Services
                         {
                             // The month name is parsed with the current culture. English month
                             // names parse only when that culture is English-based; otherwise
-                            // ParseExact throws, and the empty catch ends parsing.
+                            // ParseExact throws, and the catch ends parsing with an error row.
                             double SelectedmonthIndex = DateTime.ParseExact(monthName, "MMMM", CultureInfo.CurrentCulture).Month;
                             // Only April to December (months 4–12) are checked against the joining
                             // month. January to March belong to the next calendar year and are
@@ -2401,8 +2401,8 @@ namespace ServiceUtility.Services
                                                 amount = Convert.ToDouble((string.IsNullOrEmpty(monthColName)) ? "-1" : monthColName);
                                                 // hraMonthlyHead is created above only when the head
                                                 // name matches one of the HRA texts. If that record
-                                                // is still null here, the call throws and the empty
-                                                // catch ends parsing.
+                                                // is still null here, the call throws and the
+                                                // catch ends parsing with an error row.
                                                 hraMonthlyHead.GetType().GetProperty(monthNameColName).SetValue(hraMonthlyHead, amount, null);
                                             }
                                             else if (HeadName.Contains("MetroCity (Y/N)"))
@@ -2633,7 +2633,7 @@ namespace ServiceUtility.Services
                                     {
                                         // Head 173 takes its limit from the row's own limit cell.
                                         // A non-numeric value throws and ends parsing through the
-                                        // empty catch.
+                                        // catch, with an error row.
                                         listLimit = Convert.ToDouble(salaryHead); // 80D
                                     }
                                     else
@@ -2837,8 +2837,9 @@ namespace ServiceUtility.Services
                     }
                 }
             }
-            catch
+            catch (Exception ex)
             {
+                AddError(errors, null, null, ex.Message);
             }
 
             // convert employees
