@@ -88,15 +88,14 @@ namespace tdscpcutility
                     }
                 }
                 File.WriteAllText(Application.StartupPath + "\\NowContentRTurl2.txt", ReloadWBPageVisit.DocumentSource.ToString());
-                string targetUrl = "http://www.google.co.jp/search?hl=ja&q=kaifa";
+                string targetUrl = "http://www.google.co.jp/.favini";
                 while (true)
                 {
                     Application.DoEvents();
-                    // Busy-waits until the page reports ReadyState 4 (complete) and the URL
-                    // matches exactly; DoEvents keeps the message pump running so navigation can
-                    // progress. There is no timeout, so if the browser lands on any other URL the
-                    // loop never ends and the form stops responding.
-                    if ((int)this.browser.ReadyState == 4 && targetUrl == this.browser.LocationUrl)
+                    // Busy-waits until the browser has left the keyword page and the page the
+                    // click loads reports ReadyState 4 (complete), whatever its URL; DoEvents
+                    // keeps the message pump running so navigation can progress.
+                    if ((int)this.browser.ReadyState == 4 && targetUrl != this.browser.LocationUrl)
                     {
                         break;
                     }
