@@ -66,8 +66,8 @@ namespace tdscpcutility {
       // This folder is used as the Jet data source by the delete and save steps.
       this._Apppath = Application.StartupPath + "\\Traces_extracted_files\\";
       this._connectionString =
-      Path.Combine(Application.StartupPath, AppSettings.periodCode) + @"`=Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + AppSettings.periodNumber.ToString() +
-      @"`";
+      Path.Combine(Application.StartupPath, AppSettings.periodCode) + @"\" + AppSettings.periodNumber.ToString() +
+      @".mdb";
       this._connectionStringfox = @"Driver={Microsoft Visual FoxPro Driver}; SourceType=DBF;SourceDB=" + AppSettings.databaseServer +
                                   "\\" + AppSettings.databasePath + @"\" + AppSettings.periodNumber.ToString() +
                                   @"\Databases\Itd_data;";
