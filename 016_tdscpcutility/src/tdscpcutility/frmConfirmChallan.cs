@@ -146,7 +146,7 @@ namespace tdscpcutility
             // splits to {"20","08","2023"}.
             string[] strArray = dateTimePicker1.Value.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture).Split(new char[] { Convert.ToChar("/") });
             string[] strArray2 = dateTimePicker2.Value.ToString("dd/MM/yyyy", CultureInfo.InvariantCulture).Split(new char[] { Convert.ToChar("/") });
-            webBrowser1.Document.GetElementById("deductorTan").SetAttribute("value", strArray[0]);
+            webBrowser1.Document.GetElementById("deductorTan").SetAttribute("value", tan.Text);
             webBrowser1.Document.GetElementById("ddlMonth").SetAttribute("value", strArray[1].ToUpper());
             webBrowser1.Document.GetElementById("ddlYear").SetAttribute("value", strArray[2]);
             webBrowser1.Document.GetElementById("firstDate").SetAttribute("value", strArray2[0]);
