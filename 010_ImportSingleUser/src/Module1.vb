@@ -221,10 +221,10 @@ Partial Module Module1
     End Function
     ''' <summary>
     ''' Opens a separate connection for each statement with no transaction, so a series of calls is
-    ''' not atomic. FYear is not used here. On error the exception message is logged, but not the
-    ''' SQL, and False is returned.
+    ''' not atomic. FYear is not used here. Values, where given, are bound in order as @p0, @p1, ...
+    ''' On error the exception message is logged, but not the SQL, and False is returned.
     ''' </summary>
-    Public Function ExecuteNonQuery(ByVal SqlStr As String, ByVal FYear As Integer, ByVal DatabaseName As String) As Boolean
+    Public Function ExecuteNonQuery(ByVal SqlStr As String, ByVal FYear As Integer, ByVal DatabaseName As String, ByVal ParamArray Values() As Object) As Boolean
         CreateLog("Strat Call", "DBTransactionMySQL", "ExecuteNonQuery")
         Dim success As Boolean = True
         Dim Myconn As New MySqlCommand
@@ -236,6 +236,9 @@ Partial Module Module1
 
             Myconn.Connection = Connectionmysql
             Myconn.CommandText = SqlStr
+            For i As Integer = 0 To Values.Length - 1
+                Myconn.Parameters.AddWithValue("@p" & i, Values(i))
+            Next
             Myconn.ExecuteNonQuery()
             CreateLog("Execution Done", "Module1", "ExecuteNonQuery")
 

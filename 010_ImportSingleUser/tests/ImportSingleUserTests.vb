@@ -131,6 +131,29 @@ Public Class ImportSingleUserTests
     End Sub
 
     <Fact>
+    Public Sub ANewCompanyWhoseAddressHasAnApostropheIsListed()
+        SetGlobal("Glb_Portno", "3306")
+        SetGlobal("Database_Main", "tdsmain9101")
+        Exec("DROP DATABASE IF EXISTS tdscomp9101; DROP DATABASE IF EXISTS tdsmain9101; CREATE DATABASE tdsmain9101")
+        ' mstCompany as the server (019) creates it, with one company, so the new one gets ID 9101.
+        Dim setup As New GalroDor.clsDALC.Database_Setup
+        Dim tables As New Xml.XmlDocument
+        tables.LoadXml(CStr(setup.GetType().GetMethod("GetTables", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(setup, Nothing)))
+        Exec("USE tdsmain9101; " & tables.SelectSingleNode("//strSQL[contains(., 'mstcompany (')]").InnerText & "; INSERT INTO mstcompany (id) VALUES (9100)")
+        Dim company As New Data.DataTable
+        For Each column In {"OrgCode", "OrgName", "DisplayName", "Block1", "Build2", "PostOffice3", "SubDivi4", "Town", "State", "Pincode", "Email", "OrgType", "PANNo", "TANNo", "Status", "RespName", "RespDesignation", "RespAddress1", "RespAddress2", "RespAddress3", "RespAddress4", "RespAddress5", "RespState", "RespPincode", "TelePhone", "RespTelePhone", "ResPan", "ITDPassword", "RespFatherName"}
+            company.Columns.Add(column)
+        Next
+        company.Rows.Add("1", "D'Souza Traders", "D'Souza", "12", "St. John's Road", "", "", "Bengaluru", "15", "560001", "", "", "ABCPD1234E", "BLRD12345F", "", "Mary D'Souza", "Partner", "14 O'Shaughnessy Road")
+        Using frm As New Import_Single_user
+            frm.GetType().GetMethod("CreateNewcompany", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {2025, company.Select()})
+        End Using
+        Assert.Equal("St. John's Road", Exec("SELECT Build2 FROM tdsmain9101.mstcompany WHERE id = 9101"))
+        Assert.Equal("14 O'Shaughnessy Road", Exec("SELECT RespAddress1 FROM tdsmain9101.mstcompany WHERE id = 9101"))
+        Assert.Equal("D'Souza Traders", Exec("SELECT OrgName FROM tdsmain9101.mstcompany WHERE id = 9101"))
+    End Sub
+
+    <Fact>
     Public Sub AnEmptyPortSettingGivesTheDefaultPort()
         Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "tds9101", "Empty", "Settings")).Parent.FullName
         IO.File.WriteAllText(IO.Path.Combine(folder, "Settings", "MySqlPort.ini"), "")
