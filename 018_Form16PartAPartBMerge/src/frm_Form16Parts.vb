@@ -242,7 +242,8 @@ Public Class frm_Form16Parts
                                             End If
 
                                         Catch ex As Exception
-
+                                            strSB.Append(ex.ToString() + "Error in digital signature." + Environment.NewLine)
+                                            strSB.Append(sourceFile + "Error in digital signature." + Environment.NewLine)
                                         End Try
                                     ElseIf Me.RadioButton1.Checked = True Then
 
@@ -535,7 +536,7 @@ Public Class frm_Form16Parts
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Private Sub txt_pages_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_pages.KeyPress

@@ -109,4 +109,20 @@ Public Class Form16PartsTests
         Assert.All(names, Sub(n) Assert.True(fields.VerifySignature(n).Verify()))
     End Sub
 
+    <Fact>
+    Public Sub Generate_WithPfxThatCannotSign_LogsTheSignatureError()
+        Dim pfx = Path.Combine(AppContext.BaseDirectory, "signer.pfx")
+        Dim certOnly = Path.Combine(Root, "certonly.pfx")
+        File.WriteAllBytes(certOnly, New X509Certificate2(New X509Certificate2(pfx, "test123").RawData).Export(X509ContentType.Pfx, "test123"))
+        ' A wrong password, then a certificate file without its private key.
+        For Each cert In {New String() {pfx, "wrong"}, New String() {certOnly, "test123"}}
+            Dim log = Generate(Sub(f)
+                                   Ctl(Of RadioButton)(f, "rbn_both").Checked = True
+                                   Ctl(Of TextBox)(f, "txt_pfxfile").Text = cert(0)
+                                   Ctl(Of TextBox)(f, "txt_CertPass").Text = cert(1)
+                               End Sub)
+            Assert.Contains("PQRST5678K_2016-17.pdfError in digital signature.", log)
+        Next
+    End Sub
+
 End Class
