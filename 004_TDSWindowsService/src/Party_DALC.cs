@@ -572,7 +572,7 @@ namespace TDS_WindowsService
                     if (ds.Tables[0].Columns["Date Of Leaving"].DataType == typeof(DateTime))
                     {
                         ds.Tables[0].Columns.Add("DOLDummy", typeof(Int32));
-                        ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Int32>("DOLDummy", Convert.ToInt32(D.Field<DateTime>("Date Of Leaving").ToString("yyyyMMdd"))));
+                        ds.Tables[0].AsEnumerable().ToList().ForEach(D => { if (!D.IsNull("Date Of Leaving")) { D.SetField<Int32>("DOLDummy", Convert.ToInt32(D.Field<DateTime>("Date Of Leaving").ToString("yyyyMMdd"))); } });
                         ds.Tables[0].Columns.Remove("Date Of Leaving");
                         ds.Tables[0].Columns["DOLDummy"].ColumnName = "Date Of Leaving";
                         dsResult.Tables[0].Columns["Date Of Leaving"].DataType = typeof(Int32);

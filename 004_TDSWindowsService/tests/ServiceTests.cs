@@ -27,6 +27,7 @@ namespace TDS_WindowsServiceTests
         const string Server = "Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;";
         static readonly string Base = AppDomain.CurrentDomain.BaseDirectory;
         static readonly string Header = "DeducteeCode,DeducteeName*,VendorID,Section*,PAN*,DocumentNo*,LowerDeductionFlag,CertificateNo,Tan*,Fyear*,PaymentAmount*,PaymentDate*,Rate*,TDS*,Surcharge,Cess,TotalDeductedAmt,IsTransporter(InCase194C),IsRentOnMachinery(InCase194I),IsFeeForTechnicalServices(InCase194J),IsModified,ChallanNo,BSRCode,ChallanDate";
+        static readonly string[] Header24Q = "Employee Name*,PAN*,Senior Citizen Status,TAN*,Fyear*,Date of Joining,Date of Leaving,Salary received by current employer (Annual)*,Salary received by previous employer,Value of perquisites,Profit in lieu of salary,House rent allowance,LTA,Gratuity,Pension,Leave encashment,Amount of any other exemption u/s 10,Standard deduction,Entertainment allowance,Professional tax,Income From House Property,Income from Business & Profession,Income From Capital Gain,Income From other Sources,Gross Deduction Amount(80C),Deductible Amount(80C),Gross Deduction Amount(80CCC),Deductible Amount(80CCC),Gross Deduction Amount(80CCD),Deductible Amount(80CCD),Gross Deduction Amount(80CCD 1B),Deductible Amount(80CCD 1B),Gross Deduction Amount(80CCD 2),Deductible Amount(80CCD 2),Gross Deduction Amount(80D),Deductible Amount(80D),Gross Deduction Amount(80E),Deductible Amount(80E),Gross Deduction Amount(80G),Qualifying Amount(80G),Deductible Amount(80G),Gross Deduction Amount(80TTA),Qualifying Amount(80TTA),Deductible Amount(80TTA),Other Deductions under Chapter  VIA,Qualifying Other Deductions under Chapter  VIA,Deductible Other Deductions under Chapter  VIA,Total Taxable Income*,Income Tax regime (Y/N),Income Tax,Rebate 87A,Surcharge,Cess,Relife U/S 89,Net Income Tax,TDS from prev employer,Whether rent paid exceeds 1 lakhs(Y/N),Total no of PAN of Landlord,Landlord 1,Landlord PAN 1,Landlord 2,Landlord PAN 2,Landlord 3,Landlord PAN 3,Landlord 4,Landlord PAN 4,Whether interest paid to lender(Y/N),Total no of PAN of Lender,Lender 1,Lender PAN 1,Lender 2,Lender PAN 2,Lender 3,Lender PAN 3,Lender 4,Lender PAN 4,Whether contributions paid by the trustees(Y/N),Name of the superannuation fund,From Date of contribution,To Date of contribution,Amount of contribution repaid,Average rate of deduction of tax,Amount of tax deducted on repayment,Gross total income including contribution,DocumentNo*,IsModified".Split(',');
         static bool ready;
 
         public ServiceTests()
@@ -128,6 +129,14 @@ namespace TDS_WindowsServiceTests
             Assert.Equal(2, Directory.GetFiles(Path.Combine(folder, "CompleteParty")).Length);
             Assert.Equal(new[] { "T004-301|20240705", "T004-302|20240705", "T004-303|20240720", "T004-304|0" },
                 Query("tdsstaging", "SELECT DocumentNo, PaymentDate FROM tds_partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+        }
+
+        [Fact]
+        public void Import24QStagesAnEmployeeStillInServiceFromADateColumn()
+        {
+            // The leaving dates are date cells; the employee still in service has none.
+            Assert.Equal(new[] { "T004-401|20190401|0", "T004-402|20200701|20240930" },
+                Staged24Q(new object[] { "T004-401", new DateTime(2019, 4, 1), null }, new object[] { "T004-402", new DateTime(2020, 7, 1), new DateTime(2024, 9, 30) }));
         }
 
         [Fact]
@@ -256,6 +265,29 @@ namespace TDS_WindowsServiceTests
             Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
             Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
             return folder;
+        }
+
+        /// <summary>A 24Q employee sheet, one row per { DocumentNo, joining, leaving }, imported from an emptied 24Q_Party folder: the staged DocumentNo|DOJ|DOL rows of this TAN.</summary>
+        static string[] Staged24Q(params object[][] employees)
+        {
+            string folder = Path.Combine(Base, "Staging", "24Q_Party");
+            if (Directory.Exists(folder)) Directory.Delete(folder, true);
+            Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
+            Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
+            Run("tdsstaging", "DELETE FROM tds_24partymaster WHERE Tan = '" + Tan + "'");
+            WriteSheet(Path.Combine(folder, "employees.xlsx"), Header24Q, employees.Select(e =>
+            {
+                object[] row = new object[Header24Q.Length];
+                new object[] { "Ravi Kumar", "ABCPK1234R", "N", Tan, 2024, e[1], e[2], 600000 }.CopyTo(row, 0);
+                row[Header24Q.Length - 2] = e[0];
+                row[Header24Q.Length - 1] = "N";
+                return row;
+            }).ToArray());
+
+            Call("InsertDataFromExlCSV", "InsertData");
+
+            Assert.Single(Directory.GetFiles(Path.Combine(folder, "CompleteParty"), "*_employees.xlsx"));
+            return Query("tdsstaging", "SELECT DocumentNo, DOJ, DOL FROM tds_24partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray();
         }
 
         static void Run(string database, params string[] statements)
