@@ -556,7 +556,7 @@ namespace TDS_WindowsService
                     if (ds.Tables[0].Columns["Date Of Joining"].DataType == typeof(DateTime))
                     {
                         ds.Tables[0].Columns.Add("DOJDummy", typeof(Int32));
-                        ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Int32>("DOJDummy", Convert.ToInt32(D.Field<DateTime>("Date Of Joining").ToString("yyyyMMdd"))));
+                        ds.Tables[0].AsEnumerable().ToList().ForEach(D => { if (!D.IsNull("Date Of Joining")) { D.SetField<Int32>("DOJDummy", Convert.ToInt32(D.Field<DateTime>("Date Of Joining").ToString("yyyyMMdd"))); } });
                         ds.Tables[0].Columns.Remove("Date Of Joining");
                         ds.Tables[0].Columns["DOJDummy"].ColumnName = "Date Of Joining";
                         // Set after the clone so Load receives Int32 values into an Int32 column

@@ -140,6 +140,13 @@ namespace TDS_WindowsServiceTests
         }
 
         [Fact]
+        public void Import24QStagesABlankJoiningDateFromADateColumn()
+        {
+            Assert.Equal(new[] { "T004-411|0|20240930", "T004-412|20200701|20241031" },
+                Staged24Q(new object[] { "T004-411", null, new DateTime(2024, 9, 30) }, new object[] { "T004-412", new DateTime(2020, 7, 1), new DateTime(2024, 10, 31) }));
+        }
+
+        [Fact]
         public void PushWritesGoodRowsToTheCompanyAndErrorsBack()
         {
             Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'",
