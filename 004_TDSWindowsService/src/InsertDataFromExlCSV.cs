@@ -1014,7 +1014,7 @@ namespace TDS_WindowsService
                 {
                     UtilityFunction.WriteErrorLog("Party retry is being execute.");
                     System.Threading.Thread.Sleep(3000);
-                    IsSuccessfull = UploadPartyData_Excel_To_Staging();
+                    IsSuccessfull = Upload24PartyData_Excel_To_Staging_New();
                 }
                 else
                 {
