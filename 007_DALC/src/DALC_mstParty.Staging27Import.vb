@@ -38,6 +38,7 @@ Partial Public Class DALC_mstParty
             For Each row27 As DataRow In ds.Tables(0).DefaultView.ToTable(True, "Tan", "Fyear").Rows
                 strTan = row27("Tan").ToString()
                 Fyear = row27("Fyear").ToString()
+                arrInsertquery = New ArrayList()
                 LoadCompany()
                 Dim IsModifiedAlreadyExist27 As New Text.StringBuilder
                 strCompName = GetCompName(strTan, Fyear)

@@ -209,6 +209,23 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Imports27QDeductionsOfTwoTansOnceEach()
+        ' A second TAN whose company keeps its books in the same database.
+        Run("TdsMain", "DELETE FROM mstCompany WHERE TANNo = 'PNED97003E'", "INSERT INTO mstCompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '_dalct', 'PNED97003E', " & FYear & ", 0)")
+        Run("tdsstaging", "DELETE FROM tds_27partymaster WHERE Tan IN ('PNED97001E', 'PNED97003E')")
+        Run(Comp, "DELETE FROM DetailOfTaxDed27 WHERE DocumentNo LIKE 'S-%'")
+        Run("tdsstaging", "INSERT INTO tds_27partymaster (DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, Cess, TotalDeductedAmt, GrossingUpIndicator, TDS_as_per_IT_Act_and_DTAA, Nature_Of_Remittance, Country_to_which_remittance_is_made, IsModified, ChallanNo, BSRCode, ChallanDate) VALUES " &
+            "('Oliver Smith', '193', 'ABCPS1234Q', 'S-1', 'PNED97001E', 2024, 100000, 20240710, 10, 10000, 0, 10000, 'N', 'A', 'INTEREST PAYMENT', 'UNITED KINGDOM', 'N', '', '', 0), " &
+            "('Emma Brown', '193', 'ABCPB1234R', 'S-2', 'PNED97003E', 2024, 100000, 20240710, 10, 10000, 0, 10000, 'N', 'A', 'INTEREST PAYMENT', 'UNITED KINGDOM', 'N', '', '', 0)")
+        Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE Tan IN ('PNED97001E', 'PNED97003E') ORDER BY DocumentNo", FYear, "Staging", "tdsstaging")
+        Dim errors As DataTable = New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder)
+        Run("TdsMain", "DELETE FROM mstCompany WHERE TANNo = 'PNED97003E'")
+        Assert.Equal(0, errors.Rows.Count)
+        Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed27 WHERE DocumentNo = 'S-1'"))
+        Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed27 WHERE DocumentNo = 'S-2'"))
+    End Sub
+
+    <Fact>
     Public Sub ImportsFromAnOutsideMySqlDatabase()
         Assert.Equal("Connection Established Successfull !!", Remote.TestConnection("MySQL", "Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;Database=" & Comp))
         Assert.StartsWith("Failed !!", Remote.TestConnection("Oracle", "Data Source=orcl"))
