@@ -226,6 +226,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Imports27QDeductionWhoseDocumentNoHasAnApostrophe()
+        Run("tdsstaging", "DELETE FROM tds_27partymaster WHERE Tan = 'PNED97001E'")
+        Run(Comp, "DELETE FROM DetailOfTaxDed27 WHERE DocumentNo LIKE 'U-%'")
+        Run("tdsstaging", "INSERT INTO tds_27partymaster (DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, Cess, TotalDeductedAmt, GrossingUpIndicator, TDS_as_per_IT_Act_and_DTAA, Nature_Of_Remittance, Country_to_which_remittance_is_made, IsModified, ChallanNo, BSRCode, ChallanDate) VALUES " &
+            "('Oliver Smith', '193', 'ABCPS1234Q', 'U-1 D''Souza', 'PNED97001E', 2024, 100000, 20240710, 10, 10000, 0, 10000, 'N', 'A', 'INTEREST PAYMENT', 'UNITED KINGDOM', 'N', '', '', 0)")
+        Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE Tan = 'PNED97001E'", FYear, "Staging", "tdsstaging")
+        Assert.Equal(0, New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder).Rows.Count)
+        Assert.Equal("U-1 D'Souza", Scalar(Comp, "SELECT DocumentNo FROM DetailOfTaxDed27 WHERE DocumentNo LIKE 'U-%'"))
+        Assert.Equal("INTEREST PAYMENT", Scalar(Comp, "SELECT e.NatureRemittance FROM ExtDetailOfTaxDed27 e JOIN DetailOfTaxDed27 d ON e.Dedid = d.ID WHERE d.DocumentNo LIKE 'U-%'"))
+    End Sub
+
+    <Fact>
     Public Sub ImportsFromAnOutsideMySqlDatabase()
         Assert.Equal("Connection Established Successfull !!", Remote.TestConnection("MySQL", "Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;Database=" & Comp))
         Assert.StartsWith("Failed !!", Remote.TestConnection("Oracle", "Data Source=orcl"))
