@@ -195,6 +195,12 @@ Partial Public Class DALC_mstParty
 
                             Else
                                 drr = dsSection.Tables("SectionDetail").Select("PartyID=0 And Form=" & FormType & " And TaxSection='" & dr("Section") & "' and description='" & SectionDesc & "'")
+                                If drr.Length = 0 Then
+                                    If Not hs_Errors.ContainsKey(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section")) Then
+                                        hs_Errors.Add(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section"), "Invalid Section")
+                                    End If
+                                    Continue For
+                                End If
 
                             End If
 
@@ -271,6 +277,12 @@ Partial Public Class DALC_mstParty
                                 Dim str As String = ""
                                 If System.Convert.ToInt32(FYear) > 2025 Then
                                     Dim drr1() As DataRow = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=" & FormType & " and (TaxSection='" & dr("Section") & "' OR SectionNewITAct='" & dr("Section") & "' OR CodeNewITAct='" & dr("Section") & "' ) and description='" & SectionDesc & "'")
+                                    If drr1.Length = 0 Then
+                                        If Not hs_Errors.ContainsKey(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section")) Then
+                                            hs_Errors.Add(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section"), "Invalid Section")
+                                        End If
+                                        Continue For
+                                    End If
                                     Dim SectionNewITAct1 As String = drr1(0)("SectionNewITAct")
                                     Dim CodeNewITAct1 As String = drr1(0)("CodeNewITAct")
                                     If drr1(0)("TaxSection").ToString().Trim() = "194C" Then
@@ -286,6 +298,12 @@ Partial Public Class DALC_mstParty
                                     End If
                                 Else
                                     Dim drr1() As DataRow = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=" & FormType & " and TaxSection='" & dr("Section") & "' and description='" & SectionDesc & "'")
+                                    If drr1.Length = 0 Then
+                                        If Not hs_Errors.ContainsKey(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section")) Then
+                                            hs_Errors.Add(dr("PAN") & "-" & dr(PartyNamCol).ToString & "-" & dr("Section"), "Invalid Section")
+                                        End If
+                                        Continue For
+                                    End If
 
                                     If Not CompId = "" Then
                                         str = "insert into SectionDetail (PartyId, TaxSection, Description, form, TaxRate, Surcharge,CompId,Fyear) values(" & PartyExistPartyID & ",'" & SqlText(dr("Section")) & "','" & drr1(0)("Description") & "'," & drr1(0)("form") & "," & drr1(0)("TaxRate") & "," & drr1(0)("Surcharge") & "," & CompId & "," & FYear & ");"

@@ -153,6 +153,27 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub DirectImportReportsAPartyWhoseSectionRowIsMissingAndAddsTheOthers()
+        Run(Comp, "DELETE FROM SectionDetail WHERE PartyId IN (SELECT ID FROM mstParty WHERE PANNo IN ('AAACP1234C', 'AAACL1234C'))", "DELETE FROM mstParty WHERE PANNo IN ('AAACP1234C', 'AAACL1234C')", "DELETE FROM DetailOfTaxDed26 WHERE DocumentNo LIKE 'V-%'")
+        ' The company has taken machinery rent out of its section list.
+        Run(Comp, "DELETE FROM SectionDetail WHERE PartyId = 0 AND form = 26 AND TaxSection = '194I' AND Description = 'Rent on Machinery'")
+        Dim staged As New DataTable
+        For Each column As String In {"ID", "Tan", "DeducteeName", "PAN", "Section", "CertificateNo", "Reason", "Sec194C", "Sec194I", "Sec194J", "DocumentNo", "IsModified"}
+            staged.Columns.Add(column)
+        Next
+        For Each column As String In {"Fyear", "PaymentDate"} : staged.Columns.Add(column, GetType(Integer)) : Next
+        For Each column As String In {"Rate", "PaymentAmount", "TDS", "Surcharge", "Cess", "TotalDeductedAmt"} : staged.Columns.Add(column, GetType(Decimal)) : Next
+        staged.Rows.Add("51", "PNED97001E", "Painters Ltd", "AAACP1234C", "194C", "", "", "N", "N", "N", "V-1", "N", 2024, 20240610, 2, 10000, 200, 0, 0, 200)
+        staged.Rows.Add("52", "PNED97001E", "Lessors Ltd", "AAACL1234C", "194I", "", "", "N", "Y", "N", "V-2", "N", 2024, 20240610, 2, 10000, 200, 0, 0, 200)
+        Dim ds As New DataSet
+        ds.Tables.Add(staged)
+        Dim errors As DataTable = New DALC_mstParty().InsertFromStagingByProc_New(ds, New Text.StringBuilder, True)
+        Run(Comp, "INSERT INTO SectionDetail (PartyId, TaxSection, Description, form, TaxRate, Surcharge) VALUES (0, '194I', 'Rent on Machinery', 26, 2, 0)")
+        Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed26 WHERE DocumentNo = 'V-1'"))
+        Assert.Equal("V-2:Invalid Section", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
+    End Sub
+
+    <Fact>
     Public Sub Reports24QDeducteesOfEveryTanAndYear()
         Dim staged As New DataTable
         For Each column As String In {"ID", "Tan", "Fyear", "EmployeeName", "PAN", "DateofPayment", "GrossAmount", "TDS", "Surcharge", "ECess", "TotalTaxDeducted", "DocumentNo", "IsModified"}
