@@ -220,6 +220,12 @@ Partial Public Class DALC_mstParty
                             Else
                                 ' Before 2026, matching uses TaxSection only.
                                 drSec = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=" & FormType & " and TaxSection='" & drStagingParty("Section") & "' and description='" & SectionDescription & "'")
+                                If drSec.Length = 0 Then
+                                    If Not hst_ErrRecord.ContainsKey(drStagingParty("PAN") & "-" & drStagingParty(DeducteeName) & "-" & drStagingParty("Section")) Then
+                                        hst_ErrRecord.Add(drStagingParty("PAN") & "-" & drStagingParty(DeducteeName) & "-" & drStagingParty("Section"), "Section not found in master")
+                                    End If
+                                    Continue For
+                                End If
                             End If
                             Dim strMaster As String = ""
                             Dim strExtMaster As String = ""
@@ -320,6 +326,12 @@ Partial Public Class DALC_mstParty
                                     End If
                                 Else
                                     Dim drSecUpper() As DataRow = dsSection.Tables("SectionDetail").Select("PartyID=0 and Form=" & FormType & " and TaxSection='" & drStagingParty("Section") & "' and description='" & SectionDescription & "'")
+                                    If drSecUpper.Length = 0 Then
+                                        If Not hst_ErrRecord.ContainsKey(drStagingParty("PAN") & "-" & drStagingParty(DeducteeName) & "-" & drStagingParty("Section")) Then
+                                            hst_ErrRecord.Add(drStagingParty("PAN") & "-" & drStagingParty(DeducteeName) & "-" & drStagingParty("Section"), "Section not found in master")
+                                        End If
+                                        Continue For
+                                    End If
                                     If CompID <> "" Then
                                         ' Before 2026 the staging section text is stored as
                                         ' TaxSection.

@@ -174,6 +174,22 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub StagingImportReportsAPartyWhoseSectionRowIsMissingAndAddsTheOthers()
+        Run(Comp, "DELETE FROM SectionDetail WHERE PartyId IN (SELECT ID FROM mstParty WHERE PANNo IN ('AAACQ1234C', 'AAACM1234C'))", "DELETE FROM mstParty WHERE PANNo IN ('AAACQ1234C', 'AAACM1234C')", "DELETE FROM DetailOfTaxDed26 WHERE DocumentNo LIKE 'W-%'")
+        Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = 'PNED97001E'")
+        Run("tdsstaging", "INSERT INTO tds_partymaster (DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, TotalDeductedAmt, Sec194C, Sec194I, Sec194J, IsModified) VALUES " &
+            "('Quarry Works Ltd', '194C', 'AAACQ1234C', 'W-1', 'PNED97001E', 2024, 10000, 20240610, 2, 200, 200, 'N', 'N', 'N', 'N'), " &
+            "('Machine Hire Ltd', '194I', 'AAACM1234C', 'W-2', 'PNED97001E', 2024, 10000, 20240610, 2, 200, 200, 'N', 'Y', 'N', 'N')")
+        Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_partymaster WHERE Tan = 'PNED97001E' ORDER BY DocumentNo", FYear, "Staging", "tdsstaging")
+        ' The company has taken machinery rent out of its section list.
+        Run(Comp, "DELETE FROM SectionDetail WHERE PartyId = 0 AND form = 26 AND TaxSection = '194I' AND Description = 'Rent on Machinery'")
+        Dim errors As DataTable = New DALC_mstParty().InsertFromStagingByProc_New(ds, New Text.StringBuilder)
+        Run(Comp, "INSERT INTO SectionDetail (PartyId, TaxSection, Description, form, TaxRate, Surcharge) VALUES (0, '194I', 'Rent on Machinery', 26, 2, 0)")
+        Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed26 WHERE DocumentNo = 'W-1'"))
+        Assert.Equal("W-2:Section not found in master", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
+    End Sub
+
+    <Fact>
     Public Sub Reports24QDeducteesOfEveryTanAndYear()
         Dim staged As New DataTable
         For Each column As String In {"ID", "Tan", "Fyear", "EmployeeName", "PAN", "DateofPayment", "GrossAmount", "TDS", "Surcharge", "ECess", "TotalTaxDeducted", "DocumentNo", "IsModified"}
