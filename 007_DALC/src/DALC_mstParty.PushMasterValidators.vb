@@ -178,26 +178,26 @@ Partial Public Class DALC_mstParty
                 End If
             End If
 
-            If String.IsNullOrEmpty(Data.DocumentNo.Trim) Then
+            If String.IsNullOrEmpty(Trim(Data.DocumentNo)) Then
                 If Not ErrorMsg.Contains("Invalid  Document No.") Then
                     ErrorMsg &= "Invalid  Document No." & ErrorStg
                 End If
             End If
 
 
-            If String.IsNullOrEmpty(Data.Reason.Trim) AndAlso (Not String.IsNullOrEmpty(Data.CertificateNo.Trim)) AndAlso (Not ErrorMsg.Contains("Invalid Reason.")) Then
+            If String.IsNullOrEmpty(Trim(Data.Reason)) AndAlso (Not String.IsNullOrEmpty(Trim(Data.CertificateNo))) AndAlso (Not ErrorMsg.Contains("Invalid Reason.")) Then
                 If Not ErrorMsg.Contains("Invalid Reason.") Then
                     ErrorMsg &= "Invalid Reason." & ErrorStg
                 End If
             End If
 
-            If (Not String.IsNullOrEmpty(Data.Reason.Trim)) AndAlso (Not IsReasonValid2728(Data.Reason.Trim)) AndAlso (Not ErrorMsg.Contains("Invalid Reason.")) Then
+            If (Not String.IsNullOrEmpty(Trim(Data.Reason))) AndAlso (Not IsReasonValid2728(Trim(Data.Reason))) AndAlso (Not ErrorMsg.Contains("Invalid Reason.")) Then
                 If Not ErrorMsg.Contains("Invalid Reason.") Then
                     ErrorMsg &= "Invalid Reason." & ErrorStg
                 End If
             End If
 
-            If String.IsNullOrEmpty(Data.CertificateNo.Trim) AndAlso (Not String.IsNullOrEmpty(Data.Reason.Trim)) AndAlso Data.Reason.Trim() = "A" Then
+            If String.IsNullOrEmpty(Trim(Data.CertificateNo)) AndAlso (Not String.IsNullOrEmpty(Trim(Data.Reason))) AndAlso Trim(Data.Reason) = "A" Then
                 If (Not ErrorMsg.Contains("Invalid Certificate No.")) Then
                     ErrorMsg &= "Invalid Certificate No." & ErrorStg
                 End If
@@ -218,7 +218,7 @@ Partial Public Class DALC_mstParty
                 ErrorMsg &= "PAN Not In Proper Structure(First 5 Is Alphabet, Next 4 Is Numeric, Last 1 Is Alphabet)" & ErrorStg
             End If
 
-            If IsValidGrossUpIndicator(Data.GrossingUpIndicator.Trim) = False AndAlso (Not ErrorMsg.Contains("Invalid Grossing Up Indicator.")) Then
+            If IsValidGrossUpIndicator(Trim(Data.GrossingUpIndicator)) = False AndAlso (Not ErrorMsg.Contains("Invalid Grossing Up Indicator.")) Then
                 ErrorMsg &= "Invalid Grossing Up Indicator." & ErrorStg
             End If
 
@@ -272,7 +272,7 @@ Partial Public Class DALC_mstParty
 
             ' Same rule: a certificate number skips the section rate result, although
             ' IsSectionRate27Valid is still called.
-            If String.IsNullOrEmpty(Data.CertificateNo.Trim) And Not IsSectionRate27Valid(Data) AndAlso (Not ErrorMsg.Contains("Invalid Rate.")) Then
+            If String.IsNullOrEmpty(Trim(Data.CertificateNo)) And Not IsSectionRate27Valid(Data) AndAlso (Not ErrorMsg.Contains("Invalid Rate.")) Then
                 ErrorMsg &= "Invalid Rate." & ErrorStg
             End If
 
@@ -302,8 +302,7 @@ Partial Public Class DALC_mstParty
         Catch ex As Exception
             ' On an exception, the messages gathered so far are returned as they stand, still
             ' ending with the separator. If none were gathered, the result is empty. A Nothing
-            ' DocumentNo, Reason, CertificateNo or GrossingUpIndicator makes Trim throw, and a
-            ' Nothing PAN makes Length throw; any of these ends the checks here.
+            ' PAN makes Length throw, which ends the checks here.
             CreateLogStaging("Error = " & ex.Message, "DALC", "Validate27Data_Multiple")
         End Try
 

@@ -208,6 +208,16 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub RefusesA27QStagingRowWithoutADocumentNo()
+        ' A NULL DocumentNo in the staging table reaches the entity as Nothing.
+        Dim row As New GST_Push27PartyMaster With {.ID = 9, .Tan = "PNED97001E", .Fyear = FYear, .DeducteeName = "Oliver Smith", .Section = "193", .PAN = "ABCPS1234Q", .DocumentNo = Nothing,
+            .PaymentAmount = 100000, .PaymentDate = 20240710, .Rate = 10, .TDS = 10000, .TotalDeductedAmt = 10000, .GrossingUpIndicator = "N", .TDS_as_per_IT_Act_and_DTAA = "A",
+            .Nature_Of_Remittance = "INTEREST PAYMENT", .Country_to_which_remittance_is_made = "UNITED KINGDOM"}
+        Dim errors As List(Of Push_ErrorList) = New DALC_mstParty().Insert27FromStagingByProc(New List(Of GST_Push27PartyMaster) From {row})
+        Assert.Contains("Invalid  Document No.", errors.Single.ErrorMessage)
+    End Sub
+
+    <Fact>
     Public Sub Reports27QRowsOfAnUnknownCompanyAndTakesAnUpperCaseCountry()
         Dim stranger As New GST_Push27PartyMaster With {.ID = 8, .Tan = "PNEZ00000Z", .Fyear = FYear, .DeducteeName = "Non Resident", .PAN = "PANNOTAVBL", .DocumentNo = "Q-2", .PaymentDate = 20240610, .Country_to_which_remittance_is_made = "PAPUA NEW GUINEA"}
         Dim errors As List(Of Push_ErrorList) = New DALC_mstParty().Insert27FromStagingByProc(New List(Of GST_Push27PartyMaster) From {stranger})
