@@ -1655,7 +1655,8 @@ tag:        If conn.State = ConnectionState.Closed Then
         Dim UID As String = "root"
         Dim Pwd As String = "YOUR_DB_PASSWORD"
         Dim portno As String = obj.Getportno
-        Dim connStr As String = "Server= " & servername & ";Port=" & portno & ";Database=" & dbname & ";UID=" & UID & ";Password=" & Pwd & ";"
+        Dim csb As New MySql.Data.MySqlClient.MySqlConnectionStringBuilder("Port=" & portno & ";UID=" & UID & ";Password=" & Pwd & ";") With {.Server = servername, .Database = dbname}
+        Dim connStr As String = csb.ConnectionString
         Dim conn As New MySql.Data.MySqlClient.MySqlConnection(connStr)
         Try
             conn.Open()
