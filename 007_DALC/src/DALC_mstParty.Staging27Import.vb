@@ -118,7 +118,7 @@ Partial Public Class DALC_mstParty
                         dt.Rows.Add(New Object() {rowAdd("ID").ToString().Trim(), strErrmsg, rowAdd("DocumentNo").ToString().Trim(), rowAdd("FYear").ToString().Trim()})
                     Else
                         If rowAdd("PAN").ToString().ToUpper().Trim() = "PANNOTAVBL" Then
-                            Dim dPartyID As DataRow() = dsSection.Tables("mstparty").[Select]("PANNo='" + rowAdd("PAN").ToString() + "' and PName='" + rowAdd("DeducteeName").ToString() + "'")
+                            Dim dPartyID As DataRow() = dsSection.Tables("mstparty").[Select]("PANNo='" + rowAdd("PAN").ToString() + "' and PName='" + rowAdd("DeducteeName").ToString().Replace("'", "''") + "'")
                             If dPartyID IsNot Nothing AndAlso dPartyID.Length > 0 Then
                                 partyId = dPartyID(0)("Id").ToString()
                             End If

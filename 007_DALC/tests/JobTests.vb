@@ -285,6 +285,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Imports27QDeductionOfAPartyWithoutPanWhoseNameHasAnApostrophe()
+        Run("tdsstaging", "DELETE FROM tds_27partymaster WHERE Tan = 'PNED97001E'")
+        Run(Comp, "DELETE FROM DetailOfTaxDed27 WHERE DocumentNo LIKE 'Y-%'")
+        Run("tdsstaging", "INSERT INTO tds_27partymaster (DeducteeName, Section, PAN, DocumentNo, Tan, Fyear, PaymentAmount, PaymentDate, Rate, TDS, Cess, TotalDeductedAmt, GrossingUpIndicator, TDS_as_per_IT_Act_and_DTAA, Nature_Of_Remittance, Country_to_which_remittance_is_made, IsModified, ChallanNo, BSRCode, ChallanDate) VALUES " &
+            "('Sean O''Brien', '193', 'PANNOTAVBL', 'Y-1', 'PNED97001E', 2024, 100000, 20240710, 20, 20000, 0, 20000, 'N', 'A', 'INTEREST PAYMENT', 'UNITED KINGDOM', 'N', '', '', 0)")
+        Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE Tan = 'PNED97001E'", FYear, "Staging", "tdsstaging")
+        Dim errors As DataTable = New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder)
+        Assert.Equal("", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
+        Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed27 WHERE DocumentNo = 'Y-1'"))
+    End Sub
+
+    <Fact>
     Public Sub ImportsFromAnOutsideMySqlDatabase()
         Assert.Equal("Connection Established Successfull !!", Remote.TestConnection("MySQL", "Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;Database=" & Comp))
         Assert.StartsWith("Failed !!", Remote.TestConnection("Oracle", "Data Source=orcl"))
