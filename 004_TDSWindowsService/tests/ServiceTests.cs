@@ -132,18 +132,12 @@ namespace TDS_WindowsServiceTests
         }
 
         [Fact]
-        public void Import24QStagesAnEmployeeStillInServiceFromADateColumn()
+        public void Import24QStagesBlankCellsOfDateColumns()
         {
-            // The leaving dates are date cells; the employee still in service has none.
-            Assert.Equal(new[] { "T004-401|20190401|0", "T004-402|20200701|20240930" },
-                Staged24Q(new object[] { "T004-401", new DateTime(2019, 4, 1), null }, new object[] { "T004-402", new DateTime(2020, 7, 1), new DateTime(2024, 9, 30) }));
-        }
-
-        [Fact]
-        public void Import24QStagesABlankJoiningDateFromADateColumn()
-        {
-            Assert.Equal(new[] { "T004-411|0|20240930", "T004-412|20200701|20241031" },
-                Staged24Q(new object[] { "T004-411", null, new DateTime(2024, 9, 30) }, new object[] { "T004-412", new DateTime(2020, 7, 1), new DateTime(2024, 10, 31) }));
+            // The dates are date cells; the employee still in service has no leaving date, the
+            // other no joining date.
+            Assert.Equal(new[] { "T004-401|20190401|0", "T004-402|0|20240930" },
+                Staged24Q(new object[] { "T004-401", new DateTime(2019, 4, 1), null }, new object[] { "T004-402", null, new DateTime(2024, 9, 30) }));
         }
 
         [Fact]
