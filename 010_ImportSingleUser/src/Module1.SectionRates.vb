@@ -319,26 +319,26 @@ Partial Module Module1
             ' year's default dates.
             If FYear >= 2023 Then
                 If Glb_TDSType = "MULTIUSER" Then
-                    fd = "20230401"
-                    td = "20240331"
+                    fd = FYear & "0401"
+                    td = (FYear + 1) & "0331"
                 Else
                     ' These dates are built from year, month and day, so the current culture
                     ' does not affect them.
-                    fd = StrDateFormtQuery(New Date(2023, 4, 1))
-                    td = StrDateFormtQuery(New Date(2024, 3, 31))
+                    fd = StrDateFormtQuery(New Date(FYear, 4, 1))
+                    td = StrDateFormtQuery(New Date(FYear + 1, 3, 31))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Foreign Remittance under LRS for Medical treatment/ other education',5,0,28," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
 
                 If Glb_TDSType = "MULTIUSER" Then
-                    ' The "other cases" row at 20 percent starts on 1 Oct 2023. The 5 percent row
-                    ' for the same description, added further down, runs from 1 Apr to 30 Sep
-                    ' 2023. Together they cover the year without overlap.
-                    fd = "20231001"
-                    td = "20240331"
+                    ' The "other cases" row at 20 percent starts on 1 Oct of FYear. The 5 percent
+                    ' row for the same description, added further down, runs from 1 Apr to 30 Sep
+                    ' of FYear. Together they cover the year without overlap.
+                    fd = FYear & "1001"
+                    td = (FYear + 1) & "0331"
                 Else
-                    fd = StrDateFormtQuery(New Date(2023, 10, 1))
-                    td = StrDateFormtQuery(New Date(2024, 3, 31))
+                    fd = StrDateFormtQuery(New Date(FYear, 10, 1))
+                    td = StrDateFormtQuery(New Date(FYear + 1, 3, 31))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Foreign Remittance under LRS in other cases',20,0,28," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
@@ -346,12 +346,12 @@ Partial Module Module1
                 mycmd.Add(sqlstring)
 
                 If Glb_TDSType = "MULTIUSER" Then
-                    ' The 194LC rows start on 1 Jul 2023, not on 1 April.
-                    fd = "20230701"
-                    td = "20240331"
+                    ' The 194LC rows start on 1 Jul of FYear, not on 1 April.
+                    fd = FYear & "0701"
+                    td = (FYear + 1) & "0331"
                 Else
-                    fd = StrDateFormtQuery(New Date(2023, 7, 1))
-                    td = StrDateFormtQuery(New Date(2024, 3, 31))
+                    fd = StrDateFormtQuery(New Date(FYear, 7, 1))
+                    td = StrDateFormtQuery(New Date(FYear + 1, 3, 31))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('194LC','Income under clause (i) and (ia) of sub-section (2) of section 194LC',5,0,27," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
@@ -359,22 +359,22 @@ Partial Module Module1
                 mycmd.Add(sqlstring)
 
                 If Glb_TDSType = "MULTIUSER" Then
-                    fd = "20230701"
-                    td = "20240331"
+                    fd = FYear & "0701"
+                    td = (FYear + 1) & "0331"
                 Else
-                    fd = StrDateFormtQuery(New Date(2023, 7, 1))
-                    td = StrDateFormtQuery(New Date(2024, 3, 31))
+                    fd = StrDateFormtQuery(New Date(FYear, 7, 1))
+                    td = StrDateFormtQuery(New Date(FYear + 1, 3, 31))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('194LC','Income under clause (ic) of sub-section (2) of section 194LC',9,0,27," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)
 
 
                 If Glb_TDSType = "MULTIUSER" Then
-                    fd = "20230401"
-                    td = "20230930"
+                    fd = FYear & "0401"
+                    td = FYear & "0930"
                 Else
-                    fd = StrDateFormtQuery(New Date(2023, 4, 1))
-                    td = StrDateFormtQuery(New Date(2023, 9, 30))
+                    fd = StrDateFormtQuery(New Date(FYear, 4, 1))
+                    td = StrDateFormtQuery(New Date(FYear, 9, 30))
                 End If
                 sqlstring = "Insert into SectionRate(TaxSection,Description,TaxRate,Surcharge,form,FromDate ,ToDate ) values ('206C','Foreign Remittance under LRS in other cases',5,0,28," & fd & "," & td & ")"
                 mycmd.Add(sqlstring)

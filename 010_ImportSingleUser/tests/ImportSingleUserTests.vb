@@ -117,7 +117,9 @@ Public Class ImportSingleUserTests
         MakeCompany()
         Assert.Equal(37L, CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.statecode")))
         Assert.True(CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.individual")) > 100)
-        Assert.True(CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.sectionrate WHERE FromDate = 20230401")) > 0)
+        Assert.True(CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.sectionrate WHERE FromDate = 20250401")) > 0)
+        ' The rates with their own periods (LRS, 194LC) fall in the company's year too.
+        Assert.Equal(0L, CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.sectionrate WHERE FromDate < 20250401 OR ToDate > 20260331")))
         Assert.Equal(1L, CLng(Exec("SELECT COUNT(*) FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='employeetaxinformation' AND column_name='RegimeStatus'")))
         Assert.Equal(1L, CLng(Exec("SELECT COUNT(*) FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='mstemployee' AND column_name='dtpDOB'")))
         Assert.Equal(70L, CLng(Exec("SELECT CHARACTER_MAXIMUM_LENGTH FROM information_schema.columns WHERE table_schema='tdscomp9101' AND table_name='letteraddressdetail' AND column_name='Name'")))
