@@ -46,6 +46,16 @@ namespace tdscpcutility.Tests
             }
         }
 
+        /// <summary>A portal address on 127.0.0.1 where nothing listens.</summary>
+        static string Unreachable()
+        {
+            System.Net.Sockets.TcpListener listener = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            listener.Start();
+            int port = ((System.Net.IPEndPoint)listener.LocalEndpoint).Port;
+            listener.Stop();
+            return "http://127.0.0.1:" + port + "/";
+        }
+
         static T Field<T>(object o, string name)
         {
             return (T)o.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
@@ -222,6 +232,10 @@ namespace tdscpcutility.Tests
             AppSettings.outputFolder = "Form16";
             FrmSPAN form = new FrmSPAN();
             form.Show();
+            // With the portal out of reach, Refresh reports the failure.
+            AppSettings.portalServer = Unreachable();
+            Assert.Single(Answering(() => Call(form, "btnRefresh_Click", null, EventArgs.Empty)));
+            AppSettings.portalServer = portal.Prefix;
             Call(form, "btnRefresh_Click", null, EventArgs.Empty);
             // The login comes from tblTracesSpanDetail (Jet), set here as it would give it.
             SetField(form, "tracesUserId", "TRCUSER01");

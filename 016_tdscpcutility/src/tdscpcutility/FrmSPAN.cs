@@ -144,7 +144,7 @@ namespace tdscpcutility
         /// <summary>
         /// Refresh variant of the form load. It starts a new cookie jar, and so a new session, then
         /// loads a fresh captcha. It has no try/catch, so any network or image error propagates to
-        /// the Refresh click handler.
+        /// the Refresh click handler, which shows it.
         /// </summary>
         private void Page_LoadN()
         {
@@ -606,7 +606,14 @@ namespace tdscpcutility
 
         private void btnRefresh_Click(object sender, EventArgs e)
         {
-            Page_LoadN();
+            try
+            {
+                Page_LoadN();
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show("Error : " + ex.Message, "Error");
+            }
         }
 
         private void txtCaptchaText_TextChanged(object sender, EventArgs e)
