@@ -346,7 +346,7 @@ Public Class mstEmployeeExt
             Case 2
                 Return MySqlDbType.Int32
             Case 3
-                Return MySqlDbType.Int32
+                Return MySqlDbType.Double
             Case 4
                 Return MySqlDbType.VarChar
             Case 5

@@ -59,6 +59,13 @@ Public Class EntityJobsTests
         Assert.Equal(head.FieldCount(), walked.Count)
         Assert.Equal(200.0, walked("HeadTaxable"))
         Assert.Equal(#4/1/2024#, head.GetNumberDate(20240401))
+
+        ' A ten-digit number is walked with the type of its double column, not a 32-bit integer.
+        Dim employee As New mstEmployeeExt(1, "", 2226543210, 9876543210, "", "", "", "", "", "", "01/04/2024")
+        employee.InitPos()
+        Do
+            If employee.GetObjName() = "MobileNo" Then Assert.Equal(MySql.Data.MySqlClient.MySqlDbType.Double, employee.CurrObjMySQLDataType())
+        Loop While employee.MoveNext() AndAlso employee.GetObjName() <> ""
     End Sub
 
     <Fact>
