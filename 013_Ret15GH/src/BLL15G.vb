@@ -13,7 +13,7 @@ Public Class BLL15G
 
     ''' <summary>
     ''' Deletes the current company's rows for the year and quarter and inserts nothing. Data15G is
-    ''' left unchanged.
+    ''' left unchanged. The function returns True only when the delete ran.
     ''' </summary>
     Public Function SaveGridData_afterDeleteComplete() As Boolean
 
@@ -30,6 +30,8 @@ Public Class BLL15G
             objDB.ExecuteNonQuery(query)
 
             objDB.CloseConnection(True)
+
+            blnReturn = True
 
         Catch ex As Exception
             objDB.CloseConnection(False)

@@ -55,6 +55,8 @@ Public Class Ret15GHTests
         Assert.Equal(New Date(2025, 4, 6), shown.Rows(1).Cells("DateofDeclar_24").Value)
         Assert.Equal("MAHARASHTRA", shown.Rows(1).Cells("State_12").Value)
         Assert.Equal(0, New BLL15G().GetGridData("Q2").Tables(0).Rows.Count)
+        Assert.True(New BLL15G().SaveGridData_afterDeleteComplete())
+        Assert.Equal(0L, CLng(Scalar("select count(*) from ret15gh_test_data.Form15G where Qtr='Q1' and CompanyId=7")))
     End Sub
 
     <Fact>
