@@ -1017,7 +1017,7 @@ Module mdl_ExcelExports
                 strrecord.Append("" & sColumnHead & ",")
 
                 sColumnHead = "(DD/MM/YYYY) " & vbCrLf & "(Mandatory)"
-                strrecord.Append("" & sColumnHead & "")
+                strrecord.Append("""" & sColumnHead & """")
                 ' One blank line separates the hint row from the column headings.
                 strrecord.Append(System.Environment.NewLine)
                 strrecord.Append(System.Environment.NewLine)

@@ -135,6 +135,7 @@ Public Class Ret15GHTests
         Answering(Sub() CSVExport(dgv, Path.Combine(dir, "121.csv"), dgv))
         Dim text = File.ReadAllText(Path.Combine(dir, "121.csv"))
         Assert.StartsWith(",Maximum 125 characters (Mandatory),", text)
+        Assert.Contains(",""(DD/MM/YYYY) " & vbCrLf & "(Mandatory)""" & Environment.NewLine & Environment.NewLine & "Serial No.,", text)
         Assert.EndsWith(Environment.NewLine & "1,Ravi Kumar,ABCPK1234L,123456789012,15/06/1960,INDIA,,12 Lake View,MG Road,400069,Andheri,Andheri East,Mumbai,MAHARASHTRA,ravi@example.in,9820012345,45000,180000,45000,05/04/2026", text)
         Assert.False(File.Exists(Path.Combine(dir, "Form15gIncomeDetails.csv")))
     End Sub
