@@ -361,9 +361,8 @@ Module MDL_XML_Validation
         Next
         sb = New System.Text.StringBuilder()
         sb.Append(InMainLine & vbNewLine)
-        ' Each call appends the raw line to xmlErr.txt at the root of the system drive, for
-        ' example "C:\xmlErr.txt".
-        Dim errStream As StreamWriter = New StreamWriter(Left(System.Environment.SystemDirectory, 3) & "xmlErr.txt", True)
+        ' Each call appends the raw line to xmlErr.txt in the user's temporary folder.
+        Dim errStream As StreamWriter = New StreamWriter(Path.GetTempPath() & "xmlErr.txt", True)
         errStream.WriteLine(sb.ToString)
         errStream.Close()
         errStream.Dispose()

@@ -206,10 +206,19 @@ Public Class Ret15GHTests
         Dim result As Boolean
         Answering(Sub() result = ValidateXML(Path.Combine(dir, "ret15gh_good.xml"), xsd))
         Assert.False(result)
-        Answering(Sub() result = ValidateXML(Path.Combine(dir, "ret15gh_bad.xml"), xsd))
+        ' The user may not write in the drive's root, where the raw lines were written; Mono names no system folder, so here that is the current folder.
+        Dim started = Environment.CurrentDirectory
+        Environment.CurrentDirectory = "/proc"
+        Try
+            Answering(Sub() result = ValidateXML(Path.Combine(dir, "ret15gh_bad.xml"), xsd))
+        Finally
+            Environment.CurrentDirectory = started
+        End Try
         Assert.True(result)
         Assert.Equal(2, mdl_Frm_XML_ErrorList.GetTotalError())
         Assert.Equal("7", mdl_Frm_XML_ErrorList.LVW_XML_Error.Items(0).Text)
+        Assert.Equal("Blank Value", mdl_Frm_XML_ErrorList.LVW_XML_Error.Items(0).SubItems(3).Text)
+        Assert.Contains("12345ABCDE", mdl_Frm_XML_ErrorList.LVW_XML_Error.Items(0).SubItems(5).Text)
     End Sub
 
 End Class
