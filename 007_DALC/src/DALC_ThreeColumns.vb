@@ -26,7 +26,7 @@ Public Class DALC_ThreeColumns
                 Next
                 InsertThreeColumns = True
             Catch ex As Exception
-
+                Throw
             End Try
         ElseIf ConnectionType = ConType.MySQL Then
             Try
@@ -38,7 +38,7 @@ Public Class DALC_ThreeColumns
                 Next
                 InsertThreeColumns = True
             Catch ex As Exception
-
+                Throw
             End Try
         End If
     End Function

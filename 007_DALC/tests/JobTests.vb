@@ -58,6 +58,15 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ASaveThatStopsPartwayIsReportedToTheCaller()
+        Run(Comp, "DELETE FROM ThreeColumns WHERE AssesseeID = 86")
+        ' A record of another kind in the middle: the first row is written, the save stops there.
+        Dim heads As New ArrayList From {New ThreeColumns With {.AssesseeID = 86, .HeadId = 1, .StartDate = #4/1/2025#}, New HeadsTotal, New ThreeColumns With {.AssesseeID = 86, .HeadId = 2, .StartDate = #4/1/2025#}}
+        Assert.Throws(Of InvalidCastException)(Function() Remote.DALC_InsertThreeColumns(FYear, heads, Comp))
+        Assert.Single(Remote.DALC_GetDataThreeColumns(86, 1, FYear, #4/1/2025#, Comp)(0))
+    End Sub
+
+    <Fact>
     Public Sub FormHelperReadsOnlyTheRowsOfTheYear()
         Remote.DALC_DeleteProfessionalTax(82, 9, FYear, Comp)
         Remote.DALC_InsertProfessionalTax(FYear, New ArrayList From {
