@@ -18,8 +18,8 @@ Public Class DALC_Commuted_pension
         obj_DBTransactionMySQL = New DBTransactionMySQL
         If ConnectionType = ConType.MSAccess Then
             Try
-                ' Every element must be an Entity.Commuted_pension. A failed cast is swallowed and
-                ' stops the loop, but rows inserted before it remain.
+                ' Every element must be an Entity.Commuted_pension. A failed cast stops the loop and
+                ' is passed on, but rows inserted before it remain.
                 Dim ienum As IEnumerator = alist_Commuted_pension.GetEnumerator
                 While (ienum.MoveNext)
 
@@ -32,6 +32,7 @@ Public Class DALC_Commuted_pension
                 InsertCommuted_pension = True
 
             Catch ex As Exception
+                Throw
             End Try
         ElseIf ConnectionType = ConType.MySQL Then
             Try
@@ -46,6 +47,7 @@ Public Class DALC_Commuted_pension
                 InsertCommuted_pension = True
 
             Catch ex As Exception
+                Throw
             End Try
         End If
     End Function

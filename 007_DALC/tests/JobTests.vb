@@ -64,6 +64,9 @@ Public Class JobTests
         Dim heads As New ArrayList From {New ThreeColumns With {.AssesseeID = 86, .HeadId = 1, .StartDate = #4/1/2025#}, New HeadsTotal, New ThreeColumns With {.AssesseeID = 86, .HeadId = 2, .StartDate = #4/1/2025#}}
         Assert.Throws(Of InvalidCastException)(Function() Remote.DALC_InsertThreeColumns(FYear, heads, Comp))
         Assert.Single(Remote.DALC_GetDataThreeColumns(86, 1, FYear, #4/1/2025#, Comp)(0))
+        ' A company whose database is not on the server.
+        Dim pension As New ArrayList From {New Commuted_pension With {.AssesseeId = 86, .pension = 1000}}
+        Assert.Throws(Of MySqlException)(Function() Remote.DALC_InsertCommuted_pension(FYear, pension, "tdscomp_dalct_none"))
     End Sub
 
     <Fact>
