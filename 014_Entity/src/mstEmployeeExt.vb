@@ -344,7 +344,7 @@ Public Class mstEmployeeExt
             Case 1
                 Return MySqlDbType.VarChar
             Case 2
-                Return MySqlDbType.Int32
+                Return MySqlDbType.Double
             Case 3
                 Return MySqlDbType.Double
             Case 4

@@ -64,7 +64,7 @@ Public Class EntityJobsTests
         Dim employee As New mstEmployeeExt(1, "", 2226543210, 9876543210, "", "", "", "", "", "", "01/04/2024")
         employee.InitPos()
         Do
-            If employee.GetObjName() = "MobileNo" Then Assert.Equal(MySql.Data.MySqlClient.MySqlDbType.Double, employee.CurrObjMySQLDataType())
+            If employee.GetObjName() = "PhoneNo" Or employee.GetObjName() = "MobileNo" Then Assert.Equal(MySql.Data.MySqlClient.MySqlDbType.Double, employee.CurrObjMySQLDataType())
         Loop While employee.MoveNext() AndAlso employee.GetObjName() <> ""
     End Sub
 
