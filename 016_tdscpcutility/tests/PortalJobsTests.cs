@@ -236,6 +236,9 @@ namespace tdscpcutility.Tests
             AppSettings.portalServer = Unreachable();
             Assert.Single(Answering(() => Call(form, "btnRefresh_Click", null, EventArgs.Empty)));
             AppSettings.portalServer = portal.Prefix;
+            // As after an earlier login whose session the portal has ended: Refresh starts a new
+            // session, which Save logs in to.
+            SetField(form, "loggedIn", true);
             Call(form, "btnRefresh_Click", null, EventArgs.Empty);
             // The login comes from tblTracesSpanDetail (Jet), set here as it would give it.
             SetField(form, "tracesUserId", "TRCUSER01");

@@ -142,9 +142,9 @@ namespace tdscpcutility
         }
     
         /// <summary>
-        /// Refresh variant of the form load. It starts a new cookie jar, and so a new session, then
-        /// loads a fresh captcha. It has no try/catch, so any network or image error propagates to
-        /// the Refresh click handler, which shows it.
+        /// Refresh variant of the form load. It starts a new cookie jar, and so a new session that
+        /// the next Save logs in to, then loads a fresh captcha. It has no try/catch, so any
+        /// network or image error propagates to the Refresh click handler, which shows it.
         /// </summary>
         private void Page_LoadN()
         {
@@ -179,6 +179,7 @@ namespace tdscpcutility
             System.Net.ServicePointManager.ServerCertificateValidationCallback = (senderc, certc, chainc, sslPolicyErrorsc) => sslPolicyErrorsc == SslPolicyErrors.None;
 
             cookiejarqq = new CookieContainer();
+            loggedIn = false;
             jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml");
 
             http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
@@ -432,8 +433,8 @@ namespace tdscpcutility
             // are running.
             btnSave.Visible = false;
 
-            // Login runs only on the first successful click. Later clicks reuse the session
-            // cookies and go straight to the request page.
+            // Login runs only on the first successful click of a session (the form load or a
+            // Refresh). Later clicks reuse the session cookies and go straight to the request page.
             if (!loggedIn)
             {
                 File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", ">>  Login started  <<");
