@@ -207,8 +207,8 @@ Public Class InstallProcess
         MINI_Text &= "cd\" & vbNewLine
         MINI_Text &= Left(WinInstallPath, 2) & vbNewLine
         MINI_Text &= "cd " & WinInstallPath & "MySQL Server 5.0\bin" & vbNewLine
-        MINI_Text &= "NET STOP MySQL" & vbNewLine
-        MINI_Text &= "mysqld-nt --remove MySQL" & vbNewLine
+        MINI_Text &= "NET STOP MySQLTDS" & vbNewLine
+        MINI_Text &= "mysqld-nt --remove MySQLTDS" & vbNewLine
         Dim StrWrB As New System.IO.StreamWriter(WinInstallPath & "MySQL Server 5.0\u.bat")
         StrWrB.Write(MINI_Text)
         StrWrB.Close()

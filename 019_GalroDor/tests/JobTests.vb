@@ -189,6 +189,25 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub MySqlInstall_TheUninstallBatchRemovesTheServiceThatTheInstallBatchAdds()
+        Dim root As String = Dir("TDSData") & "/"
+        M("WinInstallPath", root)
+        Directory.CreateDirectory(root & "MySQL Server 5.0")
+        File.WriteAllText(root & "MySQL Server 5.0/My.ini", "")
+        Try
+            GetType(InstallProcess).GetMethod("CreateA_BAT", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+            InstallProcess.CreateUninstall_BAT()
+            For Each batch As String In {"a.bat", "u.bat"}
+                Dim text As String = File.ReadAllText(root & "MySQL Server 5.0/" & batch)
+                Assert.Contains("NET STOP MySQLTDS" & vbNewLine, text)
+                Assert.Contains("mysqld-nt --remove MySQLTDS" & vbNewLine, text)
+            Next
+        Finally
+            Directory.Delete(root, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Services_SwapInTheNewServiceFilesAndRecordTheServerPath()
         Dim home As String = CStr(M("XMLFilePath", Dir("mysqlhome")))
         Directory.CreateDirectory(home)
