@@ -57,8 +57,9 @@ Public Class frm_Database_Setup
             FileSysStream.Close()
             FileSysStream = Nothing
         Catch ex As Exception
-            ' On failure the error is only logged, and no file may exist afterwards.
+            ' On failure the error is logged and shown, and no file may exist afterwards.
             CreateLog(ex.Message, "Registration", "CreateXmlFiles")
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "Database SetUp")
         End Try
     End Sub
     Private Sub Btn_TestConnection_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_TestConnection.Click
@@ -81,6 +82,8 @@ Public Class frm_Database_Setup
 
             Else
                 CreateXmlFiles(UCase(Trim(CBoComputerName.Text)), "YOUR_DB_PASSWORD", DatabaseNameTDS)
+                ' The form stays open when the settings could not be written.
+                If Not System.IO.File.Exists(path) Then Exit Sub
             End If
             glb_DataBaseSetup.Close()
         Else

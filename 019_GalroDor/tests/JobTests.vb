@@ -143,7 +143,13 @@ Public Class JobTests
         Assert.Single(said)
         Assert.False(File.Exists(config))
 
+        ' Without its Config folder the choice can't be saved: the form says so and stays open.
         combo.Text = "dbhost019"
+        Directory.Delete(Dir("Config"), True)
+        said = Answer(Sub() CallPrivate(setup, "Btn_TestConnection_Click", setup, EventArgs.Empty))
+        Assert.Single(said)
+        Assert.False(setup.IsDisposed)
+        OneConfigFolder()
         CallPrivate(setup, "Btn_TestConnection_Click", setup, EventArgs.Empty)
         Assert.True(setup.IsDisposed)
         Assert.Equal("DBHOST019", CStr(M("getServerName")))
