@@ -133,5 +133,8 @@ Public Class JobTests
         doc.LoadXml(org.ToXMLString())
         Assert.Equal("Shah & Sons", doc.SelectSingleNode("/Organisation/OrgName").InnerText)
         Assert.Equal("Plot <5> & 6, Pune", org.ToXML().SelectSingleNode("/Organisation/OrgAdd").InnerText)
+        ' A control character has no form in XML: the caller is told, not handed an empty document.
+        org.OrgAdd = "Plot 5" & ChrW(1)
+        Assert.Throws(Of System.Xml.XmlException)(Function() org.ToXML())
     End Sub
 End Class

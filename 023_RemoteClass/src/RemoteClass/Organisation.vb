@@ -257,7 +257,7 @@ Public Class Entity
             Try
                 XMLDoc.LoadXml(T.ToString)
             Catch ex As Exception
-                MsgBox(ex.Message, MsgBoxStyle.Critical)
+                Throw
             End Try
 
             Return XMLDoc
