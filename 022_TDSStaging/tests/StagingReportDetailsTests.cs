@@ -134,6 +134,18 @@ public class StagingReportDetailsTests
     }
 
     [Fact]
+    public void AmountEdit_FillsAnEmptyTaxCell()
+    {
+        Sql(Conn, "INSERT INTO tds_partymaster (DeducteeName,PAN,Tan,Fyear,PaymentAmount,PaymentDate,Rate,TDS,IsSuccess,IsCompleted,ErrorMsg) VALUES ('Kumar','KLMNO4321P','PNEA12345B',2024,0,20240401,2,NULL,0,1,'Short deduction.')");
+        using (var f = Open("Error", "Short deduction.", "1", "26Q"))
+        {
+            Assert.True(Edit(f, 1, "PaymentAmount", "10000"));
+            Assert.Equal("200", Cell(f, 1, "TDS"));
+            Assert.Equal("200.00", Cell(f, 1, "TotalDeductedAmt"));
+        }
+    }
+
+    [Fact]
     public void DeducteeAndChallanEdits_RecalculateTheirOwnTotals()
     {
         Sql(Conn, "INSERT INTO tds_24deductee (EmployeeName,PAN,Tan,Fyear,DateofPayment,GrossAmount,TDS,Surcharge,ECess,TotalTaxDeducted,IsSuccess,IsCompleted,ErrorMsg) VALUES ('Ravi','ABCDE1234F','PNEA12345B',2024,20240331,90000,9000,0,360,9999,0,1,'Invalid Total Tax Deducted Amount.')");

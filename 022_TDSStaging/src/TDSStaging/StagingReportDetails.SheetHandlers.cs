@@ -176,13 +176,19 @@ namespace TDSStaging
                                 {
                                     if (spreadsheetControl1.Document.Worksheets[0].Cells[0, i].Value.ToString().ToUpper() == "TCS".ToUpper())
                                     {
-                                        // An empty tax cell here makes Convert.ToDecimal throw.
-                                        Sum = Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString());
+                                        // An emptied tax cell counts as zero.
+                                        if (spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString() != "")
+                                        {
+                                            Sum = Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString());
+                                        }
                                     }
                                 }
                                 else if (spreadsheetControl1.Document.Worksheets[0].Cells[0, i].Value.ToString().ToUpper() == "TDS".ToUpper())
                                 {
-                                    Sum = Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString());
+                                    if (spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString() != "")
+                                    {
+                                        Sum = Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString());
+                                    }
                                 }
                             }
                         }
@@ -201,10 +207,10 @@ namespace TDSStaging
                                 if (spreadsheetControl1.Document.Worksheets[0].Cells[0, i].Value.ToString().ToUpper() == "TCS".ToUpper())
                                 {
                                     // A tax value already larger than the computed one is kept and
-                                    // used for the total. Only a smaller or equal value is
+                                    // used for the total. Only an empty, smaller or equal value is
                                     // overwritten. When the tax cell was just edited, Sum equals
                                     // the cell, so the cell is unchanged.
-                                    if (Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString()) <= Sum)
+                                    if (spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString() == "" || Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString()) <= Sum)
                                     {
                                         spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value = Sum;
                                     }
@@ -216,7 +222,7 @@ namespace TDSStaging
                             }
                             else if (spreadsheetControl1.Document.Worksheets[0].Cells[0, i].Value.ToString().ToUpper() == "TDS".ToUpper())
                             {
-                                if (Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString()) <= Sum)
+                                if (spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString() == "" || Convert.ToDecimal(spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value.ToString()) <= Sum)
                                 {
                                     spreadsheetControl1.Document.Worksheets[0].Cells[e.RowIndex, i].Value = Sum;
                                 }
