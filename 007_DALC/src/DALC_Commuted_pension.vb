@@ -63,9 +63,9 @@ Public Class DALC_Commuted_pension
             ElseIf ConnectionType = ConType.MySQL Then
 
                 Dim obj_DBTransactionMySQL As New DBTransactionMySQL
-                ' Under MySQL, only rows whose StartDate begins with FYear + 1 are deleted. For
-                ' example, FYear 2023 matches StartDate values starting with 2024.
-                strSQL = "DELETE from Commuted_pension where Assesseeid=" & EmployeeID & " and left(StartDate,4)= " & FYear + 1 & " "
+                ' Under MySQL, only rows whose AStartDate begins with FYear + 1 are deleted. For
+                ' example, FYear 2023 matches AStartDate values starting with 2024.
+                strSQL = "DELETE from Commuted_pension where Assesseeid=" & EmployeeID & " and left(AStartDate,4)= " & FYear + 1 & " "
                 DeleteCommuted_pension = obj_DBTransactionMySQL.DeleteQueryTDS(strSQL, FYear, DatabaseName)
 
             End If

@@ -70,6 +70,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub DeletesTheCommutedPensionOfTheYearBeforeItIsSavedAgain()
+        Run(Comp, "DELETE FROM Commuted_pension WHERE AssesseeId = 87")
+        Remote.DALC_InsertCommuted_pension(FYear, New ArrayList From {New Commuted_pension With {.AssesseeId = 87, .AStartDate = 20250401, .pension = 1000}}, Comp)
+        Assert.True(Remote.DALC_DeleteCommuted_pension(87, 0, FYear, #4/1/2025#, Comp))
+        Assert.Equal(0L, Scalar(Comp, "SELECT COUNT(*) FROM Commuted_pension WHERE AssesseeId = 87"))
+    End Sub
+
+    <Fact>
     Public Sub FormHelperReadsOnlyTheRowsOfTheYear()
         Remote.DALC_DeleteProfessionalTax(82, 9, FYear, Comp)
         Remote.DALC_InsertProfessionalTax(FYear, New ArrayList From {
