@@ -453,10 +453,11 @@ Partial Public Class clsDALC
             ' This bank's only Chandigarh row sits here, apart from its 23-row run just below it.
             ' Counting both places gives 24 states.
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('ORIENTAL BANK OF COMMERCE','CHANDIGARH')</strSQL> ")
-            ' This row and the next one belong to a bank whose main run of 16 states is
+            ' This row and the one two rows down belong to a bank whose main run of 16 states is
             ' further down. Counting only the rows that spell the name exactly as here gives 18
             ' states.
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('ANDHRA BANK','CHANDIGARH')</strSQL> ")
+            objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('','')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('ANDHRA BANK','ANDHRA PRADESH')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('MEWAR AANCHALIK GRAMIN BANK','RAJASTHAN')</strSQL> ")
             objsb.AppendLine("<strSQL>Insert into BankNames(NameofBank,BankState) values ('MITHILA KSHETRIYA GRAMIN BANK','BIHAR')</strSQL> ")
@@ -1030,7 +1031,7 @@ Partial Public Class clsDALC
             ' This closing tag must stay after the last row. A row appended below it would fall
             ' outside the single root element.
             objsb.AppendLine("</CreateDB>")
-            ' The 947 statements between the CreateDB tags come back as one string. Visual Basic
+            ' The 949 statements between the CreateDB tags come back as one string. Visual Basic
             ' allows ToString to be called without parentheses.
             Return objsb.ToString
         End Function

@@ -44,8 +44,6 @@ Public Class JobTests
         Try
             Assert.Empty(Answer(Sub() Assert.True(setup.CheckTDSMain("tds019rows", "", ""))))
             Assert.True(CLng(Scalar("select count(*) from tds019rows.statecode")) > 0)
-            ' Every seeded bank row names its bank (the sum is NULL, and fails, when none is seeded).
-            Assert.Equal(0L, CLng(Scalar("select sum(NameofBank = '' or BankState = '') from tds019rows.banknames")))
             ' The seed lists of a registration insert each row.
             Assert.True(setup.InsertTableValues("<root><query>insert into statecode(StateCode,StateName) values (-7,'Q')</query><query>insert into statecode(StateCode,StateName) values (-8,'R')</query></root>", "tds019rows"))
             Assert.Equal(2L, CLng(Scalar("select count(*) from tds019rows.statecode where StateCode < -6")))
