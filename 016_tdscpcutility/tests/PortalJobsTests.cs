@@ -236,9 +236,12 @@ namespace tdscpcutility.Tests
             AppSettings.portalServer = Unreachable();
             Assert.Single(Answering(() => Call(form, "btnRefresh_Click", null, EventArgs.Empty)));
             AppSettings.portalServer = portal.Prefix;
-            // As after an earlier login whose session the portal has ended: Refresh starts a new
-            // session, which Save logs in to.
+            // As after an earlier login whose session the portal has ended: Save reports the error
+            // and shows its button again, and Refresh starts a new session, which Save logs in to.
             SetField(form, "loggedIn", true);
+            Field<TextBox>(form, "txtCaptchaText").Text = "ABCDEF";
+            Assert.StartsWith("Error", Answering(() => Call(form, "btnSave_Click", null, EventArgs.Empty)).Single());
+            Assert.True(Field<Button>(form, "btnSave").Visible);
             Call(form, "btnRefresh_Click", null, EventArgs.Empty);
             // The login comes from tblTracesSpanDetail (Jet), set here as it would give it.
             SetField(form, "tracesUserId", "TRCUSER01");

@@ -433,175 +433,185 @@ namespace tdscpcutility
             // are running.
             btnSave.Visible = false;
 
-            // Login runs only on the first successful click of a session (the form load or a
-            // Refresh). Later clicks reuse the session cookies and go straight to the request page.
-            if (!loggedIn)
+            try
             {
-                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", ">>  Login started  <<");
+                // Login runs only on the first successful click of a session (the form load or a
+                // Refresh). Later clicks reuse the session cookies and go straight to the request
+                // page.
+                if (!loggedIn)
+                {
+                    File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", ">>  Login started  <<");
+                    Application.DoEvents();
+                    // The portal user name is the user id and the TAN joined by a caret. For example,
+                    // id "u1" with TAN "T9" gives "u1^T9".
+                    string userTan = tracesUserId + "^" + tracesTan;
+                    jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login-submit.xhtml");
+                    http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
+                    if (proxyUrl.Trim() != "")
+                    {
+                        http_PostqqWeb.Proxy = myProxy;
+                    }
+                    http_PostqqWeb.Method = "POST";
+                    http_PostqqWeb.Referer = ReferURI;
+                    http_PostqqWeb.CookieContainer = cookiejarqq;
+                    http_PostqqWeb.Accept = "*/*";
+                    http_PostqqWeb.UserAgent = userAgent;
+                    http_PostqqWeb.ContentType = "application/x-www-form-urlencoded";
+                    // Only the user id and the password are URL-encoded. The combined user name, the
+                    // TAN and the trimmed captcha are posted as they are.
+                    postData_jsButton = "userId=" + HttpUtility.UrlEncode(tracesUserId) + "&username=" + userTan + "&password=" + HttpUtility.UrlEncode(tracesPassword) + "&tan=" + tracesTan + "&captcha=" + txtCaptchaText.Text.Trim();
+                    File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Post Login Url:" + jsButton);
+                    bool loginFailed;
+                    using (Stream Sw = http_PostqqWeb.GetRequestStream())
+                    {
+                        File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Post Login Writing ");
+                        bytes = Encoding.ASCII.GetBytes(postData_jsButton);
+                        Sw.Write(bytes, 0, bytes.Length);
+                        Sw.Close();
+                        File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Post Login Executed ");
+                    }
+                    loginFailed = false;
+                    http_QqWebResp = (HttpWebResponse)http_PostqqWeb.GetResponse();
+                    // Reading the body here consumes the response stream, so the later read of
+                    // pageSource after a successful login gets no page content.
+                    File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n PageSource login is" + new StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd());
+                    // ResponseUri is the final address after redirects. It is kept as the Referer for
+                    // the next request.
+                    ReferURI = http_QqWebResp.ResponseUri.ToString();
+                    File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Login response url:" + ReferURI);
+                    // Login counts as successful when the final URI is exactly the home page, or is
+                    // any URI containing "home".
+                    if (ReferURI != AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/home.xhtml"))
+                    {
+                        File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Login response url differs ");
+                        if (!ReferURI.Contains("home"))
+                        {
+                            loginFailed = true;
+                        }
+                    }
+                    if (loginFailed)
+                    {
+                        MessageBox.Show("Login failed. Please check the login details and the captcha text.");
+                        // On failure, the details form is shown modally so the stored login can be
+                        // edited, and then this form closes.
+                        Frm_TracesDetails frmTracesDetails = new Frm_TracesDetails();
+                        frmTracesDetails.ShowDialog();
+                        Close();
+                        return;
+                    }
+                    // Set only after a successful login, so a failed attempt never skips the login
+                    // step on a later click.
+                    loggedIn = true;
+                    pageSource = new StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd();
+                }
+
+                string outputFolder = AppSettings.outputFolder;
                 Application.DoEvents();
-                // The portal user name is the user id and the TAN joined by a caret. For example,
-                // id "u1" with TAN "T9" gives "u1^T9".
-                string userTan = tracesUserId + "^" + tracesTan;
-                jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login-submit.xhtml");
+                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request page started ");
+                jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/request.xhtml");
+                http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
+                if (proxyUrl.Trim() != "")
+                {
+                    http_PostqqWeb.Proxy = myProxy;
+                }
+                http_PostqqWeb.Method = "GET";
+                http_PostqqWeb.Referer = ReferURI;
+                http_PostqqWeb.CookieContainer = cookiejarqq;
+                http_PostqqWeb.Accept = "*/*";
+                http_PostqqWeb.UserAgent = userAgent;
+                http_PostqqWeb.ContentType = "application/x-www-form-urlencoded";
+                http_QqWebResp = (HttpWebResponse)http_PostqqWeb.GetResponse();
+                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request page received ");
+                // The request page is fetched first because its javax.faces.ViewState value must be
+                // posted back with the form.
+                pageSource = new StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd();
+                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n PageSource request is" + pageSource);
+                ReferURI = http_QqWebResp.ResponseUri.ToString();
+                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request page parsing ");
+                HtmlAgilityPack.HtmlDocument requestDocument = new HtmlAgilityPack.HtmlDocument();
+                requestDocument.LoadHtml(pageSource);
+                jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/request.xhtml");
                 http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
                 if (proxyUrl.Trim() != "")
                 {
                     http_PostqqWeb.Proxy = myProxy;
                 }
                 http_PostqqWeb.Method = "POST";
-                http_PostqqWeb.Referer = ReferURI;
+                http_PostqqWeb.Referer = "https://www.tdscpc.gov.in/app/request.xhtml";
                 http_PostqqWeb.CookieContainer = cookiejarqq;
                 http_PostqqWeb.Accept = "*/*";
                 http_PostqqWeb.UserAgent = userAgent;
                 http_PostqqWeb.ContentType = "application/x-www-form-urlencoded";
-                // Only the user id and the password are URL-encoded. The combined user name, the
-                // TAN and the trimmed captcha are posted as they are.
-                postData_jsButton = "userId=" + HttpUtility.UrlEncode(tracesUserId) + "&username=" + userTan + "&password=" + HttpUtility.UrlEncode(tracesPassword) + "&tan=" + tracesTan + "&captcha=" + txtCaptchaText.Text.Trim();
-                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Post Login Url:" + jsButton);
-                bool loginFailed;
+                // outputFolder is posted without URL encoding. If the page has no element with id
+                // javax.faces.ViewState, GetElementbyId returns null and this line throws into the
+                // catch below, which shows the error and the button again.
+                postData_jsButton = "folder=" + outputFolder + "&submit=submit&javax.faces.ViewState=" + HttpUtility.UrlEncode(requestDocument.GetElementbyId("javax.faces.ViewState").Attributes["value"].Value);
+                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n PostData request is" + postData_jsButton);
                 using (Stream Sw = http_PostqqWeb.GetRequestStream())
                 {
-                    File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Post Login Writing ");
                     bytes = Encoding.ASCII.GetBytes(postData_jsButton);
                     Sw.Write(bytes, 0, bytes.Length);
                     Sw.Close();
-                    File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Post Login Executed ");
                 }
-                loginFailed = false;
                 http_QqWebResp = (HttpWebResponse)http_PostqqWeb.GetResponse();
-                // Reading the body here consumes the response stream, so the later read of
-                // pageSource after a successful login gets no page content.
-                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n PageSource login is" + new StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd());
-                // ResponseUri is the final address after redirects. It is kept as the Referer for
-                // the next request.
+                pageSource = new StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd();
+                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n PageSource submit is" + pageSource);
                 ReferURI = http_QqWebResp.ResponseUri.ToString();
-                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Login response url:" + ReferURI);
-                // Login counts as successful when the final URI is exactly the home page, or is
-                // any URI containing "home".
-                if (ReferURI != AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/home.xhtml"))
+                // Being redirected back to the login page means the portal no longer accepts this
+                // session. The user has to refresh the captcha to start a new one.
+                if (ReferURI == AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml"))
                 {
-                    File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Login response url differs ");
-                    if (!ReferURI.Contains("home"))
-                    {
-                        loginFailed = true;
-                    }
-                }
-                if (loginFailed)
-                {
-                    MessageBox.Show("Login failed. Please check the login details and the captcha text.");
-                    // On failure, the details form is shown modally so the stored login can be
-                    // edited, and then this form closes.
-                    Frm_TracesDetails frmTracesDetails = new Frm_TracesDetails();
-                    frmTracesDetails.ShowDialog();
-                    Close();
+                    MessageBox.Show("Session expired. Please refresh the captcha and try again.");
+                    btnSave.Visible = true;
                     return;
                 }
-                // Set only after a successful login, so a failed attempt never skips the login
-                // step on a later click.
-                loggedIn = true;
-                pageSource = new StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd();
-            }
-
-            string outputFolder = AppSettings.outputFolder;
-            Application.DoEvents();
-            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request page started ");
-            jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/request.xhtml");
-            http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
-            if (proxyUrl.Trim() != "")
-            {
-                http_PostqqWeb.Proxy = myProxy;
-            }
-            http_PostqqWeb.Method = "GET";
-            http_PostqqWeb.Referer = ReferURI;
-            http_PostqqWeb.CookieContainer = cookiejarqq;
-            http_PostqqWeb.Accept = "*/*";
-            http_PostqqWeb.UserAgent = userAgent;
-            http_PostqqWeb.ContentType = "application/x-www-form-urlencoded";
-            http_QqWebResp = (HttpWebResponse)http_PostqqWeb.GetResponse();
-            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request page received ");
-            // The request page is fetched first because its javax.faces.ViewState value must be
-            // posted back with the form.
-            pageSource = new StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd();
-            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n PageSource request is" + pageSource);
-            ReferURI = http_QqWebResp.ResponseUri.ToString();
-            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request page parsing ");
-            HtmlAgilityPack.HtmlDocument requestDocument = new HtmlAgilityPack.HtmlDocument();
-            requestDocument.LoadHtml(pageSource);
-            jsButton = AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/request.xhtml");
-            http_PostqqWeb = (HttpWebRequest)WebRequest.Create(jsButton);
-            if (proxyUrl.Trim() != "")
-            {
-                http_PostqqWeb.Proxy = myProxy;
-            }
-            http_PostqqWeb.Method = "POST";
-            http_PostqqWeb.Referer = "https://www.tdscpc.gov.in/app/request.xhtml";
-            http_PostqqWeb.CookieContainer = cookiejarqq;
-            http_PostqqWeb.Accept = "*/*";
-            http_PostqqWeb.UserAgent = userAgent;
-            http_PostqqWeb.ContentType = "application/x-www-form-urlencoded";
-            // outputFolder is posted without URL encoding. If the page has no element with id
-            // javax.faces.ViewState, GetElementbyId returns null and this line throws, which this
-            // handler does not catch.
-            postData_jsButton = "folder=" + outputFolder + "&submit=submit&javax.faces.ViewState=" + HttpUtility.UrlEncode(requestDocument.GetElementbyId("javax.faces.ViewState").Attributes["value"].Value);
-            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n PostData request is" + postData_jsButton);
-            using (Stream Sw = http_PostqqWeb.GetRequestStream())
-            {
-                bytes = Encoding.ASCII.GetBytes(postData_jsButton);
-                Sw.Write(bytes, 0, bytes.Length);
-                Sw.Close();
-            }
-            http_QqWebResp = (HttpWebResponse)http_PostqqWeb.GetResponse();
-            pageSource = new StreamReader(http_QqWebResp.GetResponseStream()).ReadToEnd();
-            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n PageSource submit is" + pageSource);
-            ReferURI = http_QqWebResp.ResponseUri.ToString();
-            // Being redirected back to the login page means the portal no longer accepts this
-            // session. The user has to refresh the captcha to start a new one.
-            if (ReferURI == AppSettings.PortalUrl("https://www.tdscpc.gov.in/app/login.xhtml"))
-            {
-                MessageBox.Show("Session expired. Please refresh the captcha and try again.");
-                return;
-            }
-            HtmlAgilityPack.HtmlDocument resultDocument = new HtmlAgilityPack.HtmlDocument();
-            resultDocument.LoadHtml(pageSource);
-            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Result page parsing ");
-            // The reference text is read from the span with id requestNo. If that span is missing
-            // or empty, nothing is written and no message is shown.
-            HtmlNode resultNode = resultDocument.DocumentNode.SelectSingleNode(string.Format("//span[@id='{0}']", "requestNo"));
-            if (resultNode != null)
-            {
-                if (resultNode.InnerText != "")
+                HtmlAgilityPack.HtmlDocument resultDocument = new HtmlAgilityPack.HtmlDocument();
+                resultDocument.LoadHtml(pageSource);
+                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Result page parsing ");
+                // The reference text is read from the span with id requestNo. If that span is missing
+                // or empty, nothing is written and no message is shown.
+                HtmlNode resultNode = resultDocument.DocumentNode.SelectSingleNode(string.Format("//span[@id='{0}']", "requestNo"));
+                if (resultNode != null)
                 {
-                    string filePath = Application.StartupPath + @"\RequestDetails.txt";
-                    try
+                    if (resultNode.InnerText != "")
                     {
-                        File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Writing request details ");
-                        // The file is opened in append mode, which creates it if it is absent, and
-                        // is written with the system default ANSI encoding.
-                        StreamWriter writer = new StreamWriter(File.Open(filePath, FileMode.Append, FileAccess.Write), Encoding.Default);
-                        if (!File.Exists(filePath))
+                        string filePath = Application.StartupPath + @"\RequestDetails.txt";
+                        try
                         {
-                            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Creating request details file ");
-                            File.Create(filePath);
-                            writer.WriteLine(resultNode.InnerText.Trim());
-                            writer.Close();
+                            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Writing request details ");
+                            // The file is opened in append mode, which creates it if it is absent, and
+                            // is written with the system default ANSI encoding.
+                            StreamWriter writer = new StreamWriter(File.Open(filePath, FileMode.Append, FileAccess.Write), Encoding.Default);
+                            if (!File.Exists(filePath))
+                            {
+                                File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Creating request details file ");
+                                File.Create(filePath);
+                                writer.WriteLine(resultNode.InnerText.Trim());
+                                writer.Close();
+                            }
+                            else if (File.Exists(filePath))
+                            {
+                                writer.WriteLine(resultNode.InnerText.Trim());
+                                writer.Close();
+                            }
+                            File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request details written ");
+                            // The same trimmed reference text that was written to the file is shown to
+                            // the user before the form closes.
+                            MessageBox.Show(resultNode.InnerText.Trim());
+                            writer.Dispose();
+                            Close();
                         }
-                        else if (File.Exists(filePath))
+                        catch (Exception ex)
                         {
-                            writer.WriteLine(resultNode.InnerText.Trim());
-                            writer.Close();
+                            MessageBox.Show("Error : " + ex.Message, "Error");
                         }
-                        File.AppendAllText(Application.StartupPath + @"\TraceDetailsLog.txt", "\r\n\r\n Request details written ");
-                        // The same trimmed reference text that was written to the file is shown to
-                        // the user before the form closes.
-                        MessageBox.Show(resultNode.InnerText.Trim());
-                        writer.Dispose();
-                        Close();
-                    }
-                    catch (Exception ex)
-                    {
-                        MessageBox.Show("Error : " + ex.Message, "Error");
                     }
                 }
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show("Error : " + ex.Message, "Error");
+                btnSave.Visible = true;
             }
         }
 
