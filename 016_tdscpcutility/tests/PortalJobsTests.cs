@@ -187,6 +187,9 @@ namespace tdscpcutility.Tests
             Assert.True((bool)Call(form, "tdsbulkdownload"));
             byte[] file = File.ReadAllBytes(Path.Combine(work, "challan.xlsx"));
             Assert.Equal("PK", System.Text.Encoding.ASCII.GetString(file, 0, 2));
+            // With the portal out of reach, the download says why it failed.
+            AppSettings.portalServer = Unreachable();
+            Assert.Single(Answering(() => Assert.False((bool)Call(form, "tdsbulkdownload"))));
             form.Dispose();
         }
 

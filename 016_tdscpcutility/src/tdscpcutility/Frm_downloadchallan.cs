@@ -117,8 +117,8 @@ namespace tdscpcutility
 
         /// <summary>
         /// Runs three requests in order: a GET, then two POSTs to login1.xhtml. They share one
-        /// cookie container so the session carries over. Any exception ends the run and returns
-        /// false.
+        /// cookie container so the session carries over. Any exception ends the run, shows its
+        /// message and returns false.
         /// </summary>
         private bool tdsbulkdownload()
         {
@@ -231,8 +231,9 @@ namespace tdscpcutility
                 using (var output = File.Create(destPath))
                     CopyStream(sd, output);
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                MessageBox.Show(ex.Message);
                 return false;
             }
             return true;
