@@ -174,6 +174,10 @@ namespace tdscpcutility.Tests
             System.Data.DataSet receipts = Field<System.Data.DataSet>(form, "_ds");
             Assert.Equal(2, receipts.Tables.Count);
             Assert.Equal("TIN FC PUNE", receipts.Tables[1].Rows[1][3]);
+            // A summary that cannot be fetched keeps its statement's place, with no receipts.
+            AppSettings.portalServer = Unreachable();
+            Call(form, "viewsummary");
+            Assert.Equal(new[] { 0, 0 }, Field<System.Data.DataSet>(form, "_ds").Tables.Cast<System.Data.DataTable>().Select(t => t.Rows.Count));
             form.Dispose();
         }
 

@@ -489,8 +489,8 @@ namespace tdscpcutility {
               int tranno = Convert.ToInt32(OleCmd.ExecuteScalar());
               // Tables in _ds are matched to grid rows purely by position. tableIndex advances
               // only for rows with a non-null first cell, while viewsummary adds a table only for
-              // rows with a quarter from 1 to 4 whose fetch succeeded. These two orders must stay
-              // in step.
+              // rows with a quarter from 1 to 4 (an empty one when the fetch failed). These two
+              // orders must stay in step.
               foreach (DataRow dr in _ds.Tables[tableIndex].Rows) {
                 string clmn1 = "INSERT INTO qtddetail" +
                                     "(qd_udate,qd_entdate,qd_sender,qd_rcvname,qd_rcvtan,qd_tranno)" +
@@ -612,7 +612,8 @@ namespace tdscpcutility {
           myproxy.Credentials = CredentialCache.DefaultCredentials;
         }
       }
-      // A row whose fetch fails is skipped silently and adds no table to _ds.
+      // A row whose fetch fails gets an empty table in _ds, so the tables stay in step with the
+      // rows saveQuraterdetail stores.
       foreach (DataGridViewRow viewrow in (IEnumerable)this.grd_tan.Rows) {
         try {
           // Rows whose first cell is not Q1 to Q4 give 0 and are not fetched. A null first cell
@@ -633,6 +634,9 @@ namespace tdscpcutility {
             summaryhtmllist.Add(this._htmlFrmall);
           }
         } catch (Exception) {
+          if (viewrow.Cells[0].Value != null) {
+            summaryhtmllist.Add(null);
+          }
         }
       }
       HtmlAgilityPack.HtmlDocument htmlAgilityPack1 = new HtmlAgilityPack.HtmlDocument();
@@ -640,6 +644,10 @@ namespace tdscpcutility {
       // without the expected table makes SelectSingleNode return null, and the InnerHtml access
       // then throws. That exception is not caught in this method.
       foreach (string html in summaryhtmllist) {
+        if (html == null) {
+          this._ds.Tables.Add(new DataTable());
+          continue;
+        }
         htmlAgilityPack1.LoadHtml(html);
         // The character replacements are applied to the raw table markup before it is parsed into
         // rows.
