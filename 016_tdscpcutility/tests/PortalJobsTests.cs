@@ -208,6 +208,14 @@ namespace tdscpcutility.Tests
             Assert.ThrowsAny<Exception>(() => Call(form, "OnLoad", EventArgs.Empty));
             Assert.NotEqual(before, portal.LastCaptcha);
             Assert.NotNull(Field<PictureBox>(form, "piccaptcha").Image);
+            // The PAN list, bound as Load Data binds it, shows its columns, PAN first.
+            DataGridView pans = Field<DataGridView>(form, "dgvpanvalidation");
+            System.Data.DataTable list = new System.Data.DataTable();
+            list.Columns.Add("PAN");
+            list.Columns.Add("Name");
+            list.Rows.Add("ABCPS1234K", "SURESH KUMAR PATIL");
+            pans.DataSource = list;
+            Assert.Equal("ABCPS1234K", pans.Rows[0].Cells[0].Value);
             DataGridView results = Field<DataGridView>(form, "dgvpanvendor");
             results.DataSource = null;
             results.Columns.Clear();

@@ -77,7 +77,7 @@ namespace tdscpcutility
             System.Net.ServicePointManager.Expect100Continue = true;
 
             picwait.Hide();
-            dgvpanvalidation.AutoGenerateColumns = false;
+            dgvpanvalidation.AutoGenerateColumns = true;
         }
         public void loadData()
         {
@@ -249,7 +249,7 @@ namespace tdscpcutility
 
                 System.Net.ServicePointManager.Expect100Continue = true;
                 picwait.Hide();
-                dgvpanvalidation.AutoGenerateColumns = false;
+                dgvpanvalidation.AutoGenerateColumns = true;
 
                 System.Net.ServicePointManager.ServerCertificateValidationCallback = (sender, certificate, chain, sslPolicyErrors) => sslPolicyErrors == SslPolicyErrors.None;
                 cookies = new CookieContainer();
