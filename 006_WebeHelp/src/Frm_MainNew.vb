@@ -243,6 +243,7 @@ Public Class Frm_MainNew
                 Catch ex As Exception
 
                     If System.IO.File.Exists(Application.StartupPath & "\Web-e-Help\LclDs.dll") Then
+                        mdl_ds = New DataSet
                         mdl_ds.ReadXml(Application.StartupPath & "\Web-e-Help\LclDs.dll", System.Data.XmlReadMode.Auto)
                     End If
                 End Try

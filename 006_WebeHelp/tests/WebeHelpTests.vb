@@ -56,4 +56,54 @@ Public Class WebeHelpTests
         Assert.Equal("1", ht_FileVer("4"))
     End Sub
 
+    <Fact>
+    Public Sub StartWhereTheTopicListFails_ShowsTheCachedTopics()
+        ' Loading as at the start (no topics yet, version 4 passed in, the cache at version 3): the
+        ' service signs the viewer in, then fails the topic list call.
+        Dim service As New Net.HttpListener
+        service.Prefixes.Add("http://127.0.0.1:18087/")
+        service.Start()
+        Dim signIn = Threading.Tasks.Task.Run(Sub()
+                                                  Dim answer = service.GetContext().Response
+                                                  Dim body = Text.Encoding.UTF8.GetBytes("<soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/""><soap:Body><IsUserValidResponse xmlns=""http://tempuri.org/""><IsUserValidResult>1</IsUserValidResult></IsUserValidResponse></soap:Body></soap:Envelope>")
+                                                  answer.ContentType = "text/xml; charset=utf-8"
+                                                  answer.Close(body, False)
+                                                  answer = service.GetContext().Response
+                                                  answer.StatusCode = 500
+                                                  answer.Close()
+                                              End Sub)
+        Dim direct = Net.WebRequest.DefaultWebProxy
+        Dim field = Function(name As String) GetType(Frm_MainNew).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Try
+            Net.WebRequest.DefaultWebProxy = New ProxyAt("http://127.0.0.1:18087/")
+            field("mdl_ds").SetValue(frm, Nothing)
+            field("Ver").SetValue(frm, 4)
+            frm.trv_Topic.Nodes.Clear()
+            GetType(Frm_MainNew).GetMethod("GetData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, Nothing)
+            Assert.True(signIn.Wait(10000))
+            Assert.Equal({"Getting started", "Form 16"}, frm.trv_Topic.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).Select(Function(n) n.Text))
+        Finally
+            Net.WebRequest.DefaultWebProxy = direct
+            service.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sends every request, loopback ones too, to one address.
+    ''' </summary>
+    Private Class ProxyAt
+        Implements Net.IWebProxy
+        Private ReadOnly Target As Uri
+        Public Sub New(ByVal url As String)
+            Target = New Uri(url)
+        End Sub
+        Public Property Credentials As Net.ICredentials Implements Net.IWebProxy.Credentials
+        Public Function GetProxy(ByVal destination As Uri) As Uri Implements Net.IWebProxy.GetProxy
+            Return Target
+        End Function
+        Public Function IsBypassed(ByVal host As Uri) As Boolean Implements Net.IWebProxy.IsBypassed
+            Return False
+        End Function
+    End Class
+
 End Class
