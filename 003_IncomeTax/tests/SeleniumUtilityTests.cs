@@ -5,6 +5,7 @@ using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Reflection;
+using System.Threading.Tasks;
 using testRequest;
 using Xunit;
 
@@ -110,7 +111,7 @@ namespace IncomeTaxTests
         }
 
         [Fact]
-        public void ChallanPrinting_DownloadsTheBankCounterChallan()
+        public void ChallanPrinting_DownloadsTheBankCounterChallan_EndsOnAnUnlistedSection()
         {
             string dir = Path.Combine(Path.GetTempPath(), "challans");
             if (Directory.Exists(dir)) Directory.Delete(dir, true);
@@ -120,6 +121,11 @@ namespace IncomeTaxTests
             var challan = portal.Records(StandIn.TAN, "generated").Last();
             Assert.Equal("Pay at Bank Counter Cash HDFC Bank", (string)challan.Attribute("mode") + " " + challan.Attribute("instrument").Value + " " + challan.Attribute("bank").Value);
             Assert.Contains("section 194I - Rent minor head 200 amount 1560", File.ReadAllText(Path.Combine(dir, challan.Attribute("crn").Value + ".pdf")));
+
+            // A section that the portal does not list ends the flow without a challan, and the browser is closed.
+            int made = portal.Records(StandIn.TAN, "generated").Count;
+            Run(s => { Task<bool> flow = Task.Run(() => s.ChallanPrinting(StandIn.TAN, StandIn.Password, dir, "2025-26", Payment("194Q"), "false", out status)); Assert.True(flow.Wait(TimeSpan.FromMinutes(2))); Assert.False(Running(Driver(s), 10000)); return flow.Result; }, true);
+            Assert.Equal(made, portal.Records(StandIn.TAN, "generated").Count);
         }
 
         [Fact]

@@ -1908,9 +1908,10 @@ namespace testRequest
                                             }
                                         }
 
-                                        // Repeats until a section option is clicked. It has no
-                                        // retry limit, so a section that never appears keeps this
-                                        // loop running.
+                                        // Repeats until a section option is clicked, up to three
+                                        // times. A section that never appears ends the attempt
+                                        // without a download.
+                                        int sectionTries = 0;
                                         while (true)
                                         {
                                             try
@@ -1938,8 +1939,16 @@ namespace testRequest
                                                 break;
                                             }
                                             catch (Exception ex)
-                                            { }
+                                            {
+                                                sectionTries = sectionTries + 1;
+                                                if (sectionTries < 3)
+                                                    continue;
+                                                skipDownload = true;
+                                                break;
+                                            }
                                         }
+                                        if (skipDownload)
+                                            break;
                                         while (true)
                                         {
                                             try
