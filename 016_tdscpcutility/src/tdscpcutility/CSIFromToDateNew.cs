@@ -279,18 +279,18 @@ namespace tdscpcutility
                 if (eleType.Contains("tan")) { input.value = AppSettings.selectedSector; }
                 if (eleType.Contains("pass")) { input.value = AppSettings.selectedStatus; }
                 if (eleType.Contains("captcha")) { input.value = textbox_captcha.Text; }
-                // Clicking submit starts navigation. This loop then spins until the loaded URL
-                // contains the update page address, and it has no other exit.
+                // Clicking submit starts navigation. This loop then spins until the browser has
+                // left the download page and the page the click loads is complete, whatever its
+                // URL (the update page, or the portal's answer to a wrong captcha or password).
                 if (eleType.Contains("submit"))
                 {
                     link_elmnt.click();
-                    prevLoadingUrl = "https://www.tdscpc.gov.in/app/tapan/updatecsi.xhtml";
                     while (true)
                     {
                         Application.DoEvents();
                         if (exWebBrowser1.ReadyState == csExWB.cEXWB.READYSTATE.READYSTATE_COMPLETE)
                         {
-                            if (exWebBrowser1.LocationUrl.Contains(prevLoadingUrl))
+                            if (prevLoadingUrl != exWebBrowser1.LocationUrl)
                                 break;
                         }
                     }
