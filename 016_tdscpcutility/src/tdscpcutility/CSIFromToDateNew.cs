@@ -222,9 +222,9 @@ namespace tdscpcutility
                         break;
                 }
             }
-            // dtpToMonYr always holds the earlier date of the range and dtpFromMonYr the later one
-            // (Load moves dtpFromMonYr up to today), so the portal's from fields are filled from
-            // dtpToMonYr and its to fields from dtpFromMonYr.
+            // dtpToMonYr always holds the earlier date of the range, under the From Date label, and
+            // dtpFromMonYr the later one, under To Date (Load moves it up to today), so the portal's
+            // from fields are filled from dtpToMonYr and its to fields from dtpFromMonYr.
             string[] fromDateMonthYear = dtpToMonYr.Value.ToString("dd-MM-yyyy").Split('-');
             string[] toDateMonthYear = dtpFromMonYr.Value.ToString("dd-MM-yyyy").Split('-');
             csExWB.cEXWB exweb1 = exWebBrowser1;
@@ -679,7 +679,7 @@ namespace tdscpcutility
             // 
             this.dtpFromMonYr.CustomFormat = "dd/MM/yyyy";
             this.dtpFromMonYr.Format = System.Windows.Forms.DateTimePickerFormat.Short;
-            this.dtpFromMonYr.Location = new System.Drawing.Point(3, 31);
+            this.dtpFromMonYr.Location = new System.Drawing.Point(218, 31);
             this.dtpFromMonYr.Name = "dtpFromMonYr";
             this.dtpFromMonYr.Size = new System.Drawing.Size(181, 21);
             this.dtpFromMonYr.TabIndex = 1;
@@ -688,7 +688,7 @@ namespace tdscpcutility
             // 
             this.dtpToMonYr.CustomFormat = "dd/MM/yyyy";
             this.dtpToMonYr.Format = System.Windows.Forms.DateTimePickerFormat.Short;
-            this.dtpToMonYr.Location = new System.Drawing.Point(218, 31);
+            this.dtpToMonYr.Location = new System.Drawing.Point(3, 31);
             this.dtpToMonYr.Name = "dtpToMonYr";
             this.dtpToMonYr.Size = new System.Drawing.Size(181, 21);
             this.dtpToMonYr.TabIndex = 2;
