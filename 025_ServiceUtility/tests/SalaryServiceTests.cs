@@ -56,6 +56,20 @@ namespace ServiceUtility.Tests
         }
 
         [Fact]
+        public void CalculateSalary_TakesTheSeniorSlabsFromSeniorCitiz()
+        {
+            // As ParseSalary stores them: gender in strSex, "Y" (senior) or "O" (very senior) in SeniorCitiz.
+            var ds = Employees((1, "MALE", 1200000, 400000), (2, "MALE", 1200000, 400000));
+            ds.Tables["mstemployee"].Columns.Add("SeniorCitiz");
+            ds.Tables["mstemployee"].Rows[0]["SeniorCitiz"] = "Y";
+            ds.Tables["mstemployee"].Rows[1]["SeniorCitiz"] = "O";
+            var result = service.CalculateSalary(ds, 2024);
+            // Old regime, 750000 taxable: 60000 + 2400 cess for a senior, 50000 + 2000 for a very senior.
+            Assert.Equal(62400d, Row(result, "form24deductee", 1, "SerialNo")["NetTaxPayble"]);
+            Assert.Equal(52000d, Row(result, "form24deductee", 2, "SerialNo")["NetTaxPayble"]);
+        }
+
+        [Fact]
         public void CalculateSalary_NewRegimeRebateHasMarginalRelief()
         {
             // 785000 - 75000 = 710000 taxable: tax 21000, rebate 11000 keeps tax at the 10000 excess.

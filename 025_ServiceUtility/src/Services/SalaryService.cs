@@ -312,13 +312,17 @@ namespace ServiceUtility.Services
                     headName = "Taxable Income",
                 });
 
+                // The slabs follow SeniorCitiz ("Y" senior, "O" very senior), as strSex holds only
+                // the gender.
+                string status = master.SeniorCitiz == "Y" ? "S" : master.SeniorCitiz == "O" ? "O" : master.strSex;
+
                 // PreviousEmployerSal is always 0 here, so previous-employer salary never adds to
                 // taxable income in this computation.
                 employeeComputation.Add(new EmployeeComputationModel
                 {
                     HeadId = 13,
-                    OldRegiemeAmount = getIncomeTax(employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().OldRegiemeAmount, PreviousEmployerSal, master.strSex, financialYear, false, true),
-                    NewRegiemeAmount = getIncomeTaxFlat(employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().NewRegiemeAmount, PreviousEmployerSal, master.strSex, financialYear, false, true),
+                    OldRegiemeAmount = getIncomeTax(employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().OldRegiemeAmount, PreviousEmployerSal, status, financialYear, false, true),
+                    NewRegiemeAmount = getIncomeTaxFlat(employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().NewRegiemeAmount, PreviousEmployerSal, status, financialYear, false, true),
                     headName = "Income Tax",
                 });
 
@@ -341,8 +345,8 @@ namespace ServiceUtility.Services
                 employeeComputation.Add(new EmployeeComputationModel
                 {
                     HeadId = 16,
-                    OldRegiemeAmount = CalculateSurcharge(employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().OldRegiemeAmount, surchargePreviousSal, master.strSex, financialYear, false, true, false),
-                    NewRegiemeAmount = CalculateSurcharge(employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().NewRegiemeAmount, surchargePreviousSal, master.strSex, financialYear, false, true, true),
+                    OldRegiemeAmount = CalculateSurcharge(employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().OldRegiemeAmount, surchargePreviousSal, status, financialYear, false, true, false),
+                    NewRegiemeAmount = CalculateSurcharge(employeeComputation.Where(e => e.HeadId == 12).FirstOrDefault().NewRegiemeAmount, surchargePreviousSal, status, financialYear, false, true, true),
                     headName = "Surcharge",
                 });
 
