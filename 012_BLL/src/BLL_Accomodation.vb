@@ -83,9 +83,10 @@ Public Class BLL_Accomodation
                                                              AYearFrom, DatabaseName)
 
                 Catch ex As Exception
+                    Throw
                 End Try
-                ' resultout starts empty, so a failed call makes this index throw and
-                ' alist_Accomodation keeps its incoming value.
+                ' A failed call is passed on to the handlers below, and alist_Accomodation
+                ' keeps its incoming value.
                 Try
                     alist_Accomodation = resultout(0)
                 Catch ex As Exception
@@ -99,6 +100,7 @@ Public Class BLL_Accomodation
                     Else ExitApplication()
                 End If
             Catch ex As Exception
+                Result = Windows.Forms.DialogResult.None
                 ShowMessageError(ex, "Get Data")
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry

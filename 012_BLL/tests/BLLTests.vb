@@ -64,4 +64,11 @@ Public Class BLLTests
         Assert.Contains("tdscomp_bllgone", shown.Single())
         Assert.Equal("kept", sections.Cast(Of String).Single())
     End Sub
+
+    <Fact>
+    Public Sub AFailedHeadReadIsShown()
+        Run("", "DROP DATABASE IF EXISTS tdscomp_bllgone")
+        Dim rows As New ArrayList
+        Assert.Contains("tdscomp_bllgone", Answer(Sub() Call New BLL_Accomodation().GetdataAccomodation(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")).Single())
+    End Sub
 End Class
