@@ -86,8 +86,8 @@ Public Class BLL_Commuted_pension
     End Function
 
     ''' <summary>
-    ''' Replaces alist_Commuted_pension with the first element of the list the service returns. On any
-    ''' failure the caller's list is left as it was passed in.
+    ''' Replaces alist_Commuted_pension with the first element of the list the service returns. A
+    ''' failure is shown and the caller's list is left as it was passed in.
     ''' </summary>
     Sub GetdataCommuted_pension(ByVal EmployeeID As Integer, _
                                 ByVal HeadID As Integer, _
@@ -105,14 +105,14 @@ Public Class BLL_Commuted_pension
                 Try
                     alist_Temp = o_GetRemoteClassObject.DALC_GetDataCommuted_pension(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 ' This throws if the result is empty or Nothing, or if its first element is not an
-                ' ArrayList. The error is dropped and alist_Commuted_pension keeps its old value.
+                ' ArrayList. The error is passed on and alist_Commuted_pension keeps its old value.
                 Try
                     alist_Commuted_pension = alist_Temp(0)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Exit Do
             Catch ex2 As Net.Sockets.SocketException
@@ -127,6 +127,7 @@ Public Class BLL_Commuted_pension
                 End If
             Catch ex3 As Exception
                 ShowMessageError(ex3, "Get Data")
+                Result = DialogResult.None
             End Try
         Loop While Result = DialogResult.Retry
     End Sub

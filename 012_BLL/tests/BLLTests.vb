@@ -70,5 +70,6 @@ Public Class BLLTests
         Run("", "DROP DATABASE IF EXISTS tdscomp_bllgone")
         Dim rows As New ArrayList
         Assert.Contains("tdscomp_bllgone", Answer(Sub() Call New BLL_Accomodation().GetdataAccomodation(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")).Single())
+        Assert.Single(Answer(Sub() Call New BLL_Commuted_pension().GetdataCommuted_pension(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")))
     End Sub
 End Class
