@@ -84,12 +84,14 @@ retry:
             Try
                 array_list = DALCObj.DALC_GetDataMonthlyHeads(EmployeeID, HeadID, FYear, DatabaseName)
             Catch ex3 As Exception
+                Throw
             End Try
             Try
-                ' An empty or Nothing result makes this throw, and the caller's list is then left
-                ' as passed in.
+                ' An empty or Nothing result makes this throw, the error is shown, and the
+                ' caller's list is then left as passed in.
                 alist_MonthlyHeads = array_list(0)
             Catch ex4 As Exception
+                Throw
             End Try
             Exit Sub
 
@@ -107,6 +109,7 @@ retry:
 
 
         Catch ex As Exception
+            Result = System.Windows.Forms.DialogResult.None
             ShowMessageError(ex, "Get Data")
         End Try
         If Result = System.Windows.Forms.DialogResult.Retry Then

@@ -71,5 +71,6 @@ Public Class BLLTests
         Dim rows As New ArrayList
         Assert.Contains("tdscomp_bllgone", Answer(Sub() Call New BLL_Accomodation().GetdataAccomodation(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")).Single())
         Assert.Single(Answer(Sub() Call New BLL_Commuted_pension().GetdataCommuted_pension(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")))
+        Assert.Single(Answer(Sub() Call New BLL_MonthlyHeads().GetdataMonthlyHeads(1, 1, FYear, rows, "tdscomp_bllgone")))
     End Sub
 End Class
