@@ -17,7 +17,7 @@ Public Class BLL_MultiPerks
                 Try
                     InsertMultiPerks = obj.DALC_InsertMultiPerks(FYear, alist_MultiPerks, DatabaseName)
                 Catch e As Exception
-
+                    Throw
                 End Try
                 Exit Do
             Catch se As Net.Sockets.SocketException
@@ -35,6 +35,7 @@ Public Class BLL_MultiPerks
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = System.Windows.Forms.DialogResult.None
             End Try
         Loop While Result = System.Windows.Forms.DialogResult.Retry
     End Function
@@ -70,7 +71,7 @@ Public Class BLL_MultiPerks
 
     ''' <summary>
     ''' Replaces alist_MultiPerks with the first element of the remote result. If the fetch fails,
-    ''' Array stays the empty list, Array(0) throws, and the caller's list is left unchanged.
+    ''' the error goes to the handlers below, and the caller's list is left unchanged.
     ''' </summary>
     Sub GetdataMultiPerks(ByVal EmployeeID As Int32, ByVal HeadID As Int32, ByVal FYear As Int32, ByVal AYearFrom As Date, ByRef alist_MultiPerks As ArrayList, ByVal DatabaseName As String)
         Do
@@ -80,7 +81,7 @@ Public Class BLL_MultiPerks
                 Try
                     Array = obj.DALC_GetDataMultiPerks(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch e As Exception
-
+                    Throw
                 End Try
                 Try
                     alist_MultiPerks = Array(0)
@@ -100,6 +101,7 @@ Public Class BLL_MultiPerks
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = System.Windows.Forms.DialogResult.None
             End Try
         Loop While Result = System.Windows.Forms.DialogResult.Retry
     End Sub
