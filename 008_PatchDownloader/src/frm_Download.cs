@@ -67,7 +67,13 @@ namespace PatchDownloader
               header.UserName = "<username>";
               header.Password = "<password>";
               service.AuthHeaderValue = header;
-              ds = service.BindPatchProductMaster();
+              try
+              {
+                  ds = service.BindPatchProductMaster();
+              }
+              catch (Exception)
+              {
+              }
             }
             if (ds.Tables.Count < 1)
             {

@@ -114,5 +114,16 @@ namespace PatchDownloaderTests
             p.Kill();
             Assert.DoesNotContain(host.Requests, r => r.StartsWith("HEAD"));
         }
+
+        [Fact]
+        public void UnreachableServiceIsTriedThreeTimesThenTheConnectionErrorWaitsForTheUser()
+        {
+            string config = Path.Combine(dir, "PatchDownloader.exe.config");
+            File.WriteAllText(config, File.ReadAllText(config).Replace("127.0.0.1:8008", "127.0.0.1:1"));
+            Process p = Run("N", "TDS Patch 2.1");
+            Assert.False(p.WaitForExit(8000));
+            p.Kill();
+            Assert.Contains("Connection attempt 3 ...", File.ReadAllText(Path.Combine(dir, "PatchDownloader.log")));
+        }
     }
 }
