@@ -69,7 +69,7 @@ namespace tdscpcutility
             {
                 dateTimePicker2.Value = DateTime.Now;
             }
-            // This runs after the pickers are set, and it blocks until the portal page is ready.
+            // This runs after the pickers are set, and it blocks until a page has loaded.
             LoadPage();
         }
 
@@ -83,14 +83,14 @@ namespace tdscpcutility
             panel1.Visible = true;
             webBrowser1.Navigate("https://onlineservices.tin.egov-nsdl.com/etaxnew/tdsnontds.jsp");
             string url = "https://onlineservices.tin.egov-nsdl.com/etaxnew/tdsnontds.jsp";
-            // This busy-waits on the UI thread, pumping messages until the page is complete at
-            // exactly this URL. If that URL never loads, the loop never ends.
+            // This busy-waits on the UI thread, pumping messages until the page is complete,
+            // wherever it lands (this URL, a redirect, an error page or no network).
             while (true)
             {
                 System.Windows.Forms.Application.DoEvents();
                 if (webBrowser1.ReadyState == WebBrowserReadyState.Complete)
                 {
-                    if (!(url != webBrowser1.Url.AbsoluteUri))
+                    if (webBrowser1.Document != null)
                     {
                         break;
                     }
@@ -105,15 +105,14 @@ namespace tdscpcutility
                     object obj2 = element.InvokeMember("Click");
                 }
             }
-            // After the click, the browser is expected to land on this second page. The wait below
-            // depends on the URL matching exactly.
-            url = "http://www.egov-nsdl.com/tds/etaxnew/tdspaymentV2.jsp";
+            // After the click, the wait below lasts until the browser has left the first page and
+            // the next one is complete, whatever its URL; it ends at once if the first never loaded.
             while (true)
             {
                 System.Windows.Forms.Application.DoEvents();
                 if (webBrowser1.ReadyState == WebBrowserReadyState.Complete)
                 {
-                    if (!(url != webBrowser1.Url.AbsoluteUri))
+                    if (url != webBrowser1.Url.AbsoluteUri)
                     {
                         break;
                     }
@@ -129,13 +128,12 @@ namespace tdscpcutility
         {
             this.Text = "Please Wait :";
             System.Windows.Forms.Application.DoEvents();
-            string url = "http://www.egov-nsdl.com/tds/etaxnew/tdspaymentV2.jsp";
             while (true)
             {
                 System.Windows.Forms.Application.DoEvents();
                 if (webBrowser1.ReadyState == WebBrowserReadyState.Complete)
                 {
-                    if (!(url != webBrowser1.Url.AbsoluteUri))
+                    if (webBrowser1.Document != null)
                     {
                         break;
                     }
@@ -154,16 +152,15 @@ namespace tdscpcutility
             webBrowser1.Document.GetElementById("thirdDate").SetAttribute("value", strArray2[2]);
             webBrowser1.Document.GetElementById("paymType").SetAttribute("value", AppSettings.selectedSector);
             webBrowser1.Document.GetElementById("tan_captchBox").InnerText = tan.Text;
-            // This click is followed by another wait for the same URL before control returns to
-            // the caller.
+            // This click is followed by another wait for a complete page before control returns
+            // to the caller.
             object obj2 = webBrowser1.Document.GetElementById("thirdDate").InvokeMember("Click");
-            url = "http://www.egov-nsdl.com/tds/etaxnew/tdspaymentV2.jsp";
             while (true)
             {
                 System.Windows.Forms.Application.DoEvents();
                 if (webBrowser1.ReadyState == WebBrowserReadyState.Complete)
                 {
-                    if (!(url != webBrowser1.Url.AbsoluteUri))
+                    if (webBrowser1.Document != null)
                     {
                         break;
                     }
@@ -186,13 +183,12 @@ namespace tdscpcutility
                 // clicked.
                 LoadData();
                 webBrowser1.Document.GetElementById("imgButton").InvokeMember("Click");
-                string url = "http://www.egov-nsdl.com/tds/etaxnew/tdspaymentV2.jsp";
                 while (true)
                 {
                     System.Windows.Forms.Application.DoEvents();
                     if (webBrowser1.ReadyState == WebBrowserReadyState.Complete)
                     {
-                        if (!(url != webBrowser1.Url.AbsoluteUri))
+                        if (webBrowser1.Document != null)
                         {
                             break;
                         }
