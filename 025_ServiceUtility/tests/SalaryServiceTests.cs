@@ -70,6 +70,20 @@ namespace ServiceUtility.Tests
         }
 
         [Fact]
+        public void CalculateSalary_AddsTheSalaryFromAPreviousEmployer()
+        {
+            var ds = Employees((1, "MALE", 1200000, 0));
+            var pre = ds.Tables.Add("presaltds");
+            pre.Columns.Add("Accesseeid", typeof(double));
+            pre.Columns.Add("Salary", typeof(double));
+            pre.Rows.Add(1, 300000);
+            // New regime, 1500000 - 75000 = 1425000 taxable: 20000 + 30000 + 30000 + 45000.
+            var tax = Row(service.CalculateSalary(ds, 2024), "employeetaxinformation", 1, "EmployeeId");
+            Assert.Equal(1425000d, tax["TaxableIncome"]);
+            Assert.Equal(125000d, tax["TotalTax"]);
+        }
+
+        [Fact]
         public void CalculateSalary_NewRegimeRebateHasMarginalRelief()
         {
             // 785000 - 75000 = 710000 taxable: tax 21000, rebate 11000 keeps tax at the 10000 excess.

@@ -122,7 +122,7 @@ namespace ServiceUtility.Services
                 double entAmount = 0;
                 double grossSalaryOld = 0;
                 double grossSalaryNew = 0;
-                double PreviousEmployerSal = 0;
+                double PreviousEmployerSal = presaltdsRow?.Salary ?? 0;
                 double deductionUnderVIAOldRegime = 0;
                 double deductionUnderVIANewRegime = 0;
                 string flagOtherIncome = "N";
@@ -316,8 +316,8 @@ namespace ServiceUtility.Services
                 // the gender.
                 string status = master.SeniorCitiz == "Y" ? "S" : master.SeniorCitiz == "O" ? "O" : master.strSex;
 
-                // PreviousEmployerSal is always 0 here, so previous-employer salary never adds to
-                // taxable income in this computation.
+                // Taxable income (head 12) already holds PreviousEmployerSal, which getIncomeTax
+                // does not add again after 2012.
                 employeeComputation.Add(new EmployeeComputationModel
                 {
                     HeadId = 13,
