@@ -59,6 +59,19 @@ namespace ServiceUtility.Tests
         }
 
         [Fact]
+        public void ParseSalary_StoresGenderMAsMaleAndFAsFemale()
+        {
+            var sheet = Sheet(SalaryAnd80C,
+                new[] { "Ravi Kumar", "E03", "CDEPK3456M", "M", "", "", "", "ALL MONTHS", "", "50000", "", "" },
+                new[] { "Asha Rao", "E01", "ABCPR1234K", "F", "", "", "", "ALL MONTHS", "", "50000", "", "" });
+
+            var employees = service.ParseSalary(sheet, null, 2024).Tables["mstemployee"].Rows.Cast<DataRow>();
+
+            // An empty strSex would give no slab and no old-regime tax in CalculateSalary.
+            Assert.Equal(new[] { "MALE N", "FEMALE N" }, employees.Select(r => $"{r["strSex"]} {r["SeniorCitiz"]}").ToArray());
+        }
+
+        [Fact]
         public void ParseSalary_CapsDeductionsAndNumbersCustomHeadsFrom401()
         {
             var sheet = Sheet(SalaryAnd80C,

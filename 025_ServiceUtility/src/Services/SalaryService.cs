@@ -2255,8 +2255,8 @@ namespace ServiceUtility.Services
                                 dtpDOL = Convert.ToInt32(GetDateOfLeaving(DOL).ToString("yyyyMMdd"))
                             };
 
-                            // Only S, O, G and W set SeniorCitiz and strSex. M and F pass
-                            // validation but leave both fields unset.
+                            // S, O, G and W set SeniorCitiz and strSex; M is stored as G and F
+                            // as W.
                             if (!string.IsNullOrEmpty(gender) && gender.Equals("S"))
                             {
                                 employee.SeniorCitiz = "Y";
@@ -2267,12 +2267,12 @@ namespace ServiceUtility.Services
                                 employee.SeniorCitiz = "O";
                                 employee.strSex = "MALE";
                             }
-                            else if (!string.IsNullOrEmpty(gender) && gender.Equals("G"))
+                            else if (!string.IsNullOrEmpty(gender) && (gender.Equals("G") || gender.Equals("M")))
                             {
                                 employee.SeniorCitiz = "N";
                                 employee.strSex = "MALE";
                             }
-                            else if (!string.IsNullOrEmpty(gender) && gender.Equals("W"))
+                            else if (!string.IsNullOrEmpty(gender) && (gender.Equals("W") || gender.Equals("F")))
                             {
                                 employee.SeniorCitiz = "N";
                                 employee.strSex = "FEMALE";
