@@ -98,6 +98,7 @@ namespace ServiceUtility.Tests
         [InlineData(1000000, "S", 2024, 110000)]      // senior: 300000 exempt
         [InlineData(1000000, "O", 2024, 100000)]      // very senior: 500000 exempt
         [InlineData(1200000, "F", 2018, 172500)]      // 2018 general slabs under "F"
+        [InlineData(1200000, "MALE", 2018, 172500)]
         [InlineData(512345, "W", 2022, 14970)]        // before 2023 income rounds to tens: 512350
         [InlineData(200000, "G", 2024, 0)]
         public void OldRegimeSlabs(double income, string status, int year, double tax)

@@ -539,9 +539,9 @@ namespace ServiceUtility.Services
 
             if ((fyear > 2017) && (fyear < 2019))
             {
-                // For 2018 the "F" status uses the 250000 / 500000 / 1000000 slabs. For 2019
-                // onward the same slabs apply to "G".
-                if (status.Trim().ToUpper() == "F".ToUpper())
+                // For 2018 the "F" and "G" statuses use the 250000 / 500000 / 1000000 slabs. For
+                // 2019 onward the same slabs apply to "G".
+                if (status.Trim().ToUpper() == "F".ToUpper() || status.Trim().ToUpper() == "G".ToUpper())
                 {
                     if (dTotalTaxableIncome <= (double)250000)
                     {
