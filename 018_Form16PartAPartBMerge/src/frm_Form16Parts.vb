@@ -141,12 +141,11 @@ Public Class frm_Form16Parts
         PartbFileNum = 0
         Dim pdfpageno As Double = 0
 
-        ' The progress maximum counts PDFs in the Part B folder including subfolders, while the
-        ' loop below reads only its top level.
-        totalFilesPartA = Directory.GetFiles(txt_PartB.Text, "*.pdf", SearchOption.AllDirectories)
-        PartATag = Convert.ToDouble(totalFilesPartA.Length)
-
         Try
+            ' The progress maximum counts PDFs in the Part B folder including subfolders, while the
+            ' loop below reads only its top level.
+            totalFilesPartA = Directory.GetFiles(txt_PartB.Text, "*.pdf", SearchOption.AllDirectories)
+            PartATag = Convert.ToDouble(totalFilesPartA.Length)
 
             Dim dir As String = txt_PartB.Text
             Dim d As New DirectoryInfo(dir)

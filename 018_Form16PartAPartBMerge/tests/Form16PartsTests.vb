@@ -125,4 +125,11 @@ Public Class Form16PartsTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub Generate_WithAPartBFolderThatIsNotThere_ShowsTheDataError()
+        ' The error box is answered and no log is written, so only reading the log fails.
+        File.Delete(Path.Combine(Application.StartupPath, "pdfMerge.txt"))
+        Assert.Throws(Of FileNotFoundException)(Sub() Generate(Sub(f) Ctl(Of TextBox)(f, "txt_PartB").Text = Path.Combine(Root, "none")))
+    End Sub
+
 End Class
