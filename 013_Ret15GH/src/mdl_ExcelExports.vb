@@ -829,7 +829,7 @@ Module mdl_ExcelExports
             Dim Tan_deductor As String = ""
             Dim gvrow As DataGridViewRow
             ' The last grid row is skipped. Every cell read through .Value.ToString must hold a
-            ' value: a Nothing cell throws, the empty Catch swallows it, and neither file is
+            ' value: a Nothing cell throws, the Catch shows its message, and neither file is
             ' written, because writing happens only after the loop.
             For nRow = 0 To dgv15H.Rows.Count - 2
                 strrecord.Append(System.Environment.NewLine)
@@ -932,7 +932,7 @@ Module mdl_ExcelExports
             MessageBox.Show("Exported Successfully...")
 
         Catch ex As Exception
-
+            MsgBox(ex.Message.ToString)
         End Try
 
     End Sub

@@ -151,6 +151,8 @@ Public Class Ret15GHTests
         Assert.StartsWith("H4202526PNEA54321C,Mohan Lal,CDEPL3456N,,   12-Mar-1955 ,2025-2026,INDIA,7 Temple Rd,Main St,600004,Mylapore,", lines(1))
         Assert.Contains(",9840012345,Yes,,250000,", lines(1))
         Assert.Equal("H4202526PNEA54321C,SB3003,Interest,Sec 194A - Interest,15000", File.ReadAllLines(Path.Combine(dir, "Form15hIncomeDetail.csv"))(1))
+        dgv.Rows(0).Cells("Dob_4").Value = ""
+        Assert.DoesNotContain("Exported", Assert.Single(Answering(Sub() CSVExport15H(dgv, Path.Combine(dir, "15H_nodob.csv"), dgv))))
     End Sub
 
     <Fact>
