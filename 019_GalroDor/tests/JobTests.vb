@@ -54,6 +54,8 @@ Public Class JobTests
             Assert.True(setup.updateTable("update statecode set StateName = 'Y'", "tds019rows"))
             Assert.Equal(CLng(Scalar("select count(*) from tds019rows.statecode")), CLng(Scalar("select count(*) from tds019rows.statecode where StateName = 'Y'")))
             Assert.False(setup.updateTable("update statecode set StateName = 'Z' where StateCode = -5", "tds019rows"))
+            ' A query that fails says so: no DataSet rather than an empty one.
+            Assert.Null(setup.GetTable("select * from nosuchtable", "tds019rows"))
         Finally
             Scalar("drop database if exists tds019rows")
         End Try
