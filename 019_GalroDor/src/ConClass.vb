@@ -226,8 +226,8 @@ Public Class ConClass
     End Function
 
     Public Function ExecuteNonQuery(ByVal Command As MySqlCommand) As Short
-        ' An error returns 0, the same as zero affected rows.
-        Dim ret As Short = 0
+        ' An error returns -1, so callers can tell it from zero affected rows.
+        Dim ret As Short = -1
         Try
             Command.Connection = Me.CurrentCon
             If TransactionStarted Then Command.Transaction = Me.TR
