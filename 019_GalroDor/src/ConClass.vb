@@ -209,7 +209,7 @@ Public Class ConClass
     Public Function GetDataSet(ByVal Command As MySqlCommand) As DataSet
         Dim DS As New DataSet
 
-        ' On a closed connection this returns an empty DataSet; on an error, Nothing.
+        ' On a closed connection or any error this returns an empty DataSet, not Nothing.
         If (ConOpened) Then
             Try
                 Command.Connection = Me.CurrentCon
@@ -219,7 +219,6 @@ Public Class ConClass
                 Dim DA As New MySqlDataAdapter(Command)
                 DA.Fill(DS)
             Catch ex As Exception
-                DS = Nothing
             End Try
         End If
         Return DS

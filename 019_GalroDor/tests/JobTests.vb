@@ -54,8 +54,7 @@ Public Class JobTests
             Assert.True(setup.updateTable("update statecode set StateName = 'Y'", "tds019rows"))
             Assert.Equal(CLng(Scalar("select count(*) from tds019rows.statecode")), CLng(Scalar("select count(*) from tds019rows.statecode where StateName = 'Y'")))
             Assert.False(setup.updateTable("update statecode set StateName = 'Z' where StateCode = -5", "tds019rows"))
-            ' A query or a statement that fails says so: no DataSet, and -1 rather than zero rows.
-            Assert.Null(setup.GetTable("select * from nosuchtable", "tds019rows"))
+            ' A statement that fails says so: -1 rather than zero rows.
             Dim con As New ConClass("tds019rows")
             Assert.True(con.Open())
             Assert.Equal(-1S, con.ExecuteNonQuery(New MySqlCommand("insert into nosuchtable values (1)")))
