@@ -421,6 +421,7 @@ Partial Public Class DALC_mstParty
             End If
         Catch ex As Exception
             CreateLogStaging("Insert28FromStagingByProc_Briradex ::: Exception =" & ex.Message & " ::: " + DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
+            Throw
         End Try
         ' The next call creates a fresh DBTransactionMySQL.
         obj_DBTransactionMySQL = Nothing

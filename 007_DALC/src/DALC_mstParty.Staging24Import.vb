@@ -224,9 +224,10 @@ Partial Public Class DALC_mstParty
                 End If
             Next
         Catch ex As Exception
-            ' Any failure ends every remaining group and is only logged. Batches already sent stay
-            ' written, and the caller gets the partly filled dt as if the import had finished.
+            ' Any failure ends every remaining group and is logged and passed on. Batches already
+            ' sent stay written.
             mdl_Functions.CreateLogStaging("Insert24FromStagingByProc_New ::: Exception =" & ex.Message & " ::: " & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"))
+            Throw
 
         End Try
         ' Clearing the field makes the next call create a new DBTransactionMySQL when it first has

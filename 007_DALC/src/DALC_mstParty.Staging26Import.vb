@@ -241,6 +241,7 @@ Partial Public Class DALC_mstParty
             End If
         Catch ex As Exception
             mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New ::: Exception =" & ex.Message + " ::: " & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
+            Throw
         End Try
         obj_DBTransactionMySQL = Nothing
         lStringb = Nothing

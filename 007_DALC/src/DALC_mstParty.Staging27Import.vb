@@ -160,6 +160,7 @@ Partial Public Class DALC_mstParty
         Catch ex As Exception
             Dim StrData As String = "Insert27FromStagingByProc_New ::: Exception =" + ex.Message + " ::: " + DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF")
             CreateLogStaging(StrData, "", "")
+            Throw
         End Try
         obj_DBTransactionMySQL = Nothing
         ds = Nothing
