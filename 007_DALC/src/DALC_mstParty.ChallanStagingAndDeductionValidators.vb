@@ -233,7 +233,7 @@ Partial Public Class DALC_mstParty
         ElseIf String.IsNullOrEmpty(dr("GrossAmount")) Then
             ReturnMessage = "Invalid Gross Amount."
             Return ReturnMessage
-        ElseIf String.IsNullOrEmpty(dr("DateofPayment")) Then
+        ElseIf dr("DateofPayment").ToString().Trim.Length < 6 Then
             ReturnMessage = "Invalid Date of Payment."
             Return ReturnMessage
         ElseIf Not IsTANValid(dr("Tan")) Then

@@ -323,8 +323,8 @@ Partial Public Class DALC_mstParty
 
                         ' Characters 4–5 of DateofPayment are taken as the month. For example,
                         ' "20230415" gives "04", and Val turns that into 4. A value shorter than 6
-                        ' characters throws, which ends processing of every remaining TAN/FY
-                        ' group. Val gives 0 for non-numeric amounts.
+                        ' characters, such as the 0 of an empty cell, is refused by the validation
+                        ' above. Val gives 0 for non-numeric amounts.
                         sqlQry.Append("(" & dsEMPID & "," & Val(dr__("DateofPayment").ToString().Trim.Substring(4, 2)) & "," & Val(dr__("GrossAmount").ToString()) & "," & Val(dr__("TDS").ToString()) & "," &
                                       Val(dr__("Surcharge").ToString()) & "," & Val(dr__("ECess").ToString()) & "," & Val(dr__("TotalTaxDeducted").ToString()) & ",0,'" & EscapeSqlValue(dr__("DocumentNo").ToString()) & "'),")
 
@@ -387,6 +387,7 @@ Partial Public Class DALC_mstParty
 
         Catch ex As Exception
             mdl_Functions.CreateLogStaging("Insert24QDeducteeStagingByProc_New ::: Exception =" & ex.Message & " ::: " & Date.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
+            Throw
         End Try
 
         ' The next call recreates this connection object when it is needed, because the batch code

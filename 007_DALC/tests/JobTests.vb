@@ -128,16 +128,18 @@ Public Class JobTests
     <Fact>
     Public Sub ImportsDeducteesFromStagingAndReportsBadRows()
         Run("tdsstaging", "INSERT INTO tds_24Deductee (EmployeeName, PAN, Tan, Fyear, DateofPayment, GrossAmount, TDS, Surcharge, ECess, TotalTaxDeducted, DocumentNo) VALUES " &
-            "('Ravi Kumar', 'ABCPK1234L', 'PNED97001E', 2024, 20240515, 50000, 5000, 0, 200, 5200, 'D-1'), ('Bad Total', 'ABCPB1234L', 'PNED97001E', 2024, 20240515, 50000, 5000, 0, 200, 9999, 'D-2'), ('Short Pan', 'ABC12', 'PNED97001E', 2024, 20240515, 1, 1, 0, 0, 1, 'D-3')")
+            "('Ravi Kumar', 'ABCPK1234L', 'PNED97001E', 2024, 20240515, 50000, 5000, 0, 200, 5200, 'D-1'), ('Bad Total', 'ABCPB1234L', 'PNED97001E', 2024, 20240515, 50000, 5000, 0, 200, 9999, 'D-2'), ('Short Pan', 'ABC12', 'PNED97001E', 2024, 20240515, 1, 1, 0, 0, 1, 'D-3'), " &
+            "('No Date', 'ABCPN1234L', 'PNED97001E', 2024, 0, 100, 10, 0, 0, 10, 'D-4')")
         Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_24Deductee WHERE Tan = 'PNED97001E'", FYear, "Staging", "tdsstaging")
         Dim ids As New Text.StringBuilder
         Dim errors As DataTable = New DALC_mstParty().Insert24QDeducteeStagingByProc_New(ds, ids)
-        Assert.Equal(3, ids.ToString.Split(","c).Length - 1)
+        Assert.Equal(4, ids.ToString.Split(","c).Length - 1)
         Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM mstEmployee WHERE strPAN = 'ABCPK1234L'"))
         Assert.Equal(5200.0, Scalar(Comp, "SELECT TotalTax FROM salarydeducteeonly WHERE DocumentNo = 'D-1'"))
         Assert.Equal(5.0, Scalar(Comp, "SELECT MonthofPayment FROM salarydeducteeonly WHERE DocumentNo = 'D-1'"))
         Assert.Equal("Invalid Total Tax Deducted Amount.", errors.Select("DocumentNo = 'D-2'")(0)("Error"))
         Assert.StartsWith("PAN Not In Proper Structure", errors.Select("DocumentNo = 'D-3'")(0)("Error").ToString)
+        Assert.Equal("Invalid Date of Payment.", errors.Select("DocumentNo = 'D-4'")(0)("Error"))
         ' The same document sent again, unmodified, is refused.
         Dim again As DataTable = New DALC_mstParty().Insert24QDeducteeStagingByProc_New(ds, New Text.StringBuilder)
         Assert.Equal("Deduction already exist In database.", again.Select("DocumentNo = 'D-1'")(0)("Error"))
