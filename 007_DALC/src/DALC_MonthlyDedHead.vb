@@ -55,7 +55,7 @@ Public Class DALC_MonthlyDedHead
         If ConnectionType = ConType.MSAccess Then
             Try
                 ' Items must be MonthlyDedHead. The first cast or insert failure stops the loop
-                ' and gives False, leaving earlier rows inserted.
+                ' and is passed on, leaving earlier rows inserted.
                 For Each obj_Item As Object In alist_MonthlyDedHead
                     ' Every item gets its own fresh, empty list.
                     Dim Sqllist As New ArrayList
@@ -66,7 +66,7 @@ Public Class DALC_MonthlyDedHead
                 Next
                 Return True
             Catch ex As Exception
-
+                Throw
             End Try
         ElseIf ConnectionType = ConType.MySQL Then
             Try
@@ -78,7 +78,7 @@ Public Class DALC_MonthlyDedHead
                 Next
                 Return True
             Catch ex As Exception
-
+                Throw
             End Try
         End If
     End Function

@@ -67,6 +67,8 @@ Public Class JobTests
         ' A company whose database is not on the server.
         Dim pension As New ArrayList From {New Commuted_pension With {.AssesseeId = 86, .pension = 1000}}
         Assert.Throws(Of MySqlException)(Function() Remote.DALC_InsertCommuted_pension(FYear, pension, "tdscomp_dalct_none"))
+        ' A monthly deduction list that holds a record of another kind.
+        Assert.Throws(Of InvalidCastException)(Function() Remote.DALC_InsertMonthlyDedHead(FYear, New ArrayList From {New HeadsTotal}, Comp))
     End Sub
 
     <Fact>
