@@ -573,6 +573,7 @@ Partial Public Class Import_Single_user
                                                                         strcol = ""
 
                                                                         If dr("TABLE_NAME").trim.ToString.ToLower = "sectiondetail".ToLower Then
+                                                                            Totrec = dsmultcompany.Tables(0).Rows.Count
                                                                             If Totrec < 3000 Then
                                                                                 For Each dr1 As DataRow In dsmultcompany.Tables(0).Rows
                                                                                     strMeterial = ""
