@@ -29,6 +29,7 @@ Partial Module Module1
             strQuery = "Select * from SectionDetail Where  partyid is null  or partyid =0"
             TableCollection.Add("sectiondetail", strQuery)
             TableCollection.Add("individual", "Select * from individual")
+            TableCollection.Add("issuedate", "select TDSDate from TDSIssueDate")
             ' The length function differs by mode: length() for MULTIUSER, len() otherwise.
             If Fyear < 2010 Then
                 If Glb_TDSType = "MULTIUSER" Then
@@ -997,11 +998,13 @@ Partial Module Module1
             AL.Add("Update SectionDetail set taxrate =30 where Description='Payment to Non-Resident ( Rent  )' and form =27")
             ' The year is concatenated in front of a fixed month-day. For Fyear 2020 the four rows
             ' get '20200730', '20201030', '20200130' and '20200530'. All four use the same Fyear
-            ' and are queued on every call, for every year, with no check against existing rows.
-            AL.Add("INSERT INTO TDSIssueDate (TDSDate,Frequency,Quarter) values ('" & Fyear & "0730', 'Quarterly','Q1')")
-            AL.Add("INSERT INTO TDSIssueDate (TDSDate,Frequency,Quarter) values ('" & Fyear & "1030', 'Quarterly','Q2')")
-            AL.Add("INSERT INTO TDSIssueDate (TDSDate,Frequency,Quarter) values ('" & Fyear & "0130', 'Quarterly','Q3')")
-            AL.Add("INSERT INTO TDSIssueDate (TDSDate,Frequency,Quarter) values ('" & Fyear & "0530', 'Quarterly','Q4')")
+            ' and are queued only while the snapshot holds no Q1 date of that year.
+            If ds.Tables("issuedate").Select("TDSDate = '" & Fyear & "0730'").Length = 0 Then
+                AL.Add("INSERT INTO TDSIssueDate (TDSDate,Frequency,Quarter) values ('" & Fyear & "0730', 'Quarterly','Q1')")
+                AL.Add("INSERT INTO TDSIssueDate (TDSDate,Frequency,Quarter) values ('" & Fyear & "1030', 'Quarterly','Q2')")
+                AL.Add("INSERT INTO TDSIssueDate (TDSDate,Frequency,Quarter) values ('" & Fyear & "0130', 'Quarterly','Q3')")
+                AL.Add("INSERT INTO TDSIssueDate (TDSDate,Frequency,Quarter) values ('" & Fyear & "0530', 'Quarterly','Q4')")
+            End If
 
             If Fyear > 2011 Then
                 If Glb_TDSType = "MULTIUSER" Then

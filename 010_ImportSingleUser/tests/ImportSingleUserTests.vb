@@ -103,10 +103,19 @@ Public Class ImportSingleUserTests
         End Using
     End Sub
 
+    ''' <summary>A table of the main database as the server (019) creates it.</summary>
+    Private Shared Function MainTable(ByVal name As String) As String
+        Dim setup As New GalroDor.clsDALC.Database_Setup
+        Dim tables As New Xml.XmlDocument
+        tables.LoadXml(CStr(setup.GetType().GetMethod("GetTables", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(setup, Nothing)))
+        Return tables.SelectSingleNode("//strSQL[contains(., '" & name & " (')]").InnerText
+    End Function
+
     Private Shared Sub MakeCompany()
         SetGlobal("Glb_Portno", "3306")
         SetGlobal("Database_Main", "tdsmain9101")
         Exec("DROP DATABASE IF EXISTS tdscomp9101; DROP DATABASE IF EXISTS tdsmain9101; CREATE DATABASE tdsmain9101; CREATE DATABASE tdscomp9101")
+        Exec("USE tdsmain9101; " & MainTable("StateCode") & "; " & MainTable("BankNames"))
         Call1("ReturnConstr", 9101.0)
         Call1("CreateTableforTdsmain", "tdscomp9101", 2025)
         Call1("UpdateTableNew", "tdscomp9101", 2025)
@@ -126,10 +135,11 @@ Public Class ImportSingleUserTests
     End Sub
 
     <Fact>
-    Public Sub UpgradingTheCompanyDatabaseAgainAddsNoHeadTwice()
+    Public Sub UpgradingTheCompanyDatabaseAgainAddsNoHeadOrIssueDateTwice()
         MakeCompany()
         Call1("UpdateTableNew", "tdscomp9101", 2025)
         Assert.Equal(4L, CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.individual WHERE ID IN ('135','152','153','154')")))
+        Assert.Equal(4L, CLng(Exec("SELECT COUNT(*) FROM tdscomp9101.tdsissuedate")))
     End Sub
 
     <Fact>
@@ -138,10 +148,7 @@ Public Class ImportSingleUserTests
         SetGlobal("Database_Main", "tdsmain9101")
         Exec("DROP DATABASE IF EXISTS tdscomp9101; DROP DATABASE IF EXISTS tdsmain9101; CREATE DATABASE tdsmain9101")
         ' mstCompany as the server (019) creates it, with one company, so the new one gets ID 9101.
-        Dim setup As New GalroDor.clsDALC.Database_Setup
-        Dim tables As New Xml.XmlDocument
-        tables.LoadXml(CStr(setup.GetType().GetMethod("GetTables", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(setup, Nothing)))
-        Exec("USE tdsmain9101; " & tables.SelectSingleNode("//strSQL[contains(., 'mstcompany (')]").InnerText & "; INSERT INTO mstcompany (id) VALUES (9100)")
+        Exec("USE tdsmain9101; " & MainTable("mstcompany") & "; INSERT INTO mstcompany (id) VALUES (9100)")
         Dim company As New Data.DataTable
         For Each column In {"OrgCode", "OrgName", "DisplayName", "Block1", "Build2", "PostOffice3", "SubDivi4", "Town", "State", "Pincode", "Email", "OrgType", "PANNo", "TANNo", "Status", "RespName", "RespDesignation", "RespAddress1", "RespAddress2", "RespAddress3", "RespAddress4", "RespAddress5", "RespState", "RespPincode", "TelePhone", "RespTelePhone", "ResPan", "ITDPassword", "RespFatherName"}
             company.Columns.Add(column)
