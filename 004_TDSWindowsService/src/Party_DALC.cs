@@ -478,9 +478,9 @@ namespace TDS_WindowsService
                     if (ds.Tables[0].Columns["PaymentAmount"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("PaymentAmount", ConvertPositiveAmt(D.Field<Double>("PaymentAmount")))); }
                     if (ds.Tables[0].Columns["Rate"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Rate", ConvertPositiveAmt(D.Field<Double>("Rate")))); }
                     if (ds.Tables[0].Columns["TDS"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TDS", ConvertPositiveAmt(D.Field<Double>("TDS")))); }
-                    // Unlike the 26Q method, blank Double cells are not skipped here. A DBNull
-                    // Surcharge or Cess throws and the whole import returns null.
-                    if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Surcharge", ConvertPositiveAmt(D.Field<Double>("Surcharge")))); }
+                    // A blank Surcharge or Cess cell in a number column reads as 0, as a blank
+                    // text cell does below.
+                    if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Surcharge", ConvertPositiveAmt(D.IsNull("Surcharge") ? 0 : D.Field<Double>("Surcharge")))); }
                     else if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(String))
                     {
                         ds.Tables[0].Columns.Add("SurchargeDummy", typeof(Double));
@@ -488,7 +488,7 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("Surcharge");
                         ds.Tables[0].Columns["SurchargeDummy"].ColumnName = "Surcharge";
                     }
-                    if (ds.Tables[0].Columns["Cess"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Cess", ConvertPositiveAmt(D.Field<Double>("Cess")))); }
+                    if (ds.Tables[0].Columns["Cess"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Cess", ConvertPositiveAmt(D.IsNull("Cess") ? 0 : D.Field<Double>("Cess")))); }
                     else if (ds.Tables[0].Columns["Cess"].DataType == typeof(String))
                     {
                         ds.Tables[0].Columns.Add("CessDummy", typeof(Double));

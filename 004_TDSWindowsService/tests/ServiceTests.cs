@@ -141,6 +141,22 @@ namespace TDS_WindowsServiceTests
         }
 
         [Fact]
+        public void Import27QReadsABlankSurchargeOrCessAsZero()
+        {
+            string folder = EmptyPartyFolder("27Q_Party", "tds_27partymaster");
+            string tail = ",N,A,6" + new string(',', 13) + ",N,00123,0510001,15/07/2024";
+            File.WriteAllLines(Path.Combine(folder, "nonres.csv"), new[] { string.Join(",", Header.Split(',').Take(17)) + ",GrossingUpIndicator*,TDS_as_per_IT_Act_and_DTAA*,Nature_Of_Remittance*,Unique_ackno_of_the_form_15CA,Country_to_which_remittance_is_made,Flat_Door_Block_No,Name_of_Premises,Road_Street_Lane,Area_Locality,Town_District_City,State,PIN,EmailId,Contact_No,Tax_Identification_No_Unique_Identification_No,Is195PaymentToNonResidentRent,IsModified,ChallanNo,BSRCode,ChallanDate",
+                "N1,Oliver Smith,,195,ABCPS1234Q,T004-501,,," + Tan + ",2024,200000,10/07/2024,20,40000,,1600,41600" + tail,
+                "N2,Oliver Smith,,195,ABCPS1234Q,T004-502,,," + Tan + ",2024,100000,12/07/2024,20,20000,500,,20500" + tail });
+
+            Call("InsertDataFromExlCSV", "InsertData");
+
+            Assert.Equal(new[] { "T004-501|0.00|1600.00", "T004-502|500.00|0.00" },
+                Query("tdsstaging", "SELECT DocumentNo, Surcharge, Cess FROM tds_27partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+            Run("tdsstaging", "DELETE FROM tds_27partymaster WHERE Tan = '" + Tan + "'");
+        }
+
+        [Fact]
         public void PushWritesGoodRowsToTheCompanyAndErrorsBack()
         {
             Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'",
@@ -257,14 +273,14 @@ namespace TDS_WindowsServiceTests
             job.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic).Invoke(job, null);
         }
 
-        /// <summary>The 26Q party folder with its two result folders, empty, and no staged row of this TAN.</summary>
-        static string EmptyPartyFolder()
+        /// <summary>A party folder (26Q unless named) with its two result folders, empty, and no staged row of this TAN in its table.</summary>
+        static string EmptyPartyFolder(string name = "26Q_Party", string table = "tds_partymaster")
         {
-            string folder = Path.Combine(Base, "Staging", "26Q_Party");
+            string folder = Path.Combine(Base, "Staging", name);
             if (Directory.Exists(folder)) Directory.Delete(folder, true);
             Directory.CreateDirectory(Path.Combine(folder, "CompleteParty"));
             Directory.CreateDirectory(Path.Combine(folder, "FailedParty"));
-            Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'");
+            Run("tdsstaging", "DELETE FROM " + table + " WHERE Tan = '" + Tan + "'");
             return folder;
         }
 
