@@ -1602,7 +1602,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Surcharge", ConvertPositiveAmt(D.Field<double>("Surcharge")));
+                            D.SetField<double>("Surcharge", ConvertPositiveAmt(D.IsNull("Surcharge") ? 0 : D.Field<double>("Surcharge")));
                         });
                     }
                     else
@@ -1623,7 +1623,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Cess", ConvertPositiveAmt(D.Field<double>("Cess")));
+                            D.SetField<double>("Cess", ConvertPositiveAmt(D.IsNull("Cess") ? 0 : D.Field<double>("Cess")));
                         });
                     }
                     else

@@ -728,7 +728,7 @@ namespace TDS_WindowsService
                     if (ds.Tables[0].Columns["CollectAmount"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("CollectAmount", ConvertPositiveAmt(D.Field<Double>("CollectAmount")))); }
                     if (ds.Tables[0].Columns["Rate"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Rate", ConvertPositiveAmt(D.Field<Double>("Rate")))); }
                     if (ds.Tables[0].Columns["TCS"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TCS", ConvertPositiveAmt(D.Field<Double>("TCS")))); }
-                    if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Surcharge", ConvertPositiveAmt(D.Field<Double>("Surcharge")))); }
+                    if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Surcharge", ConvertPositiveAmt(D.IsNull("Surcharge") ? 0 : D.Field<Double>("Surcharge")))); }
                     else if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(String))
                     {
                         ds.Tables[0].Columns.Add("SurchargeDummy", typeof(Double));
@@ -736,7 +736,7 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("Surcharge");
                         ds.Tables[0].Columns["SurchargeDummy"].ColumnName = "Surcharge";
                     }
-                    if (ds.Tables[0].Columns["Cess"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Cess", ConvertPositiveAmt(D.Field<Double>("Cess")))); }
+                    if (ds.Tables[0].Columns["Cess"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Cess", ConvertPositiveAmt(D.IsNull("Cess") ? 0 : D.Field<Double>("Cess")))); }
                     else if (ds.Tables[0].Columns["Cess"].DataType == typeof(String))
                     {
                         ds.Tables[0].Columns.Add("CessDummy", typeof(Double));

@@ -157,6 +157,22 @@ namespace TDS_WindowsServiceTests
         }
 
         [Fact]
+        public void Import27EQReadsABlankSurchargeOrCessAsZero()
+        {
+            string folder = EmptyPartyFolder("27EQ_Party", "tds_28partymaster");
+            string tail = ",N,N,N" + new string(',', 18) + ",N,00124,0510001,15/07/2024";
+            File.WriteAllLines(Path.Combine(folder, "tcs.csv"), new[] { "CollecteeCode,CollecteeName*,VendorID,Section*,PAN*,DocumentNo*,LowerCollectionFlag,CertificateNo,Tan*,Fyear*,CollectAmount*,CollectDate*,Rate*,TCS*,Surcharge,Cess,TotalCollectedAmt,GrossingUpIndicator*,Is_Collectee_NonResident*,Is_Permanent_Establishment_in_India*,Is_Sale_of_other_goods_for_which_cash_received_exceeds_2_lacs,Is_Services_for_which_cash_received_exceeds_2_lacs,Is_Sale_of_Motor_vehicle_of_more_than_10_lacs,Is_Tendu_leaves,Is_Mining_and_Quarrying,Is_Scrap,Is_Parking_Lot,Is_Toll_Plaza,Is_Any_other_forest_product_not_being_timber_or_tendu_leave,Is_Timber_obtained_under_any_mode_other_than_forest_lease,Is_Timber_obtained_under_a_forest_lease,Is_Alcoholic_liquor_for_human_consumption,Is_Purchase_of_Coal_Lignite_or_Iron_Ore,Is_Purchase_of_Bullion_or_Jewellery,Is_Payment_for_Overseas_Tour_Package,Is_Foreign_Remittance_under_LRS_for_education,Is_Foreign_Remittance_under_LRS_in_other_cases,Is_Receipt_on_Sale_of_other_goods,IsModified,ChallanNo,BSRCode,ChallanDate",
+                "C1,Kiran Traders,,206C,AAFCK1234L,T004-601,,," + Tan + ",2024,100000,10/07/2024,1,1000,,10,1010" + tail,
+                "C2,Kiran Traders,,206C,AAFCK1234L,T004-602,,," + Tan + ",2024,50000,12/07/2024,1,500,20,,520" + tail });
+
+            Call("InsertDataFromExlCSV", "InsertData");
+
+            Assert.Equal(new[] { "T004-601|0.00|10.00", "T004-602|20.00|0.00" },
+                Query("tdsstaging", "SELECT DocumentNo, Surcharge, Cess FROM tds_28partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+            Run("tdsstaging", "DELETE FROM tds_28partymaster WHERE Tan = '" + Tan + "'");
+        }
+
+        [Fact]
         public void PushWritesGoodRowsToTheCompanyAndErrorsBack()
         {
             Run("tdsstaging", "DELETE FROM tds_partymaster WHERE Tan = '" + Tan + "'",
