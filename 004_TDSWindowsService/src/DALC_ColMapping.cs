@@ -1699,7 +1699,7 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("FYear");
                         ds.Tables[0].Columns["FYearDummy"].ColumnName = "FYear";
                     }
-                    if (convertDate)
+                    if (convertDate || ds.Tables[0].Columns["ChallanDate"].DataType == typeof(System.DateTime))
                     {
                         if (ds.Tables[0].Columns["ChallanDate"].DataType == typeof(System.DateTime))
                         {
@@ -1719,10 +1719,10 @@ namespace TDS_WindowsService
                             });
                         }
                     }
-                    else
+                    else if (ds.Tables[0].Columns["ChallanDate"].DataType != typeof(double))
                     {
-                        // Without ConvertDate, ChallanDate must be text. A DateTime or double
-                        // column makes Field<string> throw and the method return null.
+                        // Without ConvertDate, a date cell is read as above and a number is kept as
+                        // it is, as in the other List methods; text goes through ConvertDate.
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
                             D.SetField<string>("ChallanDate", ConvertDate(D.Field<string>("ChallanDate")));

@@ -797,8 +797,8 @@ namespace TDS_WindowsService
                         // property, or the import returns null.
                         dsResult.Tables[0].Columns[iIndex].DataType = typeof(GST_PushChallanMaster).GetProperty(dsResult.Tables[0].Columns[iIndex].ColumnName).PropertyType;
                     }
-                    // Challan dates have no Double check here. A numeric column falls into the
-                    // text branch and Field<String> throws on it.
+                    // A number column of challan dates is kept as it is (yyyyMMdd), as in the party
+                    // imports.
                     if (ds.Tables[0].Columns["ChallanDate"].DataType == typeof(DateTime))
                     {
                         ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(Int32));
@@ -806,7 +806,7 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("ChallanDate");
                         ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
                     }
-                    else
+                    else if (ds.Tables[0].Columns["ChallanDate"].DataType != typeof(Double))
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<String>("ChallanDate", ConvertDate(D.Field<String>("ChallanDate"))));
                     }
