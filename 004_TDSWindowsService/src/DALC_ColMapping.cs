@@ -694,7 +694,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Surcharge", ConvertPositiveAmt(D.Field<double>("Surcharge")));
+                            D.SetField<double>("Surcharge", ConvertPositiveAmt(D.IsNull("Surcharge") ? 0 : D.Field<double>("Surcharge")));
                         });
                     }
                     else
@@ -719,7 +719,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Cess", ConvertPositiveAmt(D.Field<double>("Cess")));
+                            D.SetField<double>("Cess", ConvertPositiveAmt(D.IsNull("Cess") ? 0 : D.Field<double>("Cess")));
                         });
                     }
                     else
@@ -1080,7 +1080,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Surcharge", ConvertPositiveAmt(D.Field<double>("Surcharge")));
+                            D.SetField<double>("Surcharge", ConvertPositiveAmt(D.IsNull("Surcharge") ? 0 : D.Field<double>("Surcharge")));
                         });
                     }
                     else
@@ -1101,7 +1101,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Cess", ConvertPositiveAmt(D.Field<double>("Cess")));
+                            D.SetField<double>("Cess", ConvertPositiveAmt(D.IsNull("Cess") ? 0 : D.Field<double>("Cess")));
                         });
                     }
                     else
@@ -1767,7 +1767,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Surcharge", ConvertPositiveAmt(D.Field<double>("Surcharge")));
+                            D.SetField<double>("Surcharge", ConvertPositiveAmt(D.IsNull("Surcharge") ? 0 : D.Field<double>("Surcharge")));
                         });
                     }
                     else
@@ -1788,7 +1788,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Cess", ConvertPositiveAmt(D.Field<double>("Cess")));
+                            D.SetField<double>("Cess", ConvertPositiveAmt(D.IsNull("Cess") ? 0 : D.Field<double>("Cess")));
                         });
                     }
                     else

@@ -814,7 +814,7 @@ namespace TDS_WindowsService
                     if (ds.Tables[0].Columns["Interest"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Interest", ConvertPositiveAmt(D.Field<Double>("Interest")))); }
                     if (ds.Tables[0].Columns["LateFee"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("LateFee", ConvertPositiveAmt(D.Field<Double>("LateFee")))); }
                     if (ds.Tables[0].Columns["TDS"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TDS", ConvertPositiveAmt(D.Field<Double>("TDS")))); }
-                    if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Surcharge", ConvertPositiveAmt(D.Field<Double>("Surcharge")))); }
+                    if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Surcharge", ConvertPositiveAmt(D.IsNull("Surcharge") ? 0 : D.Field<Double>("Surcharge")))); }
                     else if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(String))
                     {
                         ds.Tables[0].Columns.Add("SurchargeDummy", typeof(Double));
@@ -822,7 +822,7 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("Surcharge");
                         ds.Tables[0].Columns["SurchargeDummy"].ColumnName = "Surcharge";
                     }
-                    if (ds.Tables[0].Columns["Cess"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Cess", ConvertPositiveAmt(D.Field<Double>("Cess")))); }
+                    if (ds.Tables[0].Columns["Cess"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Cess", ConvertPositiveAmt(D.IsNull("Cess") ? 0 : D.Field<Double>("Cess")))); }
                     else if (ds.Tables[0].Columns["Cess"].DataType == typeof(String))
                     {
                         ds.Tables[0].Columns.Add("CessDummy", typeof(Double));
