@@ -1266,7 +1266,7 @@ namespace TDS_WindowsService
                             {
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<string>("ChallanDate", ConvertDate(D.Field<string>("ChallanDate")));
+                                    if (!D.IsNull("ChallanDate")) D.SetField<string>("ChallanDate", ConvertDate(D.Field<string>("ChallanDate")));
                                 });
                             }
                         }
@@ -1288,7 +1288,7 @@ namespace TDS_WindowsService
                                 {
                                     ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                     {
-                                        D.SetField<string>("ChallanDate", ConvertDate(D.Field<string>("ChallanDate")));
+                                        if (!D.IsNull("ChallanDate")) D.SetField<string>("ChallanDate", ConvertDate(D.Field<string>("ChallanDate")));
                                     });
                                 }
                             }
@@ -1514,7 +1514,7 @@ namespace TDS_WindowsService
                             {
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<double>("ChallanDate", D.Field<double>("ChallanDate"));
+                                    if (!D.IsNull("ChallanDate")) D.SetField<double>("ChallanDate", D.Field<double>("ChallanDate"));
                                 });
 
                             }
@@ -1522,7 +1522,7 @@ namespace TDS_WindowsService
                             {
                                 ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                                 {
-                                    D.SetField<string>("ChallanDate", ConvertDate(D.Field<string>("ChallanDate")));
+                                    if (!D.IsNull("ChallanDate")) D.SetField<string>("ChallanDate", ConvertDate(D.Field<string>("ChallanDate")));
                                 });
                             }
                         }

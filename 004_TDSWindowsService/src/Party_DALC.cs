@@ -336,7 +336,7 @@ namespace TDS_WindowsService
                         if (ds.Tables[0].Columns["ChallanDate"].DataType == typeof(DateTime))
                         {
                             ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(Int32));
-                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Int32>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd"))));
+                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => { if (!D.IsNull("ChallanDate")) { D.SetField<Int32>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd"))); } });
                             ds.Tables[0].Columns.Remove("ChallanDate");
                             ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
                         }
@@ -465,13 +465,13 @@ namespace TDS_WindowsService
                         if (ds.Tables[0].Columns["ChallanDate"].DataType == typeof(DateTime))
                         {
                             ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(Int32));
-                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Int32>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd"))));
+                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => { if (!D.IsNull("ChallanDate")) { D.SetField<Int32>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd"))); } });
                             ds.Tables[0].Columns.Remove("ChallanDate");
                             ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
                         }
                         else
                         {
-                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<String>("ChallanDate", ConvertDate(D.Field<String>("ChallanDate"))));
+                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => { if (!D.IsNull("ChallanDate")) { D.SetField<String>("ChallanDate", ConvertDate(D.Field<String>("ChallanDate"))); } });
                         }
                     }
 
@@ -716,13 +716,13 @@ namespace TDS_WindowsService
                         if (ds.Tables[0].Columns["ChallanDate"].DataType == typeof(DateTime))
                         {
                             ds.Tables[0].Columns.Add("ChallanDateDummy", typeof(Int32));
-                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Int32>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd"))));
+                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => { if (!D.IsNull("ChallanDate")) { D.SetField<Int32>("ChallanDateDummy", Convert.ToInt32(D.Field<DateTime>("ChallanDate").ToString("yyyyMMdd"))); } });
                             ds.Tables[0].Columns.Remove("ChallanDate");
                             ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
                         }
                         else
                         {
-                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<String>("ChallanDate", ConvertDate(D.Field<String>("ChallanDate"))));
+                            ds.Tables[0].AsEnumerable().ToList().ForEach(D => { if (!D.IsNull("ChallanDate")) { D.SetField<String>("ChallanDate", ConvertDate(D.Field<String>("ChallanDate"))); } });
                         }
                     }
                     if (ds.Tables[0].Columns["CollectAmount"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("CollectAmount", ConvertPositiveAmt(D.Field<Double>("CollectAmount")))); }

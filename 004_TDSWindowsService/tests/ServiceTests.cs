@@ -141,34 +141,34 @@ namespace TDS_WindowsServiceTests
         }
 
         [Fact]
-        public void Import27QReadsABlankSurchargeOrCessAsZero()
+        public void Import27QStagesRowsWithBlankOptionalCells()
         {
             string folder = EmptyPartyFolder("27Q_Party", "tds_27partymaster");
-            string tail = ",N,A,6" + new string(',', 13) + ",N,00123,0510001,15/07/2024";
+            string tail = ",N,A,6" + new string(',', 13) + ",N,";
             File.WriteAllLines(Path.Combine(folder, "nonres.csv"), new[] { string.Join(",", Header.Split(',').Take(17)) + ",GrossingUpIndicator*,TDS_as_per_IT_Act_and_DTAA*,Nature_Of_Remittance*,Unique_ackno_of_the_form_15CA,Country_to_which_remittance_is_made,Flat_Door_Block_No,Name_of_Premises,Road_Street_Lane,Area_Locality,Town_District_City,State,PIN,EmailId,Contact_No,Tax_Identification_No_Unique_Identification_No,Is195PaymentToNonResidentRent,IsModified,ChallanNo,BSRCode,ChallanDate",
-                "N1,Oliver Smith,,195,ABCPS1234Q,T004-501,,," + Tan + ",2024,200000,10/07/2024,20,40000,,1600,41600" + tail,
-                "N2,Oliver Smith,,195,ABCPS1234Q,T004-502,,," + Tan + ",2024,100000,12/07/2024,20,20000,500,,20500" + tail });
+                "N1,Oliver Smith,,195,ABCPS1234Q,T004-501,,," + Tan + ",2024,200000,10/07/2024,20,40000,,1600,41600" + tail + "00123,0510001,15/07/2024",
+                "N2,Oliver Smith,,195,ABCPS1234Q,T004-502,,," + Tan + ",2024,100000,12/07/2024,20,20000,500,,20500" + tail + ",," });
 
             Call("InsertDataFromExlCSV", "InsertData");
 
-            Assert.Equal(new[] { "T004-501|0.00|1600.00", "T004-502|500.00|0.00" },
-                Query("tdsstaging", "SELECT DocumentNo, Surcharge, Cess FROM tds_27partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+            Assert.Equal(new[] { "T004-501|0.00|1600.00|20240715", "T004-502|500.00|0.00|0" },
+                Query("tdsstaging", "SELECT DocumentNo, Surcharge, Cess, ChallanDate FROM tds_27partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
             Run("tdsstaging", "DELETE FROM tds_27partymaster WHERE Tan = '" + Tan + "'");
         }
 
         [Fact]
-        public void Import27EQReadsABlankSurchargeOrCessAsZero()
+        public void Import27EQStagesRowsWithBlankOptionalCells()
         {
             string folder = EmptyPartyFolder("27EQ_Party", "tds_28partymaster");
-            string tail = ",N,N,N" + new string(',', 18) + ",N,00124,0510001,15/07/2024";
+            string tail = ",N,N,N" + new string(',', 18) + ",N,";
             File.WriteAllLines(Path.Combine(folder, "tcs.csv"), new[] { "CollecteeCode,CollecteeName*,VendorID,Section*,PAN*,DocumentNo*,LowerCollectionFlag,CertificateNo,Tan*,Fyear*,CollectAmount*,CollectDate*,Rate*,TCS*,Surcharge,Cess,TotalCollectedAmt,GrossingUpIndicator*,Is_Collectee_NonResident*,Is_Permanent_Establishment_in_India*,Is_Sale_of_other_goods_for_which_cash_received_exceeds_2_lacs,Is_Services_for_which_cash_received_exceeds_2_lacs,Is_Sale_of_Motor_vehicle_of_more_than_10_lacs,Is_Tendu_leaves,Is_Mining_and_Quarrying,Is_Scrap,Is_Parking_Lot,Is_Toll_Plaza,Is_Any_other_forest_product_not_being_timber_or_tendu_leave,Is_Timber_obtained_under_any_mode_other_than_forest_lease,Is_Timber_obtained_under_a_forest_lease,Is_Alcoholic_liquor_for_human_consumption,Is_Purchase_of_Coal_Lignite_or_Iron_Ore,Is_Purchase_of_Bullion_or_Jewellery,Is_Payment_for_Overseas_Tour_Package,Is_Foreign_Remittance_under_LRS_for_education,Is_Foreign_Remittance_under_LRS_in_other_cases,Is_Receipt_on_Sale_of_other_goods,IsModified,ChallanNo,BSRCode,ChallanDate",
-                "C1,Kiran Traders,,206C,AAFCK1234L,T004-601,,," + Tan + ",2024,100000,10/07/2024,1,1000,,10,1010" + tail,
-                "C2,Kiran Traders,,206C,AAFCK1234L,T004-602,,," + Tan + ",2024,50000,12/07/2024,1,500,20,,520" + tail });
+                "C1,Kiran Traders,,206C,AAFCK1234L,T004-601,,," + Tan + ",2024,100000,10/07/2024,1,1000,,10,1010" + tail + "00124,0510001,15/07/2024",
+                "C2,Kiran Traders,,206C,AAFCK1234L,T004-602,,," + Tan + ",2024,50000,12/07/2024,1,500,20,,520" + tail + ",," });
 
             Call("InsertDataFromExlCSV", "InsertData");
 
-            Assert.Equal(new[] { "T004-601|0.00|10.00", "T004-602|20.00|0.00" },
-                Query("tdsstaging", "SELECT DocumentNo, Surcharge, Cess FROM tds_28partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+            Assert.Equal(new[] { "T004-601|0.00|10.00|20240715", "T004-602|20.00|0.00|0" },
+                Query("tdsstaging", "SELECT DocumentNo, Surcharge, Cess, ChallanDate FROM tds_28partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
             Run("tdsstaging", "DELETE FROM tds_28partymaster WHERE Tan = '" + Tan + "'");
         }
 
