@@ -739,7 +739,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("TotalDeductedAmt", ConvertPositiveAmt(D.Field<double>("TotalDeductedAmt")));
+                            D.SetField<double>("TotalDeductedAmt", ConvertPositiveAmt(D.IsNull("TotalDeductedAmt") ? 0 : D.Field<double>("TotalDeductedAmt")));
                         });
                     }
 
@@ -1121,7 +1121,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("TotalDeductedAmt", ConvertPositiveAmt(D.Field<double>("TotalDeductedAmt")));
+                            D.SetField<double>("TotalDeductedAmt", ConvertPositiveAmt(D.IsNull("TotalDeductedAmt") ? 0 : D.Field<double>("TotalDeductedAmt")));
                         });
                     }
                     // Apostrophes are stripped from DocumentNo, for example "'00123" becomes
@@ -1381,7 +1381,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("TotalDeductedAmt", ConvertPositiveAmt(D.Field<double>("TotalDeductedAmt")));
+                            D.SetField<double>("TotalDeductedAmt", ConvertPositiveAmt(D.IsNull("TotalDeductedAmt") ? 0 : D.Field<double>("TotalDeductedAmt")));
                         });
                     }
 
@@ -1643,7 +1643,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("TotalCollectedAmt", ConvertPositiveAmt(D.Field<double>("TotalCollectedAmt")));
+                            D.SetField<double>("TotalCollectedAmt", ConvertPositiveAmt(D.IsNull("TotalCollectedAmt") ? 0 : D.Field<double>("TotalCollectedAmt")));
                         });
                     }
 
@@ -1739,21 +1739,21 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("TotalChallanAmt", ConvertPositiveAmt(D.Field<double>("TotalChallanAmt")));
+                            D.SetField<double>("TotalChallanAmt", ConvertPositiveAmt(D.IsNull("TotalChallanAmt") ? 0 : D.Field<double>("TotalChallanAmt")));
                         });
                     }
                     if (ds.Tables[0].Columns["Interest"].DataType == typeof(double))
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Interest", ConvertPositiveAmt(D.Field<double>("Interest")));
+                            D.SetField<double>("Interest", ConvertPositiveAmt(D.IsNull("Interest") ? 0 : D.Field<double>("Interest")));
                         });
                     }
                     if (ds.Tables[0].Columns["LateFee"].DataType == typeof(double))
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("LateFee", ConvertPositiveAmt(D.Field<double>("LateFee")));
+                            D.SetField<double>("LateFee", ConvertPositiveAmt(D.IsNull("LateFee") ? 0 : D.Field<double>("LateFee")));
                         });
                     }
                     if (ds.Tables[0].Columns["TDS"].DataType == typeof(double))
@@ -1808,14 +1808,14 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Others", ConvertPositiveAmt(D.Field<double>("Others")));
+                            D.SetField<double>("Others", ConvertPositiveAmt(D.IsNull("Others") ? 0 : D.Field<double>("Others")));
                         });
                     }
                     if (ds.Tables[0].Columns["Excess_Deposit"].DataType == typeof(double))
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("Excess_Deposit", ConvertPositiveAmt(D.Field<double>("Excess_Deposit")));
+                            D.SetField<double>("Excess_Deposit", ConvertPositiveAmt(D.IsNull("Excess_Deposit") ? 0 : D.Field<double>("Excess_Deposit")));
                         });
                     }
                     // This column must be selected like every amount above. Indexing a missing
@@ -1824,7 +1824,7 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                         {
-                            D.SetField<double>("TotalChallanAmt_IncludingExcess", ConvertPositiveAmt(D.Field<double>("TotalChallanAmt_IncludingExcess")));
+                            D.SetField<double>("TotalChallanAmt_IncludingExcess", ConvertPositiveAmt(D.IsNull("TotalChallanAmt_IncludingExcess") ? 0 : D.Field<double>("TotalChallanAmt_IncludingExcess")));
                         });
                     }
                     dsNew.Tables[0].Load(ds.Tables[0].CreateDataReader());

@@ -365,7 +365,7 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("Cess");
                         ds.Tables[0].Columns["CessDummy"].ColumnName = "Cess";
                     }
-                    if (ds.Tables[0].Columns["TotalDeductedAmt"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalDeductedAmt", ConvertPositiveAmt(D.Field<Double>("TotalDeductedAmt")))); }
+                    if (ds.Tables[0].Columns["TotalDeductedAmt"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalDeductedAmt", ConvertPositiveAmt(D.IsNull("TotalDeductedAmt") ? 0 : D.Field<Double>("TotalDeductedAmt")))); }
                     ds.Tables[0].Columns.Add("Reason", typeof(string));
                     ds.Tables[0].Columns.Add("Sec194J", typeof(string));
                     ds.Tables[0].Columns.Add("Sec194I", typeof(string));
@@ -496,7 +496,7 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("Cess");
                         ds.Tables[0].Columns["CessDummy"].ColumnName = "Cess";
                     }
-                    if (ds.Tables[0].Columns["TotalDeductedAmt"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalDeductedAmt", ConvertPositiveAmt(D.Field<Double>("TotalDeductedAmt")))); }
+                    if (ds.Tables[0].Columns["TotalDeductedAmt"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalDeductedAmt", ConvertPositiveAmt(D.IsNull("TotalDeductedAmt") ? 0 : D.Field<Double>("TotalDeductedAmt")))); }
                     ds.Tables[0].Columns.Add("Reason", typeof(string));                    
                     ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<String>("Reason", D.Field<String>("lowerdeductionflag")));                    
                     // PAN is upper-cased, and a missing PAN becomes an empty string instead of
@@ -744,7 +744,7 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("Cess");
                         ds.Tables[0].Columns["CessDummy"].ColumnName = "Cess";
                     }
-                    if (ds.Tables[0].Columns["TotalCollectedAmt"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalCollectedAmt", ConvertPositiveAmt(D.Field<Double>("TotalCollectedAmt")))); }
+                    if (ds.Tables[0].Columns["TotalCollectedAmt"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalCollectedAmt", ConvertPositiveAmt(D.IsNull("TotalCollectedAmt") ? 0 : D.Field<Double>("TotalCollectedAmt")))); }
                     ds.Tables[0].Columns.Add("Reason", typeof(string));
                     // Case-insensitive lookup finds LowerCollectionFlag here.
                     ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<String>("Reason", D.Field<String>("lowercollectionflag")));
@@ -810,9 +810,9 @@ namespace TDS_WindowsService
                     {
                         ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<String>("ChallanDate", ConvertDate(D.Field<String>("ChallanDate"))));
                     }
-                    if (ds.Tables[0].Columns["TotalChallanAmt"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalChallanAmt", ConvertPositiveAmt(D.Field<Double>("TotalChallanAmt")))); }
-                    if (ds.Tables[0].Columns["Interest"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Interest", ConvertPositiveAmt(D.Field<Double>("Interest")))); }
-                    if (ds.Tables[0].Columns["LateFee"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("LateFee", ConvertPositiveAmt(D.Field<Double>("LateFee")))); }
+                    if (ds.Tables[0].Columns["TotalChallanAmt"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalChallanAmt", ConvertPositiveAmt(D.IsNull("TotalChallanAmt") ? 0 : D.Field<Double>("TotalChallanAmt")))); }
+                    if (ds.Tables[0].Columns["Interest"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Interest", ConvertPositiveAmt(D.IsNull("Interest") ? 0 : D.Field<Double>("Interest")))); }
+                    if (ds.Tables[0].Columns["LateFee"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("LateFee", ConvertPositiveAmt(D.IsNull("LateFee") ? 0 : D.Field<Double>("LateFee")))); }
                     if (ds.Tables[0].Columns["TDS"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TDS", ConvertPositiveAmt(D.Field<Double>("TDS")))); }
                     if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Surcharge", ConvertPositiveAmt(D.IsNull("Surcharge") ? 0 : D.Field<Double>("Surcharge")))); }
                     else if (ds.Tables[0].Columns["Surcharge"].DataType == typeof(String))
@@ -830,9 +830,9 @@ namespace TDS_WindowsService
                         ds.Tables[0].Columns.Remove("Cess");
                         ds.Tables[0].Columns["CessDummy"].ColumnName = "Cess";
                     }
-                    if (ds.Tables[0].Columns["Others"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Others", ConvertPositiveAmt(D.Field<Double>("Others")))); }
-                    if (ds.Tables[0].Columns["Excess_Deposit"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Excess_Deposit", ConvertPositiveAmt(D.Field<Double>("Excess_Deposit")))); }
-                    if (ds.Tables[0].Columns["TotalChallanAmt_IncludingExcess"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalChallanAmt_IncludingExcess", ConvertPositiveAmt(D.Field<Double>("TotalChallanAmt_IncludingExcess")))); }
+                    if (ds.Tables[0].Columns["Others"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Others", ConvertPositiveAmt(D.IsNull("Others") ? 0 : D.Field<Double>("Others")))); }
+                    if (ds.Tables[0].Columns["Excess_Deposit"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("Excess_Deposit", ConvertPositiveAmt(D.IsNull("Excess_Deposit") ? 0 : D.Field<Double>("Excess_Deposit")))); }
+                    if (ds.Tables[0].Columns["TotalChallanAmt_IncludingExcess"].DataType == typeof(Double)) { ds.Tables[0].AsEnumerable().ToList().ForEach(D => D.SetField<Double>("TotalChallanAmt_IncludingExcess", ConvertPositiveAmt(D.IsNull("TotalChallanAmt_IncludingExcess") ? 0 : D.Field<Double>("TotalChallanAmt_IncludingExcess")))); }
                 
                     dsResult.Tables[0].Load(ds.Tables[0].CreateDataReader());
                 }
