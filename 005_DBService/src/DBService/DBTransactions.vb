@@ -701,17 +701,17 @@ Public Class DBTransactions
         Dim writer As System.IO.StreamWriter
         ' The log goes in the root of the system drive, because the first three characters of
         ' SystemDirectory are kept; "C:\Windows\system32" gives "C:\" plus the file name. The
-        ' writer appends and is opened outside the Try, so a failure to open it goes up to the
-        ' caller. Every caller calls this from inside a Catch block.
-        writer = New System.IO.StreamWriter(Left$(Environment.SystemDirectory, 3) & ConnectionBlobHolder.GetString(579), True)
+        ' writer appends and is opened inside the Try, so a failure to open it does not go up to
+        ' the caller. Every caller calls this from inside a Catch block.
         Try
-            ' The line holds MessageHead, the message, then the date and the time of day. Write
-            ' errors are swallowed. The function never assigns a result, so it always returns
+            writer = New System.IO.StreamWriter(Left$(Environment.SystemDirectory, 3) & ConnectionBlobHolder.GetString(579), True)
+            ' The line holds MessageHead, the message, then the date and the time of day. Open and
+            ' write errors are swallowed. The function never assigns a result, so it always returns
             ' False.
             writer.WriteLine(MessageHead.ToString + ConnectionBlobHolder.GetString(618) + ErrMsg + ConnectionBlobHolder.GetString(633) + Now.Date.Date.ToString + ConnectionBlobHolder.GetString(648) + Now.TimeOfDay.ToString)
         Catch FailedToWrite As Exception
         Finally
-            writer.Close()
+            If writer IsNot Nothing Then writer.Close()
             writer = Nothing
         End Try
     End Function
