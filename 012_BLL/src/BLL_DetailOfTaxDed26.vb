@@ -112,14 +112,15 @@ Public Class BLL_DetailOfTaxDed26
                 Try
                     AllLists = DALCobj.DALC_GetDataDetailOfTaxDed26(EmployeeID, HeadID, FYear, AYearFrom, DatabaseName)
                 Catch ex As Exception
+                    Throw
                 End Try
                 Try
                     ' After a failed call AllLists is still empty, or Nothing if the data layer
-                    ' returned that. Index 0 then throws and is ignored, leaving the caller's list
-                    ' unchanged.
+                    ' returned that. Index 0 then throws, the error is shown, and the caller's list
+                    ' is left unchanged.
                     alist_DetailOfTaxDed26 = AllLists(0)
                 Catch ex As Exception
-
+                    Throw
                 End Try
                 Exit Do
             Catch ex As SocketException
@@ -134,6 +135,7 @@ Public Class BLL_DetailOfTaxDed26
                 End If
             Catch ex As Exception
                 ShowMessageError(ex, "Get Data")
+                Result = Windows.Forms.DialogResult.None
             End Try
         Loop While Result = Windows.Forms.DialogResult.Retry
     End Sub

@@ -72,6 +72,7 @@ Public Class BLLTests
         Assert.Contains("tdscomp_bllgone", Answer(Sub() Call New BLL_Accomodation().GetdataAccomodation(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")).Single())
         Assert.Single(Answer(Sub() Call New BLL_Commuted_pension().GetdataCommuted_pension(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")))
         Assert.Single(Answer(Sub() Call New BLL_MonthlyHeads().GetdataMonthlyHeads(1, 1, FYear, rows, "tdscomp_bllgone")))
+        Assert.Single(Answer(Sub() Call New BLL_DetailOfTaxDed26().GetdataDetailOfTaxDed26(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")))
         Assert.Contains("tdscomp_bllgone", Answer(Sub() Call New BLL_MultiPerks().GetdataMultiPerks(1, 1, FYear, #4/1/2024#, rows, "tdscomp_bllgone")).Single())
         Assert.Contains("tdscomp_bllgone", Answer(Sub() Call New BLL_MultiPerks().InsertMultiPerks(FYear, New ArrayList From {New MultiPerks()}, "tdscomp_bllgone")).Single())
     End Sub
