@@ -40,6 +40,10 @@ namespace ServiceUtility.Tests
             mst.Columns.Add("strPAN");
             mst.Columns.Add("strEmpName");
             mst.Rows.Add(5, "ABCPR1234K", "Asha Rao");
+            // Asha's Basic Salary was uploaded before at 40000 a month; this sheet uploads it again.
+            var heads = existing.Tables.Add("monthlyheads");
+            foreach (var c in "AssesseeID HeadId Apr May Jun Jul Aug Sep Oct Nov Decc Jan Feb Mar Tot Taxable".Split(' ')) heads.Columns.Add(c, typeof(double));
+            heads.Rows.Add(new object[] { 5, 37 }.Concat(Enumerable.Repeat((object)40000, 12)).Concat(new object[] { 480000, 480000 }).ToArray());
 
             var sheet = Sheet(SalaryAnd80C,
                 new[] { "Asha Rao", "E01", "ABCPR1234K", "W", "", "", "15/08/1985", "ALL MONTHS", "80C = 150000", "50000", "20000", "" },
@@ -53,7 +57,7 @@ namespace ServiceUtility.Tests
             Assert.Equal(6d, employees["Vikram Sen"]["SerialNo"]);
             Assert.Equal("Y", employees["Vikram Sen"]["SeniorCitiz"]);
             Assert.Equal(19600101d, employees["Vikram Sen"]["dtpDOB"]);
-            Assert.Equal(600000d, Head(result, "monthlyheads", 5, 37)["Tot"]);
+            Assert.Equal("600000 600000", $"{Head(result, "monthlyheads", 5, 37)["Tot"]} {Head(result, "monthlyheads", 5, 37)["Taxable"]}");
             Assert.Equal(1080000d, Head(result, "monthlyheads", 6, 37)["Tot"]);
             Assert.Equal("E02", result.Tables["mstemployeeext"].Rows.Cast<DataRow>().Single(r => (double)r["SerialNo"] == 6)["EmployeeCode"]);
         }

@@ -2799,6 +2799,10 @@ namespace ServiceUtility.Services
                                         }
                                     }
 
+                                    // A month that already holds an amount, from the existing
+                                    // data or an earlier row, has that amount taken back out of
+                                    // Tot and Taxable, so a re-uploaded month replaces it.
+                                    var oldAmount = (double)monthlyHead.GetType().GetProperty(monthNameColName).GetValue(monthlyHead, null);
                                     monthlyHead.GetType().GetProperty(monthNameColName).SetValue(monthlyHead, amount, null);
 
                                     if (HeadName.Contains("Exempt"))
@@ -2807,7 +2811,7 @@ namespace ServiceUtility.Services
                                         // so Taxable = Tot − exempt only when the exempt columns
                                         // come after the gross columns or are summed up over all
                                         // of them.
-                                        monthlyHead.Taxable -= amount;
+                                        monthlyHead.Taxable -= amount - oldAmount;
                                     }
                                     else if (headId == 171)
                                     {
@@ -2816,8 +2820,8 @@ namespace ServiceUtility.Services
                                     }
                                     else
                                     {
-                                        monthlyHead.Tot += amount;
-                                        monthlyHead.Taxable += amount;
+                                        monthlyHead.Tot += amount - oldAmount;
+                                        monthlyHead.Taxable += amount - oldAmount;
                                     }
                                 }
 
