@@ -1711,7 +1711,7 @@ namespace TDS_WindowsService
                             ds.Tables[0].Columns.Remove("ChallanDate");
                             ds.Tables[0].Columns["ChallanDateDummy"].ColumnName = "ChallanDate";
                         }
-                        else
+                        else if (ds.Tables[0].Columns["ChallanDate"].DataType != typeof(double))
                         {
                             ds.Tables[0].AsEnumerable().ToList().ForEach(D =>
                             {

@@ -183,14 +183,18 @@ namespace TDS_WindowsServiceTests
             object[] Line(string no, object date) => new object[] { Tan, 2024, "195", 40000, 0, 1600, 0, 0, 0, 41600, 0, 41600, "0510001", no, date, "Q2", "T004-" + no, "27Q", "N" };
             // A date cell read through a mapping file without ConvertDate.
             WriteSheet(Path.Combine(folder, "bank.xlsx"), header, Line("00125", new DateTime(2024, 7, 15)));
-            File.WriteAllText(Path.Combine(folder, "bank_map.xml"), "<Mapping>" + string.Concat(header.Select(h => "<col><key>" + h.TrimEnd('*') + "</key><value>" + h + "</value></col>")) + "</Mapping>");
+            string map = "<Mapping>" + string.Concat(header.Select(h => "<col><key>" + h.TrimEnd('*') + "</key><value>" + h + "</value></col>")) + "</Mapping>";
+            File.WriteAllText(Path.Combine(folder, "bank_map.xml"), map);
             Call("InsertDataFromExlCSV", "InsertData");
-            // A number cell in yyyyMMdd form, read without a mapping file.
+            // A number cell in yyyyMMdd form, read without a mapping file, and through one with ConvertDate.
             File.Delete(Path.Combine(folder, "bank_map.xml"));
             WriteSheet(Path.Combine(folder, "bank2.xlsx"), header, Line("00126", 20240716));
             Call("InsertDataFromExlCSV", "InsertData");
+            WriteSheet(Path.Combine(folder, "bank3.xlsx"), header, Line("00127", 20240717));
+            File.WriteAllText(Path.Combine(folder, "bank_map.xml"), map.Replace("</Mapping>", "<OtherConfiguration><ConvertDate>1</ConvertDate><ConvertState/><CustomCondition/><CompleteQuery/><DateFormat/><PickYMFromDate/></OtherConfiguration></Mapping>"));
+            Call("InsertDataFromExlCSV", "InsertData");
 
-            Assert.Equal(new[] { "00125|20240715|40000.00", "00126|20240716|40000.00" }, Query("tdsstaging", "SELECT ChallanNo, ChallanDate, TDS FROM tds_challanmaster WHERE Tan = '" + Tan + "' ORDER BY ChallanNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+            Assert.Equal(new[] { "00125|20240715|40000.00", "00126|20240716|40000.00", "00127|20240717|40000.00" }, Query("tdsstaging", "SELECT ChallanNo, ChallanDate, TDS FROM tds_challanmaster WHERE Tan = '" + Tan + "' ORDER BY ChallanNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
             Run("tdsstaging", "DELETE FROM tds_challanmaster WHERE Tan = '" + Tan + "'");
         }
 
