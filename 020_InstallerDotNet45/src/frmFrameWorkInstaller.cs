@@ -146,7 +146,7 @@ namespace Installer_DotNet4_5
                             if (Path.GetFileName(fPath).Contains("45"))
                             {
                                 lblProgressBar.Text = "Installing .Net Framework 4.5"; lblProgressBar.Refresh(); Application.DoEvents();
-                                if (obj.Install(fPath) != 5100)
+                                if (new int[] { 0, 1641, 3010 }.Contains(obj.Install(fPath)))
                                 {
                                     MessageBox.Show("A .Net Framework 4.5 Version is Installed.System need to restart to take the effects. System will restart with in 1 Minute.", "System Restart", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                                     utilcls.KillProcess("TaxServer2008");

@@ -79,6 +79,28 @@ namespace InstallerTests
             Assert.StartsWith("0 at", File.ReadAllText(Path.Combine(dir, "ExitCode.txt")));
         }
 
+        [Theory]
+        [InlineData("#!/bin/sh\nexit 1\n", "+x")]
+        public void InstallerThatFailsOrCannotStartIsNotTakenAsInstalled(string setup, string mode)
+        {
+            using (ZipFile z = new ZipFile())
+            {
+                z.CompressionLevel = Ionic.Zlib.CompressionLevel.None;
+                z.AddEntry("NDP45/readme.txt", new string('x', 5000));
+                z.Save(Path.Combine(host.Folder, "dotNetFrameWork.zip"));
+            }
+            string exe = Path.Combine(dir, "framework", "NDP45", "dotNetFx45_Full_x86_x64.exe");
+            Directory.CreateDirectory(Path.GetDirectoryName(exe));
+            File.WriteAllText(exe, setup);
+            Process.Start("chmod", mode + " " + exe).WaitForExit();
+            Process p = Run("");
+            bool ended = p.WaitForExit(60000);
+            if (!ended) p.Kill();
+            Assert.True(ended);
+            Assert.True(File.Exists(Path.Combine(dir, "shortpath.txt")));
+            Assert.False(File.Exists(Path.Combine(dir, "shutdown.log")));
+        }
+
         [Fact]
         public void CorruptDownloadIsRetriedThreeTimesAndNotInstalled()
         {
