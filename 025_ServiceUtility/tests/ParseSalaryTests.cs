@@ -47,7 +47,8 @@ namespace ServiceUtility.Tests
 
             var sheet = Sheet(SalaryAnd80C,
                 new[] { "Asha Rao", "E01", "ABCPR1234K", "W", "", "", "15/08/1985", "ALL MONTHS", "80C = 150000", "50000", "20000", "" },
-                new[] { "Vikram Sen", "E02", "BCDPS2345L", "S", "", "", "01/01/1960", "ALL MONTHS", "", "90000", "", "5000" });
+                new[] { "Vikram Sen", "E02", "BCDPS2345L", "S", "", "", "01/01/1960", "ALL MONTHS", "", "90000", "", "5000" },
+                new[] { "Vikram Sen", "E02", "BCDPS2345L", "S", "", "", "01/01/1960", "MAY", "", "100000", "", "" });
 
             var result = service.ParseSalary(sheet, existing, 2024);
 
@@ -58,7 +59,9 @@ namespace ServiceUtility.Tests
             Assert.Equal("Y", employees["Vikram Sen"]["SeniorCitiz"]);
             Assert.Equal(19600101d, employees["Vikram Sen"]["dtpDOB"]);
             Assert.Equal("600000 600000", $"{Head(result, "monthlyheads", 5, 37)["Tot"]} {Head(result, "monthlyheads", 5, 37)["Taxable"]}");
-            Assert.Equal(1080000d, Head(result, "monthlyheads", 6, 37)["Tot"]);
+            // His MAY row changes May alone: 11 x 90000 + 100000.
+            var vikram = Head(result, "monthlyheads", 6, 37);
+            Assert.Equal("90000 100000 90000 1090000", $"{vikram["Apr"]} {vikram["May"]} {vikram["Jun"]} {vikram["Tot"]}");
             Assert.Equal("E02", result.Tables["mstemployeeext"].Rows.Cast<DataRow>().Single(r => (double)r["SerialNo"] == 6)["EmployeeCode"]);
         }
 

@@ -2231,13 +2231,11 @@ namespace ServiceUtility.Services
                         // Months to read for this row
                         if (monthName.Equals("ALL MONTHS"))
                         {
-                            // The month list is carried from one row to the next. An "ALL MONTHS"
-                            // row resets it to all twelve months. A single-month row replaces it
-                            // only when that month is not already in the list, so a list that
-                            // still holds all twelve months from an earlier row is kept.
+                            // An "ALL MONTHS" row sets the list to all twelve months. A
+                            // single-month row sets it to that month alone.
                             employeeExistingList = monthList.Split(',').ToList();
                         }
-                        else if (!employeeExistingList.Any(e => e.Equals(monthName)))
+                        else
                         {
                             employeeExistingList = new List<string> { monthName };
                         }
@@ -2670,9 +2668,8 @@ namespace ServiceUtility.Services
                                         }
 
                                         // Taxable and Tot are incremented for every month in the
-                                        // list, including months not written above. For a
-                                        // single-month row the list holds one month, so this adds
-                                        // only once.
+                                        // list. For a single-month row the list holds one month,
+                                        // so this adds only once.
                                         deductionSection.Taxable += allowedRemaining;
                                         deductionSection.Tot += amount;
                                         // The key uses the stored HeadId. For head 171 this is the
@@ -2781,9 +2778,6 @@ namespace ServiceUtility.Services
                                         monthNameColName += "c";
                                     }
 
-                                    // Outside the selected month, amount keeps its value from the
-                                    // previous pass, or from the deduction or HRA code above. That
-                                    // value is then written to the other months too.
                                     if (month.Equals(monthName, StringComparison.OrdinalIgnoreCase) || monthName.Equals("ALL MONTHS", StringComparison.OrdinalIgnoreCase))
                                     {
                                         if (headId == 171)
