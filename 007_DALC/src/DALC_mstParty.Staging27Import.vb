@@ -98,7 +98,7 @@ Partial Public Class DALC_mstParty
                     sbIds.Append(rowAdd("ID").ToString() + ",")
                     If rowAdd("IsModified").ToString() = "Y" Then
                         If Not System.IO.File.Exists(My.Application.Info.DirectoryPath & "\staging_allowduplicatedoc.enc") Then
-                            IsModifiedAlreadyExist27.Append(rowAdd("DocumentNo").ToString() + ",")
+                            IsModifiedAlreadyExist27.Append("'" & SqlText(rowAdd("DocumentNo").ToString()) & "',")
                         End If
                     End If
 

@@ -306,6 +306,11 @@ Public Class JobTests
         Assert.Equal(0, New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder).Rows.Count)
         Assert.Equal("U-1 D'Souza", Scalar(Comp, "SELECT DocumentNo FROM DetailOfTaxDed27 WHERE DocumentNo LIKE 'U-%'"))
         Assert.Equal("INTEREST PAYMENT", Scalar(Comp, "SELECT e.NatureRemittance FROM ExtDetailOfTaxDed27 e JOIN DetailOfTaxDed27 d ON e.Dedid = d.ID WHERE d.DocumentNo LIKE 'U-%'"))
+        ' Sent again as modified, it replaces the row it wrote.
+        Run("tdsstaging", "UPDATE tds_27partymaster SET IsModified = 'Y' WHERE Tan = 'PNED97001E'")
+        ds = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE Tan = 'PNED97001E'", FYear, "Staging", "tdsstaging")
+        Assert.Equal(0, New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder).Rows.Count)
+        Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed27 WHERE DocumentNo LIKE 'U-%'"))
     End Sub
 
     <Fact>
