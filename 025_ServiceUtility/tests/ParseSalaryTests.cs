@@ -97,6 +97,27 @@ namespace ServiceUtility.Tests
         }
 
         [Fact]
+        public void ParseSalary_PutsTheHraReceivedAloneInTheMonthlyHead()
+        {
+            var hra = new[]
+            {
+                new[] { "28", "66", "House Rent Allowance" },
+                new[] { "28", "66", "RentPaid - House Rent Allowance" },
+            };
+            var sheet = Sheet(hra,
+                new[] { "Ravi Kumar", "E03", "CDEPK3456M", "G", "", "", "", "ALL MONTHS", "", "20000", "25000" });
+
+            var result = service.ParseSalary(sheet, null, 2024);
+
+            Assert.Empty(result.Tables["errors"].Rows);
+            // The rent paid goes to hramonthly alone; the allowance is 12 x 20000.
+            var head = Head(result, "monthlyheads", 1, 66);
+            Assert.Equal("20000 240000 240000", $"{head["Apr"]} {head["Tot"]} {head["Taxable"]}");
+            var month = result.Tables["hramonthly"].Rows[0];
+            Assert.Equal("20000 25000", $"{month["AprRec"]} {month["AprUtil"]}");
+        }
+
+        [Fact]
         public void ParseSalary_ReportsBadCellsAndStoresNoRowAfterAnError()
         {
             // 15 blank heads after Basic Salary put 80C in column 26, spreadsheet letter AA.

@@ -2456,8 +2456,8 @@ namespace ServiceUtility.Services
                                         // This also applies to the rent columns.
                                         continue;
                                     }
-                                    //Skipping metro city value  not to affect                 
-                                    if (HeadName.Contains("MetroCity"))
+                                    //Skipping metro city and rent paid values not to affect
+                                    if (HeadName.Contains("MetroCity") || HeadName.Replace(" ", "").Contains("RentPaid-HouseRentAllowance"))
                                     {
                                         continue;
                                     }
