@@ -77,14 +77,19 @@ namespace TDS_WindowsServiceTests
                 "D3,Esha Design,V2,194J,AAFCE2222N,T004-003,,," + Tan + ",2024,60000,20240801,10,6000,0,0,6000,,,N,N,,," });
             WriteSheet(Path.Combine(folder, "late.xlsx"), Header.Split(','),
                 new object[] { "D4", "Farah Tech", "V4", "194J", "AAFCF3333P", "T004-004", null, null, Tan, 2024, 40000, "1/08/2024", 10, 4000, 0, 0, 4000, null, null, "N", "N" });
+            // Challan dates as date cells; the second payment has no challan yet.
+            WriteSheet(Path.Combine(folder, "paid.xlsx"), Header.Split(','),
+                new object[] { "D5", "Gita Works", "V5", "194J", "AAFCG4444Q", "T004-005", null, null, Tan, 2024, 20000, "02/08/2024", 10, 2000, 0, 0, 2000, "N", "N", "N", "N", "00130", "0510001", new DateTime(2024, 8, 7) },
+                new object[] { "D6", "Hari Prints", "V6", "194J", "AAFCH5555R", "T004-006", null, null, Tan, 2024, 30000, "03/08/2024", 10, 3000, 0, 0, 3000, "N", "N", "N", "N" });
 
             Call("InsertDataFromExlCSV", "InsertData");
 
             Assert.Single(Directory.GetFiles(Path.Combine(folder, "CompleteParty"), "*_Party26Q.csv"));
+            Assert.Single(Directory.GetFiles(Path.Combine(folder, "CompleteParty"), "*_paid.xlsx"));
             Assert.Single(Directory.GetFiles(Path.Combine(folder, "FailedParty"), "*_late.xlsx"));
             Assert.Contains("ConvertDate", File.ReadAllText(Directory.GetFiles(Path.Combine(folder, "FailedParty"), "*_late.txt").Single()));
-            DataTable rows = Query("tdsstaging", "SELECT DocumentNo, PaymentAmount, TDS, PaymentDate FROM tds_partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo");
-            Assert.Equal(new[] { "T004-001|100000.00|10000.00|20240615", "T004-003,T004-002|30000.00|3000.00|20240801" },
+            DataTable rows = Query("tdsstaging", "SELECT DocumentNo, PaymentAmount, TDS, PaymentDate, ChallanDate FROM tds_partymaster WHERE Tan = '" + Tan + "' ORDER BY DocumentNo");
+            Assert.Equal(new[] { "T004-001|100000.00|10000.00|20240615|0", "T004-003,T004-002|30000.00|3000.00|20240801|0", "T004-005|20000.00|2000.00|20240802|20240807", "T004-006|30000.00|3000.00|20240803|0" },
                 rows.Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
         }
 
@@ -188,13 +193,15 @@ namespace TDS_WindowsServiceTests
             Call("InsertDataFromExlCSV", "InsertData");
             // A number cell in yyyyMMdd form, read without a mapping file, and through one with ConvertDate.
             File.Delete(Path.Combine(folder, "bank_map.xml"));
-            WriteSheet(Path.Combine(folder, "bank2.xlsx"), header, Line("00126", 20240716));
+            // Its second challan has blank Surcharge and Cess cells in those number columns.
+            WriteSheet(Path.Combine(folder, "bank2.xlsx"), header, Line("00126", 20240716), Line("00128", 20240718).Select((v, i) => i == 4 || i == 5 ? null : v).ToArray());
             Call("InsertDataFromExlCSV", "InsertData");
+            Assert.Single(Directory.GetFiles(Path.Combine(folder, "CompleteChallan"), "*_bank2.xlsx"));
             WriteSheet(Path.Combine(folder, "bank3.xlsx"), header, Line("00127", 20240717));
             File.WriteAllText(Path.Combine(folder, "bank_map.xml"), map.Replace("</Mapping>", "<OtherConfiguration><ConvertDate>1</ConvertDate><ConvertState/><CustomCondition/><CompleteQuery/><DateFormat/><PickYMFromDate/></OtherConfiguration></Mapping>"));
             Call("InsertDataFromExlCSV", "InsertData");
 
-            Assert.Equal(new[] { "00125|20240715|40000.00", "00126|20240716|40000.00", "00127|20240717|40000.00" }, Query("tdsstaging", "SELECT ChallanNo, ChallanDate, TDS FROM tds_challanmaster WHERE Tan = '" + Tan + "' ORDER BY ChallanNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
+            Assert.Equal(new[] { "00125|20240715|40000.00", "00126|20240716|40000.00", "00127|20240717|40000.00", "00128|20240718|40000.00" }, Query("tdsstaging", "SELECT ChallanNo, ChallanDate, TDS FROM tds_challanmaster WHERE Tan = '" + Tan + "' ORDER BY ChallanNo").Rows.Cast<DataRow>().Select(r => string.Join("|", r.ItemArray)).ToArray());
             Run("tdsstaging", "DELETE FROM tds_challanmaster WHERE Tan = '" + Tan + "'");
         }
 
