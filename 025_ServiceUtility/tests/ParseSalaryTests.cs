@@ -104,15 +104,22 @@ namespace ServiceUtility.Tests
                 new[] { "28", "66", "House Rent Allowance" },
                 new[] { "28", "66", "RentPaid - House Rent Allowance" },
             };
+            // Asha already has a landlord record; Ravi has none.
+            var existing = new DataSet();
+            existing.Tables.Add("mstemployee").Columns.AddRange(new[] { new DataColumn("SerialNo", typeof(double)), new DataColumn("strPAN"), new DataColumn("strEmpName") });
+            existing.Tables["mstemployee"].Rows.Add(5, "ABCPR1234K", "Asha Rao");
+            existing.Tables.Add("hralldetail").Columns.Add("Empid", typeof(double));
+            existing.Tables["hralldetail"].Rows.Add(5);
             var sheet = Sheet(hra,
+                new[] { "Asha Rao", "E01", "ABCPR1234K", "W", "", "", "", "ALL MONTHS", "", "20000", "25000" },
                 new[] { "Ravi Kumar", "E03", "CDEPK3456M", "G", "", "", "", "ALL MONTHS", "", "20000", "25000" });
 
-            var result = service.ParseSalary(sheet, null, 2024);
+            var result = service.ParseSalary(sheet, existing, 2024);
 
             Assert.Empty(result.Tables["errors"].Rows);
             // The rent paid goes to hramonthly alone; the allowance is 12 x 20000.
-            var head = Head(result, "monthlyheads", 1, 66);
-            Assert.Equal("20000 240000 240000", $"{head["Apr"]} {head["Tot"]} {head["Taxable"]}");
+            var heads = new[] { 5d, 6d }.Select(e => Head(result, "monthlyheads", e, 66)).Select(h => $"{h["Apr"]} {h["Tot"]} {h["Taxable"]}");
+            Assert.Equal(new[] { "20000 240000 240000", "20000 240000 240000" }, heads);
             var month = result.Tables["hramonthly"].Rows[0];
             Assert.Equal("20000 25000", $"{month["AprRec"]} {month["AprUtil"]}");
         }

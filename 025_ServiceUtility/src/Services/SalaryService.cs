@@ -2451,13 +2451,9 @@ namespace ServiceUtility.Services
                                     if (hraAllHead != null)
                                     {
                                         hraAllDetailDictionary[employee.SerialNo] = hraAllHead;
-                                        // Once the landlord record exists, every later HRA column
-                                        // for this employee skips the monthly-head write below.
-                                        // This also applies to the rent columns.
-                                        continue;
                                     }
-                                    //Skipping metro city and rent paid values not to affect
-                                    if (HeadName.Contains("MetroCity") || HeadName.Replace(" ", "").Contains("RentPaid-HouseRentAllowance"))
+                                    //Skipping landlord, metro city and rent paid values not to affect
+                                    if (HeadName.Contains("Landlord") || HeadName.Contains("MetroCity") || HeadName.Replace(" ", "").Contains("RentPaid-HouseRentAllowance"))
                                     {
                                         continue;
                                     }
