@@ -78,7 +78,7 @@ namespace Installer_DotNet4_5
                     }
                 }
             }
-            catch (Exception ex) { utilcls.WriteLog(AppDomain.CurrentDomain.BaseDirectory + @"\Exception.txt", "Install Exception : " + ex.Message, true); }
+            catch (Exception ex) { Res = -1; utilcls.WriteLog(AppDomain.CurrentDomain.BaseDirectory + @"\Exception.txt", "Install Exception : " + ex.Message, true); }
             return Res;
         }
     }

@@ -81,6 +81,7 @@ namespace InstallerTests
 
         [Theory]
         [InlineData("#!/bin/sh\nexit 1\n", "+x")]
+        [InlineData("not a program", "-x")]
         public void InstallerThatFailsOrCannotStartIsNotTakenAsInstalled(string setup, string mode)
         {
             using (ZipFile z = new ZipFile())
