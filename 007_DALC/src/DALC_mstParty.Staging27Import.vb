@@ -150,8 +150,8 @@ Partial Public Class DALC_mstParty
                     obj_DBTransactionMySQL = New DBTransactionMySQL()
                 End If
                 If IsModifiedAlreadyExist27 IsNot Nothing AndAlso IsModifiedAlreadyExist27.Length > 0 Then
-                    obj_DBTransactionMySQL.ExecuteNonQuery(str27ExtDeleteIn_PreImportCheck + "(" + IsModifiedAlreadyExist27.ToString().Substring(0, IsModifiedAlreadyExist27.ToString().Length - 1) + "))", Fyear, strCompName)
-                    obj_DBTransactionMySQL.ExecuteNonQuery(str27Delete_PreImportCheck + "(" + IsModifiedAlreadyExist27.ToString().Substring(0, IsModifiedAlreadyExist27.ToString().Length - 1) + ")", Fyear, strCompName)
+                    If Not obj_DBTransactionMySQL.ExecuteNonQuery(str27ExtDeleteIn_PreImportCheck + "(" + IsModifiedAlreadyExist27.ToString().Substring(0, IsModifiedAlreadyExist27.ToString().Length - 1) + "))", Fyear, strCompName) Then Throw New DataException("Insert27FromStagingByProc_New ::: the delete of modified documents failed in " & strCompName)
+                    If Not obj_DBTransactionMySQL.ExecuteNonQuery(str27Delete_PreImportCheck + "(" + IsModifiedAlreadyExist27.ToString().Substring(0, IsModifiedAlreadyExist27.ToString().Length - 1) + ")", Fyear, strCompName) Then Throw New DataException("Insert27FromStagingByProc_New ::: the delete of modified documents failed in " & strCompName)
                 End If
 
                 obj_DBTransactionMySQL.ExecuteNonQueryTDS_Multiple27Q(arrInsertquery, Fyear, strCompName)

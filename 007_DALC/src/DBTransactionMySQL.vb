@@ -2014,6 +2014,7 @@ tag:        If conn.State = ConnectionState.Closed Then
                     cmd.ExecuteScalar()
                 Catch ex As Exception
                     CreateLog(ex.Message, "DBTransactionMySQL", "ExecuteNonQueryTDS_Multiple27Q")
+                    Throw
                 End Try
 
             Next
@@ -2026,6 +2027,7 @@ tag:        If conn.State = ConnectionState.Closed Then
             method = "ExecuteNonQueryTDS_MultipleNew"
             CreateLog(QryStr, MSG, method)
             If conn.State = ConnectionState.Open Then conn.Close()
+            Throw
         End Try
         cmd = Nothing
         Return hs

@@ -277,6 +277,14 @@ Public Class JobTests
         Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE Tan = 'PNED97001E' ORDER BY DocumentNo", FYear, "Staging", "tdsstaging")
         Dim errors As DataTable = New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder)
         Assert.Equal("R-2:Section does Not exist In database.", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
+        ' A 2026 deduction that the company's DetailOfTaxDed27 refuses (it has no SectionNewITAct column) fails the import.
+        Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026", "INSERT INTO mstCompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '_dalct', 'PNED97001E', 2026, 0)")
+        Run(Comp, "UPDATE SectionDetail SET SectionNewITAct = '393', CodeNewITAct = '1001' WHERE TaxSection = '193'")
+        Run("tdsstaging", "UPDATE tds_27partymaster SET Fyear = 2026, PaymentDate = 20260710 WHERE DocumentNo = 'R-1'")
+        ds = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE DocumentNo = 'R-1'", FYear, "Staging", "tdsstaging")
+        Dim failure As Exception = Record.Exception(Sub() Call New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder))
+        Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026")
+        Assert.Contains("SectionNewITAct", Assert.IsType(Of MySqlException)(failure).Message)
     End Sub
 
     <Fact>
