@@ -101,18 +101,19 @@ namespace ServiceUtility.Tests
         {
             var hra = new[]
             {
+                new[] { "28", "66", "Landlord Name" },
                 new[] { "28", "66", "House Rent Allowance" },
                 new[] { "28", "66", "RentPaid - House Rent Allowance" },
             };
-            // Asha already has a landlord record; Ravi has none.
+            // Asha already has a landlord record; Ravi's comes from the sheet.
             var existing = new DataSet();
             existing.Tables.Add("mstemployee").Columns.AddRange(new[] { new DataColumn("SerialNo", typeof(double)), new DataColumn("strPAN"), new DataColumn("strEmpName") });
             existing.Tables["mstemployee"].Rows.Add(5, "ABCPR1234K", "Asha Rao");
             existing.Tables.Add("hralldetail").Columns.Add("Empid", typeof(double));
             existing.Tables["hralldetail"].Rows.Add(5);
             var sheet = Sheet(hra,
-                new[] { "Asha Rao", "E01", "ABCPR1234K", "W", "", "", "", "ALL MONTHS", "", "20000", "25000" },
-                new[] { "Ravi Kumar", "E03", "CDEPK3456M", "G", "", "", "", "ALL MONTHS", "", "20000", "25000" });
+                new[] { "Asha Rao", "E01", "ABCPR1234K", "W", "", "", "", "ALL MONTHS", "", "", "20000", "25000" },
+                new[] { "Ravi Kumar", "E03", "CDEPK3456M", "G", "", "", "", "ALL MONTHS", "", "K Mehta", "20000", "25000" });
 
             var result = service.ParseSalary(sheet, existing, 2024);
 
@@ -122,6 +123,7 @@ namespace ServiceUtility.Tests
             Assert.Equal(new[] { "20000 240000 240000", "20000 240000 240000" }, heads);
             var month = result.Tables["hramonthly"].Rows[0];
             Assert.Equal("20000 25000", $"{month["AprRec"]} {month["AprUtil"]}");
+            Assert.Equal("K Mehta", result.Tables["hralldetail"].Rows.Cast<DataRow>().Single(r => (double)r["Empid"] == 6)["Name"]);
         }
 
         [Fact]

@@ -2430,17 +2430,17 @@ namespace ServiceUtility.Services
                                     // HRA Landloard
                                     if (HeadName.Contains("Landlord Name"))
                                     {
-                                        monthNameColName = "HRALL_Name";
+                                        monthNameColName = "Name";
                                         hraAllHead.GetType().GetProperty(monthNameColName).SetValue(hraAllHead, monthColName, null);
                                     }
                                     else if (HeadName.Contains("Landlord PAN"))
                                     {
-                                        monthNameColName = "HRALL_PAN";
+                                        monthNameColName = "PAN";
                                         hraAllHead.GetType().GetProperty(monthNameColName).SetValue(hraAllHead, monthColName, null);
                                     }
                                     else if (HeadName.Contains("Landlord Address"))
                                     {
-                                        monthNameColName = "HRALL_Address";
+                                        monthNameColName = "Address";
                                         hraAllHead.GetType().GetProperty(monthNameColName).SetValue(hraAllHead, monthColName, null);
                                     }
 
