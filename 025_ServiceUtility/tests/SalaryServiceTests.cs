@@ -125,9 +125,12 @@ namespace ServiceUtility.Tests
         [InlineData(6000000, false, 161250)]          // full 10% once relief no longer bites
         [InlineData(5010000, true, 7000)]             // new regime relief base 1190000
         [InlineData(10010000, false, 288250)]         // 15% band, relief against 1 crore
-        public void SurchargeWithMarginalRelief(double income, bool newRegime, double surcharge)
+        [InlineData(5010000, true, 7000, 2025)]       // FY 2025 new regime: tax 1080000 at 50 lakh
+        [InlineData(10010000, true, 265000, 2025)]    // 2838000 at 1 crore
+        [InlineData(20010000, true, 844000, 2025)]    // 6417000 at 2 crore
+        public void SurchargeWithMarginalRelief(double income, bool newRegime, double surcharge, int year = 2024)
         {
-            Assert.Equal(surcharge, service.CalculateSurcharge(income, 0, "MALE", 2024, false, true, newRegime));
+            Assert.Equal(surcharge, service.CalculateSurcharge(income, 0, "MALE", year, false, true, newRegime));
         }
     }
 }

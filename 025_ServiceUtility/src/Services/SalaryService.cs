@@ -1748,7 +1748,7 @@ namespace ServiceUtility.Services
                     {
                         if (IsNewResime)
                         {
-                            dSurcharge_5Per_MoreThan5Lakh = 1190000 + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 1080000 : 1190000) + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
@@ -1759,7 +1759,7 @@ namespace ServiceUtility.Services
                     {
                         if (IsNewResime)
                         {
-                            dSurcharge_5Per_MoreThan5Lakh = 1190000 - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 1080000 : 1190000) - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
@@ -1770,7 +1770,7 @@ namespace ServiceUtility.Services
                     {
                         if (IsNewResime)
                         {
-                            dSurcharge_5Per_MoreThan5Lakh = 1190000 - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 1080000 : 1190000) - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
@@ -1814,7 +1814,7 @@ namespace ServiceUtility.Services
                     {
                         if (IsNewResime)
                         {
-                            dSurcharge_5Per_MoreThan5Lakh = 2959000 + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 2838000 : 2959000) + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
@@ -1828,7 +1828,7 @@ namespace ServiceUtility.Services
                     {
                         if (IsNewResime)
                         {
-                            dSurcharge_5Per_MoreThan5Lakh = 2959000 - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 2838000 : 2959000) - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
@@ -1839,7 +1839,7 @@ namespace ServiceUtility.Services
                     {
                         if (IsNewResime)
                         {
-                            dSurcharge_5Per_MoreThan5Lakh = 2959000 - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 2838000 : 2959000) - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
@@ -1884,7 +1884,7 @@ namespace ServiceUtility.Services
                         if (IsNewResime)
                         {
 
-                            dSurcharge_5Per_MoreThan5Lakh = 6543500 + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 6417000 : 6543500) + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
@@ -1896,7 +1896,7 @@ namespace ServiceUtility.Services
                     {
                         if (IsNewResime)
                         {
-                            dSurcharge_5Per_MoreThan5Lakh = 6543500 - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 6417000 : 6543500) - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
@@ -1907,7 +1907,7 @@ namespace ServiceUtility.Services
                     {
                         if (IsNewResime)
                         {
-                            dSurcharge_5Per_MoreThan5Lakh = 6543500 - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
+                            dSurcharge_5Per_MoreThan5Lakh = (dteAssesmentYear >= 2025 ? 6417000 : 6543500) - tempHealthCess + temp_IT_5Per_MoreThan5Lakh;
                         }
                         else
                         {
