@@ -373,10 +373,10 @@ Partial Public Class DALC_mstParty
                                 If DocumentNos IsNot Nothing AndAlso DocumentNos.Length > 0 Then
                                     ' The delete runs before the insert so replaced documents are
                                     ' not duplicated. Substring removes the trailing comma.
-                                    obj_DBTransactionMySQL.ExecuteNonQuery(deletestr & "(" & DocumentNos.ToString.Substring(0, DocumentNos.ToString.Length - 1) & ")", FinYear, CompId)
+                                    If Not obj_DBTransactionMySQL.ExecuteNonQuery(deletestr & "(" & DocumentNos.ToString.Substring(0, DocumentNos.ToString.Length - 1) & ")", FinYear, CompId) Then Throw New DataException("Insert28FromStagingByProc_New ::: a write to " & CompId & " failed")
                                 End If
 
-                                obj_DBTransactionMySQL.ExecuteNonQuery(insertstr & insertQuery.ToString.Substring(0, insertQuery.ToString.Length - 1), FinYear, CompId)
+                                If Not obj_DBTransactionMySQL.ExecuteNonQuery(insertstr & insertQuery.ToString.Substring(0, insertQuery.ToString.Length - 1), FinYear, CompId) Then Throw New DataException("Insert28FromStagingByProc_New ::: a write to " & CompId & " failed")
 
                                 insertQuery = New System.Text.StringBuilder
                                 DocumentNos = New System.Text.StringBuilder
@@ -390,9 +390,9 @@ Partial Public Class DALC_mstParty
                 If insertQuery IsNot Nothing AndAlso insertQuery.ToString.Length > 0 Then
                     If obj_DBTransactionMySQL Is Nothing Then obj_DBTransactionMySQL = New DBTransactionMySQL
                     If DocumentNos IsNot Nothing AndAlso DocumentNos.Length > 0 Then
-                        obj_DBTransactionMySQL.ExecuteNonQuery(deletestr & "(" & DocumentNos.ToString.Substring(0, DocumentNos.ToString.Length - 1) & ")", FinYear, CompId)
+                        If Not obj_DBTransactionMySQL.ExecuteNonQuery(deletestr & "(" & DocumentNos.ToString.Substring(0, DocumentNos.ToString.Length - 1) & ")", FinYear, CompId) Then Throw New DataException("Insert28FromStagingByProc_New ::: a write to " & CompId & " failed")
                     End If
-                    obj_DBTransactionMySQL.ExecuteNonQuery(insertstr & insertQuery.ToString.Substring(0, insertQuery.ToString.Length - 1), FinYear, CompId)
+                    If Not obj_DBTransactionMySQL.ExecuteNonQuery(insertstr & insertQuery.ToString.Substring(0, insertQuery.ToString.Length - 1), FinYear, CompId) Then Throw New DataException("Insert28FromStagingByProc_New ::: a write to " & CompId & " failed")
                 End If
                 DocumentNos = New System.Text.StringBuilder
 

@@ -334,6 +334,26 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Imports28QCollectionsAndFailsOnOneTheDatabaseRefuses()
+        Run("tdsstaging", "DELETE FROM tds_28partymaster WHERE Tan = 'PNED97001E'")
+        Run(Comp, "DELETE FROM DetailOfTaxDed27EQ WHERE DocumentNo LIKE 'K-%'")
+        Run("tdsstaging", "INSERT INTO tds_28partymaster (CollecteeName, Section, PAN, DocumentNo, Tan, Fyear, CollectAmount, CollectDate, Rate, TCS, TotalCollectedAmt, Is_Scrap, IsModified) VALUES " &
+            "('Kiran Traders', '206C', 'AAFCK1234L', 'K-1', 'PNED97001E', 2024, 100000, 20240710, 1, 1000, 1000, 'Y', 'N')")
+        Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_28partymaster WHERE Tan = 'PNED97001E'", FYear, "Staging", "tdsstaging")
+        Dim errors As DataTable = New DALC_mstParty().Insert28FromStagingByProc_New(ds, New Text.StringBuilder)
+        Assert.Equal("", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
+        Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed27EQ WHERE DocumentNo = 'K-1'"))
+        ' A 2026 collection that the company's DetailOfTaxDed27EQ refuses (it has no SectionNewITAct column) fails the import.
+        Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026", "INSERT INTO mstCompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '_dalct', 'PNED97001E', 2026, 0)")
+        Run(Comp, "UPDATE SectionDetail SET SectionNewITAct = '394', CodeNewITAct = '1060' WHERE form = 28 AND Description = 'Scrap'")
+        Run("tdsstaging", "UPDATE tds_28partymaster SET Fyear = 2026, CollectDate = 20260710, DocumentNo = 'K-2' WHERE Tan = 'PNED97001E'")
+        ds = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_28partymaster WHERE Tan = 'PNED97001E'", FYear, "Staging", "tdsstaging")
+        Dim failure As Exception = Record.Exception(Sub() Call New DALC_mstParty().Insert28FromStagingByProc_New(ds, New Text.StringBuilder))
+        Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026")
+        Assert.IsType(Of DataException)(failure)
+    End Sub
+
+    <Fact>
     Public Sub ImportsFromAnOutsideMySqlDatabase()
         Assert.Equal("Connection Established Successfull !!", Remote.TestConnection("MySQL", "Server=127.0.0.1;Port=3306;UID=root;Password=YOUR_DB_PASSWORD;Database=" & Comp))
         Assert.StartsWith("Failed !!", Remote.TestConnection("Oracle", "Data Source=orcl"))
