@@ -184,14 +184,14 @@ Partial Public Class DALC_mstParty
                                 If sbDoc IsNot Nothing Then
                                     If sbDoc.Length > 0 Then
                                         mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Start Deleting" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
-                                        obj_DBTransactionMySQL.ExecuteNonQuery(lstrDeleteQuery & "(" & sbDoc.ToString.Substring(0, sbDoc.ToString.Length - 1) & ")", l_FinancialYear, str_Company)
+                                        If Not obj_DBTransactionMySQL.ExecuteNonQuery(lstrDeleteQuery & "(" & sbDoc.ToString.Substring(0, sbDoc.ToString.Length - 1) & ")", l_FinancialYear, str_Company) Then Throw New DataException("InsertFromStagingByProc_New ::: a write to " & str_Company & " failed")
                                         mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Finished Deleting" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
                                     End If
                                 End If
                                 If lStringb IsNot Nothing Then
                                     If lStringb.Length > 0 Then
                                         mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Start Inserting 2000" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
-                                        obj_DBTransactionMySQL.ExecuteNonQuery(lstrQuery & lStringb.ToString.Substring(0, lStringb.ToString.Length - 1), l_FinancialYear, str_Company)
+                                        If Not obj_DBTransactionMySQL.ExecuteNonQuery(lstrQuery & lStringb.ToString.Substring(0, lStringb.ToString.Length - 1), l_FinancialYear, str_Company) Then Throw New DataException("InsertFromStagingByProc_New ::: a write to " & str_Company & " failed")
                                         mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Finished Inserting 2000" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
                                     End If
                                 End If
@@ -211,12 +211,12 @@ Partial Public Class DALC_mstParty
                         If sbDoc IsNot Nothing Then
                             If sbDoc.Length > 0 Then
                                 mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Start Deleting" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
-                                obj_DBTransactionMySQL.ExecuteNonQuery(lstrDeleteQuery & "(" & sbDoc.ToString.Substring(0, sbDoc.ToString.Length - 1) & ")", l_FinancialYear, str_Company)
+                                If Not obj_DBTransactionMySQL.ExecuteNonQuery(lstrDeleteQuery & "(" & sbDoc.ToString.Substring(0, sbDoc.ToString.Length - 1) & ")", l_FinancialYear, str_Company) Then Throw New DataException("InsertFromStagingByProc_New ::: a write to " & str_Company & " failed")
                                 mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Finished Deleting" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
                             End If
                         End If
                         mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Start Inserting" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
-                        obj_DBTransactionMySQL.ExecuteNonQuery(lstrQuery & lStringb.ToString.Substring(0, lStringb.ToString.Length - 1), l_FinancialYear, str_Company)
+                        If Not obj_DBTransactionMySQL.ExecuteNonQuery(lstrQuery & lStringb.ToString.Substring(0, lStringb.ToString.Length - 1), l_FinancialYear, str_Company) Then Throw New DataException("InsertFromStagingByProc_New ::: a write to " & str_Company & " failed")
                         mdl_Functions.CreateLogStaging("InsertFromStagingByProc_New :: Finished Inserting" & System.DateTime.Now.ToString("yyyyMMdd HH:mm:ss.FFF"), "", "")
                     End If
                 End If
