@@ -148,6 +148,17 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub Imports24QSalaryDetailsFromStaging()
+        Run("tdsstaging", "DELETE FROM tds_24partymaster WHERE Tan = 'PNED97001E'")
+        Run("tdsstaging", "INSERT INTO tds_24partymaster (EmployeeName, PAN, Tan, Fyear, SalaryFromCurrentEmployer, TaxableIncome, IncomeTax, Cess, NetIncomeTax, DocumentNo, IsModified) VALUES " &
+            "('Anil Rao', 'ABCPR1234K', 'PNED97001E', 2024, 800000, 725000, 40000, 1600, 41600, 'E-1', 'N')")
+        Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_24partymaster WHERE Tan = 'PNED97001E'", FYear, "Staging", "tdsstaging")
+        Dim errors As DataTable = New DALC_mstParty().Insert24FromStagingByProc_New(ds, New Text.StringBuilder)
+        Assert.Equal("", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
+        Assert.Equal(41600.0, Scalar(Comp, "SELECT NetTaxPayble FROM form24Deductee WHERE DocumentNo = 'E-1'"))
+    End Sub
+
+    <Fact>
     Public Sub RefusesA27QStagingRowThatFailsValidation()
         Dim row As New GST_Push27PartyMaster With {.ID = 7, .Tan = "PNED97001E", .Fyear = FYear, .DeducteeName = "Non Resident", .PAN = "PANNOTAVBL", .DocumentNo = "Q-1", .PaymentDate = 20240610}
         Dim errors As List(Of Push_ErrorList) = New DALC_mstParty().Insert27FromStagingByProc(New List(Of GST_Push27PartyMaster) From {row})
@@ -277,14 +288,17 @@ Public Class JobTests
         Dim ds As DataSet = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE Tan = 'PNED97001E' ORDER BY DocumentNo", FYear, "Staging", "tdsstaging")
         Dim errors As DataTable = New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder)
         Assert.Equal("R-2:Section does Not exist In database.", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
-        ' A 2026 deduction that the company's DetailOfTaxDed27 refuses (it has no SectionNewITAct column) fails the import.
+        ' A 2026 deduction is written with its section's new-Act number and code.
         Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026", "INSERT INTO mstCompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '_dalct', 'PNED97001E', 2026, 0)")
         Run(Comp, "UPDATE SectionDetail SET SectionNewITAct = '393', CodeNewITAct = '1001' WHERE TaxSection = '193'")
-        Run("tdsstaging", "UPDATE tds_27partymaster SET Fyear = 2026, PaymentDate = 20260710 WHERE DocumentNo = 'R-1'")
-        ds = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE DocumentNo = 'R-1'", FYear, "Staging", "tdsstaging")
-        Dim failure As Exception = Record.Exception(Sub() Call New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder))
-        Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026")
-        Assert.Contains("SectionNewITAct", Assert.IsType(Of MySqlException)(failure).Message)
+        Run("tdsstaging", "UPDATE tds_27partymaster SET Fyear = 2026, PaymentDate = 20260710, DocumentNo = 'R-3' WHERE DocumentNo = 'R-1'")
+        ds = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_27partymaster WHERE DocumentNo = 'R-3'", FYear, "Staging", "tdsstaging")
+        Try
+            Assert.Equal(0, New DALC_mstParty().Insert27FromStagingByProc_New(ds, New Text.StringBuilder).Rows.Count)
+        Finally
+            Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026")
+        End Try
+        Assert.Equal("1001", Scalar(Comp, "SELECT CodeNewITAct FROM DetailOfTaxDed27 WHERE DocumentNo = 'R-3'"))
     End Sub
 
     <Fact>
@@ -334,7 +348,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Imports28QCollectionsAndFailsOnOneTheDatabaseRefuses()
+    Public Sub Imports28QCollectionsOfThisYearAndOfTheNewAct()
         Run("tdsstaging", "DELETE FROM tds_28partymaster WHERE Tan = 'PNED97001E'")
         Run(Comp, "DELETE FROM DetailOfTaxDed27EQ WHERE DocumentNo LIKE 'K-%'")
         Run("tdsstaging", "INSERT INTO tds_28partymaster (CollecteeName, Section, PAN, DocumentNo, Tan, Fyear, CollectAmount, CollectDate, Rate, TCS, TotalCollectedAmt, Is_Scrap, IsModified) VALUES " &
@@ -343,14 +357,17 @@ Public Class JobTests
         Dim errors As DataTable = New DALC_mstParty().Insert28FromStagingByProc_New(ds, New Text.StringBuilder)
         Assert.Equal("", String.Join("|", errors.Rows.Cast(Of DataRow).Select(Function(r) r("DocumentNo") & ":" & r("Error"))))
         Assert.Equal(1L, Scalar(Comp, "SELECT COUNT(*) FROM DetailOfTaxDed27EQ WHERE DocumentNo = 'K-1'"))
-        ' A 2026 collection that the company's DetailOfTaxDed27EQ refuses (it has no SectionNewITAct column) fails the import.
+        ' A 2026 collection is written with its section's new-Act number and code.
         Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026", "INSERT INTO mstCompany (id, OrgCode, TANNo, FinancialYear, IsCompDel) VALUES (0, '_dalct', 'PNED97001E', 2026, 0)")
         Run(Comp, "UPDATE SectionDetail SET SectionNewITAct = '394', CodeNewITAct = '1060' WHERE form = 28 AND Description = 'Scrap'")
         Run("tdsstaging", "UPDATE tds_28partymaster SET Fyear = 2026, CollectDate = 20260710, DocumentNo = 'K-2' WHERE Tan = 'PNED97001E'")
         ds = Remote.DALC_GetStaggingDataSet("SELECT * FROM tds_28partymaster WHERE Tan = 'PNED97001E'", FYear, "Staging", "tdsstaging")
-        Dim failure As Exception = Record.Exception(Sub() Call New DALC_mstParty().Insert28FromStagingByProc_New(ds, New Text.StringBuilder))
-        Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026")
-        Assert.IsType(Of DataException)(failure)
+        Try
+            Assert.Equal(0, New DALC_mstParty().Insert28FromStagingByProc_New(ds, New Text.StringBuilder).Rows.Count)
+        Finally
+            Run("TdsMain", "DELETE FROM mstCompany WHERE OrgCode = '_dalct' AND FinancialYear = 2026")
+        End Try
+        Assert.Equal("1060", Scalar(Comp, "SELECT CodeNewITAct FROM DetailOfTaxDed27EQ WHERE DocumentNo = 'K-2'"))
     End Sub
 
     <Fact>

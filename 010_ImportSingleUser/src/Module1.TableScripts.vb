@@ -278,6 +278,7 @@ Partial Module Module1
                 commandlist.Add("ALTER TABLE DetailOfTaxDed27 ADD COLUMN TaxSectionDetail Varchar(200)")
                 ' NOT NULL default 0 gives every existing Form24Deductee row a Rebate87A of 0.
                 commandlist.Add("ALTER TABLE Form24Deductee ADD COLUMN Rebate87A  double NOT NULL default 0")
+                commandlist.Add("ALTER TABLE Form24Deductee ADD COLUMN DocumentNo varchar(200)")
                 commandlist.Add("ALTER TABLE TaxDeductedExt ADD COLUMN Form varchar(50)")
                 commandlist.Add("ALTER TABLE TaxDeductedExt ADD COLUMN Quater varchar(50)")
 
@@ -318,6 +319,10 @@ Partial Module Module1
                 commandlist.Add("alter table DetailOfTaxDed26 add column SectionNewITAct VARCHAR(255)")
                 commandlist.Add("alter table DetailOfTaxDed26 add column CodeNewITAct VARCHAR(255)")
                 commandlist.Add("alter table DetailOfTaxDed26 add column Form121 VARCHAR(255)")
+                commandlist.Add("alter table DetailOfTaxDed27 add column SectionNewITAct VARCHAR(255)")
+                commandlist.Add("alter table DetailOfTaxDed27 add column CodeNewITAct VARCHAR(255)")
+                commandlist.Add("alter table DetailOfTaxDed27EQ add column SectionNewITAct VARCHAR(255)")
+                commandlist.Add("alter table DetailOfTaxDed27EQ add column CodeNewITAct VARCHAR(255)")
                 commandlist.Add("alter table SectionDetail add column SectionNewITAct VARCHAR(255)")
                 commandlist.Add("alter table SectionDetail add column CodeNewITAct VARCHAR(255)")
                 commandlist.Add("alter table mstEmployeeExt add column dtpDOJActual double")
